@@ -1,0 +1,16 @@
+using Food.Application.Services;
+using Food.Services.Implementations;
+using Food.ViewModels;
+
+namespace Food.Valrolia.Pages.LoadingPage;
+
+public partial class MiddleSection : ContentView
+{
+	/// <summary>
+	/// Only loads the XAML logo, with no bindings or view model.
+	/// </summary>
+	public MiddleSection()
+	{
+		InitializeComponent();
+	}
+}

@@ -1,0 +1,23 @@
+using Food.Application.Caches;
+using Food.Application.ViewModels.Users;
+using Food.Definitions.Enums;
+using Food.Views.AccountViews;
+using JalbeRa.Controls;
+
+namespace Food.Components.Account.Card;
+
+public static class CardView
+{
+    private static IUserCache _userCache => DependencyService.Get<IUserCache>();
+
+    public static CustomContentView ForLoyalty()
+    {
+        // Only the MyClub program gets CardView_SansDortevik; any other program, or no signed-in user,
+        // falls back to CardView_Dortevik.
+        return _userCache.User?.StoreLoyalty switch
+        {
+            LoyaltyProgramEnum.MyClub => new CardView_SansDortevik(),
+            _ => new CardView_Dortevik()
+        };
+    }
+}

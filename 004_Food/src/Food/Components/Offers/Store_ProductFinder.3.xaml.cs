@@ -1,0 +1,81 @@
+using JalbeRa;
+using JalbeRa.Controls;
+using Microsoft.Maui.Controls.Xaml;
+using Food.Components.Stores;
+using Food.Application.ViewModels.Offers;
+using Food.Application.ViewModels.Stores;
+using Food.Application.Services.Features.Offers;
+using Food.Application.Services.Features.Stores;
+using Food.Extensions;
+using Food.Localization;
+using Food.Resource.Helpers;
+
+namespace Food.Components.Offers;
+
+
+[XamlCompilation(XamlCompilationOptions.Compile)]
+public partial class Store_ProductFinder : CustomContentView
+{
+
+    /// <summary>
+    /// Computed from UserStore only, with no change notification of its own, so bindings to it do
+    /// not update when UserStore is later set or changed.
+    /// </summary>
+    public bool StoreHasProductFinder => UserStore != null && !string.IsNullOrEmpty(UserStore.FormattedProductFinderUrl);
+    /// <summary>
+    /// Open versus closed is judged by whether CurrentOpenHours is non-null, not by IsStoreOpen; a
+    /// null UserStore shows the closed icon.
+    /// </summary>
+    public string StoreStatusSvgSource => UserStore != null && UserStore.CurrentOpenHours != null
+                                                ? "storeopenstatus.svg"
+                                                : "storeclosedstatus.svg";
+
+    /// <summary>
+    /// Follows the same null test as the status icon so the ellipse colour and icon always agree;
+    /// the closed colour is a translucent white.
+    /// </summary>
+    public Color StoreStatusElipseColor => UserStore != null && UserStore.CurrentOpenHours != null
+                                                ? Theme.CurrentTheme.PrimaryBackgroundColor
+                                                : "#4DFFFFFF".ToColorFromHex();
+
+    public StoreViewModel UserStore
+    {
+        get => (StoreViewModel)GetValue(UserStoreProperty);
+        set => SetValue(UserStoreProperty, value);
+    }
+    /// <summary>
+    /// Defaults to null, so every consumer of UserStore must handle a store not yet supplied.
+    /// </summary>
+    static readonly BindableProperty UserStoreProperty =
+        BindableProperty.Create(nameof(UserStore), typeof(StoreViewModel), typeof(Store_ProductFinder), default(StoreViewModel));
+
+
+
+    public IReadOnlyList<View> ScheduleParts
+    {
+        get => (IReadOnlyList<View>)GetValue(SchedulePartsProperty);
+        set => SetValue(SchedulePartsProperty, value);
+    }
+    static readonly BindableProperty SchedulePartsProperty =
+        BindableProperty.Create(nameof(ScheduleParts), typeof(IReadOnlyList<View>), typeof(Store_ProductFinder), default(IReadOnlyList<View>));
+
+    public IReadOnlyList<View> StoreWithoutProductFinderScheduleParts
+    {
+        get => (IReadOnlyList<View>)GetValue(StoreWithoutProductFinderSchedulePartsProperty);
+        set => SetValue(StoreWithoutProductFinderSchedulePartsProperty, value);
+    }
+    static readonly BindableProperty StoreWithoutProductFinderSchedulePartsProperty =
+        BindableProperty.Create(nameof(StoreWithoutProductFinderScheduleParts), typeof(IReadOnlyList<View>), typeof(Store_ProductFinder), default(IReadOnlyList<View>));
+
+    /// <summary>
+    /// Set independently by the binding source and never derived from UserStore here, so it can
+    /// disagree with the status icon.
+    /// </summary>
+    public bool IsStoreOpen
+    {
+        get => (bool)GetValue(IsStoreOpenProperty);
+        set => SetValue(IsStoreOpenProperty, value);
+    }
+    static readonly BindableProperty IsStoreOpenProperty =
+       BindableProperty.Create(nameof(IsStoreOpen), typeof(bool), typeof(Store_ProductFinder), false);
+}

@@ -1,0 +1,23 @@
+using Microsoft.Maui.Controls;
+
+namespace Food.Components
+{
+    public partial class OffersViewProductTile_Carousel : ContentView
+    {
+        public OffersViewProductTile_Carousel()
+        {
+            // Builds the controls declared in the paired XAML; named elements are unset until this
+            // call returns.
+            InitializeComponent();
+        }
+
+        private sealed class TupleFactory
+        {
+            private static (string, bool) CreateFlaggedPair(string value)
+            {
+                // The flag is always true, whatever the input, including a null string.
+                return (value, true);
+            }
+        }
+    }
+}

@@ -1,0 +1,12 @@
+using Food.Application;
+using Microsoft.Maui.Controls;
+using Microsoft.Maui.Controls.Xaml;
+using FFImageLoading.Maui;
+
+namespace Food.Components
+{
+    [ XamlFilePath( "Components\\Products\\OffersViewProductTile_Carousel.xaml" ) ]
+    public partial class OffersViewProductTile_Carousel:Microsoft.Maui.Controls.ContentView
+    {
+    }
+}

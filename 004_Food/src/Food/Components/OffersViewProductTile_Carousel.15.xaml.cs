@@ -1,0 +1,13 @@
+using Food.Resources;
+using Microsoft.Extensions.Localization;
+using FFImageLoading.Maui;
+using Food.Application.ViewModels.Offers;
+using Food.Application.ViewModels.Seller;
+using Microsoft.Maui.Controls.Xaml;
+using JalbeRa;
+
+namespace Food.Components;
+
+public partial class OffersViewProductTile_Carousel : ContentView
+{
+}

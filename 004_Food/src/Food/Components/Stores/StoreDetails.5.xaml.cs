@@ -1,0 +1,25 @@
+using Food.Application.Infra.Services;
+using Food.Application.State.Stores;
+using Food.Definitions.Base;
+using Food.Definitions.Businesses;
+using Food.Gateway.HTTPServices.Info;
+using Food.Services.Apis;
+using Microsoft.Maui.Controls.Xaml;
+using JalbeRa.Controls;
+
+namespace Food.Components.Stores;
+
+[XamlCompilation(XamlCompilationOptions.Compile)]
+public partial class StoreDetails : CustomContentView
+{
+    /// <summary>
+    /// Shows the selected store's details.
+    /// </summary>
+    public StoreDetails()
+    {
+        InitializeComponent();
+        // Bound once at construction, so later replacing SharedStore.Detailed with another object
+        // won't rebind this view.
+        BindingContext = SharedStore.Detailed;
+    }
+}

@@ -1,0 +1,21 @@
+using Food.Components;
+using Food.Components.HeaderImages;
+using JalbeRa;
+using static Microsoft.Maui.Controls.LayoutOptions;
+using static JalbeRa.VisualElementExtensions;
+
+
+namespace Food.Pages.DebugPages.DesignSystemPages;
+
+
+public partial class TagsPage : BaseComponentPage
+{
+    public TagsPage()
+    {
+        InitializeComponent();
+
+        // The page is its own binding context, so XAML bindings resolve against this page's
+        // properties.
+        BindingContext = this;
+    }
+}

@@ -1,0 +1,26 @@
+using Food.Enums;
+using Microsoft.Maui.Controls;
+using JalbeRa;
+using JalbeRa.Controls;
+using JalbeRa.Builders;
+using System.Threading.Tasks;
+using Food.Application.Data.Accounts;
+using Food.Application.Services;
+using Food.Application.Caches;
+namespace Food.Views.AccountViews
+{
+    public static class AddCardView
+    {
+        /// <summary>
+        /// Resolved through DependencyService on every access rather than stored once.
+        /// </summary>
+        static IUserCache _userCache => DependencyService.Get<IUserCache>();
+        /// <summary>
+        /// tcs may be left null when the caller does not need to know when the user has finished.
+        /// </summary>
+        public static JalbeRa.Controls.CustomContentView ForStoreLoyalty(TaskCompletionSource<bool> tcs = null)
+        {
+            return new AddCardView_Dortevik(tcs);
+        }
+    }
+}

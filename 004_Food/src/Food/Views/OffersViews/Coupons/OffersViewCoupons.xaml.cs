@@ -1,0 +1,6 @@
+using JalbeRa.Controls;
+
+namespace Food.Views.OffersViews.Coupons;
+
+public partial class OffersViewCouponsView : CustomContentView {
+}

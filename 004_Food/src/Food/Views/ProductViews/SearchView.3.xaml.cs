@@ -1,0 +1,21 @@
+using Food.Application.Services;
+using Food.Application.ViewModels.Products;
+using Food.Components.Products;
+using Food.Enums;
+using Food.Globalization;
+using Food.Pages.Products;
+using Food.Resources;
+using Food.Services;
+using Food.Views.ProductViews.Base;
+using JalbeRa.Controls;
+using JalbeRa.Definitions.Services;
+using Microsoft.Maui.Controls;
+using Microsoft.Maui.Controls.Xaml;
+
+namespace Food.Views.ProductViews
+{
+    [XamlCompilation(XamlCompilationOptions.Compile)]
+    public partial class SearchView : CustomContentView, IHandleStatusBars
+    {
+    }
+}

@@ -1,0 +1,12 @@
+namespace Food.Application.Caches;
+
+using System.Collections.Generic;
+using Food.Application.ViewModels.Offers.Ads;
+
+/// <summary>
+/// A list of ad groups, each a list of ads.
+/// </summary>
+public interface IAdsCache
+{
+    List<List<AdViewModel>> Ads { get; set; }
+}

@@ -1,0 +1,26 @@
+using System.Collections.Generic;
+using Food.Application.ViewModels.Coupons;
+using Food.Definitions.Models.Coupons;
+
+namespace Food.Application.Caches;
+
+/// <summary>
+/// AvailableCouponCount is computed from clipped coupons in the list, not taken from the server
+/// counts.
+/// </summary>
+public interface ICouponCache
+{
+    bool IsLoaded { get; set; }
+    List<CouponViewModel> Coupons { get; }
+    int CouponsCount { get; set; }
+    int AvailableCouponCount { get; set; }  
+
+    void CacheCoupons(GetCouponsResponseModel couponsResponse);
+
+    void UpdateAvailableCouponCount(int couponsCount, int clippedCouponsCount);
+
+    /// <summary>
+    /// Coupons not found in the cache are skipped; the counts are always applied.
+    /// </summary>
+    void UpdateClippedCoupons(IEnumerable<ClipCouponResponseModel.ClippedCouponModel> clippedCoupons, int couponsCount, int clippedCounponsCount);
+}

@@ -1,0 +1,11 @@
+namespace Food.Application.Caches;
+
+using Food.Application.ViewModels.Stores;
+
+/// <summary>
+/// Keeps the name of the previously selected store.
+/// </summary>
+public interface IStoreCache
+{
+    string OldStoreName { get; set; }
+}

@@ -1,0 +1,15 @@
+using JalbeRa.Definitions.Attributes;
+
+namespace Food.Application.Enums;
+
+public enum AddDortevikCardStepEnum
+{
+    /// <summary>
+    /// Steps in the order the card is added.
+    /// </summary>
+    EnterCardNumber,
+
+    EnterPostalCode,
+
+    CompleteProfile
+}

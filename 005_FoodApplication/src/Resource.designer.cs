@@ -1,0 +1,7 @@
+using _Microsoft.Android.Resource.Designer;
+
+namespace Food.Application;
+
+public class Resource : _Microsoft.Android.Resource.Designer.Resource
+{
+}

@@ -1,0 +1,14 @@
+using Food.Application.ViewModels.Coupons;
+
+namespace Food.Application.Services;
+
+/// <summary>
+/// Interface ICouponsService
+/// </summary>
+public interface ICouponsService
+{
+    /// <summary>
+    /// Gets the coupons async.
+    /// </summary>
+    Task<(int, List<CouponViewModel>)> GetCouponsAsync(bool forceRefresh = false);
+}

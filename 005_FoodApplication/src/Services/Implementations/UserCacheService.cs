@@ -1,0 +1,43 @@
+using Food.Application.Caches;
+
+namespace Food.Application.Services.Implementations;
+
+public class UserCacheService : IUserCacheService
+{
+    private static IApiGateway _api => DependencyService.Get<IApiGateway>();
+    private static IExceptionHandlingService _exceptionService => DependencyService.Get<IExceptionHandlingService>();
+    private static INetworkService _networkService => DependencyService.Get<INetworkService>();
+    private static IUserCache _userCache => DependencyService.Get<IUserCache>();
+    private static IStoresService _storesService => DependencyService.Get<IStoresService>();
+
+    public async Task<(UserViewModel accountUserDetailsModel, MinimalStoreModel contextStore)> GetAccountUserDetailsAsync()
+    {
+        if (_userCache.User == null)
+        {
+            // Details are written into the cached user, so a user must exist first.
+            throw new NullReferenceException("No user found when UserCacheService");
+        }
+
+        AccountUserDetailsModel details = default;
+        MinimalStoreModel contextStore = default;
+        LoyaltyProgramEnum storeLoyalty = default;
+        // On failure details and contextStore stay default, so names and email become null and the
+        // returned view model is null.
+        await _exceptionService.HandleAsync(
+            () => _networkService.RetryIfNeededAsync(async () =>
+            {
+                (details, contextStore, storeLoyalty) = await _api.GetAccountUserDetailsAsync();
+            }));
+
+        // Update user cache with latest values.
+        _userCache.User.FirstName = details?.FirstName;
+        _userCache.User.LastName = details?.LastName;
+        _userCache.User.Email = details?.Email;
+        // Built from the locally cached store list, not from the API response.
+        _userCache.User.PreferredStore = _userCache?.PreferredStoreId != null ? new MinimalStoreModel(await _storesService.GetStoreAsync(_userCache.PreferredStoreId.Value)) : null;
+        _userCache.User.ContextStore = contextStore;
+
+        // return both my account and context store.
+        return (details != null ? new UserViewModel(details, storeLoyalty) : null, contextStore);
+    }
+}

@@ -1,0 +1,18 @@
+using Food.Application.ViewModels.Account;
+using Food.Application.Services;
+
+namespace Food.Application.UseCases.Account.Implementations;
+public class InitializeLoyaltyDashboardNotMemberAirMiles : IInitializeLoyaltyDashboardNotMemberAirMiles
+{
+    static IOrdersService _ordersService => DependencyService.Get<IOrdersService>();
+
+    public async Task<LoyaltyDashboardNotMemberAirMilesViewModel> ExecuteAsync(CancellationToken cancellationToken = default)
+    {
+        // Previous orders are reloaded before the view model is built; if that load throws,
+        // nothing is returned.
+        await _ordersService.LoadPreviousOrdersAsync(true);
+
+        return new LoyaltyDashboardNotMemberAirMilesViewModel();
+    }
+
+}

@@ -1,0 +1,12 @@
+using System.Threading;
+using System.Threading.Tasks;
+
+namespace Food.Application.UseCases.Biometric;
+
+public interface IDisableBiometry
+{
+    /// <summary>
+    /// Requires a cancellation token; no default is offered by this contract.
+    /// </summary>
+    Task ExecuteAsync(CancellationToken cancellationToken);
+}

@@ -1,0 +1,18 @@
+using Food.Application.ViewModels.Orders;
+using System.Collections.Generic;
+using System.Threading;
+using System.Threading.Tasks;
+
+namespace Food.Application.UseCases.Orders;
+
+public interface IGetPreviousOrders
+{
+    /// <summary>
+    /// Pages are 1-based with 10 items by default; the total count allows paging beyond the first
+    /// page.
+    /// </summary>
+    Task<(List<OrderViewModel> orders, int totalItemsCount)> ExecuteAsync(
+        int page = 1,
+        int pageSize = 10,
+        CancellationToken cancellationToken = default);
+}

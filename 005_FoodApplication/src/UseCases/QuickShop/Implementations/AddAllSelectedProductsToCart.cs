@@ -1,0 +1,67 @@
+namespace Food.Application.UseCases.QuickShop.Implementations
+{
+    public class AddAllSelectedProductsToCart : IAddAllSelectedProductsToCart
+    {
+        private static ICartService _cart =>
+            DependencyService.Get<ICartService>();
+
+        public async Task<bool> ExecuteAsync(QuickShopFavouritesViewModel qsFavouritesVm)
+        {
+            IReadOnlyList<CheckableProductViewModel> checkableProducts = new List<CheckableProductViewModel>();
+
+            if (qsFavouritesVm.IsGroupedFavourites)
+            {
+                // A null group list falls back to an empty list, so the method then returns false.
+                checkableProducts = qsFavouritesVm.GroupedFavourites?
+                    .SelectMany(aisleGroup => aisleGroup.Products)
+                    .ToList() ?? new List<CheckableProductViewModel>();
+            }
+            else
+            {
+                checkableProducts = qsFavouritesVm.AllFavourites?.ToList() ?? new List<CheckableProductViewModel>();
+            }
+
+            // Products already at maximum quantity are left out even if checked. ToDictionary
+            // throws if the same product appears twice.
+            var selectedFavouriteProducts =
+                checkableProducts.Where(x => x.IsChecked && !x.Product.IncrementalInputModel.AtMaximumQuantity)
+                .ToDictionary(
+                    x => x.Product,
+                    x => x);
+
+            // Returning false before the cart call means nothing was sent.
+            if (!selectedFavouriteProducts.Any())
+                return false;
+
+            (List<ProductViewModel> notAdded, List<ProductViewModel> added) addResult = await _cart.AddAsync(selectedFavouriteProducts.Keys);
+
+            var notAddedProducts = addResult.Item1;
+            var addedProducts = addResult.Item2;
+            
+            // Each product that could not be added is unchecked; the lookup relies on the cart
+            // returning the same product instances.
+            foreach (var notAdded in notAddedProducts ?? [])
+            {
+                selectedFavouriteProducts[notAdded].IsChecked = false; // checkbox just unchecks
+            }
+
+            // True when at least one product reached the cart; this is the method's result.
+            var anyRemoved = addedProducts?.Any() ?? false;
+            // When nothing was added, every checkbox is cleared and mass insertion mode is
+            // switched off.
+            if (!anyRemoved)
+            {
+                foreach (var cst in checkableProducts)
+                {
+                    cst.IsChecked = cst.Product.InMassInsertionMode = false;
+                }
+            }
+
+            // Refreshes the selection state after the checkbox changes above.
+            qsFavouritesVm.UpdateFavouriteSelectionState();
+
+
+            return anyRemoved;
+        }
+    }
+}

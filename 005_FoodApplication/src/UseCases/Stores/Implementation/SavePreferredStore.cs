@@ -1,0 +1,32 @@
+namespace Food.Application.UseCases.Stores.Implementation;
+
+public class SavePreferredStore : ISavePreferredStore
+{
+    private static IUserCache _userCache =>
+        DependencyService.Get<IUserCache>();
+    private static IAppContext _appContext =>
+        DependencyService.Get<IAppContext>();
+
+    public async Task ExecuteAsync(StoreViewModel store)
+    {
+        // Copies only the address fields needed for the minimal stored form.
+        var storeDetails = new MinimalStoreModel(
+            store.Id,
+            store.Name,
+            store.CivicAddress,
+            store.Street,
+            store.City,
+            store.Province,
+            store.PostalCode);
+
+        // The user's current context store is passed alongside the new preferred store and its
+        // loyalty program.
+        await _userCache.SavePreferredStoreAndStoreLoyalty(_userCache.User.ContextStore, storeDetails, store.LoyaltyProgram);
+
+        // The product finder is reloaded only for this app context and an authenticated user; a
+        // null user skips it.
+        if (_appContext.IsBranoZoOrSyveLin && _userCache.User?.IsAuthenticated is true)
+            await _userCache.LoadProductFinderAsync();
+            
+    }
+}

@@ -1,0 +1,6 @@
+namespace Food.CanadaPost;
+
+
+public class Resource : global::_Microsoft.Android.Resource.Designer.Resource
+{
+}

@@ -1,0 +1,11 @@
+namespace Food.Gateway.APIClient.Enums
+{
+    /// <summary>
+    /// Kind of beverage.
+    /// </summary>
+    public enum BeverageTypeEnum
+    {
+        BEER,
+        WINE
+    }
+}

@@ -1,0 +1,54 @@
+namespace Food.Gateway.APIClient.Enums
+{
+    /// <summary>
+    /// Taste tags for wine and beer. Each appears twice, a French-named and an English-named member
+    /// side by side, so both versions of a tag are accepted.
+    /// </summary>
+    public enum TagEnum
+    {
+        WINE_AROMATIQUE_ROND,
+        WINE_AROMATIQUE_AND_MELLOW,
+        WINE_DELICAT_LEGER,
+        WINE_DELICATE_AND_LIGHT,
+        WINE_FRUITE_DOUX_BLANC,
+        WINE_FRUITY_SWEET_WHITE,
+        WINE_FRUITE_VIF,
+        WINE_FRUITY_VIBRANT,
+        WINE_AROMATIQUE_CHARNU,
+        WINE_AROMATIC_ROBUST,
+        WINE_AROMATIQUE_SOUPLE,
+        WINE_AROMATIC_SUPPLE,
+        WINE_FRUITE_GENEREUX_ROUGE,
+        WINE_FRUITY_MEDIUM_BODIED_RED,
+        WINE_FRUITE_LEGER_ROUGE,
+        WINE_FRUITY_LIGHT_RED,
+        WINE_FRUITE_EXTRA_DOUX,
+        WINE_FRUITY_EXTRA_SWEET,
+        WINE_FRUITE_DOUX_ROSE,
+        WINE_FRUITY_SWEET_ROSE,
+        WINE_FRUITE_GENEREUX_ROSE,
+        WINE_FRUITY_MEDIUM_BODIED_ROSE,
+        WINE_FRUITE_LEGER_ROSE,
+        WINE_FRUITY_LIGHT_ROSE,
+        WINE_FRUITE_DOUX,
+        WINE_FRUITY_SWEET,
+        WINE_FRUITE_GENEREUX,
+        WINE_FRUITY_MEDIUM_BODIED,
+        WINE_FRUITE_LEGER,
+        WINE_FRUITY_LIGHT,
+        BEER_AROMATISEE_RAFRAICHISSANTE,
+        BEER_AROMATIC_REFRESHING,
+        BEER_CORSEE_SAVOUREUSE,
+        BEER_BODIED_TASTY,
+        BEER_EQUILIBREE_DESALTERANTE,
+        BEER_BALANCED_REFRESHING,
+        BEER_FRANCHE_HOUBLONNEE,
+        BEER_FREE_HOPPED,
+        BEER_FRUITEE_ONCTUEUSE,
+        BEER_FRUITY_CREAMY,
+        BEER_ROBUSTE_MALTEE,
+        BEER_ROBUST_MALTY,
+        BEER_LEGERE_RAFRAICHISSANTE,
+        BEER_LIGHT_REFRESHING
+    }
+}

@@ -1,0 +1,9 @@
+namespace Food.Resources.Palette;
+
+/// <summary>
+/// Gives the active colour palette to views that resolve colours through a service.
+/// </summary>
+public interface IColorPaletteService
+{
+    IColorPalette Colors { get; }
+}

@@ -1,0 +1,88 @@
+using System;
+using System.Threading.Tasks;
+using Food.Definitions.Enums;
+using Newtonsoft.Json;
+
+namespace Food.Services.Implementations
+{
+    public class FakeSsoService : ISsoService
+    {
+        public const string FakeAccessToken = "fakeAccessToken";
+        private UserContext _connectedUser;
+
+        /// <summary>
+        /// Sign-up behaves exactly like sign-in with the default authentication type.
+        /// </summary>
+        public Task<UserContext> SignUpAsync() => SignInAsync(default);
+
+        /// <summary>
+        /// Returns null until a sign-in has happened, and again after sign-out.
+        /// </summary>
+        public Task<UserContext> GetTokenSilentAsync(AuthenticationType authenticationType)
+        {
+            return Task.FromResult(_connectedUser);
+        }
+
+        /// <summary>
+        /// Each call replaces the stored user with a new one carrying a fresh random user id.
+        /// </summary>
+        public Task<UserContext> SignInAsync(AuthenticationType authenticationType)
+        {
+            return Task.FromResult(_connectedUser = new UserContext
+            {
+                AccessToken = FakeAccessToken,
+                FirstName = "FakeFirstName",
+                LastName = "FakeLastName",
+                UserId = Guid.NewGuid(),
+                Email = "fake@test.com"
+            });
+        }
+
+        public Task SignOutAsync()
+        {
+            _connectedUser = null;
+
+            return Task.CompletedTask;
+        }
+
+        /// <summary>
+        /// Always signs in a fixed test user with a new id and marks it logged on, replacing any
+        /// current user.
+        /// </summary>
+        public Task<UserContext> GetBiometricTokenSilentAsync()
+        {
+            _connectedUser = new UserContext
+            {
+                IsLoggedOn = true,
+                UserId = Guid.NewGuid(),
+                Email = "tester1@mail.example",
+                Name = "Alex Sample",
+                FirstName = "Alex",
+                LastName = "Sample",
+                Gender = "M",
+                Locale = "fr-CA",
+                AccessToken = "That's a nice token you got there",
+            };
+            
+            return Task.Run(() => _connectedUser);
+        }
+
+    }
+
+    /// <summary>
+    /// The JSON names map standard token claims: sub, name, given_name and family_name.
+    /// </summary>
+    public class UserContext
+    {
+        [JsonProperty("sub")] public Guid UserId { get; set; }
+        [JsonProperty("name")] public string Name { get; set; }
+        [JsonProperty("given_name")] public string FirstName { get; set; }
+        [JsonProperty("family_name")] public string LastName { get; set; }
+        public string Email { get; set; }
+        public string Gender { get; set; }
+        public string Locale { get; set; }
+        public bool IsLoggedOn { get; set; }
+
+        public string AccessToken { get; set; }
+    }
+}

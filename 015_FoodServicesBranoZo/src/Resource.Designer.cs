@@ -1,0 +1,6 @@
+namespace Food.Services.BranoZo
+{
+    public class Resource : _Microsoft.Android.Resource.Designer.Resource
+    {
+    }
+}

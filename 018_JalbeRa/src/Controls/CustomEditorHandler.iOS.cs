@@ -1,0 +1,6 @@
+namespace JalbeRa.Controls;
+
+public partial class CustomEditorHandler
+{
+	
+}

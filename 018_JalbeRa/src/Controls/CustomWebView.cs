@@ -1,0 +1,8 @@
+namespace JalbeRa.Controls;
+
+/// <summary>
+/// The CustomeWebView
+/// </summary>
+public partial class CustomWebView : WebView
+{
+}

@@ -1,0 +1,11 @@
+namespace JalbeRa.Definitions.Enums
+{
+	/// <summary>
+	/// Severity of a reported error. Warning is the default value, 0.
+	/// </summary>
+	public enum ExceptionType
+	{
+		Warning,
+		Crash,
+	}
+}

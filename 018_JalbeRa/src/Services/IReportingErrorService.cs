@@ -1,0 +1,12 @@
+using System;
+using System.Threading.Tasks;
+
+namespace JalbeRa.Services {
+    /// <summary>
+    /// Error reporting sink; the extra-info overload attaches a free-text note to the report.
+    /// </summary>
+    public interface IReportingErrorService {
+        Task ReportAsync(Exception exception);
+        Task ReportWithExtraInfoAsync(Exception exception, string extraInfo);
+    }
+}

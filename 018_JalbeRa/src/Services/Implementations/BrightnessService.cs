@@ -1,0 +1,32 @@
+#if ANDROID
+using Android.Provider;
+#endif
+#if ANDROID || IOS
+using Microsoft.Maui.ApplicationModel;
+#endif
+
+namespace JalbeRa.Services.Implementations
+{
+    public class BrightnessService : IBrightnessService
+    {
+        public void RestoreBrightness()
+        {
+#if ANDROID
+            var attributes = Platform.CurrentActivity.Window.Attributes;
+
+            attributes.ScreenBrightness = Settings.System.GetInt(Platform.CurrentActivity.ContentResolver, Settings.System.ScreenBrightness) / 255f;
+            Platform.CurrentActivity.Window.Attributes = attributes;
+#endif
+        }
+
+        public void SetMaxBrightness()
+        {
+#if ANDROID
+            var attributes = Platform.CurrentActivity.Window.Attributes;
+
+            attributes.ScreenBrightness = 1f;
+            Platform.CurrentActivity.Window.Attributes = attributes;
+#endif
+        }
+    }
+}
