@@ -18,4 +18,8 @@ namespace JalbeRa.Definitions.Services
 
         void Decide(bool decision);
     }
+
+    public interface IRetryableEvent<T> : IRetryableEvent, ICancellableEvent<T>
+    {
+    }
 }
