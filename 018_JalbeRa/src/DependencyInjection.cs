@@ -49,18 +49,26 @@ namespace JalbeRa
             // own Lazy list of trackers after Inject runs.
             DependencyService.RegisterSingleton<Lazy<IEnumerable<ITrackingService>>>(new Lazy<IEnumerable<ITrackingService>>(() => new ITrackingService[0]));
             DependencyService.Register<IAccessAppSettingsService, AccessAppSettingsService>();
+#if ANDROID
             DependencyService.Register<IAndroidWindowSetSoftInputMode, AndroidWindowSetSoftInputMode>();
+#endif
             DependencyService.Register<IBackgroundService, BackgroundService>();
             DependencyService.Register<IBrightnessService, BrightnessService>();
             DependencyService.Register<IWalletService, WalletService>();
+#if ANDROID
             DependencyService.Register<INavigationBarService, NavigationBarService>();
             DependencyService.Register<ISystemBarsService, SystemBarsService>();
+#endif
             DependencyService.Register<IAccessibilityService, AccessibilityService>();
+#if ANDROID
             DependencyService.Register<IParentWindowLocatorService, ParentWindowLocatorService>();
+#endif
+#if ANDROID
             DependencyService.Register<IOrientationService, OrientationService>();
             // Biometrics resolve to the Android implementation only; this registration is built
             // for the Android target.
             DependencyService.Register<IBiometricService, BiometricService_Android>();
+#endif
         }
     }
 }

@@ -76,7 +76,9 @@ public class AdvancedCustomWebView : WebView
         // for any other handler type the cast yields null and nothing is forwarded.
         base.OnPropertyChanged(propertyName);
 
+#if ANDROID
         (Handler as CustomWebViewHandler)?.OnPropertyChanged(propertyName);
+#endif
     }
 
     /// <summary>

@@ -43,7 +43,9 @@ public class CustomButton : Button
         // gets no extra call.
         base.OnPropertyChanged(propertyName);
 
+#if ANDROID
         (Handler as CustomButtonHandler)?.OnPropertyChanged(propertyName);
+#endif
 
         // This rebuild runs on iOS only. Other platforms get just the base and handler
         // notifications.
@@ -238,6 +240,16 @@ public class CustomButton : Button
 
 
     // Text Colors
+    // The Normal State Color of the Button Text: the same property as TextColor, under the name the
+    // styles and markup use beside TextDisabledColor and TextPressedColor.
+    public static readonly BindableProperty TextNormalColorProperty = TextColorProperty;
+
+    public Color TextNormalColor
+    {
+        get => TextColor;
+        set => TextColor = value;
+    }
+
     // The Disabled State Color of the Button Text
     public static readonly BindableProperty TextDisabledColorProperty = BindableProperty.Create(
         nameof(TextDisabledColor), typeof(Color), typeof(CustomButton), DefaultResource.ButtonPrimaryForegroundDisabledColor);

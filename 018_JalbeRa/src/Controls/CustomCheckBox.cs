@@ -31,7 +31,9 @@ public class CustomCheckBox : CheckBox
     protected override void OnPropertyChanged([CallerMemberName] string? propertyName = null)
     {
         base.OnPropertyChanged(propertyName);
+#if ANDROID
         (Handler as CustomCheckBoxHandler)?.OnPropertyChanged(propertyName);
+#endif
     }
 
     /// <summary>

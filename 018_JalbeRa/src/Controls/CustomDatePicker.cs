@@ -1,7 +1,6 @@
 using System.ComponentModel;
 using System.Runtime.CompilerServices;
 using Microsoft.Maui.Controls.Xaml;
-using JalbeRa.Controls.Handlers;
 using JalbeRa.Services;
 
 namespace JalbeRa.Controls;
@@ -81,7 +80,9 @@ public class CustomDatePicker : DatePicker
     {
         base.OnPropertyChanged(propertyName);
 
+#if ANDROID
         (Handler as CustomDatePickerHandler)?.OnPropertyChanged(propertyName);
+#endif
 
         switch (propertyName)
         {
@@ -111,7 +112,9 @@ public class CustomDatePicker : DatePicker
     {
         base.OnHandlerChanged();
 
+#if ANDROID
         (Handler as CustomDatePickerHandler)?.InitialUpdates();
+#endif
     }
 
 

@@ -54,7 +54,9 @@ public class CustomEditor : Editor
 	{
 		base.OnPropertyChanged(propertyName);
 
+#if ANDROID
 		(Handler as CustomEditorHandler)?.OnPropertyChanged(propertyName);
+#endif
 
 		switch (propertyName)
 		{

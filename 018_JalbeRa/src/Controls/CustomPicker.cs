@@ -25,47 +25,47 @@ namespace JalbeRa.Controls
 
         public static readonly BindableProperty VariantProperty = BindableProperty.Create(nameof(Variant),
                                                                 typeof(VariantEnum), typeof(CustomPicker),
-                                                                VariantEnum.FullBorder, mode: BindingMode.TwoWay);
+                                                                VariantEnum.FullBorder, defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BorderWidth),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBackgroundColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BackgroundDisabledColorProperty = BindableProperty.Create(nameof(BackgroundDisabledColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBackgroundDisabledColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BackgroundFocusedColorProperty = BindableProperty.Create(nameof(BackgroundFocusedColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBackgroundFocusedColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BorderModeProperty = BindableProperty.Create(nameof(BorderMode),
                                                                 typeof(BorderModeEnum), typeof(CustomPicker),
                                                                 BorderModeEnum.IfValue,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BorderWidthProperty = BindableProperty.Create(nameof(BorderWidth),
                                                                 typeof(double), typeof(CustomPicker),
                                                                 1.0,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BorderColorProperty = BindableProperty.Create(nameof(BorderColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBorderColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BorderDisabledColorProperty = BindableProperty.Create(nameof(BorderDisabledColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBorderDisabledColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty BorderFocusedColorProperty = BindableProperty.Create(nameof(BorderFocusedColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBorderHoverFocusedColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         /// <summary>
         /// Defaults to the same color as the focused border, so pressed and focused look alike
@@ -74,7 +74,7 @@ namespace JalbeRa.Controls
         public static readonly BindableProperty Android_BorderPressedColorProperty = BindableProperty.Create(nameof(Android_BorderPressedColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBorderHoverFocusedColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         /// <summary>
         /// Same default as the focused border color.
@@ -82,7 +82,7 @@ namespace JalbeRa.Controls
         public static readonly BindableProperty Android_BorderFocusedPressedColorProperty = BindableProperty.Create(nameof(Android_BorderFocusedPressedColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBorderHoverFocusedColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         /// <summary>
         /// Stored as int, so fractional radii cannot be expressed.
@@ -90,7 +90,7 @@ namespace JalbeRa.Controls
         public static readonly BindableProperty CornerRadiusProperty = BindableProperty.Create(nameof(CornerRadius),
                                                                 typeof(int), typeof(CustomPicker),
                                                                 4,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         /// <summary>
         /// Typed as CustomFontImageSource rather than the general ImageSource, so only that source
@@ -99,12 +99,12 @@ namespace JalbeRa.Controls
         public static readonly BindableProperty ImageSourceProperty = BindableProperty.Create(nameof(ImageSource),
                                                                 typeof(CustomFontImageSource), typeof(CustomPicker),
                                                                 null,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty LeftImageSourceProperty = BindableProperty.Create(nameof(LeftImageSource),
                                                                 typeof(CustomFontImageSource), typeof(CustomPicker),
                                                                 null,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         /// <summary>
         /// Default distance in device-independent units, like the two paddings below.
@@ -112,27 +112,27 @@ namespace JalbeRa.Controls
         public static readonly BindableProperty ImageSpacingProperty = BindableProperty.Create(nameof(ImageSpacing),
                                                                 typeof(double), typeof(CustomPicker),
                                                                 16.0,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty PaddingLeftProperty = BindableProperty.Create(nameof(PaddingLeft),
                                                                 typeof(double), typeof(CustomPicker),
                                                                 16.0,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty PaddingRightProperty = BindableProperty.Create(nameof(PaddingRight),
                                                                 typeof(double), typeof(CustomPicker),
                                                                 16.0,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty TitleDisabledColorProperty = BindableProperty.Create(nameof(TitleDisabledColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryPlaceholderDisabledColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         public static readonly BindableProperty TextDisabledColorProperty = BindableProperty.Create(nameof(TextDisabledColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryTextDisabledColor,
-                                                                mode: BindingMode.TwoWay);
+                                                                defaultBindingMode: BindingMode.TwoWay);
 
         #endregion
 
@@ -198,7 +198,9 @@ namespace JalbeRa.Controls
             // handler reacts. Handler is null until the control is attached to a platform view,
             // and a handler of another type is not notified.
             base.OnPropertyChanged(propertyName);
+#if ANDROID
             (Handler as CustomPickerHandler)?.OnPropertyChanged(propertyName);
+#endif
 
             // Only these properties feed the border rule. IsBorderVisible itself is not listed, so
             // setting it from RefreshBorderVisible re-enters this method without looping.

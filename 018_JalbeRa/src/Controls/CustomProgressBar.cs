@@ -48,7 +48,9 @@ public class CustomProgressBar : ProgressBar
 	{
 		base.OnPropertyChanged(propertyName);
 
+#if ANDROID
 		(Handler as CustomProgressBarHandler)?.OnPropertyChanged(propertyName);
+#endif
 	}
 
 	/// <summary>
@@ -59,7 +61,9 @@ public class CustomProgressBar : ProgressBar
 	{
 		base.OnHandlerChanged();
 
+#if ANDROID
 		(Handler as CustomProgressBarHandler)?.InitialUpdates();
+#endif
 	}
 
 	public Color ProgressBarProgressDisabledColor

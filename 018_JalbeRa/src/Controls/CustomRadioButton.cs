@@ -531,7 +531,7 @@ public class CustomRadioButton : RadioButton
         };
 
         // The parent's Padding becomes the label's margin. It does not pad the circle.
-        content.SetBinding(View.MarginProperty, new Binding(Layout.PaddingProperty.PropertyName, source: RelativeBindingSource.TemplatedParent));
+        content.SetBinding(View.MarginProperty, new Binding(Microsoft.Maui.Controls.Layout.PaddingProperty.PropertyName, source: RelativeBindingSource.TemplatedParent));
 
         grid.Add(circle, 0, 0);
         grid.Add(content, 1, 0);

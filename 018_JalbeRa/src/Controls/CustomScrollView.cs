@@ -28,7 +28,9 @@ public class CustomScrollView : ScrollView
 	{
 		base.OnPropertyChanged(propertyName);
 
+#if ANDROID
 		(Handler as CustomScrollViewHandler)?.OnPropertyChanged(propertyName);
+#endif
 	}
 
 	public bool WatchScrollPosition

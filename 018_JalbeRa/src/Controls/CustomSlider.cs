@@ -26,7 +26,9 @@ public class CustomSlider : Slider
   protected override void OnPropertyChanged([CallerMemberName] string propertyName = null)
   {
     base.OnPropertyChanged(propertyName);
+#if ANDROID
     (Handler as CustomSliderHandler)?.OnPropertyChanged(propertyName);
+#endif
   }
 
   /// <summary>
@@ -36,7 +38,9 @@ public class CustomSlider : Slider
   protected override void OnHandlerChanged()
   {
     base.OnHandlerChanged();
+#if ANDROID
     (Handler as CustomSliderHandler)?.InitialUpdates();
+#endif
   }
 
   public Color SliderDisabledColor

@@ -1,5 +1,4 @@
 using Microsoft.Maui.Controls.Xaml;
-using JalbeRa.Handlers;
 using JalbeRa.Services;
 using System.ComponentModel;
 using System.Runtime.CompilerServices;
@@ -119,10 +118,12 @@ public class CustomTimePicker : TimePicker
 
         // The handler is null until the control is attached. Changes made before that are applied
         // by InitialUpdates in OnHandlerChanged.
+#if ANDROID
         if (Handler is CustomTimePickerHandler handler)
         {
             handler.OnPropertyChanged(propertyName);
         }
+#endif
 
         // TimePicker's own Time property has the same name, so writing base.Time in
         // RefreshBaseTime also lands here. The second pass writes the same value again, which
@@ -143,10 +144,12 @@ public class CustomTimePicker : TimePicker
     {
         base.OnHandlerChanged();
 
+#if ANDROID
         if (Handler is CustomTimePickerHandler handler)
         {
             handler.InitialUpdates();
         }
+#endif
     }
 
     protected void RefreshValueVisible()

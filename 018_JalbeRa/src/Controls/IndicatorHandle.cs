@@ -13,7 +13,7 @@ public class IndicatorHandle : IAsyncDisposable
 
 	private static IThreadService _threadService => DependencyService.Get<IThreadService>();
 
-	protected IndicatorHandle(Button button, ActivityIndicator indicator)
+	protected internal IndicatorHandle(Button button, ActivityIndicator indicator)
 	{
 		_button = button;
 		_indicator = indicator;

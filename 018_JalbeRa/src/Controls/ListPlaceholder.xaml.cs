@@ -137,7 +137,7 @@ namespace JalbeRa.Controls
         {
             foreach (var view in PlaceholderGrid.Children)
             {
-                view.AbortAnimation($"ListPlaceholderLoop{PlaceholderGrid.Children.IndexOf(view)}");
+                ((VisualElement)view).AbortAnimation($"ListPlaceholderLoop{PlaceholderGrid.Children.IndexOf(view)}");
             }
         }
 

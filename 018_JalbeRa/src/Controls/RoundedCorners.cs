@@ -1,6 +1,5 @@
 using System.ComponentModel;
 using Microsoft.Maui.Controls.Shapes;
-using JalbeRa.Behaviors;
 using JalbeRa.Services;
 
 namespace JalbeRa.Controls;

@@ -508,7 +508,7 @@ namespace JalbeRa.Controls
 				VerticalOptions = LayoutOptions.Fill
 			};
 			// The control's Padding becomes the margin around the content, not around the ring.
-			contentPresenter.SetBinding(View.MarginProperty, new Binding(nameof(Layout.Padding), source: RelativeBindingSource.TemplatedParent));
+			contentPresenter.SetBinding(View.MarginProperty, new Binding(nameof(Microsoft.Maui.Controls.Layout.Padding), source: RelativeBindingSource.TemplatedParent));
 			grid.Add(contentPresenter, 1, 0);
 
 			border.Content = grid;

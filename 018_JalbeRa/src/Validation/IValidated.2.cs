@@ -5,7 +5,7 @@ namespace JalbeRa.Validation {
     /// <summary>
     /// Covariant in T so a validated derived type can be used as one of its base.
     /// </summary>
-    public interface IValidated<out T> : IValidated, IValidatable<T> {
+    public interface IValidated<out T> : IValidated {
         /// <summary>
         /// Errors, Warnings and Successes are ValidationFeedback filtered by kind.
         /// </summary>

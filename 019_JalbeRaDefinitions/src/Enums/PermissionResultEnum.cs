@@ -8,5 +8,6 @@ namespace JalbeRa.Definitions.Enums
         Unkown,
         Granted,
         Denied,
+        Cancelled,
     }
 }

@@ -2,6 +2,7 @@ using System;
 using System.IO;
 using System.Text;
 using JalbeRa.Definitions.Models;
+using Org.BouncyCastle.Asn1.X509;
 using Org.BouncyCastle.Asn1.X9;
 using Org.BouncyCastle.Crypto;
 using Org.BouncyCastle.Crypto.Generators;

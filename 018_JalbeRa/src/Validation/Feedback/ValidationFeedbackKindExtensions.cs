@@ -6,13 +6,13 @@ namespace JalbeRa.Validation.Feedback;
 public static class ValidationFeedbackKindExtensions
 {
     /// <summary>
-    /// Only Error maps to Critical; None, Warning and Success all map to Warning, so a caller that
-    /// needs to tell them apart must check the kind first.
+    /// Only Error maps to the Error state (the styles' error look); None, Warning and Success all
+    /// map to Normal, so a caller that needs to tell them apart must check the kind first.
     /// </summary>
     public static ElementState ToElementState(this ValidationFeedbackKind validationKind)
         => validationKind switch
         {
-            ValidationFeedbackKind.Error => ElementState.Critical,
-            _ => ElementState.Warning
+            ValidationFeedbackKind.Error => ElementState.Error,
+            _ => ElementState.Normal
         };
 }

@@ -1,6 +1,5 @@
 using Microsoft.Maui.Controls;
 using AlviRel.Agent;
-using AlviRel.Droid;
 
 namespace AlviRel.Agent.Maui
 {

@@ -1,5 +1,4 @@
 using AlviRel.Agent;
-using Android.Text;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Shapes;
 using System;

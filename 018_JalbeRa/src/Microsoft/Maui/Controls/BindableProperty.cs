@@ -23,28 +23,33 @@ public static class BindableProperty<TTarget>
     /// <summary>Creates a bindable property.</summary>
     /// <param name="accessor">The accessor member expression.</param>
     /// <param name="defaultValue">The default value for the property.</param>
-    /// <param name="onChanged">Specify a delegate to be called after the property is changed.</param>
+    /// <param name="propertyChanged">Specify a delegate to be called after the property is changed.</param>
     /// <param name="onChanging">Specify a delegate to be called before the property is changed.</param>
     /// <param name="validateValue">Specify a delegate to be called when a value is provided but before it is set.</param>
     /// <param name="coerceValue">Specify a delegate to be called when a value is provided but after it has been validated.</param>
     /// <param name="defaultBindingMode">Specify a default mode for any binding that uses this property.</param>
     /// <typeparam name="TValue">The type of the property.</typeparam>
     /// <returns>The bindable property.</returns>
-    public static BindableProperty Create<TValue>(Expression<Func<TTarget, TValue>> accessor, TValue defaultValue = default(TValue), OnChangedDelegate<TValue> onChanged = null, OnChangingDelegate<TValue> onChanging = null, ValidateDelegate<TValue> validateValue = null, CoerceValueDelegate<TValue> coerceValue = null, BindingMode defaultBindingMode = BindingMode.OneWay) =>
-        Build(accessor, defaultValue, null, onChanged, onChanging, validateValue, coerceValue, defaultBindingMode);
+    [System.Runtime.CompilerServices.OverloadResolutionPriority(1)]
+    public static BindableProperty Create<TValue>(Expression<Func<TTarget, TValue>> accessor, TValue defaultValue = default(TValue), OnChangedDelegate<TValue> propertyChanged = null, OnChangingDelegate<TValue> onChanging = null, ValidateDelegate<TValue> validateValue = null, CoerceValueDelegate<TValue> coerceValue = null, BindingMode defaultBindingMode = BindingMode.OneWay) =>
+        Build(accessor, defaultValue, null, propertyChanged, onChanging, validateValue, coerceValue, defaultBindingMode);
+
+    /// <summary>Creates a bindable property whose binding mode comes second.</summary>
+    public static BindableProperty Create<TValue>(Expression<Func<TTarget, TValue>> accessor, BindingMode defaultBindingMode, TValue defaultValue = default(TValue)) =>
+        Build(accessor, defaultValue, defaultBindingMode: defaultBindingMode);
 
     /// <summary>Creates a bindable property.</summary>
     /// <param name="accessor">The accessor member expression.</param>
     /// <param name="defaultValueCreator">Specify a delegate for calculating the default value for the property.</param>
-    /// <param name="onChanged">Specify a delegate to be called after the property is changed.</param>
+    /// <param name="propertyChanged">Specify a delegate to be called after the property is changed.</param>
     /// <param name="onChanging">Specify a delegate to be called before the property is changed.</param>
     /// <param name="validateValue">Specify a delegate to be called when a value is provided but before it is set.</param>
     /// <param name="coerceValue">Specify a delegate to be called when a value is provided but after it has been validated.</param>
     /// <param name="defaultBindingMode">Specify a default mode for any binding that uses this property.</param>
     /// <typeparam name="TValue">The type of the property.</typeparam>
     /// <returns>The bindable property.</returns>
-    public static BindableProperty Create<TValue>(Expression<Func<TTarget, TValue>> accessor, ValueCreatorDelegate<TValue> defaultValueCreator, OnChangedDelegate<TValue> onChanged = null, OnChangingDelegate<TValue> onChanging = null, ValidateDelegate<TValue> validateValue = null, CoerceValueDelegate<TValue> coerceValue = null, BindingMode defaultBindingMode = BindingMode.OneWay) =>
-        Build(accessor, default, defaultValueCreator, onChanged, onChanging, validateValue, coerceValue, defaultBindingMode);
+    public static BindableProperty Create<TValue>(Expression<Func<TTarget, TValue>> accessor, ValueCreatorDelegate<TValue> defaultValueCreator, OnChangedDelegate<TValue> propertyChanged = null, OnChangingDelegate<TValue> onChanging = null, ValidateDelegate<TValue> validateValue = null, CoerceValueDelegate<TValue> coerceValue = null, BindingMode defaultBindingMode = BindingMode.OneWay) =>
+        Build(accessor, default, defaultValueCreator, propertyChanged, onChanging, validateValue, coerceValue, defaultBindingMode);
 
     /// <summary>
     /// Shared by both Create overloads. Each overload supplies only one of defaultValue or
