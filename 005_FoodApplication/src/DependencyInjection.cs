@@ -33,6 +33,7 @@ using Food.Application.UseCases.Stores.Implementation;
 using Food.Application.UseCases.Wallet;
 using Food.Definitions.Configs;
 using Food.Services;
+using Food.Services.EnvironmentConfigs;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Embedding;
 using JalbeRa.Services;
@@ -56,7 +57,9 @@ public static class DependencyInjection
         // Qualified to pick the implementation in Services.Implementations rather than another
         // type with the same name.
         DependencyService.Register<IAuthenticationService, Services.Implementations.AuthenticationService>();
-        DependencyService.Register<ICartService, CartService>();
+        // The cart service of Services.Implementations is the fuller of the two CartService classes
+        // (it also keeps the cart cache and the quick-shop lists in step); it answers for the cart.
+        DependencyService.Register<Services.ICartService, Services.Implementations.CartService>();
         DependencyService.Register<IOffersViewCartService, OffersViewCartService>();
         DependencyService.Register<IStoresService, StoresService>();
         // Maps the Essentials browser interface to the local BrowserService, so opening an
@@ -64,7 +67,12 @@ public static class DependencyInjection
         DependencyService.Register<IXamarijalbeRaBrowserService, BrowserService>();
         DependencyService.Register<IXamarijalbeRaShareService, XamarijalbeRaShareService>();
         DependencyService.Register<IOrdersService, OrdersService>();
-        DependencyService.Register<ISsoService, SsoService>();
+        // Pointed at this machine (FOOD_SERVER_URL), the project's own FakeSsoService signs in;
+        // otherwise the MSAL sign-in service does.
+        if (LocalServerEnvironmentConfigs.IsLocalServer)
+            DependencyService.Register<ISsoService, Food.Services.Implementations.FakeSsoService>();
+        else
+            DependencyService.Register<ISsoService, SsoService>();
         // Qualified so that AppContext resolves to the application's own implementation rather
         // than System.AppContext.
         DependencyService.Register<IAppContext, Services.Implementations.AppContext>();
@@ -78,6 +86,7 @@ public static class DependencyInjection
         DependencyService.Register<IFirebaseTrackingService, Services.Implementations.FirebaseTrackingService>();
         DependencyService.Register<ITrackingService, Services.Implementations.TrackingService>();
         DependencyService.Register<IAdsService, AdsService>();
+        DependencyService.Register<IAirMilesService, AirMilesService>();
         DependencyService.Register<ITutorialService, Services.Implementations.TutorialService>();
         DependencyService.Register<IPerformanceTrackingService, Services.Implementations.PerformanceTrackingService>();
 
@@ -125,6 +134,8 @@ public static class DependencyInjection
         DependencyService.Register<ILinkLegacyCardToAccount, LinkLegacyCardToAccount>();
         DependencyService.Register<IDeactivateDortevikCard, DeactivateDortevikCard>();
         DependencyService.Register<IDeleteAccount, DeleteAccount>();
+        DependencyService.Register<IRefreshAirMilesBalance, RefreshAirMilesBalance>();
+        DependencyService.Register<IUnlinkCardFromAccount, UnlinkCardFromAccount>();
         DependencyService.Register<IUpdateAccountUserDetails, UpdateAccountUserDetails>();
         DependencyService.Register<IInitializeLoyaltyDashboardIxviNia, InitializeLoyaltyDashboardIxviNia>();
         DependencyService.Register<IInitializeLoyaltyDashboardNotMemberIxviNia, InitializeLoyaltyDashboardNotMemberIxviNia>();
@@ -179,6 +190,7 @@ public static class DependencyInjection
         DependencyService.Register<ISearchActiveStores, Application.UseCases.Stores.Implementation.SearchActiveStores>();
         DependencyService.Register<ILoadStores, Application.UseCases.Stores.Implementation.LoadStores>();
         DependencyService.Register<ISavePreferredStore, Application.UseCases.Stores.Implementation.SavePreferredStore>();
+        DependencyService.Register<IGetDeliveryNotifications, Application.UseCases.Stores.Implementation.GetDeliveryNotifications>();
         // Sign-in and sign-up are qualified because the Authentication namespaces also hold an
         // AuthenticationService-related service type.
         DependencyService.Register<ISignIn, Application.UseCases.Authentication.Implementations.SignIn>();

@@ -8,14 +8,12 @@ namespace Food.Application.Caches;
 /// AvailableCouponCount is computed from clipped coupons in the list, not taken from the server
 /// counts.
 /// </summary>
-public interface ICouponCache
+public partial interface ICouponCache
 {
     bool IsLoaded { get; set; }
     List<CouponViewModel> Coupons { get; }
     int CouponsCount { get; set; }
     int AvailableCouponCount { get; set; }  
-
-    void CacheCoupons(GetCouponsResponseModel couponsResponse);
 
     void UpdateAvailableCouponCount(int couponsCount, int clippedCouponsCount);
 

@@ -4,7 +4,7 @@ using JalbeRa.ViewModels;
 
 namespace Food.Application.Caches;
 
-public interface IFavouriteService
+public partial interface IFavouriteService
 {
     /// <summary>
     /// The result of this method has a reference to a Ref which changes value depending on changes happening on products in favorites.
@@ -15,6 +15,4 @@ public interface IFavouriteService
     /// Changes only flags that views still hold, then reloads the products.
     /// </summary>
     Task SetIsInFavouritesAsync(string sku, bool value);
-
-    Task ClearCacheAsync();
 }

@@ -2,12 +2,6 @@ using Food.Definitions.Models.Products;
 
 namespace Food.Application.Caches;
 
-public interface IProductCache
+public partial interface IProductCache
 {
-    /// <summary>
-    /// Variants are cached per sku and variant id pair.
-    /// </summary>
-    IReadOnlyList<ProductModel> GetVariants(string sku, string variantId);
-
-    void SetVariants(string sku, string variantId, IReadOnlyList<ProductModel> variants);
 }

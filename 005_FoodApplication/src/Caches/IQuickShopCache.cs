@@ -9,7 +9,7 @@ namespace Food.Application.Caches
     /// Lists are null until loaded; the force-reload flags tell callers to refetch even when a list
     /// is present.
     /// </summary>
-    public interface IQuickShopCache
+    public partial interface IQuickShopCache
     {
         List<ProductViewModel>? UsalProducts { get; set; }
         (List<ProductViewModel>? PreviousPurchases, bool HasReachedEnd) PreviousPurchasesProducts { get; set; }
@@ -17,7 +17,6 @@ namespace Food.Application.Caches
         bool IsUsalProductsForceReload { get; set; }
         bool IsPreviousPurchasesProductsForceReload { get; set; }
         bool IsFavoritesProductsForceReload { get; set; }
-        void SetForceReload(bool isForceReload = true);
         Task ClearProducts();
     }
 }

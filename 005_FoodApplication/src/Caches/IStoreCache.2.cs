@@ -1,6 +1,6 @@
 namespace Food.Application.Caches;
 
-public interface IStoreCache
+public partial interface IStoreCache
 {
     /// <summary>
     /// The store name from before the last store change.

@@ -5,7 +5,6 @@ using Food.Application.ViewModels.Stores;
 /// <summary>
 /// Keeps the name of the previously selected store.
 /// </summary>
-public interface IStoreCache
+public partial interface IStoreCache
 {
-    string OldStoreName { get; set; }
 }
