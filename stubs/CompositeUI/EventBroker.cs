@@ -27,6 +27,11 @@ namespace Microsoft.Practices.CompositeUI.EventBroker
     [AttributeUsage(AttributeTargets.Event, AllowMultiple = true)]
     public sealed class EventPublicationAttribute : Attribute
     {
+        public EventPublicationAttribute(string topic)
+            : this(topic, PublicationScope.Global)
+        {
+        }
+
         public EventPublicationAttribute(string topic, PublicationScope scope)
         {
             Topic = topic;
