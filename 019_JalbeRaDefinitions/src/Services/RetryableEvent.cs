@@ -40,10 +40,9 @@ namespace JalbeRa.Definitions.Services
             if (!WasHandled)
             {
                 Decision = decision;
-                // The callback runs before WasHandled is set, so a callback that calls Decide
-                // again will run twice.
-                _onDecision(decision);
+                // Set before the callback, so a callback that calls Decide again is ignored.
                 WasHandled = true;
+                _onDecision(decision);
                 _cancellationTokenRegistration.Dispose();
             }
         }
