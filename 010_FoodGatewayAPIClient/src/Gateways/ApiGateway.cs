@@ -697,7 +697,7 @@ public partial class ApiGateway : IApiGateway, IDisposable
 
     #region -- Cart --
 
-    public async Task<(int ProductsCount, int DifferentProductsCount, DeliveryInfoModel? DeliveryInfo)> GetCartAsync(CancellationToken cancellationToken = default)
+    public async Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo)> GetCartAsync(CancellationToken cancellationToken = default)
     {
         var cart = await HandleHttpExceptionsAsync(async () =>
         {
@@ -724,7 +724,7 @@ public partial class ApiGateway : IApiGateway, IDisposable
         return (cart.TotalProducts, cart.TotalDifferentProducts, cart.GetDeliveryServiceInfo());
     }
 
-    public async Task<(int ProductsCount, int DifferentProductsCount, int Quantity)> UpdateCartEntryAsync(int index, CartEntryModel model)
+    public async Task<(int TotalProducts, int TotalDifferentProducts, int Quantity)> UpdateCartEntryAsync(int index, CartEntryModel model)
     {
         var response = await HandleHttpExceptionsAsync(async ()
             =>
@@ -746,7 +746,7 @@ public partial class ApiGateway : IApiGateway, IDisposable
         return (response.TotalProducts, response.TotalDifferentProducts, response.CartEntryResult.Quantity);
     }
 
-    public async Task<(int ProductsCount, int DifferentProductsCount)> RemoveProductFromCartAsync(int index)
+    public async Task<(int TotalProducts, int TotalDifferentProducts)> RemoveProductFromCartAsync(int index)
     {
         var response = await HandleHttpExceptionsAsync(async ()
            =>

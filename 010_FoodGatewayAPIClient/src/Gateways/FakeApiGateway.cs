@@ -137,7 +137,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
     public virtual Task<(AccountUserDetailsModel, long?, LoyaltyProgramEnum)> GetAccountUserDetailsAsync(CancellationToken cancellationToken = default)
         => Task.FromResult((_appGatewayUserContext.FakeAccountUserDetails.Item1,
                 _appGatewayUserContext.FakeAccountUserDetails.Item2?.Id,
-                _appGatewayUserContext.FakeAccountUserDetails.Item2?.LoyaltyProgram ?? LoyaltyProgramEnum.None
+                _appGatewayUserContext.FakeAccountUserDetails.StoreLoyalty
             ));
 
     public Task DeleteAccountAsync(CancellationToken cancellationToken = default) => Task.CompletedTask;
@@ -252,7 +252,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
                 : CardValidationStepEnum.Address,
             address: cardNumber.EndsWith("2222")
                 ? null
-                : new CardAddressModel("100, rue Exemple", "porte de derrière", "A1A 1A1", "Villeexemple", ProvinceEnum.QC, "555 555-0100", "555 555-0101"),
+                : new CardAddressModel("100, rue Exemple", "porte de derrière", "A1A 1A1", "Villeexemple", ProvinceEnum.Quebec, "555 555-0100", "555 555-0101"),
             personalInfo: new PersonalInfoModel(_random.Next(1900, 2008))));
     }
     
@@ -620,7 +620,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
         // the response as loaded.
         CouponStatusEnum[] clippedStatuses =
         {
-            CouponStatusEnum.Clipped, CouponStatusEnum.ClippedNotUnclipable
+            CouponStatusEnum.Clipped, CouponStatusEnum.Unclippable
         };
         
         var updatedClippedCouponsCount = response.ActiveCoupons
@@ -637,19 +637,19 @@ public class FakeApiGateway : IApiGateway, IDisposable
         nameof(CouponStatusEnum.Available) => "A",
         nameof(CouponStatusEnum.AvailableSoon) => "AS",
         nameof(CouponStatusEnum.Clipped) => "C",
-        nameof(CouponStatusEnum.ClippedNotUnclipable) => "CN",
+        "ClippedNotUnclipable" => "CN",
         nameof(CouponStatusEnum.Burned) => "B",
         _ => ""
     };
     
     private static string GetBannerEnumAbreviationForImage(string banner) => banner switch
     {
-        nameof(BannerEnum.ValroliaQC) => "MQ",
-        nameof(BannerEnum.ValroliaON) => "MO",
-        nameof(BannerEnum.Dortevik) => "M",
-        nameof(BannerEnum.SyveLin) => "S",
-        nameof(BannerEnum.PJC) => "P",
-        nameof(BannerEnum.Brunet) => "B",
+        nameof(BannerCodeEnum.ValroliaQC) => "MQ",
+        nameof(BannerCodeEnum.ValroliaON) => "MO",
+        nameof(BannerCodeEnum.Dortevik) => "M",
+        nameof(BannerCodeEnum.SyveLin) => "S",
+        nameof(BannerCodeEnum.PJC) => "P",
+        nameof(BannerCodeEnum.Brunet) => "B",
         _ => ""
     };
     
@@ -804,7 +804,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
         return Task.FromResult((items.Select(x => x.ToBusiness(_env.WebViewsBaseUrl)).ToList(), products.Skip(pageSize * pageIndex).Any()));
     }
     
-    public Task<(List<SearchSuggestionModel> Suggestions, List<ProductModel>? results)> GetProductAutocompleteSuggestionsAsync(string input, CancellationToken cancellationToken = default)
+    public Task<(List<SearchSuggestionModel> Suggestions, List<ProductModel>? Products)> GetProductAutocompleteSuggestionsAsync(string input, CancellationToken cancellationToken = default)
     {
         var autocompleteResponse = JsonConvert.DeserializeObject<AutocompleteResponseApiModel>(_fakeSearchSuggestionsJson)!;
         

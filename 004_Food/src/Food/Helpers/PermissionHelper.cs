@@ -1,4 +1,4 @@
-using Food.Definitions.Enums;
+using JalbeRa.Definitions.Enums;
 
 namespace Food.Helpers;
 

@@ -19,6 +19,7 @@ using Microsoft.Maui.Controls.Xaml;
 using JalbeRa.Controls;
 using JalbeRa.Converters;
 using JalbeRa.Definitions.Enums;
+using AuthenticationType = Food.Definitions.Enums.AuthenticationType;
 using JalbeRa.Enums;
 using JalbeRa.Services;
 using System;

@@ -1,6 +1,7 @@
 using Food.Definitions.Enums;
 using Food.Services;
 using JalbeRa.Definitions.Enums;
+using AuthenticationType = Food.Definitions.Enums.AuthenticationType;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Services;
 using JalbeRa.Services.Implementations;

@@ -19,6 +19,7 @@ using JalbeRa.Definitions.Models;
 using JalbeRa.Services;
 using JalbeRa.Services.Xamarin.Essentials;
 using JalbeRa.Definitions.Enums;
+using AuthenticationType = Food.Definitions.Enums.AuthenticationType;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.Services.Implementations

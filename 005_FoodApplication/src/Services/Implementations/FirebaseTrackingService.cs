@@ -1240,8 +1240,8 @@ namespace Food.Application.Services.Implementations
             ["favorite_store_id"] = (_userCache.User?.PreferredStore).CleanFavoriteStoreId(),
             ["favorite_store_region"] = _userCache.User?.PreferredStore?.Province switch
             {
-                ProvinceEnum.QC => "QC",
-                ProvinceEnum.ON => "ON",
+                ProvinceEnum.Quebec => "QC",
+                ProvinceEnum.Ontario => "ON",
                 _ => null
             }
         };

@@ -134,7 +134,7 @@ public class SsoService : ISsoService
 
             // Biometric sign-in needs both the requested type and the environment switch;
             // otherwise the browser flow is used even for a biometry request.
-            if (authenticationType == AuthenticationType.Biometry && _env.EnableBiometry)
+            if (authenticationType == AuthenticationType.Biometrics && _env.EnableBiometry)
             {
                 authResult = await BiometricSignInInteractivelyAsync();
             }

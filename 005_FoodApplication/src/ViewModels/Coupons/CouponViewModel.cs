@@ -189,23 +189,23 @@ namespace Food.Application.ViewModels.Coupons
         /// </summary>
         public string BannerLabel => Banner switch
         {
-            BannerCodeEnum.DORTEVIK => OffersTextResource.Coupon_AtDortevik,
-            BannerCodeEnum.SYVELIN => OffersTextResource.Coupon_AtSyveLin,
-            BannerCodeEnum.BRANOZO => OffersTextResource.Coupon_AtBranoZo,
+            BannerCodeEnum.Dortevik => OffersTextResource.Coupon_AtDortevik,
+            BannerCodeEnum.SyveLin => OffersTextResource.Coupon_AtSyveLin,
+            BannerCodeEnum.BranoZo => OffersTextResource.Coupon_AtBranoZo,
             _ => OffersTextResource.Coupon_AtValrolia
         };
 
         public string BannerIcon => Banner switch
         {
-            BannerCodeEnum.DORTEVIK => StaticResource.Logo_Dortevik_Ellipsis_Purple,
-            BannerCodeEnum.SYVELIN => StaticResource.Logo_Round_SyveLin,
-            BannerCodeEnum.BRANOZO => StaticResource.Logo_Round_ZalvaRio,
+            BannerCodeEnum.Dortevik => StaticResource.Logo_Dortevik_Ellipsis_Purple,
+            BannerCodeEnum.SyveLin => StaticResource.Logo_Round_SyveLin,
+            BannerCodeEnum.BranoZo => StaticResource.Logo_Round_ZalvaRio,
             _ => StaticResource.Logo_Rounded_M
         };
 
         public string ClipButtonIcon => Status switch
         {
-            CouponStatusEnum.CLIPPABLE => StaticResource.Icon_Plus,
+            CouponStatusEnum.Available => StaticResource.Icon_Plus,
             CouponStatusEnum.CLIPPABLE_PERMANENT => StaticResource.Icon_Plus,
             _ => StaticResource.Icon_Check
         };
@@ -215,10 +215,10 @@ namespace Food.Application.ViewModels.Coupons
         /// </summary>
         public int ClipButtonIconSize => Status switch
         {
-            CouponStatusEnum.CLIPPABLE => 16,
+            CouponStatusEnum.Available => 16,
             CouponStatusEnum.CLIPPABLE_PERMANENT => 16,
-            CouponStatusEnum.CLIPPED => 24,
-            CouponStatusEnum.CLIPPED_PERMANENT => 24,
+            CouponStatusEnum.Clipped => 24,
+            CouponStatusEnum.Unclippable => 24,
             _ => 0
         };
 
@@ -229,12 +229,12 @@ namespace Food.Application.ViewModels.Coupons
         /// </summary>
         public Color ClipButtonColor => (Status, _userCache.User?.StoreLoyalty) switch
         {
-            (CouponStatusEnum.CLIPPABLE, LoyaltyProgramEnum.VALROLIA) => StaticResource.PrimaryPurpleColor,
-            (CouponStatusEnum.CLIPPED, LoyaltyProgramEnum.VALROLIA) => StaticResource.PrimaryPurpleDarkColor,
-            (CouponStatusEnum.CLIPPABLE, LoyaltyProgramEnum.SANSMOI) => StaticResource.PrimaryRedColor,
-            (CouponStatusEnum.CLIPPED, LoyaltyProgramEnum.SANSMOI) => StaticResource.SansDortevikClippedCouponColor,
-            (CouponStatusEnum.CLIPPABLE, _) => StaticResource.MyTastesColor,
-            (CouponStatusEnum.CLIPPED, _) => StaticResource.MyTastesDarkColor,
+            (CouponStatusEnum.Available, LoyaltyProgramEnum.Dortevik) => StaticResource.PrimaryPurpleColor,
+            (CouponStatusEnum.Clipped, LoyaltyProgramEnum.Dortevik) => StaticResource.PrimaryPurpleDarkColor,
+            (CouponStatusEnum.Available, LoyaltyProgramEnum.SansDortevik) => StaticResource.PrimaryRedColor,
+            (CouponStatusEnum.Clipped, LoyaltyProgramEnum.SansDortevik) => StaticResource.SansDortevikClippedCouponColor,
+            (CouponStatusEnum.Available, _) => StaticResource.MyTastesColor,
+            (CouponStatusEnum.Clipped, _) => StaticResource.MyTastesDarkColor,
             _ => StaticResource.UnavailableGrayColor
         };
 
@@ -243,19 +243,19 @@ namespace Food.Application.ViewModels.Coupons
         /// </summary>
         public bool ClipButtonEnabled => Status switch
         {
-            CouponStatusEnum.CLIPPABLE => true,
-            CouponStatusEnum.CLIPPED => true,
+            CouponStatusEnum.Available => true,
+            CouponStatusEnum.Clipped => true,
             _ => false
         };
 
-        public bool CanBeClipped => Status == CouponStatusEnum.CLIPPABLE;
+        public bool CanBeClipped => Status == CouponStatusEnum.Available;
 
-        public bool IsConsumed => Status == CouponStatusEnum.CONSUMED;
+        public bool IsConsumed => Status == CouponStatusEnum.Burned;
 
         /// <summary>
         /// Unlike CanBeClipped, this counts permanent clips as well.
         /// </summary>
-        public bool IsInCart => Status == CouponStatusEnum.CLIPPED || Status == CouponStatusEnum.CLIPPED_PERMANENT;
+        public bool IsInCart => Status == CouponStatusEnum.Clipped || Status == CouponStatusEnum.Unclippable;
 
         #endregion
 
@@ -317,7 +317,7 @@ namespace Food.Application.ViewModels.Coupons
             get
             {
                 // Throws when no user is cached; callers should check ShowProductIciIcon first.
-                var inQc = _userCache.User!.ContextStore.Province == ProvinceEnum.QC;
+                var inQc = _userCache.User!.ContextStore.Province == ProvinceEnum.Quebec;
                 if (!ProductOfQuebec && !ProductOfCanada)
                 {
                     return string.Empty;

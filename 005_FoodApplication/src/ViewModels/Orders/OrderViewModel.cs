@@ -119,8 +119,8 @@ public class OrderViewModel : BaseViewModel
         (Type, Status) switch
         {
             (OrderTypeEnum.Order, OrderStatusEnum.SCHEDULED) => AccountTextResource.OrderStatus_Received,
-            (OrderTypeEnum.Order, OrderStatusEnum.CANCELLED) => AccountTextResource.OrderStatus_Cancelled,
-            (OrderTypeEnum.Order, OrderStatusEnum.COMPLETED) => AccountTextResource.OrderStatus_Complete,
+            (OrderTypeEnum.Order, OrderStatusEnum.Cancelled) => AccountTextResource.OrderStatus_Cancelled,
+            (OrderTypeEnum.Order, OrderStatusEnum.Completed) => AccountTextResource.OrderStatus_Complete,
             (OrderTypeEnum.Order, OrderStatusEnum.READY_FOR_PICKUP) => AccountTextResource.OrderStatus_InProgress,
             (OrderTypeEnum.Order, OrderStatusEnum.IN_PROGRESS) => AccountTextResource.OrderStatus_InProgress,
             (OrderTypeEnum.Order, OrderStatusEnum.PAYMENT_FAILED) => AccountTextResource.OrderStatus_PaymentDeclined,
@@ -131,11 +131,11 @@ public class OrderViewModel : BaseViewModel
             (OrderTypeEnum.Order, OrderStatusEnum.READY_TO_DISPATCH) =>
                 AccountTextResource.OrderStatus_InProgress,
             (OrderTypeEnum.Order, OrderStatusEnum.DISPATCHED) => AccountTextResource.OrderStatus_InProgress,
-            (OrderTypeEnum.Order, OrderStatusEnum.PENDING_APPROVAL) =>
+            (OrderTypeEnum.Order, OrderStatusEnum.PendingApproval) =>
                 AccountTextResource.OrderStatus_PendingApproval,
             (OrderTypeEnum.Order, OrderStatusEnum.ACCEPTED) => AccountTextResource.OrderStatus_InProgress,
-            (OrderTypeEnum.DeliveryCharge, OrderStatusEnum.REFUNDED) => AccountTextResource.OrderStatus_Refunded,
-            (OrderTypeEnum.DeliveryCharge, OrderStatusEnum.DELIVERED) => AccountTextResource.OrderStatus_Refunded,
+            (OrderTypeEnum.DeliveryCharge, OrderStatusEnum.Refunded) => AccountTextResource.OrderStatus_Refunded,
+            (OrderTypeEnum.DeliveryCharge, OrderStatusEnum.Delivered) => AccountTextResource.OrderStatus_Refunded,
             (OrderTypeEnum.DeliveryCharge, OrderStatusEnum.SCHEDULED) => AccountTextResource.OrderStatus_Received,
             _ => string.Empty
         };
@@ -227,7 +227,7 @@ public class OrderViewModel : BaseViewModel
                     .InProgress,
             OrderStatusEnum.READY_FOR_PICKUP or OrderStatusEnum.DISPATCHED or OrderStatusEnum.READY_TO_DISPATCH =>
                 OrderProgressStepEnum.Ready,
-            OrderStatusEnum.COMPLETED or OrderStatusEnum.CANCELLED => OrderProgressStepEnum.Delivered,
+            OrderStatusEnum.Completed or OrderStatusEnum.Cancelled => OrderProgressStepEnum.Delivered,
             _ => OrderProgressStepEnum.Unknown
         };
     }

@@ -154,17 +154,17 @@ namespace Food.Application.ViewModels.Products
 
             if (model.Icons?.Any() is true)
             {
-                this.ShowCouponIcon = model.Icons.Contains(IconEnum.COUPON);
-                this.ShowNewIcon = model.Icons.Contains(IconEnum.NEW);
+                this.ShowCouponIcon = model.Icons.Contains(IconEnum.Coupon);
+                this.ShowNewIcon = model.Icons.Contains(IconEnum.New);
                 this.ShowSaleIcon = model.Icons.Contains(IconEnum.RED_PRICE);
-                this.ShowQcProductIcon = model.Icons.Contains(IconEnum.QC_PRODUCT);
-                this.ShowCaProductIcon = model.Icons.Contains(IconEnum.CA_PRODUCT);
+                this.ShowQcProductIcon = model.Icons.Contains(IconEnum.QcProduct);
+                this.ShowCaProductIcon = model.Icons.Contains(IconEnum.CaProduct);
 
                 // When a product carries both origin icons, only the one matching the user's
                 // province stays visible.
                 if (ShowQcProductIcon && ShowCaProductIcon)
                 {
-                    if (_provinceEnum == ProvinceEnum.QC)
+                    if (_provinceEnum == ProvinceEnum.Quebec)
                     {
                         ShowCaProductIcon = false;
                     }
@@ -176,7 +176,7 @@ namespace Food.Application.ViewModels.Products
 
                 // Outside QC the QC icon is always swapped for the CA icon, even when the model
                 // only sent QC.
-                if (_provinceEnum != ProvinceEnum.QC && ShowQcProductIcon)
+                if (_provinceEnum != ProvinceEnum.Quebec && ShowQcProductIcon)
                 {
                     ShowQcProductIcon = false;
                     ShowCaProductIcon = true;

@@ -21,11 +21,11 @@ namespace Food.Gateway.APIClient.Models.Account
             return value switch
             {
                 ApiLoyaltyProgram.Dortevik => LoyaltyProgramEnum.Dortevik,
-                ApiLoyaltyProgram.AirMiles => _env.DisableAirMiles ? LoyaltyProgramEnum.Sans : LoyaltyProgramEnum.AirMiles,
+                ApiLoyaltyProgram.AirMiles => _env.DisableAirMiles ? LoyaltyProgramEnum.SansDortevik : LoyaltyProgramEnum.AirMiles,
                 ApiLoyaltyProgram.ThunderBucks => LoyaltyProgramEnum.ThunderBucks,
                 ApiLoyaltyProgram.SyveLin => LoyaltyProgramEnum.Dortevik,
                 ApiLoyaltyProgram.BranoZo => LoyaltyProgramEnum.Dortevik,
-                ApiLoyaltyProgram.SansDortevik => LoyaltyProgramEnum.Sans,
+                ApiLoyaltyProgram.SansDortevik => LoyaltyProgramEnum.SansDortevik,
                 _ => LoyaltyProgramEnum.None
             };
         }

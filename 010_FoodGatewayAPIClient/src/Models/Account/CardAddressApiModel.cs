@@ -19,7 +19,7 @@ namespace Food.Gateway.APIClient.Models.Account
         public string ProvinceId { get; set; }
 
         /// <summary>
-        /// A province code that is not one of the thirteen listed gives ProvinceEnum.None.
+        /// A province code that is not one of the thirteen listed gives ProvinceEnum.NotSpecified.
         /// </summary>
         public CardAddressModel ToBusiness()
         {
@@ -51,20 +51,20 @@ namespace Food.Gateway.APIClient.Models.Account
         {
             return provinceIndicative switch
             {
-                "AB" => ProvinceEnum.AB,
-                "BC" => ProvinceEnum.BC,
-                "MB" => ProvinceEnum.MB,
-                "NB" => ProvinceEnum.NB,
-                "NL" => ProvinceEnum.NL,
-                "NS" => ProvinceEnum.NS,
-                "NT" => ProvinceEnum.NT,
-                "NU" => ProvinceEnum.NU,
-                "ON" => ProvinceEnum.ON,
-                "PE" => ProvinceEnum.PE,
-                "QC" => ProvinceEnum.QC,
-                "SK" => ProvinceEnum.SK,
-                "YT" => ProvinceEnum.YT,
-                _ => ProvinceEnum.None
+                "AB" => ProvinceEnum.Alberta,
+                "BC" => ProvinceEnum.BritishColumbia,
+                "MB" => ProvinceEnum.Manitoba,
+                "NB" => ProvinceEnum.NewBrunswick,
+                "NL" => ProvinceEnum.NewfoundlandAndLabrador,
+                "NS" => ProvinceEnum.NovaScotia,
+                "NT" => ProvinceEnum.NorthwestTerritories,
+                "NU" => ProvinceEnum.Nunavut,
+                "ON" => ProvinceEnum.Ontario,
+                "PE" => ProvinceEnum.PrinceEdwardIsland,
+                "QC" => ProvinceEnum.Quebec,
+                "SK" => ProvinceEnum.Saskatchewan,
+                "YT" => ProvinceEnum.Yukon,
+                _ => ProvinceEnum.NotSpecified
             };
         }
     }

@@ -23,7 +23,7 @@ public class CartApiModel
     {
         var serviceType = ServiceType?.ServiceType switch
         {
-            "CORNERSHOP_HOME_DELIVERY" => DeliveryServiceTypeEnum.CornerShop,
+            "CORNERSHOP_HOME_DELIVERY" => DeliveryServiceTypeEnum.Cornershop,
             "HOME_DELIVERY" => DeliveryServiceTypeEnum.HomeDelivery,
             "MPRIORITY_HOME_DELIVERY" => DeliveryServiceTypeEnum.Mpriority,
             "MPRIORITY_PICKUP" => DeliveryServiceTypeEnum.MpriorityPickup,
@@ -36,7 +36,7 @@ public class CartApiModel
         // Unknown tries the address first and then the store.
         var postalCode = serviceType switch
         {
-            DeliveryServiceTypeEnum.CornerShop => DeliveryInfo.Address.PostalCode,
+            DeliveryServiceTypeEnum.Cornershop => DeliveryInfo.Address.PostalCode,
             DeliveryServiceTypeEnum.HomeDelivery => DeliveryInfo.Address.PostalCode,
             DeliveryServiceTypeEnum.Mpriority => DeliveryInfo.Address.PostalCode,
             DeliveryServiceTypeEnum.MpriorityPickup => Store?.PostalCode,

@@ -6,7 +6,7 @@ namespace Food.Components.BottomMenu;
 
 public partial class FlyerTab : BottomMenuTab
 {
-	public override NavigationStackEnum NavigationStack => NavigationStackEnum.FlyerStack;
+	public override NavigationStackEnum NavigationStack => NavigationStackEnum.Flyer;
     /// <summary>
     /// Both return named XAML elements, which stay null until InitializeComponent runs.
     /// </summary>

@@ -25,7 +25,7 @@ public partial class ToastPopup : CustomPopupPage
                 // than white.
                 this.CloseToastButton.TextColor = Food.Resources.StaticResource.SuccessColor;
                 break;
-            case ToastTypeEnum.Information:
+            case ToastTypeEnum.Info:
                 this.IconLabel.Text = "";
                 this.IconLabel.TextColor = Food.Resources.StaticResource.WhiteColor;
                 this.ContentLabel.TextColor = Food.Resources.StaticResource.WhiteColor;

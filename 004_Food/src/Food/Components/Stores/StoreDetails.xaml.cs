@@ -237,7 +237,7 @@ namespace Food.Components.Stores
                     {
                         Thoroughfare = Store.CivicAddress,
                         Locality = Store.City,
-                        AdminArea = Store.Province == ProvinceEnum.Québec ? "QC" : "ON",
+                        AdminArea = Store.Province == ProvinceEnum.Quebec ? "QC" : "ON",
                         CountryName = "Canada",
                         PostalCode = Store.PostalCode,
                         Location = new Location

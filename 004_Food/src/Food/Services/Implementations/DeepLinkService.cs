@@ -132,7 +132,7 @@ namespace Food.Services.Implementations
                         {
                             await App.MasterPage.Navigation.PushAsync(new LoadingPage(true));
                         }
-                        else if (_userCache.User.AuthenticationStatus is AuthenticationStatus.Anonyme or AuthenticationStatus.RecognizedAccount || _userCache.User.WasMember)
+                        else if (_userCache.User.AuthenticationStatus is AuthenticationStatus.Anonymous or AuthenticationStatus.RecognizedAccount || _userCache.User.WasMember)
                         {
                             await App.MasterPage.Navigation.PushAsync(JoinProgramPage.ForCurrentLoyalty());
                         }

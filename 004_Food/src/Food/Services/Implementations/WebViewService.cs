@@ -151,7 +151,7 @@ public class WebViewService : IWebViewService
     /// <returns>The webview.</returns>
     public async Task<WebViewView?> GetNewsletterConsentWebViewAsync()
     {
-        var url = await GetUriAsync(WebViewEnum.NewsletterConsent);
+        var url = await GetUriAsync(WebViewEnum.NewslettersConsents);
         var uri = new Uri(url!);
         var tracking = _trackingService.GetWebViewNewsletterConsentTrackingData();
 
@@ -285,7 +285,7 @@ public class WebViewService : IWebViewService
     /// <returns>The webview.</returns>
     public async Task<WebViewView?> GetServiceAndTimeslotWebViewAsync()
     {
-        var url = await GetUriAsync(WebViewEnum.ServiceAndTimeslot);
+        var url = await GetUriAsync(WebViewEnum.ServiceTimeslot);
         var uri = new Uri(url!);
         var tracking = _trackingService.GetWebViewPreferredStoreDetailsTrackingData();
 

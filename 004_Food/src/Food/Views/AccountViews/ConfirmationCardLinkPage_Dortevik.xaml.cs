@@ -57,7 +57,7 @@ public partial class ConfirmationCardLinkPage_Dortevik : CustomContentPage
                 {
                     MasterPage master = new MasterPage();
 
-                    await master.SwitchToTabAsync(NavigationStackEnum.AccountStack, true);
+                    await master.SwitchToTabAsync(NavigationStackEnum.Account, true);
 
                     await App.NavigateToPageAsync(master);
                 }

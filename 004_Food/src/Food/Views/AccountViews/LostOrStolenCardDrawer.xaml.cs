@@ -62,7 +62,7 @@ public partial class LostOrStolenCardDrawer : BottomDrawer
 
                 MasterPage master = new MasterPage();
 
-                await master.SwitchToTabAsync(NavigationStackEnum.AccountStack, false);
+                await master.SwitchToTabAsync(NavigationStackEnum.Account, false);
 
                 // After the last card is removed there is nothing left to manage, so only the
                 // account tab is shown.

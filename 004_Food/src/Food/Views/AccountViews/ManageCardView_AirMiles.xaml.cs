@@ -30,7 +30,7 @@ namespace Food.Views.AccountViews
             this.SetBinding(
                 source: _ => _.UserCache.User.PrimaryCard.Number,
                 targetProperty: FormattedCardNumberProperty,
-                converter: _ => CardViewModel.FormatCardNumber(_, Definitions.Enums.LoyaltyProgramEnum.AIR_MILES));
+                converter: _ => CardViewModel.FormatCardNumber(_, Definitions.Enums.LoyaltyProgramEnum.AirMiles));
 
             this.InitializeComponent();
         }

@@ -38,7 +38,7 @@ public partial class MyCouponsBottomDrawer : Components.BottomDrawer
                     if (!(_userCache.User?.IsMember ?? false)) return;
 
                     MasterPage masterPage = new();
-                    await masterPage.SwitchToTabAsync(NavigationStackEnum.AccountPage, true);
+                    await masterPage.SwitchToTabAsync(NavigationStackEnum.Account, true);
                     await App.NavigateToPageAsync(masterPage);
                 };
 

@@ -67,14 +67,14 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
         // A null status, or any other value, removes neither incentive.
         switch (_userCache.User?.AuthenticationStatus)
         {
-            case AuthenticationStatus.AuthMember:
+            case AuthenticationStatus.Member:
                 _ = OffersViewVerticalStackLayout.Children.Remove(IncentiveNotMember);
                 // With the removal at 153, the drawer stays only in the Valrolia app for users who
                 // are not AuthMember.
                 _ = OffersViewContentGrid.Children.Remove(OrderProgressDrawer);
                 
                 break;
-            case AuthenticationStatus.AuthNotMember:
+            case AuthenticationStatus.NotMember:
                 _ = OffersViewVerticalStackLayout.Children.Remove(IncentiveAnonymous);
                 break;
             case AuthenticationStatus.Anonymous:
@@ -156,7 +156,7 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
             // This mirrors the removals at 138 and 153, so only a drawer still in the grid is
             // refreshed.
             if (OrderProgressDrawer != null && _appContext!.IsValroliaApp)
-                if (_userCache!.User?.AuthenticationStatus != AuthenticationStatus.AuthMember)
+                if (_userCache!.User?.AuthenticationStatus != AuthenticationStatus.Member)
                 {
                     tasks.Add(OrderProgressDrawer.OnRefreshRequested());
                 }

@@ -38,7 +38,7 @@ public class LinkLegacyCardToAccount : ILinkLegacyCardToAccount
         {
             // Only the legacy path is allowed here; a user already linked via DORTEVIK makes this throw
             // before any API call is made.
-            if (_userCache.LoyaltyProgram == LoyaltyProgramEnum.DORTEVIK)
+            if (_userCache.LoyaltyProgram == LoyaltyProgramEnum.Dortevik)
             {
                 // Bad workflow: should not allow to use this operation when body is already connected via DORTEVIK
                 throw new System.InvalidOperationException();

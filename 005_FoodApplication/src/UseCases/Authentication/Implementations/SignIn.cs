@@ -1,6 +1,5 @@
 using Food.Application.ViewModels.Authentication;
 using Food.Definitions.Enums;
-using Food.Definitions.Enums.Account;
 using Food.Definitions.Exceptions;
 using Food.Services;
 using Food.Application.Services;

@@ -1,6 +1,5 @@
 using Food.Application.Services;
 using Food.Application.ViewModels.Authentication;
-using Food.Definitions.Enums.Account;
 using JalbeRa.Definitions.Enums;
 using JalbeRa.Definitions.Models;
 using JalbeRa.Services;
@@ -51,7 +50,7 @@ public class BiometricSignIn : IBiometricSignIn
 
             if (biometricAuthResult.Authenticated)
             {
-                var authenticatedSession = await _authentication.GetAuthenticatedSessionAsync(viewType, AuthenticationType.Biometric);
+                var authenticatedSession = await _authentication.GetAuthenticatedSessionAsync(viewType, AuthenticationType.Biometrics);
 
                 if (authenticatedSession.Authenticated)
                 {

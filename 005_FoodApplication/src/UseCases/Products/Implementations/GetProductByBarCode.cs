@@ -33,7 +33,7 @@ public class GetProductByBarCode : IGetProductByBarCode
                 : _userCache.User.ContextStore;
 
             // Only QC is passed through; every other province, including none, is sent as ON.
-            var product = await _networkService.RetryIfNeededAsync(() => _apiGateway.GetProductByBarCodeAsync(barCodeValue, store.Province == ProvinceEnum.QC ? ProvinceEnum.QC : ProvinceEnum.ON, cancellationToken), cancellationToken);
+            var product = await _networkService.RetryIfNeededAsync(() => _apiGateway.GetProductByBarCodeAsync(barCodeValue, store.Province == ProvinceEnum.Quebec ? ProvinceEnum.Quebec : ProvinceEnum.Ontario, cancellationToken), cancellationToken);
 
             // A missing product short-circuits to null without building a view model.
             return product == null ? null : await ProductViewModel.FromModel(product, allowVariantButton);

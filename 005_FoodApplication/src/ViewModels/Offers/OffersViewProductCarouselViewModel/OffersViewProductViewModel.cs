@@ -115,7 +115,7 @@ namespace Food.Application.ViewModels.Offers.OffersViewProductCarouselViewModel
                 // is kept: Qc in QC, Ca elsewhere.
                 if (ShowQcProductIcon && ShowCaProductIcon)
                 {
-                    if (_provinceEnum == ProvinceEnum.QC)
+                    if (_provinceEnum == ProvinceEnum.Quebec)
                     {
                         ShowCaProductIcon = false;
                     }
@@ -128,7 +128,7 @@ namespace Food.Application.ViewModels.Offers.OffersViewProductCarouselViewModel
                 // This runs after the conflict step, so it only fires when Qc arrived without Ca.
                 // Outside QC the Qc badge is turned into a Ca badge. For example, in ON
                 // [QcProduct] shows Ca, and in QC it shows Qc.
-                if (_provinceEnum != ProvinceEnum.QC && ShowQcProductIcon)
+                if (_provinceEnum != ProvinceEnum.Quebec && ShowQcProductIcon)
                 {
                     ShowQcProductIcon = false;
                     ShowCaProductIcon = true;

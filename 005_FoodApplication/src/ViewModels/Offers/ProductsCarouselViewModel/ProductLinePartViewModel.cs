@@ -23,7 +23,7 @@ public class ProductLinePartViewModel : BaseViewModel
 		// falls back to charcoal.
 		Color = productLinePartModel.Color switch
 		{
-			Definitions.Enums.ColorEnum.Grey => StaticResource.GrayTextColor,
+			Definitions.Enums.ColorEnum.Gray => StaticResource.GrayTextColor,
 			Definitions.Enums.ColorEnum.Red => StaticResource.PrimaryRedColor,
 			_ => StaticResource.PrimaryCharcoalColor,
 		};

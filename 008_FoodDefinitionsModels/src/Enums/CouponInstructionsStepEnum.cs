@@ -1,0 +1,12 @@
+namespace Food.Definitions.Enums;
+
+/// <summary>
+/// Step of the coupon instructions.
+/// </summary>
+public enum CouponInstructionsStepEnum
+{
+    Step1,
+    Step2,
+    HowToClip,
+    HowToRedeem,
+}

@@ -1,0 +1,15 @@
+using Food.Definitions.Models.Account;
+using System;
+using System.Threading.Tasks;
+
+namespace Food.Definitions.Repositories;
+
+/// <summary>
+/// Settings of each user kept on the device.
+/// </summary>
+public interface IUserSettingsRepository
+{
+    Task<UserSettingsModel?> GetUserSettingsAsync(Guid userId);
+    Task SaveUserSettingsAsync(UserSettingsModel userSettingsModel);
+    Task StoreRecentlyScannedProductSkuAsync(string sku);
+}
