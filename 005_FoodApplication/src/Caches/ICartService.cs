@@ -1,7 +1,5 @@
 using Food.Application.ViewModels.Carts;
 using Food.Application.ViewModels.Products;
-using Food.Definitions.Models.Carts;
-using Food.Definitions.Models.Offers;
 using Food.Definitions.Models.Products;
 
 namespace Food.Application.Caches;

@@ -9,7 +9,6 @@ using Food.Services.FavoriteStores;
 using Microsoft.Maui.Controls;
 using Food.Resources;
 using Food.Application.ViewModels.Stores;
-using Food.Definitions.Models.Stores.Location;
 using Food.Services.Analytics;
 using Food.Services.Caches;
 

@@ -1,7 +1,5 @@
-using Food.Definitions.Models.Inventory;
 using Microsoft.Maui.Controls;
 using Food.Definitions.Enums;
-using Food.Definitions.DTOs.Cart;
 using Food.Application.Services;
 using Food.Application.Helpers;
 using System;

@@ -6,7 +6,6 @@ using JalbeRa.Definitions.Services;
 using JalbeRa.Services;
 using JalbeRa.Services.Implementations;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Extensions;
 using Food.Application.Services;
 using Food.Services.EnvironmentConfigs;
 using Food.Application.Caches;

@@ -10,8 +10,6 @@ using Food.Definitions.Exceptions;
 using Food.Definitions.Gateways;
 using Food.Definitions.Models.Biometric;
 using Food.Definitions.Repositories;
-using Food.Definitions.Services;
-using Food.Definitions.Services.Log;
 using Food.Resources;
 using Food.Services.EnvironmentConfigs;
 using Newtonsoft.Json;

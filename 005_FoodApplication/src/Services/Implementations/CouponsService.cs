@@ -4,7 +4,6 @@ using System.Threading.Tasks;
 using Food.Application.Caches;
 using Food.Application.ViewModels.Coupons;
 using Food.Definitions.Gateways;
-using Food.Definitions.Services;
 using Food.Definitions.Models.Coupons;
 using Microsoft.Maui.Controls;
 using JalbeRa.Services;

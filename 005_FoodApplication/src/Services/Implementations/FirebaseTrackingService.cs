@@ -16,7 +16,6 @@ using Food.Application.ViewModels.User;
 using System.Collections.ObjectModel;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Interfaces;
 using Food.Definitions.Models.Account;
 using Food.Definitions.Models.Coupons;
 using Food.Definitions.Models.Tracking;

@@ -1,5 +1,4 @@
 using Food.Application.ViewModels.Orders;
-using Food.Definitions.Models.Payments;
 using System.Collections.Generic;
 
 namespace Food.Application.Services.Models;

@@ -4,7 +4,6 @@ using Food.Application.ViewModels.Account.ManageCard;
 using Food.Components;
 using Food.Components.Notifications;
 using Food.Definitions.Constants;
-using Food.Definitions.Models.AppOptions;
 using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.CanadaPost;
 using Food.Pages;

@@ -2,7 +2,6 @@ using Food.Components;
 using Food.Components.Notifications;
 using Food.Core;
 using Food.Definitions.Enums;
-using Food.Definitions.Models.API.Account;
 using Food.Definitions.Models.Tracking;
 using Food.Gateway.APIClient.DefinitionEndpoint;
 using Food.Pages;

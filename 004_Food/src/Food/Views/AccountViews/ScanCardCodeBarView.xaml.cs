@@ -4,7 +4,6 @@ using System.Linq.Expressions;
 using System.Threading.Tasks;
 using Food.Application.Caches;
 using Food.Application.Services;
-using Food.Definitions.Extensions;
 using Food.Resources;
 using Food.Views.AccountViews;
 using Microsoft.Maui.Controls;

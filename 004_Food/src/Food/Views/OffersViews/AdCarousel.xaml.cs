@@ -1,7 +1,6 @@
 using System.Collections.ObjectModel;
 using Food.Application.ViewModels.Coupons;
 using Food.Components;
-using Food.Definitions.Events;
 using JalbeRa.Controls;
 
 namespace Food.Views.OffersViews;

@@ -1,5 +1,4 @@
 using JalbeRa.Helpers;
-using Food.Definitions.Constants.Binding;
 using JalbeRa.Logging;
 using Microsoft.Maui.Controls.Internals;
 using Food.Application.Caches;

@@ -8,7 +8,6 @@ using Food.Application.ViewModels.Offers.Ads;
 using Food.Components;
 using Food.Definitions.Enums;
 using Food.Definitions.Repositories;
-using Food.Definitions.Views.Coupons;
 using Food.Services;
 using Microsoft.Maui.ApplicationModel;
 using JalbeRa.Controls;
