@@ -296,8 +296,8 @@ public partial class AddCardView_AirMiles : CustomContentView
                 // AddressLine1.
                 WithoutAddressCompletion(() =>
                 {
-                    Vm.AddressLine1 = address.AddressLine1;
-                    Vm.AddressLine2 = address.AddressLine2;
+                    Vm.AddressLine1 = address.Line1;
+                    Vm.AddressLine2 = address.Line2;
                     Vm.City = address.City;
                     Vm.Province = address.Province;
                     Vm.PostalCode = address.PostalCode;
