@@ -1,0 +1,23 @@
+Imports TALMEBEX.CacheConfigController.[Interface].Services
+
+Namespace CacheConfigController.Services
+
+    ''' <summary>Keeps when the food rules last changed, for the caches that hold them to reload.</summary>
+    Public Class CacheConfigService
+        Implements ICacheConfigService
+
+        Private Shared _foodRuleUpdated As Date?
+
+        Public Shared ReadOnly Property FoodRuleUpdated As Date?
+            Get
+                Return _foodRuleUpdated
+            End Get
+        End Property
+
+        Public Sub UpdateFoodRule() Implements ICacheConfigService.UpdateFoodRule
+            _foodRuleUpdated = Date.UtcNow
+        End Sub
+
+    End Class
+
+End Namespace
