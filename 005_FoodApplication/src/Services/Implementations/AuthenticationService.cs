@@ -1,11 +1,11 @@
 using Food.Definitions.Enums;
 using Food.Services;
 using JalbeRa.Definitions.Enums;
+using AuthenticationType = Food.Definitions.Enums.AuthenticationType;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Services;
 using JalbeRa.Services.Implementations;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Extensions;
 using Food.Application.Services;
 using Food.Services.EnvironmentConfigs;
 using Food.Application.Caches;
