@@ -18,6 +18,11 @@ Namespace CacheConfigController.Services
             _foodRuleUpdated = Date.UtcNow
         End Sub
 
+        ''' <summary>The controllers read their data file when first asked, so every cache has its data.</summary>
+        Public Function IsDataAvailable(ByVal cacheId As Short) As Boolean Implements ICacheConfigService.IsDataAvailable
+            Return True
+        End Function
+
     End Class
 
 End Namespace
