@@ -47,6 +47,10 @@ public class CustomButton : Button
         (Handler as CustomButtonHandler)?.OnPropertyChanged(propertyName);
 #endif
 
+        // While the shared lock is in use the button ignores taps.
+        if (propertyName == nameof(IsLockInUse))
+            InputTransparent = IsLockInUse;
+
         // This rebuild runs on iOS only. Other platforms get just the base and handler
         // notifications.
         if (DeviceInfo.Platform == DevicePlatform.iOS)
@@ -90,6 +94,42 @@ public class CustomButton : Button
     {
         get => (Color)GetValue(BackgroundPressedColorProperty);
         set => SetValue(BackgroundPressedColorProperty, value);
+    }
+
+    /// <summary>
+    /// The lock flag of the custom pages and views, bound to the button so that it ignores taps
+    /// while their lock is in use.
+    /// </summary>
+    public static readonly BindableProperty IsLockInUseProperty = CustomContentPage.IsLockInUseProperty;
+
+    public bool IsLockInUse
+    {
+        get => (bool)GetValue(IsLockInUseProperty);
+        set => SetValue(IsLockInUseProperty, value);
+    }
+
+    // The Normal State background and border: the button's own BackgroundColor, BorderColor and
+    // BorderWidth, under the names the styles and markup use beside the Disabled and Pressed ones.
+    public static readonly BindableProperty BackgroundNormalColorProperty = BackgroundColorProperty;
+    public static readonly BindableProperty BorderNormalColorProperty = BorderColorProperty;
+    public static readonly BindableProperty BorderNormalWidthProperty = BorderWidthProperty;
+
+    public Color BackgroundNormalColor
+    {
+        get => BackgroundColor;
+        set => BackgroundColor = value;
+    }
+
+    public Color BorderNormalColor
+    {
+        get => BorderColor;
+        set => BorderColor = value;
+    }
+
+    public double BorderNormalWidth
+    {
+        get => BorderWidth;
+        set => BorderWidth = value;
     }
 
     // Button Default And Pressed Border, Border Properties

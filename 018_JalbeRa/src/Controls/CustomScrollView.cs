@@ -31,6 +31,22 @@ public class CustomScrollView : ScrollView
 #if ANDROID
 		(Handler as CustomScrollViewHandler)?.OnPropertyChanged(propertyName);
 #endif
+
+		// While the shared lock is in use the content ignores taps.
+		if (propertyName == nameof(IsLockInUse))
+			InputTransparent = IsLockInUse;
+	}
+
+	/// <summary>
+	/// The lock flag of the custom pages and views, bound so that the scroll view's content
+	/// ignores taps while their lock is in use.
+	/// </summary>
+	public static readonly BindableProperty IsLockInUseProperty = CustomContentPage.IsLockInUseProperty;
+
+	public bool IsLockInUse
+	{
+		get => (bool)GetValue(IsLockInUseProperty);
+		set => SetValue(IsLockInUseProperty, value);
 	}
 
 	public bool WatchScrollPosition

@@ -72,6 +72,17 @@ public partial class FlatActivityIndicator : CustomContentView, IIndicator
         set => SetValue(CornerRadiusProperty, value);
     }
 
+    /// <summary>
+    /// The indicator's colour, as an activity indicator's is named: the cursor colour.
+    /// </summary>
+    public static readonly BindableProperty ColorProperty = CursorColorProperty;
+
+    public Color Color
+    {
+        get => CursorColor;
+        set => CursorColor = value;
+    }
+
     public Color CursorColor
     {
         get => (Color)GetValue(CursorColorProperty);

@@ -8,5 +8,11 @@ namespace JalbeRa.Services {
     public interface IReportingErrorService {
         Task ReportAsync(Exception exception);
         Task ReportWithExtraInfoAsync(Exception exception, string extraInfo);
+        /// <summary>
+        /// A report tagged with its type; unless the service does better, the type goes as the
+        /// extra info.
+        /// </summary>
+        Task ReportAsync(Exception exception, JalbeRa.Definitions.Enums.ExceptionType exceptionType)
+            => ReportWithExtraInfoAsync(exception, exceptionType.ToString());
     }
 }

@@ -19,6 +19,19 @@ namespace JalbeRa.Definitions.Enums
         Rotation0,
         Rotation90,
         Rotation180,
-        Rotation270
+        Rotation270,
+        /// <summary>
+        /// Lying flat: no rotation to follow.
+        /// </summary>
+        FaceUpOrFaceDown,
+
+        // The names the app reads the same rotations under (turned clockwise is landscape left,
+        // as the Android orientation service maps them).
+        PortraitUp = Rotation0,
+        PortraitDown = Rotation180,
+        LandscapeLeft = Rotation90,
+        LandscapeRight = Rotation270,
+        ClockwiseRotation = Rotation90,
+        CounterclockwiseRotation = Rotation270
     }
 }

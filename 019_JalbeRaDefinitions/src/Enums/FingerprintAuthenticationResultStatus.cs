@@ -13,6 +13,14 @@ namespace JalbeRa.Definitions.Enums
         TooManyAttempts,
         UnknownError,
         NotAvailable,
-        Denied
+        Denied,
+        /// <summary>
+        /// The app, not the user, stopped the prompt.
+        /// </summary>
+        ApplicationCanceled,
+
+        // The names the app reads the same results under.
+        FallbackTriggered = FallbackRequested,
+        Lockout = TooManyAttempts
     }
 }

@@ -7,5 +7,11 @@ namespace JalbeRa.Definitions.Enums
 	{
 		Warning,
 		Crash,
+		Error,
+		Unknown,
+		/// <summary>
+		/// A report sent on purpose from the debug page, to check the reporting path.
+		/// </summary>
+		SendAsync,
 	}
 }

@@ -8,6 +8,10 @@ namespace JalbeRa.Validation.Feedback
         None,
         Success,
         Warning,
-        Error
+        Error,
+        /// <summary>
+        /// Another name of Error.
+        /// </summary>
+        Danger = Error
     }
 }
