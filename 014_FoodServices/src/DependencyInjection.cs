@@ -7,12 +7,12 @@ namespace Food.Services;
 public static class DependencyInjection
 {
     /// <summary>
-    /// Registers the Android implementations of the proxy and monitoring-key contracts with the
-    /// MAUI dependency service.
+    /// Registers the proxy and monitoring-key contracts with the MAUI dependency service (the
+    /// Android proxy reader is left out of this build; see README).
     /// </summary>
     public static void Inject()
     {
-        DependencyService.Register<IProxyInfoProvider, Droid.ProxySettings.ProxyInfoProvider>();
+        DependencyService.Register<IProxyInfoProvider, ProxyInfoProvider>();
         DependencyService.Register<IAlviRelConfig, Droid.AlviRel.AlviRelConfig>();
     }
 }

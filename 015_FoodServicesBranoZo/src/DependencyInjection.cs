@@ -19,11 +19,12 @@ namespace Food.Services.BranoZo
     {
         public static void Inject()
         {
-            // These bindings select the production build, environment and toggle settings; the
-            // PPR1 environment class is never registered here.
+            // These bindings select the production build, environment (pointed at this machine when
+            // FOOD_SERVER_URL is set) and toggle settings; the debug page can switch to PPR1.
             DependencyService.Register<IAppConfigsService, AppConfigsService>();
             DependencyService.Register<IBuildConfigsService, BuildConfigsProdService>();
-            DependencyService.Register<IEnvironmentConfigsService, EnvironmentConfigsProdService>();
+            DependencyService.RegisterSingleton(LocalServerEnvironmentConfigs.Wrap(new EnvironmentConfigsProdService()));
+            DependencyService.RegisterSingleton<IEnvironmentConfigsInjectionService>(new EnvironmentConfigsInjectionService(new EnvironmentConfigsProdService(), new EnvironmentConfigsPPR1Service()));
             DependencyService.Register<IFeatureTogglesService, FeatureTogglesProdService>();
 
             // One instance is registered under both interfaces so that events raised through

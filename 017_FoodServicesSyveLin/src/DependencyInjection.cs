@@ -24,10 +24,11 @@ namespace Food.Services.SyveLin
 		{
 			// Register services here
 			DependencyService.Register<IAppConfigsService, AppConfigsService>();
-			// Prod build, environment and toggle services are registered; the PPR1 environment is
-			// not wired here.
+			// These bindings select the production build, environment (pointed at this machine when
+			// FOOD_SERVER_URL is set) and toggle settings; the debug page can switch to PPR1.
 			DependencyService.Register<IBuildConfigsService, BuildConfigsProdService>();
-			DependencyService.Register<IEnvironmentConfigsService, EnvironmentConfigsProdService>();
+			DependencyService.RegisterSingleton(LocalServerEnvironmentConfigs.Wrap(new EnvironmentConfigsProdService()));
+			DependencyService.RegisterSingleton<IEnvironmentConfigsInjectionService>(new EnvironmentConfigsInjectionService(new EnvironmentConfigsProdService(), new EnvironmentConfigsPPR1Service()));
 			DependencyService.Register<IFeatureTogglesService, FeatureTogglesProdService>();
 
 			// One instance backs both interfaces, so handlers subscribed through either see the

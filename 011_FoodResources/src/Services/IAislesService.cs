@@ -1,5 +1,5 @@
 using System.Diagnostics.CodeAnalysis;
-using ColorValue = (string Icon, Microsoft.Maui.Graphics.Color Color);
+using ColorValue = (string Icon, Microsoft.Maui.Graphics.Color IconColor);
 
 namespace Food.Resources.Services;
 /// <summary>
@@ -10,7 +10,7 @@ namespace Food.Resources.Services;
 public interface IAislesService
 {
     /// <summary>
-    /// The Icon item is an image source string and Color is a MAUI colour; bindings can reach
+    /// The Icon item is an image source string and IconColor is a MAUI colour; bindings can reach
     /// either item through the tuple.
     /// </summary>
     ColorValue Icon_Aisles_MeatAndPoultry { get; }

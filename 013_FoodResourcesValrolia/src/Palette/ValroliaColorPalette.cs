@@ -7,7 +7,7 @@ public partial class ValroliaColorPalette : IColorPalette
 {
     /// <summary>
     /// Only PrimaryRed and Success are set here. The other colours read below come from the
-    /// interface or the other part of this partial class.
+    /// interface.
     /// </summary>
     public ValroliaColorPalette()
     {
@@ -53,4 +53,10 @@ public partial class ValroliaColorPalette : IColorPalette
     /// Same value as PrimaryRed, but each read creates a new Color.
     /// </summary>
     public Microsoft.Maui.Graphics.Color Red => Color.FromArgb("#D81E05");
+
+    public Color PrimaryRed { get; }
+
+    public Color Success { get; }
+
+    public Color BottomMenuTextColor => (this as IColorPalette).PrimaryRed;
 }

@@ -96,10 +96,12 @@ namespace Food.Resources.Services.Implementation
         {
             var text = "Food.Resources";
 
-            // French, DaltalixMibeVex and HarbingerRestaurant read from the ".Texts.*" namespace;
-            // any other store in English uses the root names, for example
-            // "Food.Resources.GenericTextResource" plus the suffix.
-            bool NotInvariant() => newCulture.Name.ToLowerInvariant().StartsWith("fr-") || _appConfig.StoreType == FoodStoreEnum.DaltalixMibeVex ||
+            // A brand with a suffix (and DaltalixMibeVex, HarbingerRestaurant) reads its own texts
+            // from the ".Texts.*" namespace, for example
+            // "Food.Resources.Texts.Generic.GenericTextResource_BranoZo"; a brand without one reads
+            // the root names, "Food.Resources.GenericTextResource". Either way the French texts
+            // come from the same name's fr satellite.
+            bool NotInvariant() => !string.IsNullOrEmpty(_appConfig.TextResourcePathSuffix) || _appConfig.StoreType == FoodStoreEnum.DaltalixMibeVex ||
                    _appConfig.StoreType == FoodStoreEnum.HarbingerRestaurant;
 
             SetResourceMan(typeof(GenericTextResource), text + (NotInvariant() ? ".Texts.Generic" : ""));
