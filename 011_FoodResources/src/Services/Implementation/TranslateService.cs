@@ -35,7 +35,7 @@ namespace Food.Resources.Services.Implementation
             {
                 // Lazy first use picks the language from the device, since no user choice is known
                 // yet.
-                if (_customCultureInfo == null) SetLanguage(JalbeRa.Definitions.Enums.LanguageEnum.Auto);
+                if (_customCultureInfo == null) SetLanguage(JalbeRa.Definitions.Enums.LanguageEnum.System);
                 return _customCultureInfo;
             }
         }
@@ -51,7 +51,7 @@ namespace Food.Resources.Services.Implementation
             var oldCulture = _customCultureInfo;
 
             // The DaltalixMibeVex store ignores the requested language and is always English; any
-            // value other than English or French, including Auto, follows the device culture.
+            // value other than English or French, including System, follows the device culture.
             var newCulture = _appConfig.StoreType == FoodStoreEnum.DaltalixMibeVex
                 ? new CultureInfo("en-CA") // always display this store's texts in English
                 : languageEnum switch
@@ -63,7 +63,7 @@ namespace Food.Resources.Services.Implementation
                     ? new CultureInfo("fr-CA") : new CultureInfo("en-CA")
                 };
 
-            // CultureInfo equality compares the culture name, so picking Auto on an fr device
+            // CultureInfo equality compares the culture name, so picking System on an fr device
             // after French raises no event and leaves LanguageEnum at French.
             if (!Equals(oldCulture, newCulture))
             {
@@ -134,9 +134,9 @@ namespace Food.Resources.Services.Implementation
         {
             get
             {
-                // Auto is resolved against the device culture at read time; it can differ from
+                // System is resolved against the device culture at read time; it can differ from
                 // Language for a store forced to English.
-                return LanguageEnum == JalbeRa.Definitions.Enums.LanguageEnum.Auto
+                return LanguageEnum == JalbeRa.Definitions.Enums.LanguageEnum.System
                     ? (CultureInfo.CurrentCulture.ToString().StartsWith("fr")
                             ? JalbeRa.Definitions.Enums.LanguageEnum.French
                             : JalbeRa.Definitions.Enums.LanguageEnum.English)
