@@ -16,7 +16,6 @@ using Food.Application.ViewModels.User;
 using System.Collections.ObjectModel;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Interfaces;
 using Food.Definitions.Models.Account;
 using Food.Definitions.Models.Coupons;
 using Food.Definitions.Models.Tracking;
@@ -1240,8 +1239,8 @@ namespace Food.Application.Services.Implementations
             ["favorite_store_id"] = (_userCache.User?.PreferredStore).CleanFavoriteStoreId(),
             ["favorite_store_region"] = _userCache.User?.PreferredStore?.Province switch
             {
-                ProvinceEnum.QC => "QC",
-                ProvinceEnum.ON => "ON",
+                ProvinceEnum.Quebec => "QC",
+                ProvinceEnum.Ontario => "ON",
                 _ => null
             }
         };
