@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using Food.Resources.Extensions;
 using Food.Resources.Fonts;
 using Food.Resources.Palette;
 using Food.Resources.Services;
@@ -648,24 +647,24 @@ namespace Food.Resources
         /// </summary>
         public static List<FontDescriptor> SharedFonts => new()
         { //SHARED
-            new FontDescriptor("Haffermoi-Bold.otf", FontHafferBold),
-            new FontDescriptor("Haffermoi-Regular.otf", FontHafferRegular),
-            new FontDescriptor("Haffermoi-SemiBold.otf", FontHafferMedium),
+            new FontDescriptor("Haffermoi-Bold.otf", FontHafferBold, null),
+            new FontDescriptor("Haffermoi-Regular.otf", FontHafferRegular, null),
+            new FontDescriptor("Haffermoi-SemiBold.otf", FontHafferMedium, null),
 
-            new FontDescriptor("Roboto-Thin-100.ttf", FontRoboto100),
-            new FontDescriptor("Roboto-ThinItalic-100.ttf", FontRoboto100i),
-            new FontDescriptor("Roboto-Light-300.ttf", FontRoboto300),
-            new FontDescriptor("Roboto-LightItalic-300.ttf", FontRoboto300i),
-            new FontDescriptor("Roboto-Regular-400.ttf", FontRoboto400),
-            new FontDescriptor("Roboto-Italic-400.ttf", FontRoboto400i),
-            new FontDescriptor("Roboto-Medium-500.ttf", FontRoboto500),
-            new FontDescriptor("Roboto-MediumItalic-500.ttf", FontRoboto500i),
-            new FontDescriptor("Roboto-Bold-700.ttf", FontRoboto700),
-            new FontDescriptor("Roboto-BoldItalic-700.ttf", FontRoboto700i),
-            new FontDescriptor("Roboto-Black-900.ttf", FontRoboto900),
-            new FontDescriptor("Roboto-BlackItalic-900.ttf", FontRoboto900i),
+            new FontDescriptor("Roboto-Thin-100.ttf", FontRoboto100, null),
+            new FontDescriptor("Roboto-ThinItalic-100.ttf", FontRoboto100i, null),
+            new FontDescriptor("Roboto-Light-300.ttf", FontRoboto300, null),
+            new FontDescriptor("Roboto-LightItalic-300.ttf", FontRoboto300i, null),
+            new FontDescriptor("Roboto-Regular-400.ttf", FontRoboto400, null),
+            new FontDescriptor("Roboto-Italic-400.ttf", FontRoboto400i, null),
+            new FontDescriptor("Roboto-Medium-500.ttf", FontRoboto500, null),
+            new FontDescriptor("Roboto-MediumItalic-500.ttf", FontRoboto500i, null),
+            new FontDescriptor("Roboto-Bold-700.ttf", FontRoboto700, null),
+            new FontDescriptor("Roboto-BoldItalic-700.ttf", FontRoboto700i, null),
+            new FontDescriptor("Roboto-Black-900.ttf", FontRoboto900, null),
+            new FontDescriptor("Roboto-BlackItalic-900.ttf", FontRoboto900i, null),
 
-            new FontDescriptor("Barlow-BoldItalic.ttf", FontBarlowBoldItalic)
+            new FontDescriptor("Barlow-BoldItalic.ttf", FontBarlowBoldItalic, null)
         };
 
         #region FONT
@@ -1303,7 +1302,7 @@ namespace Food.Resources
         /// Gets the logo_ round banner.
         /// </summary>
         /// <value>The logo_ round banner.</value>
-        public static string Logo_Round_ZalvaRio => _logoService.Logo_Round_ZalvaRio;
+        public static string Logo_Round_ZalvaRio => _logoService.Logo_Round_FoodBasic;
 
         #endregion ZALVARIO
 

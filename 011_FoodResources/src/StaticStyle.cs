@@ -2,8 +2,6 @@ using Font = Microsoft.Maui.Font;
 using FontWeight = Microsoft.Maui.FontWeight;
 using JalbeRa.Controls;
 using JalbeRa.Helpers;
-using JalbeRa.Pages;
-using JalbeRa.Resources.Fonts;
 using Food.Resources.Theme;
 using Food.Services;
 
@@ -20,6 +18,11 @@ namespace Food.Resources
         private const double _buttonLargeHeight = 60;
         private const double _buttonMediumHeight = 40;
         private const double _buttonSmallHeight = 32;
+
+        /// <summary>
+        /// The first value on iOS, the second elsewhere.
+        /// </summary>
+        private static T OnPlatform<T>(T iOS, T android) => DeviceInfo.Platform == DevicePlatform.iOS ? iOS : android;
 
         #endregion
 
@@ -110,7 +113,7 @@ namespace Food.Resources
             new StyleBuilder<CustomButton>(baseStyle)
             {
                 [Button.FontSizeProperty] = 18,
-                [Button.FontFamilyProperty] = FontRoboto400.FontName,
+                [Button.FontFamilyProperty] = StaticResource.FontRoboto400,
                 
             };
 
@@ -333,7 +336,7 @@ namespace Food.Resources
 		    new StyleBuilder<CustomButton>()
 		    {
 			    [Button.CornerRadiusProperty] = 30,
-			    [Button.FontFamilyProperty] = FontRoboto500.FontName,
+			    [Button.FontFamilyProperty] = StaticResource.FontRoboto500,
 			    [Button.FontSizeProperty] = 13,
 			    [VisualElement.HeightRequestProperty] = 48,
 			    [View.HorizontalOptionsProperty] = LayoutOptions.Fill,
@@ -397,7 +400,7 @@ namespace Food.Resources
                 [Button.CornerRadiusProperty] = 8,
                 [Button.BorderWidthProperty] = 1,
                 [Button.CornerRadiusProperty] = 8,
-                [Button.FontFamilyProperty] = FontRoboto500.FontName,
+                [Button.FontFamilyProperty] = StaticResource.FontRoboto500,
                 [Button.FontSizeProperty] = 13,
                 [VisualElement.HeightRequestProperty] = 35,
                 [CustomButton.Android_HighlightColorProperty] = Colors.Transparent,

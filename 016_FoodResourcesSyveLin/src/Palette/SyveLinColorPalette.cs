@@ -74,5 +74,9 @@ namespace Food.Resources.SyveLin.Palette
             Success = Color.FromRgb(1, 137, 62);
         }
 
+        public Color PrimaryRed { get; }
+
+        public Color Success { get; }
+
     }
 }

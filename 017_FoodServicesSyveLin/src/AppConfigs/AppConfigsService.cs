@@ -2,7 +2,6 @@ using Food.Definitions.Enums;
 using Food.Services.AppConfigs;
 using Microsoft.Maui.Controls;
 using JalbeRa.Definitions.Models;
-using JalbeRa.GenericTypes.Collections.Primitives;
 using JalbeRa.Services;
 using JalbeRa.Services.Xamarin.Essentials;
 using System;

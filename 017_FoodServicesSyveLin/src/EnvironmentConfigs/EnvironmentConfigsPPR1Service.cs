@@ -1,7 +1,6 @@
 using Food.Definitions.Enums;
 using Food.Resources;
 using Food.Services.EnvironmentConfigs;
-using Food.Services.RequestProvider;
 using Microsoft.Maui.Controls;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;

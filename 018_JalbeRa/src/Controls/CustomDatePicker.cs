@@ -23,7 +23,10 @@ public class CustomDatePicker : DatePicker
     public enum VariantEnum
     {
         FullBorder,
-        BottomBorder
+        BottomBorder,
+        // The names the app's styles (011 StaticStyle) set; drawn like the full border.
+        Filled,
+        Outlined
     }
 
     /// <summary>
@@ -33,7 +36,8 @@ public class CustomDatePicker : DatePicker
     {
         IfValue,
         Never,
-        Always
+        Always,
+        Normal
     }
 
     #endregion

@@ -239,12 +239,17 @@ public class CustomEditor : Editor
 		IfText,
 		Never,
 		Always,
+		// The names the app's styles (011 StaticStyle) set.
+		Outline,
+		OutlineError,
 	}
 
 	public enum VariantEnum
 	{
 		FullBorder,
 		BottomBorder,
+		Filled,
+		Outlined,
 	}
 
 	#endregion

@@ -11,12 +11,12 @@ namespace JalbeRa.Controls
     {
         #region Properties
 
-        public enum VariantEnum { FullBorder, BottomBorder }
+        public enum VariantEnum { FullBorder, BottomBorder, Filled, Outlined }
         /// <summary>
         /// Used only when Variant is BottomBorder. IfValue shows the underline when an item is
         /// selected or the picker has focus.
         /// </summary>
-        public enum BorderModeEnum { IfValue, Never, Always}
+        public enum BorderModeEnum { IfValue, Never, Always, Normal }
         /// <summary>
         /// Plain field, not a bindable property, so it cannot be set from a style. It changes only
         /// through the IsBorderVisible setter.

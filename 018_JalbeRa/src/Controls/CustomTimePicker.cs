@@ -378,12 +378,16 @@ public class CustomTimePicker : TimePicker
     {
         IfValue,
         Never,
-        Always
+        Always,
+        BottomErrorLine
     }
 
     public enum VariantEnum
     {
         FullBorder,
-        BottomBorder
+        BottomBorder,
+        // The names the app's styles (011 StaticStyle) set; drawn like the full border.
+        Filled,
+        Outlined
     }
 }

@@ -1,3 +1,4 @@
+using System.Collections;
 using System.Collections.Generic;
 using Microsoft.Maui.Controls;
 
@@ -15,7 +16,7 @@ namespace JalbeRa.Helpers
     /// </code>
     /// </example>
     /// <typeparam name="TElement">Styling to apply to a certain type.</typeparam>
-    public struct StyleBuilder<TElement>
+    public struct StyleBuilder<TElement> : IEnumerable
     {
         private readonly Style _base;
         private List<Setter> _setters;
@@ -36,6 +37,13 @@ namespace JalbeRa.Helpers
             set => (_setters ??= new List<Setter>())
                 .Add(new Setter { Property = prop, Value = value });
         }
+
+        /// <summary>
+        /// The collection-initializer form, { property, value }, of the indexer.
+        /// </summary>
+        public void Add(BindableProperty prop, object value) => this[prop] = value;
+
+        IEnumerator IEnumerable.GetEnumerator() => (_setters ?? new List<Setter>()).GetEnumerator();
 
         /// <summary>
         /// Each call builds a new Style, but the Setter objects are added to it as is, so styles

@@ -9,7 +9,6 @@ using JalbeRa.Controls.Extensions;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Helpers;
-using JalbeRa.Resources.Texts;
 
 namespace Food.Resources.Services.Implementation
 {

@@ -1,6 +1,6 @@
 using Food.Resources.Services;
 using Microsoft.Maui.Graphics;
-using static Food.Resources.SyveLin.StaticResource;
+using static Food.Resources.StaticResource;
 
 namespace Food.Resources.SyveLin.Services.Implementations;
 
