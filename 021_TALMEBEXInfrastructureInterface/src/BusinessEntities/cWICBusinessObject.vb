@@ -52,11 +52,14 @@ Namespace TALMEBEX.Infrastructure.[Interface].BusinessEntities
             End Set
         End Property
 
-        ''' <summary>A text box bound to a string that was Nothing gives it back as String.Empty: both are
-        ''' the same value.</summary>
+        ''' <summary>A text box bound to a string that was Nothing gives it back as String.Empty, and a missing
+        ''' link (a Guid) is kept as Nothing or as Guid.Empty: each pair is the same value.</summary>
         Private Shared Function SameValue(ByVal current As Object, ByVal original As Object) As Boolean
             If TypeOf current Is String OrElse TypeOf original Is String Then
                 Return String.Equals(If(CStr(current), String.Empty), If(CStr(original), String.Empty))
+            End If
+            If TypeOf current Is Guid OrElse TypeOf original Is Guid Then
+                Return Object.Equals(If(current, Guid.Empty), If(original, Guid.Empty))
             End If
             Return Object.Equals(current, original)
         End Function
