@@ -63,4 +63,14 @@ Public Class BaseClass_Form
         MyBase.OnShown(e)
     End Sub
 
+    ''' <summary>
+    ''' Gives a binding source its DataMember again, with no data source until the view binds one. Mono's
+    ''' BindingSource drops a DataMember that the designer sets together with a type as DataSource (it looks the
+    ''' member up on System.Type itself); the views call this after InitializeComponent.
+    ''' </summary>
+    Protected Shared Sub KeepDataMember(ByVal source As BindingSource, ByVal dataMember As String)
+        source.DataSource = Nothing
+        source.DataMember = dataMember
+    End Sub
+
 End Class

@@ -16,6 +16,9 @@ Public Class ContainerDetailsView
     Sub New()
         MyBase.New()
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
+        KeepDataMember(Me.bsProduct, "cProductList")
+        KeepDataMember(Me.bsProductContainer, "cProdContainerList")
         ' The form is not top level so it can be hosted inside another container as a smart part.
         Me.TopLevel = False
 

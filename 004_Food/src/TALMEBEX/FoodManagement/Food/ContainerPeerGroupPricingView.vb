@@ -56,6 +56,10 @@ Public Class ContainerPeerGroupPricingView
     Public Sub New()
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
+        KeepDataMember(Me.bsProduct, "cProductList")
+        KeepDataMember(Me.bsProductContainer, "cProdContainerList")
+        KeepDataMember(Me.bsPeerGroupPricing, "cContainerPeerGroupList")
 
         ' Add any initialization after the InitializeComponent() call.
         Me.TopLevel = False

@@ -36,6 +36,7 @@ Public Class FoodCategoryView
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
 
         'Add any initialization after the InitializeComponent() call
         Me.TopLevel = False
@@ -504,6 +505,10 @@ Public Class FoodCategoryView
 
     Private Sub bsFoodCategory_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles bsFoodCategory.PositionChanged
+        ' Mono raises PositionChanged (position unchanged) when InitializeComponent ends the binding
+        ' source's initialisation, before the presenter is injected, and at position -1 while a new list
+        ' is set: there is no current item to apply the rights to yet.
+        If _presenter Is Nothing OrElse Me.bsFoodCategory.Position < 0 Then Return
         ' Rights are reapplied on every move because the delete right depends on whether the
         ' current item is new.
         Me.SetSecurity()

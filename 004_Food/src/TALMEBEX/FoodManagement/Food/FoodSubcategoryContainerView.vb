@@ -40,6 +40,9 @@ Namespace TALMEBEX.FoodManagement.Food
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
+        KeepDataMember(Me.bsProduct, "cProductList")
+        KeepDataMember(Me.bsProductContainer, "cProdContainerList")
 
         ' For custom MDI
         Me.TopLevel = False
@@ -1083,6 +1086,10 @@ Namespace TALMEBEX.FoodManagement.Food
 
     Private Sub bsProduct_PositionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bsProduct.PositionChanged
 
+        ' Mono raises PositionChanged (position unchanged) when InitializeComponent ends the binding
+        ' source's initialisation, before the presenter is injected, and at position -1 while a new list
+        ' is set: there is no current item to apply the rights to yet.
+        If _presenter Is Nothing OrElse Me.bsProduct.Position < 0 Then Return
         ' Rights are checked again on every move, because the delete right depends on whether the
         ' current record is new.
         Call Me.SetSecurity()

@@ -21,6 +21,8 @@ Public Class FoodSubcategoryView
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
+        KeepDataMember(Me.bsProduct, "cProductList")
 
         ' A Form must not be top level to be hosted as a child control inside the shell's
         ' workspace.

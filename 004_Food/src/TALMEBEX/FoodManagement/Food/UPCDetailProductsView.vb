@@ -67,6 +67,11 @@ Partial Public Class UPCDetailProductsView
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
+        KeepDataMember(Me.bsProduct, "cProductList")
+        KeepDataMember(Me.bsProductContainer, "cProdContainerList")
+        KeepDataMember(Me.bsDetailProduct, "cDetailActiveProductList")
+        KeepDataMember(Me.bsDetailProductAPLType, "cDetailProductAPLTypeList")
 
         ' Add any initialization after the InitializeComponent() call.
         Me.TopLevel = False
@@ -388,9 +393,9 @@ Partial Public Class UPCDetailProductsView
 
         Me.cboInfoManufacturer.DataBindings.Add(New WicBinding("SelectedValue", Me.bsDetailProduct, "ViewMan_ID", True))
 
-        ' The type is set first so the DataMember is accepted before the live detail source is
-        ' assigned.
-        Me.bsDetailProductAPLType.DataSource = GetType(cDetailProduct)
+        ' The source is emptied first so the DataMember is accepted before the live detail source is
+        ' assigned (Mono would look the member up on a type given as source).
+        Me.bsDetailProductAPLType.DataSource = Nothing
         Me.bsDetailProductAPLType.DataMember = "cDetailProductAPLTypeList"
         Me.bsDetailProductAPLType.DataSource = Me.bsDetailProduct
 

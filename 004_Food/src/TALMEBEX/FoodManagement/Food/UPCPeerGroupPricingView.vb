@@ -46,6 +46,11 @@ Public Class UPCPeerGroupPricingView
 #Region " Constructor "
     Public Sub New()
         InitializeComponent()
+        KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
+        KeepDataMember(Me.bsProduct, "cProductList")
+        KeepDataMember(Me.bsProductContainer, "cProdContainerList")
+        KeepDataMember(Me.bsDetailProduct, "cDetailActiveProductList")
+        KeepDataMember(Me.bsPeerGroupPricing, "cDetailProductPeerGroupList")
 
         ' Set this to false so it can be placed within a windows panel.
         Me.TopLevel = False

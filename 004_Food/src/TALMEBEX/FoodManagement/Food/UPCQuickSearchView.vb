@@ -19,6 +19,7 @@ Public Class UPCQuickSearchView
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        KeepDataMember(Me.bsUPCSearch, "cUPCSearchResultList")
 
         ' Add any initialization after the InitializeComponent() call.
 

@@ -1,0 +1,111 @@
+Imports System.Windows.Forms
+Imports FoodManagementShell
+
+''' <summary>
+''' Drives the Food Management shell as its user does: starts it through the program's own Start, selects
+''' navigation nodes, reads the view shown, presses buttons and answers the message boxes that come up.
+''' </summary>
+Friend Class ShellDriver
+    Implements IDisposable
+
+    Public ReadOnly Shell As ShellForm
+    ''' <summary>The text of each message box answered, in order.</summary>
+    Public ReadOnly MessageBoxes As New List(Of String)
+    Private ReadOnly _answers As New Queue(Of String)
+    Private ReadOnly _timer As New Timer() With {.Interval = 50}
+
+    Public Sub New()
+        ScreenDisplay.Ensure()
+        Shell = Program.Start()
+        Shell.Show()
+        AddHandler _timer.Tick, AddressOf AnswerMessageBox
+        _timer.Start()
+        Application.DoEvents()
+    End Sub
+
+    Public Function Find(Of T As Control)(ByVal name As String) As T
+        Return DirectCast(Shell.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>Every control inside parent, at any depth.</summary>
+    Public Shared Function Descendants(Of T As Control)(ByVal parent As Control) As IEnumerable(Of T)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(Of Control)(c))).OfType(Of T)()
+    End Function
+
+    ''' <summary>The texts the record navigator's list shows (the first navigator of the view, or the one named).</summary>
+    Public Shared Function NavigatorItems(ByVal view As Control, Optional ByVal index As Integer = 0) As String()
+        Dim combo As ComboBox = Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).ElementAt(index).cboNavigator.ComboBox
+        Return combo.Items.Cast(Of Object)().Select(Function(item) combo.GetItemText(item)).ToArray()
+    End Function
+
+    ''' <summary>Presses the button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
+    Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal index As Integer = 0)
+        Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).ElementAt(index).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Selects the navigation node of that name, as a click on it does.</summary>
+    Public Sub SelectNode(ByVal name As String)
+        Dim tree As TreeView = Find(Of TreeView)("tvNavigation")
+        tree.SelectedNode = tree.Nodes.Find(name, True).Single()
+        Application.DoEvents()
+    End Sub
+
+    Public ReadOnly Property SelectedNode As String
+        Get
+            Return Find(Of TreeView)("tvNavigation").SelectedNode.Name
+        End Get
+    End Property
+
+    ''' <summary>The view the main workspace shows.</summary>
+    Public Function View(Of T As Control)() As T
+        Return Find(Of Panel)("pnlWorkspace").Controls.OfType(Of T)().Single()
+    End Function
+
+    Public ReadOnly Property Messages As String()
+        Get
+            Return Find(Of ListBox)("lstMessages").Items.Cast(Of String)().ToArray()
+        End Get
+    End Property
+
+    Public ReadOnly Property Status As String
+        Get
+            Return DirectCast(Shell.Controls.OfType(Of StatusStrip)().Single().Items("lblStatus"), ToolStripItem).Text
+        End Get
+    End Property
+
+    Public Sub Save()
+        DirectCast(Shell.Controls.OfType(Of ToolStrip)().First(Function(t) Not TypeOf t Is StatusStrip).Items("btnSave"), ToolStripItem).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The next message box that comes up is answered with the button of that text.</summary>
+    Public Sub Answer(ByVal buttonText As String)
+        _answers.Enqueue(buttonText)
+    End Sub
+
+    Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
+        Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox"))
+        If box Is Nothing OrElse _answers.Count = 0 Then
+            Return
+        End If
+        MessageBoxes.Add(String.Join(" ", box.Controls.Cast(Of Control)().Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text)).Trim())
+        Dim answer As String = _answers.Dequeue()
+        box.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
+    End Sub
+
+    ''' <summary>Closes the shell's window as its close box does; True when it closed.</summary>
+    Public Function CloseShell() As Boolean
+        Shell.Close()
+        Application.DoEvents()
+        Return Shell.IsDisposed
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Dispose()
+        If Not Shell.IsDisposed Then
+            Shell.Dispose()
+        End If
+    End Sub
+
+End Class
