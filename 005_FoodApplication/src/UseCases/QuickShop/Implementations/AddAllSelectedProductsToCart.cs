@@ -33,10 +33,10 @@ namespace Food.Application.UseCases.QuickShop.Implementations
             if (!selectedFavouriteProducts.Any())
                 return false;
 
-            (List<ProductViewModel> notAdded, List<ProductViewModel> added) addResult = await _cart.AddAsync(selectedFavouriteProducts.Keys);
+            (List<ProductViewModel> added, List<ProductViewModel> notAdded) addResult = await _cart.AddAsync(selectedFavouriteProducts.Keys);
 
-            var notAddedProducts = addResult.Item1;
-            var addedProducts = addResult.Item2;
+            var notAddedProducts = addResult.notAdded;
+            var addedProducts = addResult.added;
             
             // Each product that could not be added is unchecked; the lookup relies on the cart
             // returning the same product instances.

@@ -11,17 +11,17 @@ namespace Food.Application.UseCases.NewOffers.OffersViewProductCarousel.Implemen
 public class GetOffersViewAds : IGetOffersViewAds {
     static IAdsService _adsService => DependencyService.Get<IAdsService>();
     
-    public async Task<OffersViewAdCarouselViewModel.OffersViewAdCarouselViewModel> ExecuteAsync(CancellationToken cancellationToken){
+    public async Task<ViewModels.Offers.OffersViewAdCarouselViewModel.OffersViewAdCarouselViewModel> ExecuteAsync(CancellationToken cancellationToken){
 
         return await Task.Run(async () => {
-            var offersViewAdCarouselViewModel = new OffersViewAdCarouselViewModel.OffersViewAdCarouselViewModel();
+            var offersViewAdCarouselViewModel = new ViewModels.Offers.OffersViewAdCarouselViewModel.OffersViewAdCarouselViewModel();
 
             var results = await _adsService.GetAds(cancellationToken);
 
             // With no ads the empty view model is returned; otherwise only the first result set is
             // used.
             if (results.Any()) {
-                offersViewAdCarouselViewModel = new OffersViewAdCarouselViewModel.OffersViewAdCarouselViewModel {
+                offersViewAdCarouselViewModel = new ViewModels.Offers.OffersViewAdCarouselViewModel.OffersViewAdCarouselViewModel {
                     Ads = results.First(),
                 };
             }
