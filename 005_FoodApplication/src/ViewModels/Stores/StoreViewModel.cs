@@ -16,15 +16,8 @@ public class StoreViewModel : BaseViewModel
     /// </summary>
     private static readonly TimeZoneInfo _easternTime = TimeZoneInfo.FindSystemTimeZoneById("America/Toronto");
 
-    public StoreViewModel(StoreModel model)
+    public StoreViewModel(StoreModel model) : this(new MinimalStoreModel(model))
     {
-        Id = model.Id;
-        Name = model.Name;
-        CivicAddress = model.CivicAddress;
-        Street = model.Street;
-        City = model.City;
-        Province = model.Province;
-        PostalCode = model.PostalCode;
         PhoneNumber = model.PhoneNumber;
         Latitude = model.Latitude;
         Longitude = model.Longitude;
