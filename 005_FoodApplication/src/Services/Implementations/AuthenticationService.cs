@@ -108,8 +108,9 @@ namespace Food.Application.Services.Implementations
                 var accountUserDetails = await _userCacheService.GetAccountUserDetailsAsync();
                 var details = accountUserDetails.details;
                 var preferredStore = accountUserDetails.preferredStore;
-                // Only the preferred store is saved here, with no store loyalty.
-                await _userCache.SavePreferredStoreAndStoreLoyalty(preferredStore, null);
+                // The account's store is saved as the context store, with the loyalty program of
+                // the account; a new account has no preferred store yet.
+                await _userCache.SavePreferredStoreAndStoreLoyalty(preferredStore, null, details.StoreLoyalty);
                 await _userCache.LoadMembershipDetailsAsync();
 
                 // The product finder is loaded only in this app context and only for a connected

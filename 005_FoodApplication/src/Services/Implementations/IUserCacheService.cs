@@ -11,5 +11,5 @@ public interface IUserCacheService
     /// <summary>
     /// Returns the user and the store details together so the account screen loads them at once.
     /// </summary>
-    Task<(UserViewModel user, MinimalStoreModel storeInfo)> GetAccountUserDetailsAsync();
+    Task<(UserViewModel details, MinimalStoreModel preferredStore)> GetAccountUserDetailsAsync();
 }

@@ -6,6 +6,8 @@ public class SavePreferredStore : ISavePreferredStore
         DependencyService.Get<IUserCache>();
     private static IAppContext _appContext =>
         DependencyService.Get<IAppContext>();
+    private static IApiGateway _api =>
+        DependencyService.Get<IApiGateway>();
 
     public async Task ExecuteAsync(StoreViewModel store)
     {
@@ -18,6 +20,10 @@ public class SavePreferredStore : ISavePreferredStore
             store.City,
             store.Province,
             store.PostalCode);
+
+        // A signed-in user's preferred store is kept by the server as well.
+        if (_userCache.User?.IsAuthenticated is true)
+            await _api.SetPreferredStoreAsync(store.Id);
 
         // The user's current context store is passed alongside the new preferred store and its
         // loyalty program.
