@@ -35,7 +35,6 @@ using Food.Definitions.Configs;
 using Food.Services;
 using Food.Services.EnvironmentConfigs;
 using Microsoft.Maui.Controls;
-using Microsoft.Maui.Embedding;
 using JalbeRa.Services;
 using JalbeRa.Services.Implementations;
 using JalbeRa.Services.Xamarin.Essentials;

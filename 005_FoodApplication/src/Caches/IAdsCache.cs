@@ -1,7 +1,7 @@
 namespace Food.Application.Caches;
 
 using System.Collections.Generic;
-using Food.Application.ViewModels.Offers.Ads;
+using Food.Application.ViewModels.Coupons;
 
 /// <summary>
 /// A list of ad groups, each a list of ads.

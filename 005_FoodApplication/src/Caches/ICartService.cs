@@ -16,7 +16,7 @@ public interface ICartService
     /// <summary>
     /// Returns two product lists from a single add call.
     /// </summary>
-    Task<(List<ProductViewModel>, List<ProductViewModel>)> AddAsync(IEnumerable<ProductViewModel> entries);
+    Task<(List<ProductViewModel> successes, List<ProductViewModel> failures)> AddAsync(IEnumerable<ProductViewModel> entries);
     Task UpdateAsync(ProductViewModel entry);
     Task RemoveAsync(ProductViewModel entry);
 

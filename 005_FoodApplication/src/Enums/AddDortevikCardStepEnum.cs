@@ -1,4 +1,3 @@
-using JalbeRa.Definitions.Attributes;
 
 namespace Food.Application.Enums;
 

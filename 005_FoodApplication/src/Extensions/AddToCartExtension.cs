@@ -1,5 +1,5 @@
 using Food.Application.ViewModels.Input;
-using Food.Definitions.Models.Products.ProductModel;
+using static Food.Definitions.Models.Products.ProductModel;
 
 namespace Food.Application.Extensions;
 

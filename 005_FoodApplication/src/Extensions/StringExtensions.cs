@@ -1,5 +1,4 @@
 using Food.Application.ViewModels.Products;
-using JalbeRa.Extensions.Logging;
 using System;
 using System.Linq;
 

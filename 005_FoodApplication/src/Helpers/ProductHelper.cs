@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text.RegularExpressions;
 using Food.Application.ViewModels.Offers;
-using Food.Definitions.Models.Products.ProductModel;
+using static Food.Definitions.Models.Products.ProductModel;
 using JalbeRa.Definitions.Helpers;
 
 namespace Food.Application.Helpers

@@ -4,13 +4,9 @@ using System.Linq;
 using static Microsoft.Maui.Controls.DependencyService;
 using JalbeRa.Extensions;
 using Food.Services.Events;
-using Food.Services.Tracking;
-using Food.Services.FavoriteStores;
 using Microsoft.Maui.Controls;
 using Food.Resources;
 using Food.Application.ViewModels.Stores;
-using Food.Services.Analytics;
-using Food.Services.Caches;
 
 namespace Food.Application.Helpers
 {

@@ -1,8 +1,6 @@
 using System;
 using JalbeRa.Extensions;
 using Food.Services.Events;
-using Food.Services.Tracking;
-using Food.Services.FavoriteStores;
 using Microsoft.Maui.Controls;
 using Food.Resources;
 using Food.Definitions.Models.Stores;

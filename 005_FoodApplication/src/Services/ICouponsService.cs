@@ -10,5 +10,5 @@ public interface ICouponsService
     /// <summary>
     /// Gets the coupons async.
     /// </summary>
-    Task<(int, List<CouponViewModel>)> GetCouponsAsync(bool forceRefresh = false);
+    Task<(int couponsCount, List<CouponViewModel> coupons)> GetCouponsAsync(bool forceRefresh = false);
 }

@@ -5,7 +5,6 @@ using Food.Application.ViewModels.Aisles;
 using Food.Application.ViewModels.Coupons;
 using Food.Application.ViewModels.Favourites;
 using Food.Application.ViewModels.Offers;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Application.ViewModels.Offers.Header;
 using Food.Application.ViewModels.Orders;
 using Food.Application.ViewModels.Products;

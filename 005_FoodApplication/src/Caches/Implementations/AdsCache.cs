@@ -1,8 +1,7 @@
-using Food.Application.ViewModels.Offers.Ads;
+using Food.Application.ViewModels.Coupons;
 using System.Collections.Generic;
 using Food.Services.Events;
 using static Microsoft.Maui.Controls.DependencyService;
-using Food.Services.Caches;
 using System.Threading.Tasks;
 
 namespace Food.Application.Caches.Implementations

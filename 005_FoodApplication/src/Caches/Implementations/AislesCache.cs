@@ -1,7 +1,6 @@
 using System.Collections.Generic;
 using System.Threading.Tasks;
 using Food.Application.ViewModels.Aisles;
-using Food.Services.Caches;
 using Food.Services.Events;
 using static Microsoft.Maui.Controls.DependencyService;
 

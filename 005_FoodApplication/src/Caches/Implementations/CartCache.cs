@@ -3,7 +3,6 @@ using Food.Application.ViewModels.Carts;
 using Food.Application.ViewModels.Offers;
 using Food.Application.ViewModels.Products;
 using Food.Definitions.Exceptions;
-using Food.Services.Caches;
 
 namespace Food.Application.Caches.Implementations;
 

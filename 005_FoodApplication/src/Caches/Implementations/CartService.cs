@@ -1,5 +1,4 @@
 using System.Collections.Concurrent;
-using Food.Application.Bases.Services;
 using Food.Application.Stores.Carts;
 using Food.Application.ViewModels.Carts;
 using Food.Application.ViewModels.Products;

@@ -6,7 +6,7 @@ using System.Threading;
 using System.Threading.Tasks;
 using Food.Application.Caches;
 using Food.Application.Extensions;
-using Food.Application.ViewModels.Offers.Ads;
+using Food.Application.ViewModels.Coupons;
 using Food.Definitions.Gateways;
 using Food.Definitions.Models.Ads;
 using JalbeRa.Services;

@@ -49,7 +49,7 @@ namespace Food.Application.Services.Implementations
             _events.OnCacheDataInvalidated += ClearCacheAsync;
         }
 
-        public async Task<(List<ProductViewModel> productsInCart, List<ProductViewModel> sellOutProducts)> AddAsync(IEnumerable<ProductViewModel> products)
+        public async Task<(List<ProductViewModel> AddedProducts, List<ProductViewModel> UnavailableProducts)> AddAsync(IEnumerable<ProductViewModel> products)
         {
             using var _ = await _mutex.LockAsync();
             // Checked inside the lock so a sign-out between queued calls is still caught.

@@ -1,13 +1,9 @@
 using System.Threading;
 using System.Threading.Tasks;
-using Food.Application.Contexts;
-using Food.Application.Validators;
 using Food.Definitions.Exceptions;
 using Food.Definitions.Gateways;
-using JalbeRa.Attributes;
 using Food.Application.Caches;
 using JalbeRa.Services;
-using Food.Application.Services.Abstractions;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.Services.Implementations;

@@ -1,12 +1,8 @@
 using System.Threading;
 using System.Threading.Tasks;
-using Food.Application.Contexts;
 using JalbeRa;
-using JalbeRa.Logging;
 using JalbeRa.Services;
 using Food.Definitions.Gateways;
-using JalbeRa.Attributes;
-using Food.Application.Services.Abstractions;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.Services.Implementations;

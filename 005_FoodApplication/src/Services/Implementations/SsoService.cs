@@ -1,5 +1,4 @@
 using Food.Application.Caches;
-using Food.Application.Contexts;
 using Food.Application.Extensions;
 using Food.Definitions.Constants;
 using Food.Definitions.Enums;
@@ -15,7 +14,6 @@ using Microsoft.Identity.Client;
 using Microsoft.Maui.Controls;
 using Newtonsoft.Json;
 using JalbeRa;
-using JalbeRa.Attributes;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;
 using System;

@@ -10,7 +10,7 @@ public class UserCacheService : IUserCacheService
     private static IUserCache _userCache => DependencyService.Get<IUserCache>();
     private static IStoresService _storesService => DependencyService.Get<IStoresService>();
 
-    public async Task<(UserViewModel accountUserDetailsModel, MinimalStoreModel contextStore)> GetAccountUserDetailsAsync()
+    public async Task<(UserViewModel details, MinimalStoreModel preferredStore)> GetAccountUserDetailsAsync()
     {
         if (_userCache.User == null)
         {

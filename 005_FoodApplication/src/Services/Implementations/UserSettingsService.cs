@@ -1,4 +1,5 @@
 using Food.Application.Caches;
+using JalbeRa.Definitions.Enums;
 using Food.Resources.Palette;
 using JalbeRa.Resources.TranslateService;
 

@@ -2,7 +2,6 @@ using System.Threading;
 using System.Threading.Tasks;
 using Food.Definitions.Models.FeatureToggles;
 using Food.Definitions.Repositories;
-using Food.Services.Logs;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.UseCases.FeatureToggles

@@ -20,7 +20,7 @@ public class AutocompleteSearch : IAutocompleteSearch
 
     private static INetworkService _networkService => DependencyService.Get<INetworkService>();
 
-    public Task<(List<SearchSuggestionModel> Suggestions, List<ProductViewModel> Products)> ExecuteAsync(string input, CancellationToken cancellationToken)
+    public Task<(List<SearchSuggestionModel> searchSuggestions, List<ProductViewModel> productSuggestions)> ExecuteAsync(string input, CancellationToken cancellationToken)
     {
         return Task.Run(async () =>
         {

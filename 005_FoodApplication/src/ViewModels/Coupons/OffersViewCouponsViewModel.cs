@@ -1,5 +1,4 @@
 using Food.Application.Caches;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Coupons;
 using Food.Resources;

@@ -2,7 +2,6 @@ using System.Collections.ObjectModel;
 using System.ComponentModel;
 using Food.Application.Stores.Orders;
 using Food.Application.ViewModels.Coupons;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Application.ViewModels.Orders;
 using Food.Resources;
 using Microsoft.Maui.Controls;

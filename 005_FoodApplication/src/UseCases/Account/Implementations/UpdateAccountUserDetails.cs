@@ -14,7 +14,7 @@ public class UpdateAccountUserDetails : IUpdateAccountUserDetails
     private static IUserCacheService _userCacheService => DependencyService.Get<IUserCacheService>();
 
     /// <inheritdoc/>
-    public async Task<(UserViewModel User, MinimalStoreModel StoreForUser)> ExecuteAsync()
+    public async Task<(UserViewModel userViewModel, MinimalStoreModel userRecommendedStore)> ExecuteAsync()
     {
         // Pure pass-through; the user and the store for that user are produced together by the
         // cache service.

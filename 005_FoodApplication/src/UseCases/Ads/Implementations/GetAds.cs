@@ -4,7 +4,7 @@ using Food.Application.ViewModels.Coupons;
 using Food.Definitions.Gateways;
 using Food.Services.EnvironmentConfigs;
 using JalbeRa.Services;
-using ProvinceBC = Food.Definitions.Models.Stores.ProvinceBC;
+using ProvinceBC = Food.Definitions.Enums.ProvinceEnum;
 
 namespace Food.Application.UseCases.Ads.Implementations;
 
@@ -28,7 +28,7 @@ public class GetAds : IGetAds
             var results = await _network.RetryIfNeededAsync(async () =>
             {
                 // With no cached user, the request falls back to province BC.
-                return await _api.GetAdsAsync(_userCache.User?.PreferredStore.Province.ToApi() ?? ProvinceBC.BC);
+                return await _api.GetAdsAsync(_userCache.User?.PreferredStore.Province.ToApi() ?? ProvinceBC.BritishColumbia.ToApi());
             });
 
             // Each group from the API keeps its order as one inner list; a null result gives an

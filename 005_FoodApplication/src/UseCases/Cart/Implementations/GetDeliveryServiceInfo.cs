@@ -7,7 +7,7 @@ namespace Food.Application.UseCases.Cart.Implementations
     [ImplementationOf(typeof(IGetDeliveryServiceInfo))]
     public class GetDeliveryServiceInfo : IGetDeliveryServiceInfo
     {
-        private static ICartService _cartService => DependencyService.Get<ICartService>();
+        private static Services.ICartService _cartService => DependencyService.Get<Services.ICartService>();
         public DeliveryInfoViewModel Execute()
         {
             // Returns whatever the cart service holds, with no network call or caching in this

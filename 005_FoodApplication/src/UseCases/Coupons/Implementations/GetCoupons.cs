@@ -13,7 +13,7 @@ public class GetCoupons : IGetCoupons
     /// Runs on the thread pool so synchronous work inside the service before its first await does
     /// not block the calling thread.
     /// </summary>
-    public async Task<(int PdfCouponsCount, List<CouponViewModel> Coupons)> ExecuteAsync(bool forceRefresh = false) => await Task.Run(async () =>
+    public async Task<(int numberOfAddedCoupons, List<CouponViewModel> coupons)> ExecuteAsync(bool forceRefresh = false) => await Task.Run(async () =>
     {
         return await _couponsService.GetCouponsAsync(forceRefresh);
     });

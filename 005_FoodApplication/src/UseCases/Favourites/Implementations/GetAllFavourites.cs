@@ -7,7 +7,6 @@ using Food.Application.ViewModels.Favourites;
 using Food.Application.ViewModels.Products;
 using Food.Definitions.Gateways;
 using Food.Definitions.Models.Products;
-using Food.Services.Logs;
 using JalbeRa.Services;
 using Microsoft.Maui.Controls;
 

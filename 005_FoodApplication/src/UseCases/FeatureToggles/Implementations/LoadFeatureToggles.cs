@@ -2,7 +2,6 @@ using System.Threading;
 using System.Threading.Tasks;
 using Food.Definitions.Models.FeatureToggles;
 using Food.Definitions.Repositories;
-using Food.Services.Logs;
 using JalbeRa.Services;
 using Microsoft.Maui.Controls;
 

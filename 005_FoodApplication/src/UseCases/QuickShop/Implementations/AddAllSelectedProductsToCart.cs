@@ -2,8 +2,8 @@ namespace Food.Application.UseCases.QuickShop.Implementations
 {
     public class AddAllSelectedProductsToCart : IAddAllSelectedProductsToCart
     {
-        private static ICartService _cart =>
-            DependencyService.Get<ICartService>();
+        private static Services.ICartService _cart =>
+            DependencyService.Get<Services.ICartService>();
 
         public async Task<bool> ExecuteAsync(QuickShopFavouritesViewModel qsFavouritesVm)
         {

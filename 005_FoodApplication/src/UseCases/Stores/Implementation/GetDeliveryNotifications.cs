@@ -1,7 +1,6 @@
 using Food.Application.Caches;
 using Food.Application.Services;
 using Food.Application.Stores.Carts;
-using Food.Application.UseCases.Stores.Interface;
 using Food.Application.ViewModels.Carts;
 using Food.Application.ViewModels.DeliveryNotifications;
 using Food.Application.ViewModels.Orders;
@@ -20,7 +19,7 @@ namespace Food.Application.UseCases.Stores.Implementation
     {
         private static IUserCache _userCache => DependencyService.Get<IUserCache>();
         private static IStoresService _storesService => DependencyService.Get<IStoresService>();
-        private static ICartService _cartService => DependencyService.Get<ICartService>();
+        private static Services.ICartService _cartService => DependencyService.Get<Services.ICartService>();
         private static ICartStore _cartStore => DependencyService.Get<ICartStore>();
         private static IOrdersService _ordersService => DependencyService.Get<IOrdersService>();
         private static IEventsService eventService => DependencyService.Get<IEventsService>();

@@ -1,6 +1,5 @@
 using Food.Application.Caches;
 using Food.Application.Services;
-using Food.Application.UseCases.Stores.Interface;
 using Food.Definitions.Enums;
 using Food.Services.Events;
 using Microsoft.Maui.Controls;

@@ -1,4 +1,3 @@
-using Food.Application.Controls.General;
 using Food.Application.ViewModels.Stores;
 using Food.Definitions.Models.Ads;
 using JalbeRa.ViewModels;

@@ -1,5 +1,4 @@
 using Food.Application.Caches;
-using Food.Application.Controls.Products;
 using Food.Resources;
 using JalbeRa.ViewModels;
 

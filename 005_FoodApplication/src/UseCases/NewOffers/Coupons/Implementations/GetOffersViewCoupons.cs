@@ -7,7 +7,6 @@ using JalbeRa.Services;
 using System.Linq;
 using System.Threading.Tasks;
 using System.Threading;
-using Food.Application.ViewModels.Offers.Ads;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.UseCases.NewOffers.Coupons.Implementations

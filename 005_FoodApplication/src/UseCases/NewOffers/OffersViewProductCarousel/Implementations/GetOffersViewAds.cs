@@ -1,6 +1,6 @@
 using Food.Application.Services;
 using Food.Application.ViewModels.Offers;
-using Food.Application.ViewModels.Offers.Ads;
+using Food.Application.ViewModels.Coupons;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.UseCases.NewOffers.OffersViewProductCarousel.Implementations;
