@@ -15,7 +15,7 @@ namespace Food.Services
         Task<bool> TryRefreshSessionAsync();
         Task<AuthenticatedSessionModel> CreateAccountAsync(Type viewType);
         Task<AuthenticatedSessionModel> GetAuthenticatedSessionAsync(Type viewType, AuthenticationType authenticationType = default);
-        Task<bool> GetAnonymousSessionAsync(StoreModel preferredStore);
+        Task<bool> GetAnonymousSessionAsync(long? preferredStoreId);
         /// <summary>
         /// The SSO cache is kept unless the caller asks to clear it.
         /// </summary>

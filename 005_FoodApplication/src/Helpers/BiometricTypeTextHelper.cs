@@ -31,8 +31,8 @@ namespace Food.Application.Helpers
             {
                 return biometricType switch
                 {
-                    AuthenticationType.FaceId => GenericTextResource.Biometrics_Platform_IOS_Face,
-                    AuthenticationType.TouchId => GenericTextResource.Biometrics_Platform_IOS_Touch,
+                    AuthenticationType.Face => GenericTextResource.Biometrics_Platform_IOS_Face,
+                    AuthenticationType.Fingerprint => GenericTextResource.Biometrics_Platform_IOS_Touch,
                     _ => string.Empty,
                 };
             }
@@ -41,8 +41,8 @@ namespace Food.Application.Helpers
             {
                 return biometricType switch
                 {
-                    AuthenticationType.FaceId => GenericTextResource.Biometrics_Platform_Android_Face,
-                    AuthenticationType.TouchId => GenericTextResource.Biometrics_Platform_Android_Touch,
+                    AuthenticationType.Face => GenericTextResource.Biometrics_Platform_Android_Face,
+                    AuthenticationType.Fingerprint => GenericTextResource.Biometrics_Platform_Android_Touch,
                     _ => string.Empty,
                 };
             }

@@ -17,7 +17,7 @@ namespace Food.Application.Helpers
         /// Returns null when there is neither an id nor a name; otherwise a three-digit padded id,
         /// a hyphenated lowercase name, or "id_name", capped at 100 characters.
         /// </summary>
-        public static string CleanFavoriteStoreId(MinimalStoreModel store)
+        public static string CleanFavoriteStoreId(this MinimalStoreModel store)
         {
             if (store is null
                 || (store.Id == 0 && string.IsNullOrEmpty(store.Name)))
@@ -36,7 +36,7 @@ namespace Food.Application.Helpers
             return (store.Id.ToString("D3") + "_" + store.Name.ToLower().Replace(" ", "-")).TruncateWithEllipsis(100);
         }
 
-        public static string CleanViewName(Type type)
+        public static string CleanViewName(this Type type)
         {
             var activityName = type?.Name;
             if (string.IsNullOrWhiteSpace(activityName))

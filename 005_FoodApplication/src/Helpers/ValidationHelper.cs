@@ -15,9 +15,9 @@ namespace Food.Application.Helpers
         public static ValidationBuilder<string> BuildNameValidation(Func<string> propertyGetter)
         {
             return ValidationBuilder.Build(propertyGetter)
-            .Require(x => !string.IsNullOrWhiteSpace(x), "Validation_MandatoryField", ValidationFeedbackKind.Danger)
-            .Require(x => x?.Length <= 30, "Validation_NameTooLong", ValidationFeedbackKind.Danger)
-            .Require(x => x?.IsAlphanumeric() ?? true, "Validation_Name_Alphanumeric", ValidationFeedbackKind.Danger);
+            .Require(x => !string.IsNullOrWhiteSpace(x), "Validation_MandatoryField", ValidationFeedbackKind.Error)
+            .Require(x => x?.Length <= 30, "Validation_NameTooLong", ValidationFeedbackKind.Error)
+            .Require(x => x?.IsAlphanumeric() ?? true, "Validation_Name_Alphanumeric", ValidationFeedbackKind.Error);
         }
         #endregion Public methods
     }

@@ -371,6 +371,11 @@ public interface IFirebaseTrackingService
     void TrackWebViewItemPage(WebViewTrackingEventModel trackingEventModel);
 
     /// <summary>
+    /// Sends a tracking model (page view, action or web view event) as one named event.
+    /// </summary>
+    void Track(JalbeRa.Definitions.Models.ITrackingModel trackingModel);
+
+    /// <summary>
     /// Each method returns the tracking data for one page shown in a web view.
     /// </summary>
     WebViewTrackingLinkModel GetWebViewTrackingPageIdRewardChequeAddress();

@@ -88,7 +88,7 @@ public interface IApiGateway
 
     #region Cart
 
-    Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo)> GetCartAsync(CancellationToken cancellationToken = default);
+    Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo, long ContextStoreId)> GetCartAsync(CancellationToken cancellationToken = default);
 
     /// <summary>
     /// For each product, in the order given: its cart entry index, its quantity in the cart and

@@ -697,7 +697,7 @@ public partial class ApiGateway : IApiGateway, IDisposable
 
     #region -- Cart --
 
-    public async Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo)> GetCartAsync(CancellationToken cancellationToken = default)
+    public async Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo, long ContextStoreId)> GetCartAsync(CancellationToken cancellationToken = default)
     {
         var cart = await HandleHttpExceptionsAsync(async () =>
         {
@@ -721,7 +721,7 @@ public partial class ApiGateway : IApiGateway, IDisposable
             }
         });
 
-        return (cart.TotalProducts, cart.TotalDifferentProducts, cart.GetDeliveryServiceInfo());
+        return (cart.TotalProducts, cart.TotalDifferentProducts, cart.GetDeliveryServiceInfo(), cart.Store?.StoreId ?? 0);
     }
 
     public async Task<(int TotalProducts, int TotalDifferentProducts, int Quantity)> UpdateCartEntryAsync(int index, CartEntryModel model)

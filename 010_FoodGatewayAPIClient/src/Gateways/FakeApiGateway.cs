@@ -452,7 +452,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
     private int TotalProducts => _entries.Count();
     private int TotalDifferentProducts => _entries.Sum(x => x.Quantity);
 
-    public async Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo)> GetCartAsync(CancellationToken cancellationToken = default)
+    public async Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo, long ContextStoreId)> GetCartAsync(CancellationToken cancellationToken = default)
     {
         // Every cart mutation takes the same single-slot async lock, so concurrent adds and
         // removals do not interleave on the list.
@@ -460,9 +460,11 @@ public class FakeApiGateway : IApiGateway, IDisposable
 
         // An empty user always sees an empty cart, even after products were added to this
         // instance.
+        // The cart is kept for the user's store.
+        var storeId = _appGatewayUserContext.FakeAccountUserDetails.PreferedStore?.Id ?? 0;
         return IsEmptyUser
-            ? (0, 0, null)
-            : (TotalProducts, TotalDifferentProducts, null);
+            ? (0, 0, null, storeId)
+            : (TotalProducts, TotalDifferentProducts, null, storeId);
     }
     
     public async Task<(int TotalProducts, int TotalDifferentProducts, List<(int Index, int Quantity, bool IsNewProduct)> ChangedIndexes)> AddProductToCartAsync(IEnumerable<CartEntryModel> products)

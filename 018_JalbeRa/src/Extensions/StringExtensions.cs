@@ -8,7 +8,7 @@ public static class StringExtensions
     /// Cuts a text longer than maxLength to maxLength characters, the last being an ellipsis, e.g.
     /// "abcdef" with 4 gives "abc…". A shorter text or null is returned as it is.
     /// </summary>
-    public static string TruncateWithEllipsis(this string text, int maxLength)
+    public static string TruncateWithEllipsis(this string text, int maxLength = 100)
         => text is null || text.Length <= maxLength ? text : text[..Math.Max(0, maxLength - 1)] + "…";
 
     /// <summary>

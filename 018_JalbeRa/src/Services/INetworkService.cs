@@ -20,4 +20,6 @@ public interface INetworkService
     Task RetryIfNeededAsync(Func<Task> action, uint maxAttempts) => RetryIfNeededAsync(action, cancellationToken: default, maxAttempts);
     Task<T> RetryIfNeededAsync<T>(Func<Task<T>> action, CancellationToken cancellationToken) => RetryIfNeededAsync(action, cancellationToken, 3);
     Task<T> RetryIfNeededAsync<T>(Func<Task<T>> action, uint maxAttempts) => RetryIfNeededAsync(action, cancellationToken: default, maxAttempts);
+    Task RetryIfNeededAsync(Func<Task> action) => RetryIfNeededAsync(action, cancellationToken: default, 3);
+    Task<T> RetryIfNeededAsync<T>(Func<Task<T>> action) => RetryIfNeededAsync(action, cancellationToken: default, 3);
 }

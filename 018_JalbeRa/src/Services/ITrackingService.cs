@@ -1,4 +1,5 @@
 using JalbeRa.Definitions.Models;
+using System.Collections.Generic;
 using System.Threading.Tasks;
 
 namespace JalbeRa.Services {
@@ -9,5 +10,8 @@ namespace JalbeRa.Services {
         void Track(ITrackingModel data);
         Task TrackAsync(ITrackingModel data);
         void UpdateUserFidelity();
+        void SetUserId(string userId);
+        void SetUserProperty(string key, string value);
+        void Track(string eventName, Dictionary<string, object> data);
     }
 }

@@ -180,7 +180,7 @@ namespace Food.Application.Caches.Implementations
 
                 try
                 {
-                    var (totalItems, differentTotalItems, deliveryInfo) = await _network.RetryIfNeededAsync(async () =>
+                    var (totalItems, differentTotalItems, deliveryInfo, _) = await _network.RetryIfNeededAsync(async () =>
                         await _api.GetCartAsync());
                     _cartStore.TotalProductCount = totalItems;
                     _cartStore.TotalDifferentProductCount = differentTotalItems;

@@ -1165,7 +1165,7 @@ namespace Food.Application.Services.Implementations
         /// CommonParameters runs before the switch. So the screen-name memory is updated for every
         /// model that reaches this point, including one that the default case then drops.
         /// </summary>
-        private void Track(JalbeRa.Definitions.Models.ITrackingModel @event)
+        public void Track(JalbeRa.Definitions.Models.ITrackingModel @event)
         {
             string name;
             // The cast happens before the type switch. A model that does not derive from

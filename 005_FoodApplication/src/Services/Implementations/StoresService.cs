@@ -1,4 +1,5 @@
 using Food.Application.Caches;
+using Food.Definitions.Enums;
 
 namespace Food.Application.Services.Implementations;
 

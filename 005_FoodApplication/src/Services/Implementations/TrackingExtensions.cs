@@ -28,7 +28,7 @@ public static class TrackingExtensions
             }
             catch (Exception ex)
             {
-                _reportingErrorService.ReportAsync(ex, ExceptionType.Unknown);
+                _reportingErrorService.ReportAsync(ex);
             }
         });
     }
@@ -45,7 +45,7 @@ public static class TrackingExtensions
             }
             catch (Exception ex)
             {
-                _reportingErrorService.ReportAsync(ex, ExceptionType.Unknown);
+                _reportingErrorService.ReportAsync(ex);
             }
         });
     }

@@ -41,13 +41,27 @@ public class TrackingService : ITrackingService
         });
     }
 
+    /// <summary>
+    /// Sends the user's loyalty program and card segment again, as they stand now.
+    /// </summary>
+    public void UpdateUserFidelity()
+    {
+        var firebaseTracking = DependencyService.Get<IFirebaseTrackingService>();
+        firebaseTracking.SetUserFidelityProgramm();
+        firebaseTracking.SetUserSegmentFidelity();
+    }
+
+    /// <summary>
+    /// A tracking model (page view, action, web view event) becomes an event through the Firebase
+    /// tracking service, which names it and adds the common parameters before logging it here.
+    /// </summary>
     public void Track(ITrackingModel data)
     {
-        throw new NotImplementedException();
+        DependencyService.Get<IFirebaseTrackingService>().Track(data);
     }
 
     public Task TrackAsync(ITrackingModel data)
     {
-        throw new NotImplementedException();
+        return Task.Run(() => Track(data));
     }
 }

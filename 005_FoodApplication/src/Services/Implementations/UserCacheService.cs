@@ -1,4 +1,5 @@
 using Food.Application.Caches;
+using Food.Definitions.Enums;
 
 namespace Food.Application.Services.Implementations;
 
@@ -19,15 +20,17 @@ public class UserCacheService : IUserCacheService
         }
 
         AccountUserDetailsModel details = default;
-        MinimalStoreModel contextStore = default;
+        long? contextStoreId = default;
         LoyaltyProgramEnum storeLoyalty = default;
         // On failure details and contextStore stay default, so names and email become null and the
         // returned view model is null.
         await _exceptionService.HandleAsync(
             () => _networkService.RetryIfNeededAsync(async () =>
             {
-                (details, contextStore, storeLoyalty) = await _api.GetAccountUserDetailsAsync();
+                (details, contextStoreId, storeLoyalty) = await _api.GetAccountUserDetailsAsync();
             }));
+        // The account gives its store by id; the store list gives the rest.
+        MinimalStoreModel contextStore = contextStoreId != null ? new MinimalStoreModel(await _storesService.GetStoreAsync(contextStoreId.Value)) : null;
 
         // Update user cache with latest values.
         _userCache.User.FirstName = details?.FirstName;

@@ -52,8 +52,8 @@ public class UserSettingsService : IUserSettingsService
     {
         _userSettingsModel = null;
 
-        // Invalid is passed to the translate service when settings are unloaded.
-        _translateService.SetLanguage(LanguageEnum.Invalid);
+        // Without settings the translate service follows the device language again.
+        _translateService.SetLanguage(LanguageEnum.System);
         return Task.CompletedTask;
     }
 

@@ -170,7 +170,7 @@ namespace Food.Application.ViewModels.Coupons
 
                 return count switch
                 {
-                    0 => _translate.CurrentLanguage == LanguageEnum.FR ?
+                    0 => _translate.CurrentLanguage == LanguageEnum.French ?
                         OffersTextResource.OffersView_AvailableCouponsCountText_Singular.Replace("{n}", 0.ToString()) :
                         OffersTextResource.OffersView_AvailableCouponsCountText_Plural.Replace("{n}", 0.ToString()),
                     1 => OffersTextResource.OffersView_AvailableCouponsCountText_Singular.Replace("{n}", 1.ToString()),
@@ -187,7 +187,7 @@ namespace Food.Application.ViewModels.Coupons
                 // AvailableCouponsText.
                 return _couponCache.ClippedCouponCount switch
                 {
-                    0 => _translateService.CurrentLanguage == LanguageEnum.FR ? OffersTextResource.OffersView_ClippedCouponsCountText_Singular.Replace("{n}", 0.ToString()) : OffersTextResource.OffersView_ClippedCouponsCountText_Plural.Replace("{n}", 0.ToString()),
+                    0 => _translateService.CurrentLanguage == LanguageEnum.French ? OffersTextResource.OffersView_ClippedCouponsCountText_Singular.Replace("{n}", 0.ToString()) : OffersTextResource.OffersView_ClippedCouponsCountText_Plural.Replace("{n}", 0.ToString()),
                     1 => OffersTextResource.OffersView_ClippedCouponsCountText_Singular.Replace("{n}", 1.ToString()),
                     _ => OffersTextResource.OffersView_ClippedCouponsCountText_Plural.Replace("{n}", _couponCache.ClippedCouponCount.ToString("#,#", _translateService))
                 };

@@ -94,7 +94,7 @@ public class OffersViewViewModel : BaseViewModel
             var count = AllCouponViewModels?.Count(x => !x.IsConsumed) ?? 0;
             var text = count switch
             {
-                0 when _translate.CurrentLanguage == LanguageEnum.es => OffersTextResource
+                0 when _translate.CurrentLanguage == LanguageEnum.French => OffersTextResource
                     .OffersView_AvailableCouponsCountText_Singular.Replace("{n}", 0.ToString()),
                 0 => OffersTextResource.OffersView_AvailableCouponsCountText_Plural.Replace("{n}",
                     0.ToString()),

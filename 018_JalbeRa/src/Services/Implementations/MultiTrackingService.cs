@@ -48,5 +48,20 @@ namespace JalbeRa.Services.Implementations
                 return Task.CompletedTask;
             })));
         }
+
+        public void SetUserId(string userId) => ForEachProvider(provider => provider.SetUserId(userId));
+
+        public void SetUserProperty(string key, string value) => ForEachProvider(provider => provider.SetUserProperty(key, value));
+
+        public void Track(string eventName, Dictionary<string, object> data) => ForEachProvider(provider => provider.Track(eventName, data));
+
+        private static async void ForEachProvider(Action<ITrackingService> action)
+        {
+            await Task.WhenAll(_providers.Select(provider => _exceptionHandlingService.HandleAsync(() =>
+            {
+                action(provider);
+                return Task.CompletedTask;
+            })));
+        }
     }
 }

@@ -37,6 +37,6 @@ public class SetElectronicReceiptConsent : ISetElectronicReceiptConsent
             // The cache is updated inside the retried block, after the API call, so it changes
             // only when the server call returned without throwing.
             _userCache.User.UseElectronicReceipt = consent.Consent;
-        }, cancellationToken, retryCount: 3);
+        }, cancellationToken, maxAttempts: 3);
     }
 }

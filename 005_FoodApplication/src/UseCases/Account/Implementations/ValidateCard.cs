@@ -20,6 +20,6 @@ public class ValidateCard : IValidateCard
     public async Task<CardValidationResponseModel> ExecuteAsync(string cardNumber, string? postalCode = null)
     {
         // Validation retries up to 3 times; postalCode is optional and forwarded as-is when null.
-        return await _network.RetryIfNeededAsync(async () => await _api.ValidateCardAsync(cardNumber, postalCode), retryCount: 3);
+        return await _network.RetryIfNeededAsync(async () => await _api.ValidateCardAsync(cardNumber, postalCode), maxAttempts: 3);
     }
 }

@@ -64,7 +64,7 @@ public class BiometricSignIn : IBiometricSignIn
                     biometricAuthResult.Status = FingerprintAuthenticationResultStatus.Failed;
                 }
             }
-            else if (biometricAuthResult.Status == FingerprintAuthenticationResultStatus.FallbackTriggered)
+            else if (biometricAuthResult.Status == FingerprintAuthenticationResultStatus.FallbackRequested)
             {
                 // Fallback switches to manual sign-in. Biometrics are locked only if that sign-in
                 // also fails.
@@ -80,10 +80,9 @@ public class BiometricSignIn : IBiometricSignIn
                     await _biometricUserService.LockBiometricsAsync();
                 }
             }
-            else if (biometricAuthResult.Status == FingerprintAuthenticationResultStatus.Canceled || biometricAuthResult.Status == FingerprintAuthenticationResultStatus.ApplicationCanceled)
+            else if (biometricAuthResult.Status == FingerprintAuthenticationResultStatus.Canceled)
             {
-                // Cancelling, whether by the user or by the app, locks biometrics just like a
-                // failed manual sign-in.
+                // Cancelling locks biometrics just like a failed manual sign-in.
                 loadingViewModel.IsBiometricAvailable = false;
                 await _biometricUserService.LockBiometricsAsync();
             }

@@ -36,7 +36,7 @@ public class SetupBiometry : ISetupBiometry
                         // Only fingerprint or Face ID count. Any other type leaves
                         // IsBiometricAvailable false even when the device reports Available.
                         loadingViewModel.IsFingerprintAvailable = authenticationType == AuthenticationType.Fingerprint;
-                        loadingViewModel.IsFaceIdAvailable = authenticationType == AuthenticationType.FaceId;
+                        loadingViewModel.IsFaceIdAvailable = authenticationType == AuthenticationType.Face;
                         loadingViewModel.IsBiometricAvailable =
                             loadingViewModel.IsFaceIdAvailable || 
                             loadingViewModel.IsFingerprintAvailable;

@@ -27,7 +27,8 @@ public class GetGroupedFavourites : IGetGroupedFavourites
         {
             // Products of one aisle are built concurrently; Task.WhenAll keeps the input order, so
             // the aisle's product order is kept.
-            var products = await Task.WhenAll(aisleGroup.Products?.Select(async p => new CheckableProductViewModel(await ProductViewModel.FromModel(p.Product, true), p.Quantity, p.OptionsConfigurationId, false)));
+            // The gateway gives each favourite as (product, quantity, option code, entry number).
+            var products = await Task.WhenAll(aisleGroup.Products?.Select(async p => new CheckableProductViewModel(await ProductViewModel.FromModel(p.Product, true), p.Item2, p.Item4, false)));
             yield return new CollapsibleAisleGroupViewModel(new ObservableCollection<CheckableProductViewModel>(products ?? []), aisleGroup.AisleName, true);
         }
     }

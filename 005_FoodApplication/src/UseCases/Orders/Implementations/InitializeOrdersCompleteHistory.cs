@@ -56,7 +56,7 @@ namespace Food.Application.UseCases.Orders.Implementations
                         async () => await _apiGateway.GetOrderHistoryAsync(10, page, OrderModel.CompletedStatuses, default), cancellationToken);
 
                     var orderResultsModel = result.Item1;
-                    hasMore = result.hasMore;
+                    hasMore = result.HasMore;
                     // Overwritten on every page, so the count from the last response is the one
                     // kept.
                     pageCount = result.Item3;

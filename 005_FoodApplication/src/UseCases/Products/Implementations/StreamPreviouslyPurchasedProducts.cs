@@ -63,7 +63,7 @@ public class StreamPreviouslyPurchasedProducts : IStreamPreviouslyPurchasedProdu
                     }, cancellationToken);
 
             var products = getProductsResult.Item1;
-            hasMore = getProductsResult.hasMore;
+            hasMore = getProductsResult.HasMore;
 
             // An empty or null page skips to the loop condition, so fetching continues only while
             // the API reports more.

@@ -57,7 +57,7 @@ public class StreamUsualProducts : IStreamUsualProducts
                     }, cancellationToken);
 
             var products = getProductsResult.Item1;
-            hasMore = getProductsResult.hasMore;
+            hasMore = getProductsResult.HasMore;
 
             // An empty or null page does not stop the loop; only hasMore does.
             if (products == null || !products.Any())

@@ -20,7 +20,7 @@ public class AddToWallet : IAddToWallet
         // Every platform other than iOS takes the Google pass path.
         if(_deviceInfo.Platform == DevicePlatform.iOS)
         {
-            var passBuffer = await _networkService.RetryIfNeededAsync(() => _apiGateway.GetApplePass(cancellationToken), retryLimit: 5);
+            var passBuffer = await _networkService.RetryIfNeededAsync(() => _apiGateway.GetApplePass(cancellationToken), maxAttempts: 5);
 
             // A null buffer after the retries means nothing is added and the method ends quietly.
             if (passBuffer is null)
@@ -30,7 +30,7 @@ public class AddToWallet : IAddToWallet
         }
         else
         {
-            var passUrl = await _networkService.RetryIfNeededAsync(() => _apiGateway.GetGooglePassUrl(cancellationToken), retryLimit: 5);
+            var passUrl = await _networkService.RetryIfNeededAsync(() => _apiGateway.GetGooglePassUrl(cancellationToken), maxAttempts: 5);
 
             if (string.IsNullOrEmpty(passUrl))
                 return;

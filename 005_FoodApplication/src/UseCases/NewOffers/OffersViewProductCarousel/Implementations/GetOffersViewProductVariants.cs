@@ -36,7 +36,7 @@ public class GetOffersViewProductVariants : IGetOffersViewProductVariants {
                 productVariants = await _networkService.RetryIfNeededAsync(() => {
                         return _apiGateway.GetProductVariantsAsync(variantId, sku, cancellationToken);
                     },
-                    cancellationToken, maxRetries: 5);
+                    cancellationToken, maxAttempts: 5);
 
                 // The response is cached before the null fallback, so a null answer stays uncached
                 // and is fetched again next time.
