@@ -9,7 +9,6 @@ using JalbeRa.Controls.Extensions;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Helpers;
-using JalbeRa.Resources.Texts;
 
 namespace Food.Resources.Services.Implementation
 {
@@ -35,7 +34,7 @@ namespace Food.Resources.Services.Implementation
             {
                 // Lazy first use picks the language from the device, since no user choice is known
                 // yet.
-                if (_customCultureInfo == null) SetLanguage(JalbeRa.Definitions.Enums.LanguageEnum.Auto);
+                if (_customCultureInfo == null) SetLanguage(JalbeRa.Definitions.Enums.LanguageEnum.System);
                 return _customCultureInfo;
             }
         }
@@ -51,7 +50,7 @@ namespace Food.Resources.Services.Implementation
             var oldCulture = _customCultureInfo;
 
             // The DaltalixMibeVex store ignores the requested language and is always English; any
-            // value other than English or French, including Auto, follows the device culture.
+            // value other than English or French, including System, follows the device culture.
             var newCulture = _appConfig.StoreType == FoodStoreEnum.DaltalixMibeVex
                 ? new CultureInfo("en-CA") // always display this store's texts in English
                 : languageEnum switch
@@ -63,7 +62,7 @@ namespace Food.Resources.Services.Implementation
                     ? new CultureInfo("fr-CA") : new CultureInfo("en-CA")
                 };
 
-            // CultureInfo equality compares the culture name, so picking Auto on an fr device
+            // CultureInfo equality compares the culture name, so picking System on an fr device
             // after French raises no event and leaves LanguageEnum at French.
             if (!Equals(oldCulture, newCulture))
             {
@@ -96,10 +95,12 @@ namespace Food.Resources.Services.Implementation
         {
             var text = "Food.Resources";
 
-            // French, DaltalixMibeVex and HarbingerRestaurant read from the ".Texts.*" namespace;
-            // any other store in English uses the root names, for example
-            // "Food.Resources.GenericTextResource" plus the suffix.
-            bool NotInvariant() => newCulture.Name.ToLowerInvariant().StartsWith("fr-") || _appConfig.StoreType == FoodStoreEnum.DaltalixMibeVex ||
+            // A brand with a suffix (and DaltalixMibeVex, HarbingerRestaurant) reads its own texts
+            // from the ".Texts.*" namespace, for example
+            // "Food.Resources.Texts.Generic.GenericTextResource_BranoZo"; a brand without one reads
+            // the root names, "Food.Resources.GenericTextResource". Either way the French texts
+            // come from the same name's fr satellite.
+            bool NotInvariant() => !string.IsNullOrEmpty(_appConfig.TextResourcePathSuffix) || _appConfig.StoreType == FoodStoreEnum.DaltalixMibeVex ||
                    _appConfig.StoreType == FoodStoreEnum.HarbingerRestaurant;
 
             SetResourceMan(typeof(GenericTextResource), text + (NotInvariant() ? ".Texts.Generic" : ""));
@@ -132,9 +133,9 @@ namespace Food.Resources.Services.Implementation
         {
             get
             {
-                // Auto is resolved against the device culture at read time; it can differ from
+                // System is resolved against the device culture at read time; it can differ from
                 // Language for a store forced to English.
-                return LanguageEnum == JalbeRa.Definitions.Enums.LanguageEnum.Auto
+                return LanguageEnum == JalbeRa.Definitions.Enums.LanguageEnum.System
                     ? (CultureInfo.CurrentCulture.ToString().StartsWith("fr")
                             ? JalbeRa.Definitions.Enums.LanguageEnum.French
                             : JalbeRa.Definitions.Enums.LanguageEnum.English)
