@@ -25,4 +25,12 @@ public interface IEventsService : IJalbeRaEventsService
     void CheckOffersTutorialsReady(OffersTutorialModel tutoModel);
     Task TriggerServerMaintenanceAsync();
     public void ReloadWebView();
+
+    /// <summary>
+    /// Raised after the cart's totals changed, so cart counts can be read again.
+    /// </summary>
+    public event Handler OnUpdateCart;
+    public event Handler OnCouponChanged;
+    void UpdateCart();
+    void CouponChanged();
 }

@@ -49,6 +49,14 @@ namespace Food.Services.BranoZo.Events
         {
             OnReloadWebView?.Invoke();
         }
+
+        public event Handler OnUpdateCart;
+
+        public event Handler OnCouponChanged;
+
+        public void UpdateCart() => OnUpdateCart?.Invoke();
+
+        public void CouponChanged() => OnCouponChanged?.Invoke();
     }
 
 }

@@ -45,5 +45,9 @@ namespace Food.Services.SyveLin.Events
         /// Synchronous, fire and forget.
         /// </summary>
         public void ReloadWebView() => OnReloadWebView?.Invoke();
+        public event Handler OnUpdateCart;
+        public event Handler OnCouponChanged;
+        public void UpdateCart() => OnUpdateCart?.Invoke();
+        public void CouponChanged() => OnCouponChanged?.Invoke();
 	}
 }

@@ -20,5 +20,9 @@ namespace Food.Services.Valrolia.Events
         public async Task TriggerServerMaintenanceAsync() => await (OnServerMaintenance?.InvokeAsync() ?? Task.CompletedTask);
         public async Task LoyaltyChanged() => await (OnLoyaltyChanged?.Invoke() ?? Task.CompletedTask);
         public void ReloadWebView() => OnReloadWebView?.Invoke();
+        public event Handler OnUpdateCart;
+        public event Handler OnCouponChanged;
+        public void UpdateCart() => OnUpdateCart?.Invoke();
+        public void CouponChanged() => OnCouponChanged?.Invoke();
     }
 }

@@ -61,7 +61,7 @@ public class SsoService : ISsoService
 
             var builder = PublicClientApplicationBuilder.Create(_env.SSO_ClientId)
                 .WithB2CAuthority(_env.SSO_AuthorityBase)
-                .WithIosKeychainSecurityGroup(_buildConfigs.SSO_IOSKeyChainGroup) 
+                .WithIosKeychainSecurityGroup(_env.SSO_IOSKeyChainGroup) 
                 .WithRedirectUri(_env.SSO_RedirectUri);
 
             // The parent window callback is attached only when a locator is registered.
