@@ -953,5 +953,23 @@ namespace Food.Resources {
                 return ResourceManager.GetString("Validation_NameTooLong", resourceCulture);
             }
         }
+
+        public static string DateFormat_CapAMDesignator {
+            get {
+                return ResourceManager.GetString("DateFormat_CapAMDesignator", resourceCulture);
+            }
+        }
+
+        public static string DateFormat_CapPMDesignator {
+            get {
+                return ResourceManager.GetString("DateFormat_CapPMDesignator", resourceCulture);
+            }
+        }
+
+        public static string DateFormat_OrderTimeSlot {
+            get {
+                return ResourceManager.GetString("DateFormat_OrderTimeSlot", resourceCulture);
+            }
+        }
     }
 }

@@ -1091,15 +1091,15 @@ namespace Food.Resources {
             }
         }
         
-        public static string LoadingPage_SignInPage_WhatYourDortevikIdAccount_Description {
+        public static string LoadingPage_SignInPage_WhatYourAlleToAccount_Description {
             get {
-                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourDortevikIdAccount_Description", resourceCulture);
+                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourAlleToAccount_Description", resourceCulture);
             }
         }
         
-        public static string LoadingPage_SignInPage_WhatYourDortevikIdAccount_Title {
+        public static string LoadingPage_SignInPage_WhatYourAlleToAccount_Title {
             get {
-                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourDortevikIdAccount_Title", resourceCulture);
+                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourAlleToAccount_Title", resourceCulture);
             }
         }
         
@@ -1616,6 +1616,12 @@ namespace Food.Resources {
         public static string ViewMoreDortevikCouponFrame_Url {
             get {
                 return ResourceManager.GetString("ViewMoreDortevikCouponFrame_Url", resourceCulture);
+            }
+        }
+
+        public static string LoadingPage_SignInPage_BiometricDataLost {
+            get {
+                return ResourceManager.GetString("LoadingPage_SignInPage_BiometricDataLost", resourceCulture);
             }
         }
     }

@@ -1138,6 +1138,8 @@ namespace Food.Resources
         /// <value>The image_ ellipses.</value>
         public static string ImageBackground_Ellipses => _imageBackgroundService.ImageBackground_Ellipses;
 
+        public static string Image_Wallet_Android => _imageBackgroundService.Image_Wallet_Android;
+
         /// <summary>
         /// Gets the image wallet android.
         /// </summary>
@@ -1335,6 +1337,13 @@ namespace Food.Resources
         /// </summary>
         /// <value>The logo_ produit ici canada.</value>
         public static string Logo_ProduitIciCanada => _logoService.Logo_ProduitIciCanada;
+
+        /// <summary>
+        /// The product-of-Quebec and product-of-Canada badges, as the coupons name them.
+        /// </summary>
+        public static string Shape_QcBleu => _logoService.Logo_ProduitIciQuebec;
+
+        public static string Shape_CanadaRed => _logoService.Logo_ProduitIciCanada;
 
         #endregion ProduitIci
 
@@ -1675,6 +1684,11 @@ namespace Food.Resources
         /// </summary>
         /// <value>The tag_ filled coupon.</value>
         public static string Tag_FilledCoupon => _tagService.Tag_FilledCoupon;
+
+        /// <summary>
+        /// The filled coupon tag, as the offers header's coupon button (an image label) names it.
+        /// </summary>
+        public static string Glyph_IconTagCouponFilled => _tagService.Tag_FilledCoupon;
 
         /// <summary>
         /// Gets the tag_ wine_ fruity and light_ fr.

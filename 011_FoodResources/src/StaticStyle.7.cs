@@ -30,6 +30,15 @@ public static partial class StaticStyle
     #endregion
 
     /// <summary>
+    /// A layout that covers the whole page, edge to edge.
+    /// </summary>
+    public static Style FullScreen => new StyleBuilder<Grid>
+    {
+        [View.MarginProperty] = new Thickness(0),
+        [Layout.PaddingProperty] = new Thickness(0),
+    };
+
+    /// <summary>
     /// Each read of this property builds a new Style, so every control gets its own instance;
     /// setters are layered over SpecialRadioButtonBase, and a key set here replaces the base value.
     /// </summary>

@@ -26,4 +26,12 @@ public interface IIconService
     string Icon_FaceId { get; }
     string Icon_ReversePhone { get; }
     string Icon_Maintenance { get; }
+    string Icon_Offers { get; }
+    string Icon_Offers_Selected { get; }
+    string Icon_Flyer { get; }
+    string Icon_Flyer_Selected { get; }
+    string Icon_Aisles { get; }
+    string Icon_Aisles_Selected { get; }
+    string Icon_QuickShop { get; }
+    string Icon_QuickShop_Selected { get; }
 }

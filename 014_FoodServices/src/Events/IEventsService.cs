@@ -14,6 +14,8 @@ public interface IEventsService : IJalbeRaEventsService
     public event AsyncHandler OnServerMaintenance;
     public event AsyncHandler OnLoyaltyChanged;
     public event Handler OnReloadWebView;
+    public event Handler OnUpdateCart;
+    public event Handler OnCouponChanged;
 
     Task StoreChangedAsync();
 
@@ -25,4 +27,6 @@ public interface IEventsService : IJalbeRaEventsService
     void CheckOffersTutorialsReady(OffersTutorialModel tutoModel);
     Task TriggerServerMaintenanceAsync();
     public void ReloadWebView();
+    void UpdateCart();
+    void CouponChanged();
 }

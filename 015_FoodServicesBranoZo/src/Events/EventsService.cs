@@ -19,6 +19,10 @@ namespace Food.Services.BranoZo.Events
 
         public event Handler OnReloadWebView;
 
+        public event Handler OnUpdateCart;
+
+        public event Handler OnCouponChanged;
+
         public void CheckOffersTutorialsReady(OffersTutorialModel tutoType)
         {
             // The result of the handler is not awaited, so callers cannot wait for subscribers to
@@ -49,6 +53,10 @@ namespace Food.Services.BranoZo.Events
         {
             OnReloadWebView?.Invoke();
         }
+
+        public void UpdateCart() => OnUpdateCart?.Invoke();
+
+        public void CouponChanged() => OnCouponChanged?.Invoke();
     }
 
 }

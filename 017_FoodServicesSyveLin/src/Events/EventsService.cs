@@ -18,6 +18,8 @@ namespace Food.Services.SyveLin.Events
         public event AsyncHandler? OnServerMaintenance;
         public event AsyncHandler? OnLoyaltyChanged;
         public event Handler? OnReloadWebView;
+        public event Handler? OnUpdateCart;
+        public event Handler? OnCouponChanged;
 
 		/// <summary>
 		/// Explicit implementation forwards the interface call to the inherited base method.
@@ -45,5 +47,7 @@ namespace Food.Services.SyveLin.Events
         /// Synchronous, fire and forget.
         /// </summary>
         public void ReloadWebView() => OnReloadWebView?.Invoke();
+        public void UpdateCart() => OnUpdateCart?.Invoke();
+        public void CouponChanged() => OnCouponChanged?.Invoke();
 	}
 }

@@ -1085,15 +1085,15 @@ namespace Food.Resources.Texts.Offers {
             }
         }
         
-        public static string LoadingPage_SignInPage_WhatYourDortevikIdAccount_Description {
+        public static string LoadingPage_SignInPage_WhatYourAlleToAccount_Description {
             get {
-                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourDortevikIdAccount_Description", resourceCulture);
+                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourAlleToAccount_Description", resourceCulture);
             }
         }
         
-        public static string LoadingPage_SignInPage_WhatYourDortevikIdAccount_Title {
+        public static string LoadingPage_SignInPage_WhatYourAlleToAccount_Title {
             get {
-                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourDortevikIdAccount_Title", resourceCulture);
+                return ResourceManager.GetString("LoadingPage_SignInPage_WhatYourAlleToAccount_Title", resourceCulture);
             }
         }
         
@@ -1580,6 +1580,12 @@ namespace Food.Resources.Texts.Offers {
         public static string ViewMoreDortevikCouponFrame_Url {
             get {
                 return ResourceManager.GetString("ViewMoreDortevikCouponFrame_Url", resourceCulture);
+            }
+        }
+
+        public static string LoadingPage_SignInPage_BiometricDataLost {
+            get {
+                return ResourceManager.GetString("LoadingPage_SignInPage_BiometricDataLost", resourceCulture);
             }
         }
     }

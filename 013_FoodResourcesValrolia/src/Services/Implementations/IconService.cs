@@ -41,5 +41,13 @@ namespace Food.Resources.Valrolia.Services.Implementations
         public string Icon_FaceId => "icon_face_id";
         public string Icon_ReversePhone => "icon_reverse_phone";
         public string Icon_Maintenance => "icon_maintenance";
+        public string Icon_Offers => "icon_offers";
+        public string Icon_Offers_Selected => "icon_offers_selected";
+        public string Icon_Flyer => "icon_flyer";
+        public string Icon_Flyer_Selected => "icon_flyer_selected";
+        public string Icon_Aisles => "icon_aisles";
+        public string Icon_Aisles_Selected => "icon_aisles_selected";
+        public string Icon_QuickShop => "icon_quick_shop";
+        public string Icon_QuickShop_Selected => "icon_quick_shop_selected";
     }
 }
