@@ -14,6 +14,8 @@ public interface IEventsService : IJalbeRaEventsService
     public event AsyncHandler OnServerMaintenance;
     public event AsyncHandler OnLoyaltyChanged;
     public event Handler OnReloadWebView;
+    public event Handler OnUpdateCart;
+    public event Handler OnCouponChanged;
 
     Task StoreChangedAsync();
 
@@ -25,12 +27,6 @@ public interface IEventsService : IJalbeRaEventsService
     void CheckOffersTutorialsReady(OffersTutorialModel tutoModel);
     Task TriggerServerMaintenanceAsync();
     public void ReloadWebView();
-
-    /// <summary>
-    /// Raised after the cart's totals changed, so cart counts can be read again.
-    /// </summary>
-    public event Handler OnUpdateCart;
-    public event Handler OnCouponChanged;
     void UpdateCart();
     void CouponChanged();
 }
