@@ -195,33 +195,6 @@ namespace Food.Resources {
         }
         
         /// <summary>
-        ///   Looks up a localized string similar to AM.
-        /// </summary>
-        public static string DateFormat_CapAMDesignator {
-            get {
-                return ResourceManager.GetString("DateFormat_CapAMDesignator", resourceCulture);
-            }
-        }
-        
-        /// <summary>
-        ///   Looks up a localized string similar to PM.
-        /// </summary>
-        public static string DateFormat_CapPMDesignator {
-            get {
-                return ResourceManager.GetString("DateFormat_CapPMDesignator", resourceCulture);
-            }
-        }
-        
-        /// <summary>
-        ///   Looks up a localized string similar to htt.
-        /// </summary>
-        public static string DateFormat_OrderTimeSlot {
-            get {
-                return ResourceManager.GetString("DateFormat_OrderTimeSlot", resourceCulture);
-            }
-        }
-        
-        /// <summary>
         ///   Looks up a localized string similar to dddd dd MMMM yyyy.
         /// </summary>
         public static string DateFormat_FullDateWithDayOfTheWeek {

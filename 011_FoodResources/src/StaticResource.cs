@@ -1641,12 +1641,6 @@ namespace Food.Resources
         /// <value>The shape_ grey bubble.</value>
         public static string Shape_GreyBubble => _shapeService.Shape_GreyBubble;
 
-        /// <summary>
-        /// Product-origin badges of the coupons: Quebec (blue) and Canada (red).
-        /// </summary>
-        public static string Shape_QcBleu => _shapeService.Shape_QcBleu;
-        public static string Shape_CanadaRed => _shapeService.Shape_CanadaRed;
-
         #endregion SHAPE
 
         /*---------TAGS---------*/

@@ -41,6 +41,4 @@ public interface IShapeService
     string Shape_BarCodeOverlayCorners { get; }
     string Shape_BarCodeOverlayCorners_Success { get; }
     string Shape_GreyBubble { get; }
-    string Shape_QcBleu { get; }
-    string Shape_CanadaRed { get; }
 }

@@ -291,8 +291,6 @@ namespace Food.Resources.BranoZo.Services.Implementations
         public string Shape_BarCodeOverlayCorners => "scanning_corners";
         public string Shape_BarCodeOverlayCorners_Success => "scanning_corners_success";
         public string Shape_GreyBubble => "grey_bubble";
-        public string Shape_QcBleu => "img_qc_bleu";
-        public string Shape_CanadaRed => "img_canada_red";
     }
 
     public class TagService : ITagService

@@ -61,7 +61,5 @@ namespace Food.Resources.Valrolia.Services.Implementations
         public string Shape_BarCodeOverlayCorners_Success => "scanning_corners_success";
 
         public string Shape_GreyBubble => "grey_bubble";
-        public string Shape_QcBleu => "img_qc_bleu";
-        public string Shape_CanadaRed => "img_canada_red";
     }
 }
