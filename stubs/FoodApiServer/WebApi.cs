@@ -80,6 +80,12 @@ public static class WebApi
                     if (s.Store(body?.StoreId) == null)
                         return Fail(http, 400, "WAPIESES004", $"Unknown store {body?.StoreId}");
                     session = s.NewSession(null, body!.StoreId);
+                    // A new anonymous session (another store, a refresh) keeps the anonymous cart and its entry numbers.
+                    if (previous != null && previous.Account == null)
+                    {
+                        session.Cart.Entries.AddRange(previous.Cart.Entries);
+                        session.Cart.NextNumber = previous.Cart.NextNumber;
+                    }
                     answer = new { anomymousId = session.Id };
                 }
                 else
