@@ -60,6 +60,7 @@ namespace JalbeRa
             DependencyService.Register<ISystemBarsService, SystemBarsService>();
 #endif
             DependencyService.Register<IAccessibilityService, AccessibilityService>();
+            DependencyService.Register<IFontAutoScalingService, FontAutoScalingService>();
 #if ANDROID
             DependencyService.Register<IParentWindowLocatorService, ParentWindowLocatorService>();
 #endif
