@@ -5,7 +5,6 @@ using Food.Application.ViewModels.Aisles;
 using Food.Application.ViewModels.Coupons;
 using Food.Application.ViewModels.Favourites;
 using Food.Application.ViewModels.Offers;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Application.ViewModels.Offers.Header;
 using Food.Application.ViewModels.Orders;
 using Food.Application.ViewModels.Products;
@@ -370,6 +369,11 @@ public interface IFirebaseTrackingService
         AppCrashTrackingModel appCrashModel);
 
     void TrackWebViewItemPage(WebViewTrackingEventModel trackingEventModel);
+
+    /// <summary>
+    /// Sends a tracking model (page view, action or web view event) as one named event.
+    /// </summary>
+    void Track(JalbeRa.Definitions.Models.ITrackingModel trackingModel);
 
     /// <summary>
     /// Each method returns the tracking data for one page shown in a web view.

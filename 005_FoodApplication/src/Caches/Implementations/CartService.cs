@@ -1,5 +1,4 @@
 using System.Collections.Concurrent;
-using Food.Application.Bases.Services;
 using Food.Application.Stores.Carts;
 using Food.Application.ViewModels.Carts;
 using Food.Application.ViewModels.Products;
@@ -181,7 +180,7 @@ namespace Food.Application.Caches.Implementations
 
                 try
                 {
-                    var (totalItems, differentTotalItems, deliveryInfo) = await _network.RetryIfNeededAsync(async () =>
+                    var (totalItems, differentTotalItems, deliveryInfo, _) = await _network.RetryIfNeededAsync(async () =>
                         await _api.GetCartAsync());
                     _cartStore.TotalProductCount = totalItems;
                     _cartStore.TotalDifferentProductCount = differentTotalItems;

@@ -7,7 +7,6 @@ using Food.Application.ViewModels.Aisles;
 using Food.Application.ViewModels.Coupons;
 using Food.Application.ViewModels.Favourites;
 using Food.Application.ViewModels.Offers;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Application.ViewModels.Offers.Header;
 using Food.Application.ViewModels.Orders;
 using Food.Application.ViewModels.Products;
@@ -1166,7 +1165,7 @@ namespace Food.Application.Services.Implementations
         /// CommonParameters runs before the switch. So the screen-name memory is updated for every
         /// model that reaches this point, including one that the default case then drops.
         /// </summary>
-        private void Track(JalbeRa.Definitions.Models.ITrackingModel @event)
+        public void Track(JalbeRa.Definitions.Models.ITrackingModel @event)
         {
             string name;
             // The cast happens before the type switch. A model that does not derive from
