@@ -504,6 +504,9 @@ Public Class FoodCategoryView
 
     Private Sub bsFoodCategory_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles bsFoodCategory.PositionChanged
+        ' Mono raises PositionChanged (position unchanged) when InitializeComponent ends the binding
+        ' source's initialisation, before the presenter is injected: there are no rights to apply yet.
+        If _presenter Is Nothing Then Return
         ' Rights are reapplied on every move because the delete right depends on whether the
         ' current item is new.
         Me.SetSecurity()

@@ -1083,6 +1083,9 @@ Namespace TALMEBEX.FoodManagement.Food
 
     Private Sub bsProduct_PositionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bsProduct.PositionChanged
 
+        ' Mono raises PositionChanged (position unchanged) when InitializeComponent ends the binding
+        ' source's initialisation, before the presenter is injected: there are no rights to apply yet.
+        If _presenter Is Nothing Then Return
         ' Rights are checked again on every move, because the delete right depends on whether the
         ' current record is new.
         Call Me.SetSecurity()
