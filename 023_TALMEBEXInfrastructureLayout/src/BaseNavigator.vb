@@ -87,7 +87,11 @@ Public Class BaseNavigator
             Return _cboNavigator.ComboBox.DisplayMember
         End Get
         Set(ByVal value As String)
+            ' Mono connects a combo box to a source it was given before it had a binding context only when a
+            ' member changes, without loading the items: the source is handed on again so that they load.
+            _cboNavigator.ComboBox.DataSource = Nothing
             _cboNavigator.ComboBox.DisplayMember = value
+            _cboNavigator.ComboBox.DataSource = _bindingSource
         End Set
     End Property
 

@@ -1532,6 +1532,10 @@ Partial Public Class UPCDetailProductsView
     ''' </summary>
     Private Sub bsDetailProduct_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsDetailProduct.PositionChanged
 
+        ' Mono raises PositionChanged when InitializeComponent ends the binding source's initialisation,
+        ' before the presenter is injected, and at position -1 while a new list is set: there is no
+        ' current item to apply the rights to yet.
+        If _presenter Is Nothing OrElse Me.bsDetailProduct.Position < 0 Then Return
         Me.SetSecurity()
 
     End Sub
