@@ -47,6 +47,12 @@ Public Class ShellForm
         AddHandler _save.Click, Sub(s, e) _saveTask.Run()
     End Sub
 
+    Public ReadOnly Property RootWorkItem As WorkItem
+        Get
+            Return _rootWorkItem
+        End Get
+    End Property
+
     Private Sub Fire(ByVal topic As String, ByVal e As EventArgs)
         _rootWorkItem.EventTopics(topic).Fire(Me, e, Nothing, PublicationScope.Global)
     End Sub

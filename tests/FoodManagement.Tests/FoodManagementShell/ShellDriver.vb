@@ -1,6 +1,9 @@
 Imports System.Windows.Forms
 Imports FoodManagementShell
 
+' The tests that show the module's windows share Mono's one WinForms message loop: they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Drives the Food Management shell as its user does: starts it through the program's own Start, selects
 ''' navigation nodes, reads the view shown, presses buttons and answers the message boxes that come up.
@@ -20,6 +23,23 @@ Friend Class ShellDriver
         Shell.Show()
         AddHandler _timer.Tick, AddressOf AnswerMessageBox
         _timer.Start()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The Food Management server's stand-in the shell registered.</summary>
+    Public ReadOnly Property Server As FoodManagementServer.FoodManagementService
+        Get
+            Return DirectCast(Shell.RootWorkItem.Services.Get(Of TALMEBEX.FoodManagementProxyService.IFoodManagementProxyService)(), FoodManagementServer.FoodManagementService)
+        End Get
+    End Property
+
+    ''' <summary>Types text into the named field of the view, as the user does: focus, text, and on to the next field.</summary>
+    Public Shared Sub Type(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Dim field As Control = view.Controls.Find(name, True).Single()
+        field.Focus()
+        field.Text = text
+        Application.DoEvents()
+        view.SelectNextControl(field, True, True, True, True)
         Application.DoEvents()
     End Sub
 
@@ -89,7 +109,8 @@ Friend Class ShellDriver
         If box Is Nothing OrElse _answers.Count = 0 Then
             Return
         End If
-        MessageBoxes.Add(String.Join(" ", box.Controls.Cast(Of Control)().Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text)).Trim())
+        ' Mono's message box draws its text itself and keeps it in a field.
+        MessageBoxes.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)).Trim())
         Dim answer As String = _answers.Dequeue()
         box.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
     End Sub

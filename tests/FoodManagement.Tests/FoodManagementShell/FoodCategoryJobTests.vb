@@ -1,0 +1,46 @@
+Imports System.Windows.Forms
+Imports TALMEBEX.FoodManagement.Food
+
+''' <summary>Job V2 from the shell: browse, edit, add, delete and save the food categories.</summary>
+Public Class FoodCategoryJobTests
+
+    <Fact>
+    Public Sub CategoriesAreBrowsedEditedAddedDeletedAndSaved()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeCategory")
+            Dim view As FoodCategoryView = driver.View(Of FoodCategoryView)()
+            ShellDriver.ClickNavigator(view, ">")
+            Assert.Equal("Cheese", view.Controls.Find("txtCategoryName", True).Single().Text)
+
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.Type(view, "txtCategoryName", "Cheese, Natural")
+            driver.Save()
+            Assert.Contains("Cheese, Natural", driver.Server.GetFoods().FoodCategoryList.Select(Function(c) c.Name))
+            Assert.Equal({"01 Milk", "02 Cheese, Natural", "05 Cereal"}, ShellDriver.NavigatorItems(view))
+
+            ' A new category left empty: the required fields are reported and the save is refused.
+            ShellDriver.ClickNavigator(view, "Add")
+            Assert.Contains("Category Name is required.", driver.Messages)
+            driver.Answer("OK")
+            driver.Save()
+            Assert.Contains("Category Name is required.", String.Join("|", driver.MessageBoxes))
+            Assert.Equal(3, driver.Server.GetFoods().FoodCategoryList.Length)
+            driver.Answer("Yes")
+            ShellDriver.ClickNavigator(view, "Delete")
+            Assert.Equal("Delete this Category?", driver.MessageBoxes.Last())
+            Assert.Equal(3, ShellDriver.NavigatorItems(view).Length)
+
+            ShellDriver.ClickNavigator(view, "Add")
+            ShellDriver.Type(view, "CategoryNumber", "7")
+            ShellDriver.Type(view, "txtCategoryName", "Juice")
+            ShellDriver.Type(view, "txtShortName", "JUICE")
+            DirectCast(view.Controls.Find("dtmEffectiveDate", True).Single(), DateTimePicker).Value = Today.AddDays(1)
+            driver.Save()
+            Dim juice = driver.Server.GetFoods().FoodCategoryList.Single(Function(c) c.Name = "Juice")
+            Assert.Equal(CByte(7), juice.CategoryNr)
+            Assert.Equal(Today.AddDays(1), juice.EffectiveDt.LocalDateTime)
+            Assert.Equal({"01 Milk", "02 Cheese, Natural", "05 Cereal", "07 Juice"}, ShellDriver.NavigatorItems(view))
+        End Using
+    End Sub
+
+End Class
