@@ -16,7 +16,7 @@ Public Class BaseNavigator
 
     Private ReadOnly _lblNavigatorLeft As New ToolStripLabel()
     Private ReadOnly _cboNavigator As New ToolStripComboBox()
-    Private ReadOnly _positionItem As New ToolStripTextBox()
+    Private ReadOnly _positionItem As New ToolStripLabel()
     Private ReadOnly _countItem As New ToolStripLabel()
     Private WithEvents _movePreviousItem As New ToolStripButton("<")
     Private WithEvents _moveNextItem As New ToolStripButton(">")
@@ -37,8 +37,6 @@ Public Class BaseNavigator
         Me.Dock = DockStyle.Top
         _cboNavigator.DropDownStyle = ComboBoxStyle.DropDownList
         _cboNavigator.Size = New Size(200, 25)
-        _positionItem.ReadOnly = True
-        _positionItem.Size = New Size(40, 25)
         Me.Items.AddRange(New ToolStripItem() {_lblNavigatorLeft, _cboNavigator, New ToolStripSeparator(), _movePreviousItem, _positionItem, _countItem, _moveNextItem, New ToolStripSeparator(), _addItem, _editItem, _deleteItem})
         AddHandler _cboNavigator.ComboBox.SelectionChangeCommitted, AddressOf OnCboNavigatorCommitted
         RefreshItems()
@@ -56,7 +54,7 @@ Public Class BaseNavigator
         End Get
     End Property
 
-    Public ReadOnly Property BindingNavigatorPositionItem As ToolStripTextBox
+    Public ReadOnly Property BindingNavigatorPositionItem As ToolStripLabel
         Get
             Return _positionItem
         End Get
