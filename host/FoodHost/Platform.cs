@@ -1,0 +1,103 @@
+// The host's stand-in for what Android's MAUI platform layer gives the app: the main thread (a dispatcher over one
+// work queue, with its synchronization context) and handlers for the window and the pages. A handler here has no
+// native view: it lets MAUI treat the page as shown (alerts reach the window) and finishes each navigation the
+// NavigationPage asks for, as the native navigation would once its animation ends.
+using System.Collections.Concurrent;
+using Microsoft.Maui.Handlers;
+
+namespace FoodHost;
+
+public sealed class HostDispatcher : IDispatcher, IDispatcherProvider
+{
+    readonly BlockingCollection<Action> _queue = new();
+    int _mainThread = -1;
+
+    public bool IsDispatchRequired => Environment.CurrentManagedThreadId != _mainThread;
+
+    public bool Dispatch(Action action) { _queue.Add(action); return true; }
+
+    public bool DispatchDelayed(TimeSpan delay, Action action)
+    {
+        Task.Delay(delay).ContinueWith(_ => Dispatch(action));
+        return true;
+    }
+
+    public IDispatcherTimer CreateTimer() => new Timer(this);
+
+    public IDispatcher GetForCurrentThread() => this;
+
+    /// <summary>Runs the queued work on the calling thread, which becomes the main thread, until the process ends.</summary>
+    public void Run(Action<Exception> onError)
+    {
+        _mainThread = Environment.CurrentManagedThreadId;
+        SynchronizationContext.SetSynchronizationContext(new Context(this));
+        foreach (var action in _queue.GetConsumingEnumerable())
+        {
+            try { action(); }
+            catch (Exception e) { onError(e); }
+        }
+    }
+
+    sealed class Context(HostDispatcher dispatcher) : SynchronizationContext
+    {
+        public override void Post(SendOrPostCallback d, object state) => dispatcher.Dispatch(() => d(state));
+
+        public override void Send(SendOrPostCallback d, object state)
+        {
+            if (!dispatcher.IsDispatchRequired) { d(state); return; }
+            using var done = new ManualResetEventSlim();
+            dispatcher.Dispatch(() => { try { d(state); } finally { done.Set(); } });
+            done.Wait();
+        }
+
+        public override SynchronizationContext CreateCopy() => this;
+    }
+
+    sealed class Timer(HostDispatcher dispatcher) : IDispatcherTimer
+    {
+        System.Threading.Timer _timer;
+        public TimeSpan Interval { get; set; }
+        public bool IsRepeating { get; set; } = true;
+        public bool IsRunning => _timer != null;
+        public event EventHandler Tick;
+
+        public void Start()
+        {
+            Stop();
+            _timer = new System.Threading.Timer(_ => dispatcher.Dispatch(() =>
+            {
+                if (!IsRunning) return;
+                if (!IsRepeating) Stop();
+                Tick?.Invoke(this, EventArgs.Empty);
+            }), null, Interval, IsRepeating ? Interval : Timeout.InfiniteTimeSpan);
+        }
+
+        public void Stop() { _timer?.Dispose(); _timer = null; }
+    }
+}
+
+public sealed class HostWindowHandler() : ElementHandler<IWindow, object>(new PropertyMapper<IWindow, HostWindowHandler>())
+{
+    protected override object CreatePlatformElement() => new();
+}
+
+public sealed class HostPageHandler() : ViewHandler<IView, object>(new PropertyMapper<IView, HostPageHandler>(), Commands)
+{
+    static readonly CommandMapper<IView, HostPageHandler> Commands = new()
+    {
+        [nameof(IStackNavigation.RequestNavigation)] = (handler, view, request) =>
+            Dispatcher.GetForCurrentThread().Dispatch(() => ((IStackNavigation)view).NavigationFinished(((NavigationRequest)request).NavigationStack)),
+    };
+
+    protected override object CreatePlatformView() => new();
+
+    /// <summary>Gives the window or page a handler, as the platform does when it shows it.</summary>
+    public static void Attach(Element element, IMauiContext context)
+    {
+        if (element is null || element.Handler is not null)
+            return;
+        IElementHandler handler = element is Microsoft.Maui.Controls.Window ? new HostWindowHandler() : new HostPageHandler();
+        handler.SetMauiContext(context);
+        element.Handler = handler;
+    }
+}

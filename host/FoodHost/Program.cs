@@ -1,0 +1,193 @@
+// The host example, no part of the app: does for one head of the grocery app what Android does for it. Android's
+// MainApplication calls the head's MauiProgram.CreateMauiApp() with the platform's services in place, the activity
+// creates the app's window and the screen shows its page. Here the console is the screen: the page the window shows
+// is printed (its type and its texts, the actions numbered) each time it changes, and the user's actions are read
+// from standard input. The app keeps running until the process is stopped (or `quit`).
+//   FoodHost Valrolia|BranoZo
+// FOOD_SERVER_URL points the app at the server stand-in; FOOD_HOST_DATA names the app's data folder
+// (default ~/.local/share/FoodHost/<head>).
+using System.Reflection;
+using FoodHost;
+using JalbeRa.Controls.Popups.Services.Implementations;
+using JalbeRa.Definitions.Enums;
+using Microsoft.Maui.Controls.Internals;
+using ZXing.Net.Maui;
+using ZXing.Net.Maui.Controls;
+
+var heads = new Dictionary<string, Func<Action<MauiAppBuilder>, MauiApp>>(StringComparer.OrdinalIgnoreCase)
+{
+    ["Valrolia"] = Food.Valrolia.MauiProgram.CreateMauiApp,
+    ["BranoZo"] = Food.BranoZo.MauiProgram.CreateMauiApp,
+};
+if (args.Length != 1 || !heads.TryGetValue(args[0], out var createMauiApp))
+{
+    Console.Error.WriteLine("usage: FoodHost Valrolia|BranoZo");
+    return 2;
+}
+new Host().Run(args[0], createMauiApp);
+return 0;
+
+sealed class Host
+{
+    const string Help = "commands: page | tap N|text | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
+                        + " | scan code | network on|off | rotate 0|90|180|270 | quit";
+    static readonly MethodInfo SendTapped = typeof(TapGestureRecognizer).GetMethod("SendTapped", BindingFlags.NonPublic | BindingFlags.Instance);
+
+    readonly HostDispatcher _main = new();
+    readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
+    List<(Element Element, string Text)> _actions = [];
+    Devices _devices;
+    IMauiContext _context;
+    Window _window;
+    string _shown;
+
+    public void Run(string head, Func<Action<MauiAppBuilder>, MauiApp> createMauiApp)
+    {
+        var data = Environment.GetEnvironmentVariable("FOOD_HOST_DATA")
+                   ?? Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "FoodHost", head);
+        Directory.CreateDirectory(data);
+        // The app keeps its files (the SQLite database) under LocalApplicationData, on a phone the app's own folder.
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", data);
+        _devices = new Devices(head, Assembly.Load("Food." + head).GetName().Version!.ToString(3), data, Say);
+
+        DispatcherProvider.SetCurrent(_main);
+        var mauiApp = createMauiApp(builder =>
+        {
+            _devices.Register(builder.Services);
+            builder.Services.AddKeyedSingleton<Func<Page, AlertArguments, Task<bool>>>("Microsoft.Maui.Controls.DisplayAlert", (_, _) => Alert);
+        });
+        _devices.RegisterJalbeRa();
+        _context = new MauiContext(mauiApp.Services.CreateScope().ServiceProvider);
+        _main.Dispatch(() =>
+        {
+            var app = mauiApp.Services.GetRequiredService<IApplication>();
+            _window = (Window)app.CreateWindow(new ActivationState(_context));
+            HostPageHandler.Attach(_window, _context);
+            Show();
+        });
+        using var screen = new Timer(_ => _main.Dispatch(Show), null, 300, 300);
+        new Thread(() => { for (string line; (line = Console.ReadLine()) != null;) { var l = line; _main.Dispatch(() => Command(l)); } }) { IsBackground = true }.Start();
+        _main.Run(e => Say($"error: {e}"));
+    }
+
+    static void Say(string text) => Console.WriteLine("-- " + text);
+
+    Task<bool> Alert(Page page, AlertArguments alert)
+    {
+        var answer = new TaskCompletionSource<bool>();
+        _alerts.Add((alert, answer));
+        Say($"alert: {alert.Title} | {alert.Message} | " + (alert.Accept is null ? $"ok: {alert.Cancel}" : $"ok: {alert.Accept} | cancel: {alert.Cancel}"));
+        return answer.Task;
+    }
+
+    /// <summary>The page the screen shows: the top popup, else the top modal page, else the navigation's current page.</summary>
+    Page ShownPage()
+    {
+        var root = _window?.Page;
+        if (root is null)
+            return null;
+        foreach (var page in new[] { root }.Concat(root.Navigation.NavigationStack).Concat(root.Navigation.ModalStack))
+            HostPageHandler.Attach(page, _context);
+        Page shown = PopupNavigation.Instance.PopupStack.LastOrDefault() ?? root.Navigation.ModalStack.LastOrDefault() ?? root;
+        while (shown is NavigationPage navigation)
+            shown = navigation.CurrentPage;
+        return shown;
+    }
+
+    void Show()
+    {
+        var page = ShownPage();
+        if (page is null)
+            return;
+        var actions = new List<(Element, string)>();
+        var lines = new List<string>();
+        Describe(page, lines, actions);
+        var text = $"== {page.GetType().FullName} {Clean(page.Title)}\n" + string.Concat(lines.Select(l => $"   {l}\n"));
+        _actions = actions;
+        if (text != _shown)
+            Console.Write(_shown = text);
+    }
+
+    static void Describe(Element element, List<string> lines, List<(Element, string)> actions)
+    {
+        if (element is VisualElement { IsVisible: false })
+            return;
+        void Act(string text) { actions.Add((element, text)); lines.Add($"[{actions.Count}] {text}"); }
+        var inner = lines;
+        if (element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any())
+            inner = [];
+        switch (element)
+        {
+            case Button button: Act($"button: {Clean(button.Text)}"); break;
+            case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
+            case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
+            case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
+            case Label label when Clean(label.FormattedText?.ToString() ?? label.Text) is { Length: > 0 } text: lines.Add(text); break;
+        }
+        foreach (var child in ((IVisualTreeElement)element).GetVisualChildren().OfType<Element>())
+            Describe(child, inner, actions);
+        if (inner != lines)
+        {
+            Act("tap: " + string.Join(" | ", inner));
+        }
+    }
+
+    /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>
+    static string Clean(string text) => string.Join(" ", new string((text ?? "").Where(c => c is < '\uE000' or > '\uF8FF').ToArray())
+        .Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+
+    void Command(string line)
+    {
+        var words = line.Trim().Split(' ', 3, StringSplitOptions.RemoveEmptyEntries);
+        Element Target() => words.Length < 2 ? null
+            : int.TryParse(words[1], out var n) ? (n >= 1 && n <= _actions.Count ? _actions[n - 1].Element : null)
+            : _actions.FirstOrDefault(a => a.Text.EndsWith(string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase)).Element;
+        switch (words.FirstOrDefault()?.ToLowerInvariant())
+        {
+            case null or "page": _shown = null; Show(); break;
+            case "tap": Tap(Target()); break;
+            case "type" when Target() is InputView input && words.Length == 3: input.Text = words[2]; break;
+            case "send" when Target() is Entry entry: ((IEntryController)entry).SendCompleted(); break;
+            case "send" when Target() is SearchBar search: ((ISearchBarController)search).OnSearchButtonPressed(); break;
+            case "ok" or "cancel" when _alerts.Count > 0:
+                var (alert, answer) = _alerts[0];
+                _alerts.RemoveAt(0);
+                answer.SetResult(words[0] == "ok" && alert.Accept is not null);
+                break;
+            case "finger" when words.Length == 2:
+                _devices.Fingerprint = words[1] switch
+                {
+                    "ok" => FingerprintAuthenticationResultStatus.Succeeded,
+                    "cancel" => FingerprintAuthenticationResultStatus.Canceled,
+                    "lockout" => FingerprintAuthenticationResultStatus.TooManyAttempts,
+                    _ => FingerprintAuthenticationResultStatus.Failed,
+                };
+                break;
+            case "scan" when words.Length == 2:
+                foreach (var reader in ((IVisualTreeElement)ShownPage()).GetVisualTreeDescendants().OfType<CameraBarcodeReaderView>())
+                    Say($"camera: sees {words[1]}, reported: {reader.Detect(new BarcodeResult(words[1], (BarcodeFormat)((int)reader.Options.Formats & -(int)reader.Options.Formats)))}");
+                break;
+            case "network" when words.Length == 2: _devices.SetNetwork(words[1] == "on"); break;
+            case "rotate" when words.Length == 2 && Enum.TryParse<DeviceRotation>("Rotation" + words[1], out var rotation): _devices.Rotate(rotation); break;
+            case "quit": Environment.Exit(0); break;
+            default: Say(Help); break;
+        }
+    }
+
+    static void Tap(Element element)
+    {
+        if (element is VisualElement { IsEnabled: false } or VisualElement { InputTransparent: true })
+            Say("it does not take the tap now");
+        else if (element is Button button)
+            ((IButtonController)button).SendClicked();
+        else if (element is Switch toggle)
+            toggle.IsToggled = !toggle.IsToggled;
+        else if (element is CheckBox box)
+            box.IsChecked = !box.IsChecked;
+        else if (element is View view)
+            foreach (var tap in view.GestureRecognizers.OfType<TapGestureRecognizer>())
+                SendTapped.Invoke(tap, [view, null]);
+        else
+            Say(Help);
+    }
+}
