@@ -401,7 +401,8 @@ public static class WebApi
             c.Account!.Favourites.Entries.RemoveAll(x => x.Sku == sku) > 0 ? Results.Ok() : Fail(http, 404, "WAPIEFAV002", $"{sku} is not a favourite")));
 
         // -- Coupons: the mobile clients send the bearer token (and the session cookie). --
-        api.MapGet("coupons", (HttpContext http, string lang) => Coupons(s, http, lang, (c, a) => Results.Json(ApiShapes.Coupons(s, a, c.Lang))));
+        // Without an account the offers are shown as they stand for anyone (none clipped); clipping needs the account.
+        api.MapGet("coupons", (HttpContext http, string lang) => Coupons(s, http, lang, (c, a) => Results.Json(ApiShapes.Coupons(s, a, c.Lang)), false));
 
         api.MapPut("coupons/clip", async (HttpContext http, string lang) =>
         {
@@ -484,11 +485,11 @@ public static class WebApi
         }));
     }
 
-    static IResult Coupons(ServerState s, HttpContext http, string lang, Func<Ctx, Account, IResult> call)
+    static IResult Coupons(ServerState s, HttpContext http, string lang, Func<Ctx, Account, IResult> call, bool needsAccount = true)
     {
         lock (s)
         {
-            var account = s.AccountOfBearer(http.Request) ?? s.SessionOf(http.Request)?.Account;
+            var account = s.AccountOfBearer(http.Request) ?? s.SessionOf(http.Request)?.Account ?? (needsAccount ? null : new Account());
             return account == null
                 ? Fail(http, 401, "WAPIESES003", "Coupons need a signed-in account")
                 : call(new Ctx(Lang(lang), Base(http.Request), s.SessionOf(http.Request), account), account);
