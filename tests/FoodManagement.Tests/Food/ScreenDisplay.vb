@@ -7,13 +7,16 @@ Friend Module ScreenDisplay
 
     Private _watch As Process
 
+    ''' <summary>Test classes run side by side: one Xvfb is started, and the others wait for its display.</summary>
     Public Sub Ensure()
-        If Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then
-            Return
-        End If
-        _watch = Process.Start(New ProcessStartInfo("sh", "-c ""Xvfb -displayfd 1 -screen 0 1280x1024x24 -nolisten tcp 2>/dev/null & x=$!; read line; kill $x""") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
-        Environment.SetEnvironmentVariable("DISPLAY", ":" & _watch.StandardOutput.ReadLine())
+        SyncLock GetType(ScreenDisplay)
+            If Not String.IsNullOrEmpty(Environment.GetEnvironmentVariable("DISPLAY")) Then
+                Return
+            End If
+            _watch = Process.Start(New ProcessStartInfo("sh", "-c ""Xvfb -displayfd 1 -screen 0 1280x1024x24 -nolisten tcp 2>/dev/null & x=$!; read line; kill $x""") With {
+                .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+            Environment.SetEnvironmentVariable("DISPLAY", ":" & _watch.StandardOutput.ReadLine())
+        End SyncLock
     End Sub
 
 End Module
