@@ -9,5 +9,7 @@ public static class DependencyInjection
     {
         // Registers the concrete client so DependencyService resolves IApiGateway to ApiGateway.
         DependencyService.Register<IApiGateway, Gateways.ApiGateway>();
+        // One simulation, shared by the debug page that sets it and the gateway that answers with it.
+        DependencyService.Register<Gateways.IHttpErrorSimulationMode, Gateways.HttpErrorSimulationMode>();
     }
 }

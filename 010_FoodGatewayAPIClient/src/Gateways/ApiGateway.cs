@@ -17,6 +17,7 @@ using Food.Definitions.Models.Favourites;
 using Food.Definitions.Models.Orders;
 using Food.Definitions.Models.Products;
 using Food.Definitions.Models.Stores;
+using Food.Gateway.APIClient.Enums;
 using Food.Gateway.APIClient.FlurlConfigs;
 using Food.Gateway.APIClient.Gateways.Ads.Models;
 using Food.Gateway.APIClient.Gateways.Models.Account;
@@ -95,14 +96,28 @@ public partial class ApiGateway : IApiGateway, IDisposable
         }).WithDefaults(flurlClientBuilder => flurlClientBuilder
             .ConfigureInnerHandler(httpClientHandler =>
             {
-                // The handler is built with the proxy returned by the proxy provider when these
-                // defaults are set up.
-                httpClientHandler = new HttpClientHandler
+                // Each client's handler takes the proxy returned by the proxy provider when the
+                // client is built.
+                httpClientHandler.UseProxy = true;
+                httpClientHandler.Proxy = _proxyInfoProvider.GetProxySettings();
+            })
+            .AddMiddleware(() => new HttpErrorSimulationHandler()));
+    }
+
+    /// <summary>
+    /// Answers a request whose path holds a key of the HTTP error simulation (debug page) with that
+    /// simulated status, the message in the server's error body; other requests reach the server.
+    /// </summary>
+    private class HttpErrorSimulationHandler : DelegatingHandler
+    {
+        protected override Task<HttpResponseMessage> SendAsync(HttpRequestMessage request, CancellationToken cancellationToken)
+            => DependencyService.Get<IHttpErrorSimulationMode>()?.GetErrorToSimulate(request.RequestUri!.AbsolutePath, []) is { } error
+                ? Task.FromResult(new HttpResponseMessage((HttpStatusCode)error.Status)
                 {
-                    UseProxy = true,
-                    Proxy = _proxyInfoProvider.GetProxySettings()
-                };
-            }));
+                    RequestMessage = request,
+                    Content = new StringContent(JsonConvert.SerializeObject(new { errors = new[] { new { code = $"{error.Status}", message = error.Msg } } }))
+                })
+                : base.SendAsync(request, cancellationToken);
     }
 
     public ApiGateway()
@@ -178,6 +193,94 @@ public partial class ApiGateway : IApiGateway, IDisposable
                 promptUserForRetry,
                 handleExpiredSessions,
                 callingMethod);
+
+    /// <summary>
+    /// Runs a server call and turns Flurl's failures into the app's exceptions. A cancelled call
+    /// surfaces as TaskCanceledException and a call without any answer as
+    /// NetworkUnavailableException. A 401 on a session call refreshes the session once and runs the
+    /// call again; when that fails too, the session has expired. Other statuses: 400
+    /// BadRequestException, 401 UnauthorizedException, 5xx (and timeouts) ServerException, any
+    /// other UnhandledHttpErrorException, which is also raised to the events service. The server
+    /// and network exceptions ask the network service to prompt the user for a retry when
+    /// promptUserForRetry is set. Exceptions a call maps itself pass through unchanged.
+    /// </summary>
+    private async Task<T> HandleHttpExceptionsAsync<T>(Func<Task<T>> func,
+        bool promptUserForRetry = true,
+        bool handleExpiredSessions = true,
+        [CallerMemberName] string callingMethod = "")
+    {
+        try
+        {
+            return await func();
+        }
+        catch (FlurlHttpTimeoutException ex)
+        {
+            DebugLog("Timeout", ex, callingMethod);
+            throw new ServerException(ex, ex.Message, promptUserForRetry);
+        }
+        catch (FlurlHttpException ex) when (ex.InnerException is OperationCanceledException canceledException)
+        {
+            throw canceledException;
+        }
+        catch (FlurlHttpException ex) when (ex.StatusCode is null)
+        {
+            DebugLog("No response", ex, callingMethod);
+            throw new NetworkUnavailableException(ex, promptUserForRetry);
+        }
+        catch (FlurlHttpException ex) when (ex.StatusCode == 401 && handleExpiredSessions)
+        {
+            DebugLog("Unauthorized, refreshing the session", ex, callingMethod);
+
+            if (!await _authenticationService.TryRefreshSessionAsync())
+                throw new SessionExpiredException(ex, await TryParseError(ex));
+
+            try
+            {
+                return await HandleHttpExceptionsAsync(func, promptUserForRetry, false, callingMethod);
+            }
+            catch (UnauthorizedException unauthorized)
+            {
+                throw new SessionExpiredException(unauthorized, unauthorized.Message);
+            }
+        }
+        catch (FlurlHttpException ex)
+        {
+            var message = await TryParseError(ex);
+            DebugLog(message, ex, callingMethod);
+
+            switch (ex.StatusCode)
+            {
+                case 400:
+                    throw new BadRequestException(ex, message);
+                case 401:
+                    throw new UnauthorizedException(ex, message);
+                case >= 500:
+                    throw new ServerException(ex, message, promptUserForRetry);
+            }
+
+            var unhandled = new UnhandledHttpErrorException(ex, message);
+            await _events.UnhandledHttpError(unhandled);
+            throw unhandled;
+        }
+    }
+
+    /// <summary>
+    /// Runs the call again while it fails with a ServerException, at most retryCount more times;
+    /// the last failure is thrown.
+    /// </summary>
+    private static async Task<T> RetryOnServerException<T>(Func<Task<T>> func, int retryCount)
+    {
+        for (var retry = 0; ; retry++)
+        {
+            try
+            {
+                return await func();
+            }
+            catch (ServerException) when (retry < retryCount)
+            {
+            }
+        }
+    }
 
     [Conditional("DEBUG")]
     private static void DebugLog(string message, FlurlHttpException exception, string methodName)
@@ -573,7 +676,7 @@ public partial class ApiGateway : IApiGateway, IDisposable
             try
             {
                 return await Clients.WebAuthenticatedSession($"api/web/v1/{Lang}/cards/air-miles/balance")
-                    .GetJsonAsync<AirMilesBalanceApiModel>();
+                    .GetJsonAsync<AirMilesBalanceApiModel>(cancellationToken: cancellationToken);
             }
             catch (FlurlHttpException ex) when (ex.StatusCode == 401 || ex.StatusCode == 500)
             {
@@ -770,9 +873,48 @@ public partial class ApiGateway : IApiGateway, IDisposable
            => Clients.WebAuthenticatedSession($"api/web/v1/{Lang}/carts/entries")
                    .DeleteAsync());
 
+    /// <summary>
+    /// Adds the products in one call. The server answers per product, in request order: the cart
+    /// entry index, the quantity now in the cart and whether it took the product (SUCCESS); a
+    /// product it refused (no stock, unavailable, over the maximum) comes back as not added.
+    /// </summary>
+    public async Task<(int TotalProducts, int TotalDifferentProducts, List<(int Index, int Quantity, bool IsNewProduct)> ChangedIndexes)> AddProductToCartAsync(IEnumerable<CartEntryModel> products)
+    {
+        var response = await HandleHttpExceptionsAsync(async ()
+            =>
+        {
+            try
+            {
+                return await Clients.WebAuthenticatedSession($"api/web/v1/{Lang}/carts/entries")
+                    .PostJsonAsync(new { products = products.Select(x => new CartEntryRequestApiModel(x)) })
+                    .ReceiveJson<AddProductToCartResponseApiModel>();
+            }
+            catch (FlurlHttpException ex) when (ex.StatusCode == 404)
+            {
+                throw new MustCreateCartException();
+            }
+        });
+
+        return (response.TotalProducts, response.TotalDifferentProducts,
+            response.Products?.Select(x => (x.EntryNumber, x.Quantity, x.Status == CartEntryStatus.SUCCESS)).ToList() ?? []);
+    }
+
     #endregion --Cart--
 
     #region -- Coupons --
+
+    /// <summary>
+    /// Same mobile authenticated client as clip and unclip. Image URLs in the response are resolved
+    /// against the coupon image server base URL.
+    /// </summary>
+    public async Task<GetCouponsResponseModel> GetCouponsAsync(CancellationToken cancellationToken = default)
+    {
+        var response = await HandleHttpExceptionsAsync(()
+            => Clients.MobileAuthenticatedSession($"api/web/v1/{Lang}/coupons")
+                .GetJsonAsync<GetCouponsResponseApiModel>(cancellationToken: cancellationToken));
+
+        return response.ToBusiness(_env.CouponsImageServerBaseUrl);
+    }
 
     /// <summary>
     /// Each business coupon is converted to the API coupon and then to the clip request shape.
@@ -1049,6 +1191,18 @@ public partial class ApiGateway : IApiGateway, IDisposable
         return results?.Select(x => x.ToBusiness()).ToList() ?? [];
     }
 
+    /// <summary>
+    /// The web view address of the store's product finder; empty when the store has none.
+    /// </summary>
+    public async Task<string> GetProductFinderWebviewUrl(long storeId, CancellationToken cancellationToken = default)
+    {
+        var result = await HandleHttpExceptionsAsync(()
+            => Clients.MobileAnonymousSession($"api/mobile/v1/{Lang}/stores/{storeId}/product-finder")
+                .GetJsonAsync<ProductFinderWebviewUrlResponseApiModel>(cancellationToken: cancellationToken));
+
+        return result?.WebviewUrl ?? string.Empty;
+    }
+
     #endregion -- Stores --
 
     #region -- Wallet --
@@ -1108,8 +1262,8 @@ public partial class ApiGateway : IApiGateway, IDisposable
     #endregion -- Wallet --
 
     /// <summary>
-    /// The announcements route depends on the store type: one brand adds the province as a path
-    /// segment, the others do not. Inner arrays are ad groups; ads not meant for the current OS are
+    /// The announcements route depends on the store type: Daltalix and BriraLix leave the province
+    /// out, every other brand adds it as a path segment. Inner arrays are ad groups; ads not meant for the current OS are
     /// filtered out per group, so a group may end up empty but is kept.
     /// </summary>
     public async Task<List<List<AdModel>>> GetAdsAsync(int province, CancellationToken cancellationToken = default)
@@ -1121,7 +1275,8 @@ public partial class ApiGateway : IApiGateway, IDisposable
            {
                FoodStoreEnum.Maxi => Clients.MobileAnonymousSession($"api/mobile/v1/{Lang}/announcements/{province}"),
                FoodStoreEnum.Daltalix => Clients.MobileAnonymousSession($"api/mobile/v1/{Lang}/announcements"),
-               FoodStoreEnum.BriraLix => Clients.MobileAnonymousSession($"api/mobile/v1/{Lang}/announcements")
+               FoodStoreEnum.BriraLix => Clients.MobileAnonymousSession($"api/mobile/v1/{Lang}/announcements"),
+               _ => Clients.MobileAnonymousSession($"api/mobile/v1/{Lang}/announcements/{province}")
            };
 
            return request.GetAsync(cancellationToken: cancellationToken).ReceiveJson<AdApiModel[][]>();
@@ -1150,5 +1305,21 @@ public partial class ApiGateway : IApiGateway, IDisposable
         return result.Select(x => (Key: x.GetKey(), Url: x.GetUrl(locale)))
                      .Where(x => x.Key != null)
                      .ToDictionary(x => x.Key!.Value, x => x.Url);
+    }
+
+    /// <summary>
+    /// Asks the website's maintenance address: it answers 503 Service Unavailable while the
+    /// servers are in maintenance. Retry prompts and expired-session handling are off.
+    /// </summary>
+    public async Task<bool> GetServerInMaintenance(CancellationToken cancellationToken = default)
+    {
+        var response = await HandleHttpExceptionsAsync(()
+            => Clients.ServerMaintenance()
+                .AllowHttpStatus(503)
+                .GetAsync(cancellationToken: cancellationToken),
+            false,
+            false);
+
+        return response.StatusCode == 503;
     }
 }

@@ -31,6 +31,7 @@ using JalbeRa.Definitions.Enums;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Helpers;
 using Newtonsoft.Json;
+using NullValueHandling = Flurl.NullValueHandling;
 using AccountUserDetailsModel = Food.Definitions.Models.Account.AccountUserDetailsModel;
 using CouponApiModel = Food.Gateway.APIClient.Models.Coupons.CouponApiModel;
 
@@ -43,7 +44,26 @@ public class FakeApiGateway : IApiGateway, IDisposable
     protected static readonly string _securityCookie = Guid.NewGuid().ToString("N");
     protected static readonly string _accessToken = Guid.NewGuid().ToString("N");
     
-    private const string _fakeAisles = @"";
+    private const string _fakeAisles = """
+        {
+          "children": [
+            { "id": "fruits-vegetables", "name": "FruitsAndVegetables", "url": "fruits-vegetables", "position": 1,
+              "children": [
+                { "id": "fruits", "name": "Fruits", "url": "fruits-vegetables/fruits", "position": 1 },
+                { "id": "vegetables", "name": "Vegetables", "url": "fruits-vegetables/vegetables", "position": 2 } ] },
+            { "id": "dairy-eggs", "name": "DairyAndEggs", "url": "dairy-eggs", "position": 2,
+              "children": [ { "id": "milk", "name": "Milk", "url": "dairy-eggs/milk", "position": 1 } ] },
+            { "id": "bakery", "name": "Bakery", "url": "bakery", "position": 3, "children": [] }
+          ],
+          "aisle": {
+            "children": [
+              { "id": "fruits-vegetables", "name": "FruitsAndVegetables", "url": "fruits-vegetables", "position": 1,
+                "children": [ { "id": "fruits", "name": "Fruits", "url": "fruits-vegetables/fruits", "position": 1 } ] },
+              { "id": "bakery", "name": "Bakery", "url": "bakery", "position": 2, "children": [] }
+            ]
+          }
+        }
+        """;
     
     protected static IEnvironmentConfigsService _env => DependencyService.Get<IEnvironmentConfigsService>();
     protected static JalbeRa.Resources.TranslateService.ITranslateService _translateService => DependencyService.Get<JalbeRa.Resources.TranslateService.ITranslateService>();
@@ -62,9 +82,47 @@ public class FakeApiGateway : IApiGateway, IDisposable
     
     protected const int FakeDelayDuration = 25;
     
-    private const string _fakeGetCouponsResponse = @"";
-    private const string _testUIFakeGetCouponsResponse = @"";
-    private const string _testUIFakeGetCoupons_NoCouponResponse = @"";
+    private const string _fakeGetCouponsResponse = """
+        {
+          "nbrClippedCoupons": 2, "nbrCoupons": 5, "totalInDollars": 9.5, "totalInPoints": 1500,
+          "activeCoupons": [
+            { "couponId": "C1001", "couponTypeId": "1001", "eligibilityId": "E1001", "couponLine1": "2 $ de rabais", "couponLine2": "Café moulu 300 g",
+              "couponLine3": "À l'achat d'un produit", "legalNote": "Limite d'un coupon par transaction.", "validityStartDate": "2024-01-01T00:00:00",
+              "validityEndDate": "2030-12-31T00:00:00", "validityDaysLeft": 30, "cannotUnclip": false, "status": "Available", "mobileOnlyCoupon": false, "bannerCode": "ValroliaQC" },
+            { "couponId": "C1002", "couponTypeId": "1002", "eligibilityId": "E1002", "couponLine1": "500 points", "couponLine2": "Yogourt grec 650 g",
+              "couponLine3": "À l'achat de deux produits", "legalNote": "Points remis au passage en caisse.", "validityStartDate": "2024-01-01T00:00:00",
+              "validityEndDate": "2030-12-31T00:00:00", "validityDaysLeft": 12, "cannotUnclip": false, "status": "Clipped", "mobileOnlyCoupon": true, "bannerCode": "Dortevik" },
+            { "couponId": "C1003", "couponTypeId": "1003", "eligibilityId": "E1003", "couponLine1": "1,50 $ de rabais", "couponLine2": "Pain de blé entier",
+              "couponLine3": "À l'achat d'un produit", "legalNote": "Ne peut être retiré une fois ajouté.", "validityStartDate": "2024-01-01T00:00:00",
+              "validityEndDate": "2030-12-31T00:00:00", "validityDaysLeft": 5, "cannotUnclip": true, "status": "ClippedNotUnclipable", "mobileOnlyCoupon": false, "bannerCode": "ValroliaON" },
+            { "couponId": "C1004", "couponTypeId": "1004", "eligibilityId": "E1004", "couponLine1": "3 $ de rabais", "couponLine2": "Fromage cheddar 400 g",
+              "couponLine3": "Bientôt disponible", "legalNote": "Valide à partir de la date indiquée.", "validityStartDate": "2030-01-01T00:00:00",
+              "validityEndDate": "2030-12-31T00:00:00", "validityDaysLeft": 60, "cannotUnclip": false, "status": "AvailableSoon", "mobileOnlyCoupon": false, "bannerCode": "SyveLin" }
+          ],
+          "burnedCoupons": [
+            { "couponId": "C0999", "couponTypeId": "0999", "eligibilityId": "E0999", "couponLine1": "1 $ de rabais", "couponLine2": "Jus d'orange 1,75 L",
+              "couponLine3": "Utilisé", "legalNote": "Coupon utilisé.", "validityStartDate": "2024-01-01T00:00:00", "validityEndDate": "2030-12-31T00:00:00",
+              "validityDaysLeft": 0, "dateOfUse": "2024-06-01T00:00:00", "cannotUnclip": true, "status": "Burned", "mobileOnlyCoupon": false, "bannerCode": "ValroliaQC" }
+          ]
+        }
+        """;
+    private const string _testUIFakeGetCouponsResponse = """
+        {
+          "nbrClippedCoupons": 0, "nbrCoupons": 2, "totalInDollars": 4, "totalInPoints": 0,
+          "activeCoupons": [
+            { "couponId": "T2001", "couponTypeId": "2001", "eligibilityId": "E2001", "couponLine1": "2 $ de rabais", "couponLine2": "Café moulu 300 g",
+              "couponLine3": "À l'achat d'un produit", "legalNote": "Coupon de test.", "validityStartDate": "2024-01-01T00:00:00",
+              "validityEndDate": "2030-12-31T00:00:00", "validityDaysLeft": 30, "cannotUnclip": false, "status": "Available", "mobileOnlyCoupon": false, "bannerCode": "ValroliaQC" },
+            { "couponId": "T2002", "couponTypeId": "2002", "eligibilityId": "E2002", "couponLine1": "2 $ de rabais", "couponLine2": "PutClipErreurWAPIECPN004",
+              "couponLine3": "Échec de l'ajout", "legalNote": "Coupon de test.", "validityStartDate": "2024-01-01T00:00:00",
+              "validityEndDate": "2030-12-31T00:00:00", "validityDaysLeft": 30, "cannotUnclip": false, "status": "Available", "mobileOnlyCoupon": false, "bannerCode": "ValroliaQC" }
+          ],
+          "burnedCoupons": []
+        }
+        """;
+    private const string _testUIFakeGetCoupons_NoCouponResponse = """
+        { "nbrClippedCoupons": 0, "nbrCoupons": 0, "totalInDollars": 0, "totalInPoints": 0, "activeCoupons": [], "burnedCoupons": [] }
+        """;
     
     /// <summary>
     /// Each cookie's domain is taken from its origin URL host.
@@ -449,8 +507,8 @@ public class FakeApiGateway : IApiGateway, IDisposable
     
     #region Cart
 
-    private int TotalProducts => _entries.Count();
-    private int TotalDifferentProducts => _entries.Sum(x => x.Quantity);
+    private int TotalProducts => _entries.Sum(x => x.Quantity);
+    private int TotalDifferentProducts => _entries.Count();
 
     public async Task<(int TotalProducts, int TotalDifferentProducts, DeliveryInfoModel? DeliveryInfo)> GetCartAsync(CancellationToken cancellationToken = default)
     {
@@ -470,10 +528,11 @@ public class FakeApiGateway : IApiGateway, IDisposable
         using var _ = await _lock.LockAsync(); 
         
         // The products sequence is enumerated twice, once here and once for the returned indexes.
-        // A lazy sequence therefore runs twice.
+        // A lazy sequence therefore runs twice. Each product gets the index of its own new entry.
+        var firstIndex = _entries.Count;
         _entries.AddRange(products);
 
-        return (TotalProducts, TotalDifferentProducts, products.Select(x => (_entries.Count - 1, x.Quantity, true)).ToList());
+        return (TotalProducts, TotalDifferentProducts, products.Select((x, i) => (firstIndex + i, x.Quantity, true)).ToList());
     }
 
     /// <summary>
@@ -657,7 +716,20 @@ public class FakeApiGateway : IApiGateway, IDisposable
 
     #region Favourites
 
-    private const string _fakeFavouritesJson = @"";
+    private const string _fakeFavouritesJson = """
+        {
+          "aisles": [
+            { "aisleId": "fruits-vegetables", "name": "Fruits et légumes", "totalProducts": 2,
+              "products": [
+                { "entryNumber": 0, "quantity": 2, "product": { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "pdpURL": "produit/00000001" } },
+                { "entryNumber": 1, "quantity": 1, "product": { "sku": "00000002", "name": { "parts": [ { "text": "Pommes Cortland" } ] }, "pdpURL": "produit/00000002" } } ] },
+            { "aisleId": "dairy-eggs", "name": "Produits laitiers et oeufs", "totalProducts": 1,
+              "products": [
+                { "entryNumber": 2, "quantity": 1, "product": { "sku": "00000003", "name": { "parts": [ { "text": "Lait 2 %" } ] }, "pdpURL": "produit/00000003" },
+                  "options": { "pickingConfigurationCode": "FORMAT", "pickingOptionCode": "2L" } } ] }
+          ]
+        }
+        """;
 
     public Task AddToFavouritesAsync(CartEntryModel entry) => Task.CompletedTask;
 
@@ -745,9 +817,17 @@ public class FakeApiGateway : IApiGateway, IDisposable
 
     #region Product
 
-    private const string _fakePopularProductsJson = @"";
+    private const string _fakePopularProductsJson = """
+        { "header": "Recherches populaires", "suggestions": { "lait": "recherche?q=lait", "pain": "recherche?q=pain", "oeufs": "recherche?q=oeufs" } }
+        """;
 
-    private const string _fakeSearchSuggestionsJson = @"";
+    private const string _fakeSearchSuggestionsJson = """
+        {
+          "suggestions": { "bananes": "recherche?q=bananes", "bananes plantains": "recherche?q=bananes%20plantains" },
+          "products": [ { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "pdpURL": "produit/00000001" } ],
+          "nbrResults": 2
+        }
+        """;
 
     private static IEnumerable<ProductModel> GetProducts()
     {
@@ -761,7 +841,35 @@ public class FakeApiGateway : IApiGateway, IDisposable
         }
     }
 
-    private const string _fakeProductsJson = @"";
+    private const string _fakeProductsJson = """
+        {
+          "products": [
+            { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "brand": { "parts": [ { "text": "Vergers du Nord" } ] },
+              "format": { "parts": [ { "text": "1 kg" } ] }, "pdpURL": "produit/00000001", "icons": [ "Sale" ], "variantId": "V1",
+              "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "1,49 $" } ] },
+                                                    { "title": "regularPrice", "parts": [ { "text": "1,79 $", "strikethrough": true, "color": "GRAY" } ] } ] } ],
+              "addToCart": { "minQuantity": 1, "maxQuantity": 24, "incrementQuantity": 1, "incrementUnit": "un" } },
+            { "sku": "00000002", "name": { "parts": [ { "text": "Pommes Cortland" } ] }, "brand": { "parts": [ { "text": "Vergers du Nord" } ] },
+              "format": { "parts": [ { "text": "3 lb" } ] }, "pdpURL": "produit/00000002", "variantId": "V1",
+              "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "4,99 $" } ] } ] } ],
+              "addToCart": { "minQuantity": 1, "maxQuantity": 12, "incrementQuantity": 1, "incrementUnit": "un" } },
+            { "sku": "00000003", "name": { "parts": [ { "text": "Lait 2 %" } ] }, "brand": { "parts": [ { "text": "Laiterie Exemple" } ] },
+              "format": { "parts": [ { "text": "2 L" } ] }, "pdpURL": "produit/00000003", "icons": [ "Points" ], "variantId": "V1",
+              "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "5,29 $" } ] },
+                                                    { "title": "memberPrice", "parts": [ { "text": "4,99 $", "color": "RED" } ] } ] } ],
+              "addToCart": { "minQuantity": 1, "maxQuantity": 10, "incrementQuantity": 1, "incrementUnit": "un" } },
+            { "sku": "00000004", "name": { "parts": [ { "text": "Pain de blé entier" } ] }, "brand": { "parts": [ { "text": "Boulangerie Exemple" } ] },
+              "format": { "parts": [ { "text": "675 g" } ] }, "pdpURL": "produit/00000004", "icons": [ "HealtyChoice" ],
+              "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "3,49 $" } ] } ] } ],
+              "addToCart": { "minQuantity": 1, "maxQuantity": 6, "incrementQuantity": 1, "incrementUnit": "un" } },
+            { "sku": "00000005", "name": { "parts": [ { "text": "Fromage cheddar" } ] }, "brand": { "parts": [ { "text": "Laiterie Exemple" } ] },
+              "format": { "parts": [ { "text": "400 g" } ] }, "pdpURL": "produit/00000005", "icons": [ "Promotion" ],
+              "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "6,99 $" } ] },
+                                                    { "title": "potentialPromo", "parts": [ { "text": "2 pour 12 $" } ] } ] } ],
+              "addToCart": { "minQuantity": 1, "maxQuantity": 8, "incrementQuantity": 1, "incrementUnit": "un" } }
+          ]
+        }
+        """;
     
     public async Task<List<ProductModel>> SearchProductsBySkuAsync(IEnumerable<string> skus, CancellationToken cancellationToken = default)
     {
@@ -871,7 +979,12 @@ public class FakeApiGateway : IApiGateway, IDisposable
     }
     
     
-    protected string GetAllStoreServiceCategoriesResponse = "";
+    protected string GetAllStoreServiceCategoriesResponse = """
+        [
+          { "categoryId": "HEALTH", "description": "Santé", "descriptionEn": "Health", "descriptionFr": "Santé" },
+          { "categoryId": "FOOD", "description": "Alimentation", "descriptionEn": "Food", "descriptionFr": "Alimentation" }
+        ]
+        """;
     
     public virtual Task<List<StoreServiceCategoryDescriptionModel>> GetAllStoreServiceCategoriesAsync(CancellationToken cancellationToken = default)
     {
@@ -882,7 +995,13 @@ public class FakeApiGateway : IApiGateway, IDisposable
     
     public virtual Task SetPreferredStoreAsync(long storeId) => Task.CompletedTask;
     
-    protected const string GetStoreSpecialSchedulesResponse = @"";
+    protected const string GetStoreSpecialSchedulesResponse = """
+        [
+          { "date": "2030-12-24T00:00:00", "hourFrom": "08:00", "hourTo": "17:00", "openDay": true, "special": true, "today": false },
+          { "date": "2030-12-25T00:00:00", "hourFrom": "00:00", "hourTo": "00:00", "openDay": false, "special": true, "today": false },
+          { "date": "2030-12-31T00:00:00", "hourFrom": "08:00", "hourTo": "18:00", "openDay": true, "special": true, "today": false }
+        ]
+        """;
 
     public virtual Task<List<StoreSpecialScheduleModel>> GetStoreSpecialSchedules(long storeId, CancellationToken cancellationToken = default)
     {
@@ -919,10 +1038,55 @@ public class FakeApiGateway : IApiGateway, IDisposable
         return Task.FromResult(string.Empty);
     }
     
-    protected const string GetStoresResponse = @"";
-    protected const string GetAllStoreServicesResponse = @"";
+    protected const string GetStoresResponse = """
+        [
+          { "storeId": 6140, "bannerId": 1, "name": "Marché Exemple Centre-Ville", "civicAddress": "100", "street": "rue Principale", "city": "Montréal",
+            "province": "QC", "postalCode": "H2X 1A1", "storePhone": "514 555-0100", "latitude": 45.5088, "longitude": -73.5617, "active": true,
+            "ecommerce": true, "loyaltyProgram": 1, "valroliaStoreId": 413,
+            "weeklySchedule": { "scheduleId": "S1", "mondayFrom": "08:00", "mondayTo": "22:00", "tuesdayFrom": "08:00", "tuesdayTo": "22:00",
+              "wednesdayFrom": "08:00", "wednesdayTo": "22:00", "thursdayFrom": "08:00", "thursdayTo": "22:00", "fridayFrom": "08:00", "fridayTo": "22:00",
+              "saturdayFrom": "08:00", "saturdayTo": "20:00", "sundayFrom": "09:00", "sundayTo": "20:00" },
+            "storeServices": [ { "storeServiceOfferedId": 1, "storeId": 6140, "valroliaServiceId": "PHARMACY", "phone": "514 555-0101" },
+                               { "storeServiceOfferedId": 2, "storeId": 6140, "valroliaServiceId": "BAKERY" } ] },
+          { "storeId": 6141, "bannerId": 1, "name": "Marché Exemple Québec", "civicAddress": "250", "street": "boulevard Laurier", "city": "Québec",
+            "province": "QC", "postalCode": "G1V 2L8", "storePhone": "418 555-0100", "latitude": 46.7784, "longitude": -71.2766, "active": true,
+            "loyaltyProgram": 1, "valroliaStoreId": 414,
+            "weeklySchedule": { "scheduleId": "S2", "mondayFrom": "07:00", "mondayTo": "23:00", "tuesdayFrom": "07:00", "tuesdayTo": "23:00",
+              "wednesdayFrom": "07:00", "wednesdayTo": "23:00", "thursdayFrom": "07:00", "thursdayTo": "23:00", "fridayFrom": "07:00", "fridayTo": "23:00",
+              "saturdayFrom": "07:00", "saturdayTo": "23:00", "sundayFrom": "07:00", "sundayTo": "23:00" },
+            "storeServices": [ { "storeServiceOfferedId": 3, "storeId": 6141, "valroliaServiceId": "BAKERY" } ] },
+          { "storeId": 6142, "bannerId": 2, "name": "Marché Exemple Ottawa", "civicAddress": "75", "street": "rue Bank", "city": "Ottawa",
+            "province": "ON", "postalCode": "K1P 5N2", "storePhone": "613 555-0100", "latitude": 45.4215, "longitude": -75.6972, "active": true,
+            "loyaltyProgram": 1, "valroliaStoreId": 415,
+            "weeklySchedule": { "scheduleId": "S3", "mondayFrom": "08:00", "mondayTo": "21:00", "tuesdayFrom": "08:00", "tuesdayTo": "21:00",
+              "wednesdayFrom": "08:00", "wednesdayTo": "21:00", "thursdayFrom": "08:00", "thursdayTo": "21:00", "fridayFrom": "08:00", "fridayTo": "21:00",
+              "saturdayFrom": "08:00", "saturdayTo": "21:00", "sundayFrom": "10:00", "sundayTo": "18:00" } }
+        ]
+        """;
+    protected const string GetAllStoreServicesResponse = """
+        [
+          { "categoryId": "HEALTH", "description": "Pharmacie", "descriptionEn": "Pharmacy", "descriptionFr": "Pharmacie", "valroliaServiceId": "PHARMACY" },
+          { "categoryId": "FOOD", "description": "Boulangerie", "descriptionEn": "Bakery", "descriptionFr": "Boulangerie", "valroliaServiceId": "BAKERY" }
+        ]
+        """;
     
-    private const string _fakePagesJson = @"";
+    /// <summary>
+    /// The pages live on the web views server of the current environment; ORDER_DETAIL,
+    /// PRODUCT_DETAIL and PRODUCT_SEARCH keep the placeholders the web view service fills in.
+    /// </summary>
+    private static string _fakePagesJson => $$"""
+        [
+          { "page": "CART", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/panier", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/cart" },
+          { "page": "CHECKOUT", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/paiement", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/checkout" },
+          { "page": "FLYER", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/circulaire", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/flyer" },
+          { "page": "ORDER_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/commandes/{orderId}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/orders/{orderId}" },
+          { "page": "PRODUCT_CATALOG", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/allees", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/aisles" },
+          { "page": "PRODUCT_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/produit/{sku}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/product/{sku}" },
+          { "page": "PRODUCT_SEARCH", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/recherche?q={keyword}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/search?q={keyword}" },
+          { "page": "PAYMENT_METHODS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/modes-de-paiement", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/payment-methods" },
+          { "page": "DELIVERY_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/adresse-livraison", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/delivery-address" }
+        ]
+        """;
     /// <summary>
     /// The optional seed becomes a path segment in the range 0 to 99. Null adds an empty segment.
     /// The purpose text goes in the "text" query parameter and is dropped when null.
