@@ -1,7 +1,5 @@
 using Food.Application.ViewModels.Carts;
 using Food.Application.ViewModels.Products;
-using Food.Definitions.Models.Carts;
-using Food.Definitions.Models.Offers;
 using Food.Definitions.Models.Products;
 
 namespace Food.Application.Caches;
@@ -18,7 +16,7 @@ public interface ICartService
     /// <summary>
     /// Returns two product lists from a single add call.
     /// </summary>
-    Task<(List<ProductViewModel>, List<ProductViewModel>)> AddAsync(IEnumerable<ProductViewModel> entries);
+    Task<(List<ProductViewModel> successes, List<ProductViewModel> failures)> AddAsync(IEnumerable<ProductViewModel> entries);
     Task UpdateAsync(ProductViewModel entry);
     Task RemoveAsync(ProductViewModel entry);
 

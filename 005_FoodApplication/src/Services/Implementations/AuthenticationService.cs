@@ -1,11 +1,11 @@
 using Food.Definitions.Enums;
 using Food.Services;
 using JalbeRa.Definitions.Enums;
+using AuthenticationType = Food.Definitions.Enums.AuthenticationType;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Services;
 using JalbeRa.Services.Implementations;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Extensions;
 using Food.Application.Services;
 using Food.Services.EnvironmentConfigs;
 using Food.Application.Caches;
@@ -108,8 +108,9 @@ namespace Food.Application.Services.Implementations
                 var accountUserDetails = await _userCacheService.GetAccountUserDetailsAsync();
                 var details = accountUserDetails.details;
                 var preferredStore = accountUserDetails.preferredStore;
-                // Only the preferred store is saved here, with no store loyalty.
-                await _userCache.SavePreferredStoreAndStoreLoyalty(preferredStore, null);
+                // The account's store is saved as the context store, with the loyalty program of
+                // the account; a new account has no preferred store yet.
+                await _userCache.SavePreferredStoreAndStoreLoyalty(preferredStore, null, details.StoreLoyalty);
                 await _userCache.LoadMembershipDetailsAsync();
 
                 // The product finder is loaded only in this app context and only for a connected

@@ -10,8 +10,6 @@ using Food.Definitions.Exceptions;
 using Food.Definitions.Gateways;
 using Food.Definitions.Models.Biometric;
 using Food.Definitions.Repositories;
-using Food.Definitions.Services;
-using Food.Definitions.Services.Log;
 using Food.Resources;
 using Food.Services.EnvironmentConfigs;
 using Newtonsoft.Json;
@@ -19,6 +17,7 @@ using JalbeRa.Definitions.Models;
 using JalbeRa.Services;
 using JalbeRa.Services.Xamarin.Essentials;
 using JalbeRa.Definitions.Enums;
+using AuthenticationType = Food.Definitions.Enums.AuthenticationType;
 using Microsoft.Maui.Controls;
 
 namespace Food.Application.Services.Implementations

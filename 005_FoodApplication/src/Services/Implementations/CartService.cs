@@ -8,11 +8,9 @@ using Food.Application.ViewModels.Products;
 using Food.Definitions.Exceptions;
 using Food.Definitions.Gateways;
 using Food.Definitions.Models.Cart;
-using Food.Definitions.Services;
 using Food.Services.Events;
 using Microsoft.Maui.Controls;
 using Food.Definitions.Models.Account;
-using Food.Definitions.Services.Log;
 using Food.Application.ViewModels.Carts;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Helpers;
@@ -51,7 +49,7 @@ namespace Food.Application.Services.Implementations
             _events.OnCacheDataInvalidated += ClearCacheAsync;
         }
 
-        public async Task<(List<ProductViewModel> productsInCart, List<ProductViewModel> sellOutProducts)> AddAsync(IEnumerable<ProductViewModel> products)
+        public async Task<(List<ProductViewModel> AddedProducts, List<ProductViewModel> UnavailableProducts)> AddAsync(IEnumerable<ProductViewModel> products)
         {
             using var _ = await _mutex.LockAsync();
             // Checked inside the lock so a sign-out between queued calls is still caught.

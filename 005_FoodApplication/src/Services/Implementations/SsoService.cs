@@ -1,5 +1,4 @@
 using Food.Application.Caches;
-using Food.Application.Contexts;
 using Food.Application.Extensions;
 using Food.Definitions.Constants;
 using Food.Definitions.Enums;
@@ -15,7 +14,6 @@ using Microsoft.Identity.Client;
 using Microsoft.Maui.Controls;
 using Newtonsoft.Json;
 using JalbeRa;
-using JalbeRa.Attributes;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;
 using System;
@@ -63,7 +61,7 @@ public class SsoService : ISsoService
 
             var builder = PublicClientApplicationBuilder.Create(_env.SSO_ClientId)
                 .WithB2CAuthority(_env.SSO_AuthorityBase)
-                .WithIosKeychainSecurityGroup(_buildConfigs.SSO_IOSKeyChainGroup) 
+                .WithIosKeychainSecurityGroup(_env.SSO_IOSKeyChainGroup) 
                 .WithRedirectUri(_env.SSO_RedirectUri);
 
             // The parent window callback is attached only when a locator is registered.
@@ -134,7 +132,7 @@ public class SsoService : ISsoService
 
             // Biometric sign-in needs both the requested type and the environment switch;
             // otherwise the browser flow is used even for a biometry request.
-            if (authenticationType == AuthenticationType.Biometry && _env.EnableBiometry)
+            if (authenticationType == AuthenticationType.Biometrics && _env.EnableBiometry)
             {
                 authResult = await BiometricSignInInteractivelyAsync();
             }

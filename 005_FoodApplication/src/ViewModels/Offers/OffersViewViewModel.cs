@@ -2,7 +2,6 @@ using System.Collections.ObjectModel;
 using System.ComponentModel;
 using Food.Application.Stores.Orders;
 using Food.Application.ViewModels.Coupons;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Application.ViewModels.Orders;
 using Food.Resources;
 using Microsoft.Maui.Controls;
@@ -95,7 +94,7 @@ public class OffersViewViewModel : BaseViewModel
             var count = AllCouponViewModels?.Count(x => !x.IsConsumed) ?? 0;
             var text = count switch
             {
-                0 when _translate.CurrentLanguage == LanguageEnum.es => OffersTextResource
+                0 when _translate.CurrentLanguage == LanguageEnum.French => OffersTextResource
                     .OffersView_AvailableCouponsCountText_Singular.Replace("{n}", 0.ToString()),
                 0 => OffersTextResource.OffersView_AvailableCouponsCountText_Plural.Replace("{n}",
                     0.ToString()),
