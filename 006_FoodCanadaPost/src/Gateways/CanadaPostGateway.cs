@@ -15,7 +15,12 @@ namespace Food.CanadaPost.Gateways;
 
 public class CanadaPostGateway : ICanadaPostGateway
 {
-    private readonly IFlurlClient _client = new FlurlClient("https://ws1.postescanada-canadapost.ca/addresscomplete/interactive");
+    /// <summary>
+    /// Canada Post's service, or the one on this machine when the FOOD_SERVER_URL setting is set.
+    /// </summary>
+    private readonly IFlurlClient _client = new FlurlClient(LocalServerEnvironmentConfigs.ServerUrl is { } server
+        ? $"{server.AbsoluteUri}addresscomplete/interactive"
+        : "https://ws1.postescanada-canadapost.ca/addresscomplete/interactive");
     /// <summary>
     /// Resolved on every access rather than cached, so the current config service is used on each
     /// request.

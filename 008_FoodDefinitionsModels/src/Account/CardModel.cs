@@ -8,7 +8,7 @@ namespace Food.Definitions.Models.Account
     public class CardModel
     {
 
-        public CardModel(string number, DateTime? creationDate, string status, string type, bool isLegacy)
+        public CardModel(string number, DateTime? creationDate, string status, string type, bool isLegacy = false)
         {
             Number = number;
             CreationDate = creationDate;

@@ -32,6 +32,7 @@ public class MinimalStoreModel
 		City = storeModel.City;
 		Province = storeModel.Province;
 		PostalCode = storeModel.PostalCode;
+		ECommerce = storeModel.ECommerce;
 	}
 
     #endregion
@@ -45,6 +46,7 @@ public class MinimalStoreModel
 	public string City { get; }
 	public ProvinceEnum Province { get; }
 	public string PostalCode { get; }
+	public bool ECommerce { get; }
     /// <summary>
     /// No constructor shown assigns this property, so it keeps its default value.
     /// </summary>

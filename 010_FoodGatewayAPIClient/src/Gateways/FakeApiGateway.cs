@@ -23,7 +23,6 @@ using Food.Gateway.APIClient.Models.Favourites;
 using Food.Gateway.APIClient.Models.Products;
 using Food.Gateway.APIClient.Models.Stores;
 using Food.Gateway.APIClient.Models.WebViews;
-using Food.Resources.Utils;
 using Food.Services.EnvironmentConfigs;
 using Food.Services.Events;
 using Microsoft.Maui.Controls;
@@ -301,14 +300,14 @@ public class FakeApiGateway : IApiGateway, IDisposable
             throw new PostalCodeDoesNotMatchCardException("<ceci est un test> PostalCodeDoesNotMatchCardException");
         }
         
-        // A card ending in 2222 is reported invalid, with no address. The PersonalInfo step is
+        // A card ending in 2222 gets no consent and no address. The PersonalInfo step is
         // chosen only when the postal code is blank and the card ends in 1111.
         return Task.FromResult(new CardValidationResponseModel(
-            isCardValid: !cardNumber.EndsWith("2222"),
-            step: string.IsNullOrWhiteSpace(postalCode) && cardNumber.EndsWith("1111")
+            mustShowConsent: !cardNumber.EndsWith("2222"),
+            nextStep: string.IsNullOrWhiteSpace(postalCode) && cardNumber.EndsWith("1111")
                 ? CardValidationStepEnum.PersonalInfo
                 : CardValidationStepEnum.Address,
-            address: cardNumber.EndsWith("2222")
+            cardAddress: cardNumber.EndsWith("2222")
                 ? null
                 : new CardAddressModel("100, rue Exemple", "porte de derrière", "A1A 1A1", "Villeexemple", ProvinceEnum.Quebec, "555 555-0100", "555 555-0101"),
             personalInfo: new PersonalInfoModel(_random.Next(1900, 2008))));
@@ -962,7 +961,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
         // A postal code takes precedence and matches by prefix, ignoring case. Otherwise the city
         // must match as a substring and the province must match exactly by enum name. With neither
         // set, nothing matches.
-        var searchCondition = !string.IsNullOrEmpty(input.PostalCode)
+        Func<StoreApiModel, bool> searchCondition = !string.IsNullOrEmpty(input.PostalCode)
         ? (StoreApiModel store) => store.PostalCode?.StartsWith(input.PostalCode, StringComparison.InvariantCultureIgnoreCase) ?? false
         : (!string.IsNullOrEmpty(input.City)
             ? (StoreApiModel store) => (store.City?.Contains(input.City, StringComparison.InvariantCultureIgnoreCase) ?? false)

@@ -1,8 +1,6 @@
 using Food.Definitions.Models;
-using JalbeRa.Serialization.Json;
 using Newtonsoft.Json;
 using System.Diagnostics.CodeAnalysis;
-using Food.Services.ErrorHandling;
 
 namespace Food.Gateway.APIClient.Models
 {

@@ -29,6 +29,8 @@ public class CouponApiModel
     public string Status { get; set; }
     public bool MobileOnlyCoupon { get; set; }
     public string BannerCode { get; set; }
+    public bool ProductOfQuebec { get; set; }
+    public bool ProductOfCanada { get; set; }
 
     /// <summary>
     /// A blank ImageUrl gives null, an absolute one is kept, and a relative one is joined onto
@@ -53,7 +55,9 @@ public class CouponApiModel
         CannotUnclip,
         GetCouponStatus(Status),
         MobileOnlyCoupon,
-        GetBannerCode(BannerCode)
+        GetBannerCode(BannerCode),
+        ProductOfQuebec,
+        ProductOfCanada
     );
 
     /// <summary>
@@ -76,7 +80,9 @@ public class CouponApiModel
         CannotUnclip = model.ClippedPermanently,
         Status = GetCouponStatusName(model.Status),
         MobileOnlyCoupon = model.MobileOnly,
-        BannerCode = GetBannerCodeName(model.Banner)
+        BannerCode = GetBannerCodeName(model.Banner),
+        ProductOfQuebec = model.ProductOfQuebec,
+        ProductOfCanada = model.ProductOfCanada
     };
 
     /// <summary>
