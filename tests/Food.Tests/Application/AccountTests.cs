@@ -1,0 +1,111 @@
+using Food.Application.Caches;
+using Food.Application.Services;
+using Food.Application.Services.Implementations;
+using Food.Application.UseCases.Account;
+using Food.Application.UseCases.Stores;
+using Food.Application.ViewModels.Stores;
+using Food.Definitions.Enums;
+using Food.Definitions.Exceptions;
+using Food.Definitions.Models.Account;
+using Food.Definitions.Models.Stores;
+using Food.Services;
+using Food.Services.EnvironmentConfigs;
+using Food.Services.Implementations;
+using Food.Tests.Resources;
+using Xunit;
+
+namespace Food.Tests.Application;
+
+/// <summary>
+/// The account jobs' use cases (M6 preferred store, M30 unlink a card, M32 AirMiles balance) and the
+/// services 005 registers for the jobs that resolve them.
+/// </summary>
+[Collection(DependencyServiceCollection.Name)]
+public class AccountTests : IDisposable
+{
+    private readonly ScriptedApiGateway _api = App.Start();
+
+    private static IUserCache UserCache => App.Get<IUserCache>();
+
+    public void Dispose() => Environment.SetEnvironmentVariable(LocalServerEnvironmentConfigs.SettingName, null);
+
+    [Fact]
+    public async Task TheJobsFindTheServicesTheyResolve_AndSignInFollowsFoodServerUrl()
+    {
+        Assert.IsType<OrdersService>(App.Get<IOrdersService>());
+        Assert.IsType<AirMilesService>(App.Get<IAirMilesService>());
+        Assert.NotNull(App.Get<IRefreshAirMilesBalance>());
+        Assert.NotNull(App.Get<IUnlinkCardFromAccount>());
+        Assert.NotNull(App.Get<IGetDeliveryNotifications>());
+        Assert.IsType<CartService>(App.Get<Food.Application.Services.ICartService>());
+        Assert.IsType<SsoService>(App.Get<ISsoService>());
+
+        Environment.SetEnvironmentVariable(LocalServerEnvironmentConfigs.SettingName, "http://127.0.0.1:5080/");
+        App.Start();
+        Assert.IsType<FakeSsoService>(App.Get<ISsoService>());
+    }
+
+    [Fact]
+    public async Task TheAirMilesBalance_IsAskedForMembersOnly_AndNoneWhenAirMilesWantsASignIn()
+    {
+        await App.SignInAsync(AuthenticationStatus.NotMember);
+        _api.Answer("GetAirMilesBalanceAsync", _ => new AirMilesBalanceModel(10, 20, 12));
+
+        await App.Get<IRefreshAirMilesBalance>().ExecuteAsync();
+        Assert.Empty(_api.Calls);
+
+        var member = await App.SignInAsync();
+        await App.Get<IRefreshAirMilesBalance>().ExecuteAsync();
+        Assert.Equal(12u, member.AirMiles_AvailableDollarAmount);
+
+        _api.Fail("GetAirMilesBalanceAsync", new AirMilesAuthenticationRequiredException("sign in"));
+        await App.Get<IRefreshAirMilesBalance>().ExecuteAsync();
+        Assert.Equal(0u, member.AirMiles_AvailableDollarAmount);
+    }
+
+    [Fact]
+    public async Task UnlinkingTheCard_LeavesAFormerMemberWithoutCards()
+    {
+        await App.SignInAsync();
+        _api.Answer<MembershipModel?>("GetCardsAsync", _ => new MembershipModel(false, false, null, true, 1200, 5m, 12m,
+            [new CardModel("6006491234567890", null, "ACTIVE", "DORTEVIK", false)]));
+        await UserCache.LoadMembershipDetailsAsync();
+        Assert.Equal("6006491234567890", UserCache.PrimaryCardNumber);
+        _api.Answer("UnlinkCardAsync");
+        _api.Answer("GetProductFinderWebviewUrl", _ => "http://127.0.0.1/finder");
+        App.Get<ICouponCache>().IsLoaded = true;
+
+        await App.Get<IUnlinkCardFromAccount>().ExecuteAsync();
+
+        var user = UserCache.User!;
+        Assert.Single(_api.CallsTo("UnlinkCardAsync"));
+        Assert.Equal((false, true, null), (user.IsMember, user.WasMember, user.PrimaryCard));
+        Assert.Equal(0u, user.DortevikPoints);
+        Assert.Equal("Ann", user.FirstName);
+        Assert.Null(UserCache.PrimaryCardNumber);
+        Assert.Equal("http://127.0.0.1/finder", user.ProductFinderWebviewUrl);
+        Assert.False(App.Get<ICouponCache>().IsLoaded);
+    }
+
+    [Fact]
+    public async Task ChoosingAPreferredStore_KeepsItWithTheUser_AndTellsTheServerOnlyForASignedInUser()
+    {
+        var store = new StoreViewModel(new MinimalStoreModel(12, "North", "2 North St", "North St", "Laval", ProvinceEnum.Quebec, "H7A1A1"));
+        await UserCache.CacheUserAsync(new() { ContextStore = App.Store }, AuthenticationType.Anonymous);
+
+        await App.Get<ISavePreferredStore>().ExecuteAsync(store);
+
+        Assert.Empty(_api.Calls);
+        Assert.Equal((12L, 7L), (UserCache.PreferredStoreId, UserCache.ContextStoreId));
+
+        await App.SignInAsync();
+        _api.Answer("SetPreferredStoreAsync");
+        _api.Answer("GetProductFinderWebviewUrl", _ => "http://127.0.0.1/finder");
+
+        await App.Get<ISavePreferredStore>().ExecuteAsync(store);
+
+        Assert.Equal(12L, _api.CallsTo("SetPreferredStoreAsync").Single()[0]);
+        Assert.Equal(12L, UserCache.User!.PreferredStore!.Id);
+        Assert.Equal(12L, (long)_api.CallsTo("GetProductFinderWebviewUrl").Single()[0]!);
+    }
+}
