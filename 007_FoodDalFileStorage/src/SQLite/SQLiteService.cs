@@ -17,12 +17,16 @@ public class SQLiteService : ISQLiteService
 
 	/// <summary>
 	/// The first call fixes the path; later calls return that same connection whatever path they
-	/// pass.
+	/// pass. The folder of the path is made when it does not exist yet (a new machine's
+	/// application data folder).
 	/// </summary>
 	public SQLiteAsyncConnection GetDatabase(string databasePath)
 	{
 		if (_database == null)
+		{
+			Directory.CreateDirectory(Path.GetDirectoryName(databasePath)!);
 			_database = new SQLiteAsyncConnection(databasePath);
+		}
 
 		return _database;
 	}
