@@ -30,7 +30,10 @@ Public Class BaseClass_Navigator_Form
 
     Protected Overridable Sub OnAddNewItemClick()
         Dim items As BindingSource = NavigatorControl.BindingSource
-        If items Is Nothing OrElse Not items.AllowNew Then Return
+        If items Is Nothing Then Return
+        ' The designers turn the binding sources' AllowNew off (no rows added from the bound controls): Add is
+        ' what adds, and a view that allows no adding disables it.
+        items.AllowNew = True
         _enableValidate = True
         MakeReadOnly(False)
         Dim added As Object = items.AddNew()

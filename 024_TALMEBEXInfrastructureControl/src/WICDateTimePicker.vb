@@ -96,6 +96,20 @@ Public Class WICDateTimePicker
         End Set
     End Property
 
+    ''' <summary>The picker's value; one it can't show (a designer's Date.MinValue) leaves the box empty.</summary>
+    Public Shadows Property Value As Date
+        Get
+            Return MyBase.Value
+        End Get
+        Set(ByVal value As Date)
+            If value < Me.MinDate OrElse value > Me.MaxDate Then
+                DateOnly = value
+            Else
+                MyBase.Value = value
+            End If
+        End Set
+    End Property
+
     ''' <summary>Whether the box is empty (its date unset).</summary>
     Public ReadOnly Property IsEmpty As Boolean
         Get

@@ -34,7 +34,7 @@ Public Class FoodCategoryJobTests
             ShellDriver.Type(view, "CategoryNumber", "7")
             ShellDriver.Type(view, "txtCategoryName", "Juice")
             ShellDriver.Type(view, "txtShortName", "JUICE")
-            DirectCast(view.Controls.Find("dtmEffectiveDate", True).Single(), DateTimePicker).Value = Today.AddDays(1)
+            ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
             driver.Save()
             Dim juice = driver.Server.GetFoods().FoodCategoryList.Single(Function(c) c.Name = "Juice")
             Assert.Equal(CByte(7), juice.CategoryNr)

@@ -52,15 +52,46 @@ Friend Class ShellDriver
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(Of Control)(c))).OfType(Of T)()
     End Function
 
-    ''' <summary>The texts the record navigator's list shows (the first navigator of the view, or the one named).</summary>
-    Public Shared Function NavigatorItems(ByVal view As Control, Optional ByVal index As Integer = 0) As String()
-        Dim combo As ComboBox = Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).ElementAt(index).cboNavigator.ComboBox
+    Private Shared Function Navigator(ByVal view As Control, ByVal name As String) As TALMEBEX.Infrastructure.Layout.BaseNavigator
+        Return Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).Single(Function(n) n.Name = name)
+    End Function
+
+    ''' <summary>The texts the list of a record navigator of the view shows (the view's own one unless named).</summary>
+    Public Shared Function NavigatorItems(ByVal view As Control, Optional ByVal name As String = "baseNavigatorUserControl") As String()
+        Dim combo As ComboBox = Navigator(view, name).cboNavigator.ComboBox
         Return combo.Items.Cast(Of Object)().Select(Function(item) combo.GetItemText(item)).ToArray()
     End Function
 
     ''' <summary>Presses the button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
-    Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal index As Integer = 0)
-        Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).ElementAt(index).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+    Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal name As String = "baseNavigatorUserControl")
+        Navigator(view, name).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Picks the entry of that text in the named list of the view, and goes on to the next field.</summary>
+    Public Shared Sub Pick(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Dim combo As ComboBox = DirectCast(view.Controls.Find(name, True).Single(), ComboBox)
+        combo.Focus()
+        combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
+        Application.DoEvents()
+        view.SelectNextControl(combo, True, True, True, True)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Picks the date in the named date picker of the view, and goes on to the next field.</summary>
+    Public Shared Sub PickDate(ByVal view As Control, ByVal name As String, ByVal value As Date)
+        Dim picker As DateTimePicker = DirectCast(view.Controls.Find(name, True).Single(), DateTimePicker)
+        picker.Focus()
+        picker.Value = value
+        Application.DoEvents()
+        view.SelectNextControl(picker, True, True, True, True)
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the named link of the view.</summary>
+    Public Shared Sub ClickLink(ByVal view As Control, ByVal name As String)
+        Dim link As LinkLabel = DirectCast(view.Controls.Find(name, True).Single(), LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
         Application.DoEvents()
     End Sub
 
@@ -106,13 +137,15 @@ Friend Class ShellDriver
 
     Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
         Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox"))
-        If box Is Nothing OrElse _answers.Count = 0 Then
+        If box Is Nothing Then
             Return
         End If
         ' Mono's message box draws its text itself and keeps it in a field.
-        MessageBoxes.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)).Trim())
-        Dim answer As String = _answers.Dequeue()
-        box.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
+        Dim text As String = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)).Trim()
+        Dim buttons = box.Controls.OfType(Of Button)().ToDictionary(Function(b) b.Text.Replace("&", ""))
+        ' A box the test did not expect is recorded as such and closed with its last button.
+        MessageBoxes.Add(If(_answers.Count = 0, "Unexpected: " & text, text))
+        buttons(If(_answers.Count = 0, buttons.Keys.Last(), _answers.Dequeue())).PerformClick()
     End Sub
 
     ''' <summary>Closes the shell's window as its close box does; True when it closed.</summary>

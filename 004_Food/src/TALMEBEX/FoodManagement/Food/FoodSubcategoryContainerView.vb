@@ -618,6 +618,10 @@ Namespace TALMEBEX.FoodManagement.Food
     End Sub
 
     Private Sub bsFoodCategory_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsFoodCategory.PositionChanged
+        ' Mono raises PositionChanged when InitializeComponent ends the binding source's initialisation,
+        ' before the presenter is injected, and at position -1 while a new list is set: there is no
+        ' current item to format the view for yet.
+        If _presenter Is Nothing OrElse Me.bsFoodCategory.Position < 0 Then Return
         Me.FormatView(FormatType.Navigating)
     End Sub
 
