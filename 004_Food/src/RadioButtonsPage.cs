@@ -1,5 +1,3 @@
-using Food.Services.ServiceLayer;
-using Food.Visuals.Views.Components;
 using Food.Application.ViewModels.DesignSystemPages;using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;namespace Food.Pages.DebugPages.DesignSystemPages
 {

@@ -5,7 +5,6 @@ using FFImageLoading.Maui;
 
 namespace Food.Components
 {
-    [ XamlFilePath( "Components\\Products\\OffersViewProductTile_Carousel.xaml" ) ]
     public partial class OffersViewProductTile_Carousel:Microsoft.Maui.Controls.ContentView
     {
     }

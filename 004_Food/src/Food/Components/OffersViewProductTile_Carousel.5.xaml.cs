@@ -13,7 +13,6 @@ using Size = Microsoft.Maui.Graphics.Size;
 
 namespace Food.Components;
 
-[XamlFilePath("Components\\Products\\OffersViewProductTile_Carousel.xaml")]
 public partial class OffersViewProductTile_Carousel : ContentView
 {
 }

@@ -14,7 +14,6 @@ using ZXing.Net.Maui;
 namespace Food.Components;
 
 [XamlCompilation(XamlCompilationOptions.Compile)]
-[XamlFilePath("Components\\Products\\ProductScanResultDrawer.xaml")]
 public partial class ProductScanResultDrawer : BottomDrawer
 {
     /// <summary>

@@ -1,5 +1,3 @@
-using Food.Models;
-using Food.Models.Products;
 using JalbeRa;
 using JalbeRa.Controls;
 
@@ -18,7 +16,7 @@ public partial class ProductTile_Carousel : CustomContentView
 			{
 				await this.UseLoadingAsync(async () =>
 				{
-					await this.Product.AddtoCartWithoutBlendingAsyn();
+					await _cart.UpdateAsync(this.Product);
 				});
 			}
 		});

@@ -1,24 +1,9 @@
-using Application.Exceptions;
-using Definitions.Interfaces.Models;
-using Definitions.Internal.Models;
-using Definitions.Internal.Models.Domain;
 using Food.Definitions.Enums;
-using Food.Services.Cache;
-using Food.Services.Http;
-using Food.Views;
-using Food.Views.Auth;
-using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Controls.Extensions;
 using JalbeRa.Interfaces;
-using Microsoft.Maui.Controls;
-using Microsoft.Maui.Controls.Xaml;
-using Microsoft.Maui;
-using MenuItem = Food.Controls.MenuItem;
 
 namespace Food.Pages;
 
-[XamlCompilation(XamlCompilationOptions.Compile)] [XamlFilePath("Pages\\MasterPage.xaml")]
 public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleStatusBars
 {
     public async Task ChangeTabsAsync(CustomContentView view, bool animated = true, bool popToRootBefore = false, Enum? tabEnum = null)
@@ -128,37 +113,12 @@ public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleSt
     {
         return UseMainThreadAsync(() =>
         {
-            CurrentTabLabel.Text = NavigationText;
-            switch (_navigationManager.CurrentNavigationStackType)
-            {
-                case NavigationStackEnum.RestaurantsTab:
-                    RestaurantsTabButton.IsSelected = true;
-                    break;
-                case NavigationStackEnum.CartTab:
-                    CartTabButton.IsSelected = true;
-                    break;
-                case NavigationStackEnum.RestaurantOwnerTab:
-                    RestaurantOwnerTabButton.IsSelected = true;
-                    break;
-                case NavigationStackEnum.RestaurantsManagementTab:
-                    RestaurantManagementTabButton.IsSelected = true;
-                    break;
-                case NavigationStackEnum.ContractorsTab:
-                    ContractorsTabButton!.IsSelected = true;
-                    break;
-                case NavigationStackEnum.AdminTab:
-                    AdminTabButton!.IsSelected = true;
-                    break;
-                case NavigationStackEnum.AdminRestaurantsFoodManagementTab:
-                    AdminRestaurantsFoodManagementTabButton.IsSelected = true;
-                    break;
-                case NavigationStackEnum.ProfileTab:
-                    ProfileTabButton.IsSelected = true;
-                    break;
-                default:
-                    // Any stack type without a tab button throws.
-                    throw new ArgumentOutOfRangeException();
-            }
+            var current = _navigationManager.CurrentNavigationStackType;
+            OffersTab.IsActive = current == NavigationStackEnum.Offers;
+            FlyerTab.IsActive = current == NavigationStackEnum.Flyer;
+            AislesTab.IsActive = current == NavigationStackEnum.Aisles;
+            QuickShopTab.IsActive = current == NavigationStackEnum.QuickShop;
+            AccountTab.IsActive = current == NavigationStackEnum.Account;
 
             return Task.CompletedTask;
         });
@@ -185,7 +145,7 @@ public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleSt
                     HeaderRowHeight = 70;
                     IsNavigationBarVisible = true;
                     
-                    _ = AnimateAsync(nameof(TranslateAsync),
+                    _ = AnimateAsync("translate",
                         i =>
                         {
                             // Progress 0 to 1 moves the header from -Height to 0, sliding it down
@@ -203,7 +163,7 @@ public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleSt
                     HeaderRowHeight = 70;
                     IsNavigationBarVisible = true;
 
-                    _ = AnimateAsync(nameof(TranslateAsync),
+                    _ = AnimateAsync("translate",
                         i =>
                         {
                             // The header slides up from 0 to -Height, out of view.

@@ -194,6 +194,14 @@ namespace Food.Pages
                 BackgroundColor = StaticResource.WhiteColor,
                 HeightRequest = 64,
                 HorizontalOptions = LayoutOptions.FillAndExpand,
+                ColumnDefinitions =
+                {
+                    new ColumnDefinition(GridLength.Star),
+                    new ColumnDefinition(GridLength.Star),
+                    new ColumnDefinition(GridLength.Star),
+                    new ColumnDefinition(GridLength.Star),
+                    new ColumnDefinition(GridLength.Star),
+                },
             };
             Grid.SetRow(Menu, 2);
             Grid.SetColumn(Menu, 0);
@@ -206,21 +214,25 @@ namespace Food.Pages
             FlyerTab = new Food.Components.FlyerTab();
             FlyerTab.FlyerButtonClicked += FlyerTab_FlyerButtonClicked;
             FlyerTab.SetValue(Food.Components.FlyerTab.IsActiveProperty, false);
+            Grid.SetColumn(FlyerTab, 1);
             Menu.Add(FlyerTab);
 
             AislesTab = new Food.Components.AislesTab();
             AislesTab.AislesButtonClicked += AislesTab_AislesButtonClicked;
             AislesTab.SetValue(Food.Components.AislesTab.IsActiveProperty, false);
+            Grid.SetColumn(AislesTab, 2);
             Menu.Add(AislesTab);
 
             QuickShopTab = new Food.Components.QuickShopTab();
             QuickShopTab.SetValue(Food.Components.QuickShopTab.IsActiveProperty, false);
             QuickShopTab.QuickShopButtonClicked += QuickShopTab_QuickShopButtonClicked;
+            Grid.SetColumn(QuickShopTab, 3);
             Menu.Add(QuickShopTab);
 
             AccountTab = new Food.Components.AccountTab();
             AccountTab.AccountButtonClicked += AccountTab_AccountButtonClicked;
             AccountTab.SetValue(Food.Components.AccountTab.IsActiveProperty, false);
+            Grid.SetColumn(AccountTab, 4);
             Menu.Add(AccountTab);
             BottomMenu.Add(Menu);
 

@@ -13,7 +13,6 @@ using Food.Resource.Helpers;
 namespace Food.Components.Offers;
 
 
-[XamlCompilation(XamlCompilationOptions.Compile)]
 public partial class Store_ProductFinder : CustomContentView
 {
 
@@ -21,23 +20,6 @@ public partial class Store_ProductFinder : CustomContentView
     /// Computed from UserStore only, with no change notification of its own, so bindings to it do
     /// not update when UserStore is later set or changed.
     /// </summary>
-    public bool StoreHasProductFinder => UserStore != null && !string.IsNullOrEmpty(UserStore.FormattedProductFinderUrl);
-    /// <summary>
-    /// Open versus closed is judged by whether CurrentOpenHours is non-null, not by IsStoreOpen; a
-    /// null UserStore shows the closed icon.
-    /// </summary>
-    public string StoreStatusSvgSource => UserStore != null && UserStore.CurrentOpenHours != null
-                                                ? "storeopenstatus.svg"
-                                                : "storeclosedstatus.svg";
-
-    /// <summary>
-    /// Follows the same null test as the status icon so the ellipse colour and icon always agree;
-    /// the closed colour is a translucent white.
-    /// </summary>
-    public Color StoreStatusElipseColor => UserStore != null && UserStore.CurrentOpenHours != null
-                                                ? Theme.CurrentTheme.PrimaryBackgroundColor
-                                                : "#4DFFFFFF".ToColorFromHex();
-
     public StoreViewModel UserStore
     {
         get => (StoreViewModel)GetValue(UserStoreProperty);

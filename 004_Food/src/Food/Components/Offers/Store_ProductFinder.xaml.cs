@@ -69,27 +69,6 @@ public partial class Store_ProductFinder : CustomContentView
     }
     #endregion
 
-    #region Declarations
-    public Application.ViewModels.Stores.StoreViewModel UserStore
-    {
-        get => (Application.ViewModels.Stores.StoreViewModel)GetValue(UserStoreProperty);
-    }
-
-    public IReadOnlyList<View> ScheduleParts
-    {
-        get => (IReadOnlyList<View>)GetValue(SchedulePartsProperty);
-    }
-
-    public IReadOnlyList<View> StoreWithoutProductFinderScheduleParts
-    {
-        get => (IReadOnlyList<View>)GetValue(StoreWithoutProductFinderSchedulePartsProperty);
-    }
-
-    public bool IsStoreOpen
-    {
-        get => (bool)GetValue(IsStoreOpenProperty);
-    }
-    #endregion
 
     #region Events/Xaml Events
     async void ProductFinderAisleButton_Clicked(object sender, EventArgs e)

@@ -14,7 +14,6 @@ using JalbeRa.Definitions.Enums;
 namespace Food.Views.AccountViews;
 
 [XamlCompilation(XamlCompilationOptions.Compile)]
-[XamlFilePath("Views\\AccountViews\\AppSettingsView.xaml")]
 public partial class AppSettingsView : JalbeRa.Controls.CustomContentView
 {
     private static readonly BindableProperty VMProperty = BindableProperty.Create(propertyName: "VM", returnType: typeof(AppSettingsViewModel), declaringType: typeof(AppSettingsView), propertyChanged: null);

@@ -11,7 +11,6 @@ using Microsoft.Maui.Controls.Xaml;
 using JalbeRa.Controls;
 
 [XamlCompilation(XamlCompilationOptions.Compile)]
-[XamlFilePath("Views\\AccountViews\\IxviNia\\LoyaltyDashboard_PointsHeader_Dortevik.xaml")]
 public partial class LoyaltyDashboard_PointsHeader_Dortevik
 : CustomContentView
 {

@@ -21,16 +21,16 @@ public abstract class BaseComponentPage : CustomContentPage
     protected bool _isBackgroundInverted;
 
     public static readonly BindableProperty LightBackgroundColorProperty = BindableProperty.Create(
-        nameof(LightBackgroundColor), typeof(Color), typeof(PrimaryButtonsPage), StaticResource.LightBackgroundColor);
+        nameof(LightBackgroundColor), typeof(Color), typeof(BaseComponentPage), StaticResource.LightBackgroundColor);
 
     public static readonly BindableProperty LightForegroundColorProperty = BindableProperty.Create(
-        nameof(LightForegroundColor), typeof(Color), typeof(PrimaryButtonsPage), StaticResource.PrimaryCharcoalColor);
+        nameof(LightForegroundColor), typeof(Color), typeof(BaseComponentPage), StaticResource.PrimaryCharcoalColor);
 
     public static readonly BindableProperty DarkBackgroundColorProperty = BindableProperty.Create(
-        nameof(DarkBackgroundColor), typeof(Color), typeof(PrimaryButtonsPage), StaticResource.PrimaryCharcoalColor);
+        nameof(DarkBackgroundColor), typeof(Color), typeof(BaseComponentPage), StaticResource.PrimaryCharcoalColor);
 
     public static readonly BindableProperty DarkForegroundColorProperty = BindableProperty.Create(
-        nameof(DarkForegroundColor), typeof(Color), typeof(PrimaryButtonsPage), StaticResource.LightBackgroundColor);
+        nameof(DarkForegroundColor), typeof(Color), typeof(BaseComponentPage), StaticResource.LightBackgroundColor);
 
     public Color DarkBackgroundColor
     {

@@ -16,7 +16,6 @@ using JalbeRa.Controls;
 
 namespace Food.Views.OffersViews.Coupons;
 
-[XamlFilePath("Views\\OffersViews\\Coupons\\OffersViewCouponsView.xaml")]
 public partial class OffersViewCouponsView : CustomContentView
 {
     #region Properties

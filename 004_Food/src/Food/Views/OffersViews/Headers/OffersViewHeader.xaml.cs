@@ -7,6 +7,8 @@ using JalbeRa.Controls;
 
 namespace Food.Views.OffersViews.Headers;
 
+using AisleButton = Food.Components.AisleButton;
+
 [XamlCompilation(XamlCompilationOptions.Compile)]
 public partial class OffersViewHeader : CustomContentView
 {
