@@ -6,6 +6,13 @@ namespace Food.Application.Enums
     public enum AddAirMilesCardStepEnum
     {
         EnterCardNumber = 0,
-        CompleteProfile = 1
+        CompleteProfile = 1,
+
+        // The names AddCardView_AirMiles's parts give the two steps.
+        Welcome = EnterCardNumber,
+        CardNumber = EnterCardNumber,
+        FillOutUserDetails = CompleteProfile,
+        Profile = CompleteProfile,
+        SecondStep = CompleteProfile,
     }
 }

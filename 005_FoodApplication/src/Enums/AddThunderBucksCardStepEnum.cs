@@ -6,6 +6,12 @@ namespace Food.Application.Enums
     public enum AddThunderBucksCardStepEnum
     {
         EnterCardNumber = 0,
-        CompleteProfile = 1
+        CompleteProfile = 1,
+
+        // The names AddCardView_ThunderBucks's parts give the two steps.
+        CardNumber = EnterCardNumber,
+        CARD_LINK = EnterCardNumber,
+        Profile = CompleteProfile,
+        PersonalInfo = CompleteProfile,
     }
 }

@@ -20,7 +20,12 @@ namespace Food.Views.AccountViews
         /// </summary>
         public static JalbeRa.Controls.CustomContentView ForStoreLoyalty(TaskCompletionSource<bool> tcs = null)
         {
-            return new AddCardView_Dortevik(tcs);
+            return _userCache.User?.StoreLoyalty switch
+            {
+                Definitions.Enums.LoyaltyProgramEnum.AirMiles => new AddCardView_AirMiles(tcs),
+                Definitions.Enums.LoyaltyProgramEnum.ThunderBucks => new AddCardView_ThunderBucks(tcs),
+                _ => new AddCardView_Dortevik(tcs),
+            };
         }
     }
 }

@@ -54,15 +54,6 @@ public partial class AddCardView_AirMiles : CustomContentView
     private CanadaPostSuggestionsDropdown AddressCompletion;
     private CustomButton ScrollToBottomButton;
 
-    /// <summary>
-    /// Constructeur.
-    /// </summary>
-    public AddCardView_AirMiles()
-    {
-        // Sets this view as its own BindingContext, so every "Vm.*", "Step" and "IsLockInUse" path
-        // resolves against this class's properties.
-        InitializeComponent();
-    }
 
     /// <summary>
     /// Step1 and Step2 share one grid cell and show only while Step equals their enum value. The

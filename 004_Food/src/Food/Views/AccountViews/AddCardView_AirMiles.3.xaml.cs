@@ -35,10 +35,8 @@ public partial class AddCardView_AirMiles : CustomContentView
 	private static readonly BindableProperty OptinWebViewProperty = BindableProperty<AddCardView_AirMiles>.Create<WebViewView>(x => x.OptinWebView, (WebViewView)null, null, null, null, null, BindingMode.OneWay);
 
 	/// <summary>
-	/// CreateVm supplies the default, so each instance gets its own view model from that factory.
+	/// CreateViewModel supplies the default, so each instance gets its own view model from that factory.
 	/// </summary>
-	private static readonly BindableProperty VmProperty = BindableProperty<AddCardView_AirMiles>.Create<AddCardViewModel_AirMiles>(x => x.Vm, CreateVm, null, null, null, null, BindingMode.OneWay);
+	private static readonly BindableProperty VmProperty = BindableProperty<AddCardView_AirMiles>.Create<AddCardViewModel_AirMiles>(x => x.Vm, CreateViewModel, null, null, null, null, BindingMode.OneWay);
 
-	public AddAirMilesCardStepEnum Step { get; set; }
-	public AddCardViewModel_AirMiles Vm { get; set; }
 }

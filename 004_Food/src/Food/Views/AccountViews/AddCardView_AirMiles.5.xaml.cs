@@ -29,7 +29,7 @@ public partial class AddCardView_AirMiles : CustomContentView
     /// known linking error sets the view-model message and re-enables back navigation. Any other
     /// exception also re-enables it, then is rethrown.
     /// </summary>
-    private async void LinkButton_Clicked(object? sender, EventArgs? e)
+    private async Task LinkButton_Clicked(object? sender, EventArgs? e)
     {
         // The indicator handle is disposed on every exit path, including returns and rethrows, so
         // the button indicator never stays active.

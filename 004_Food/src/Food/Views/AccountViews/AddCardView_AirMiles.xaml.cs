@@ -180,10 +180,7 @@ public partial class AddCardView_AirMiles : CustomContentView
         {
             await UseLockAsync(async () =>
             {
-                await CardLinkActivityIndicator.IsVisibleFor(async () =>
-                {
-                    await TryMoveToNextStepAsync();
-                });
+                await LinkButton_Clicked(sender, e);
             });
         });
     }

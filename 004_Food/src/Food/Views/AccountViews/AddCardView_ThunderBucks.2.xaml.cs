@@ -23,7 +23,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
     public static readonly BindableProperty StepProperty = BindableProperty<AddCardView_ThunderBucks>.Create<AddThunderBucksCardStepEnum>(
         view => view.Step,
         default(AddThunderBucksCardStepEnum),
-        (view, value) => view.OnStepChanged(value),
+        (view, oldValue, value) => view.OnStepChanged(oldValue, value),
         null,
         null,
         null,

@@ -1,4 +1,5 @@
 using Food.Application.Enums;
+using Food.Components;
 using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.Tracking;
 using Microsoft.Maui.Controls;
@@ -10,7 +11,7 @@ namespace Food.Views.AccountViews;
 
 public partial class AddCardView_ThunderBucks : CustomContentView
 {
-    public AddCardView_ThunderBucks()
+    private void SetUpSteps()
     {
         CircleProgressIndicator progress = (CircleProgressIndicator)Resources["CircleProgressIndicator"];
 

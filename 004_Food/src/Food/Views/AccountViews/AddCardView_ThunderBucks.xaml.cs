@@ -33,6 +33,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
         // Binding paths such as "Step", "IsLockInUse" and "Vm.*" resolve against this view, so the
         // view must be its own binding context.
         BindingContext = this;
+        SetUpSteps();
     }
 
     /// <summary>
@@ -62,6 +63,9 @@ public partial class AddCardView_ThunderBucks : CustomContentView
         var totalStepSpan = new Span { Style = StaticStyle.Subtitle2 };
         totalStepSpan.SetBinding(Span.TextProperty, new Binding("TotalStepIndicator"));
 
+        var stepProgress = new CircleProgressIndicator { HeightRequest = 32, WidthRequest = 32, HorizontalOptions = LayoutOptions.Center };
+        stepProgress.SetBinding(CircleProgressIndicator.ProgressProperty, new Binding("Step", converter: CustomConverter.Create<AddThunderBucksCardStepEnum, double>(step => ((int)step + 1) / 2d)));
+        Resources["CircleProgressIndicator"] = stepProgress;
         var stepLabel = new Label
         {
             HorizontalTextAlignment = TextAlignment.Center,
@@ -515,6 +519,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
                 Children =
                 {
                     headerImage,
+                    stepProgress,
                     stepLabel,
                     new Grid { Children = { cardNumberStep, Step3 } }
                 }
@@ -608,8 +613,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
 
     private async void SubscribeToNewsletter_Clicked(object sender, TappedEventArgs e)
     {
-        // Tapping the newsletter text opens the subscription form link rather than toggling the
-        // checkbox.
-        await GetCurrentModalPage().ShowLinkConfirmation(StaticConstant.ThunderBucks_NewsletterSubscriptionFormUrl);
+        // Tapping the newsletter text toggles the checkbox beside it.
+        await UseLockAsync(() => Task.FromResult(Vm.SubscribeToNewsletter = !Vm.SubscribeToNewsletter));
     }
 }

@@ -19,6 +19,7 @@ public partial class AislesView : CustomContentView
     public AislesView()
 	{
 		InitializeComponent();
+		BindingContext = this;
 	}
 
     private void InitializeComponent()
@@ -236,13 +237,11 @@ public partial class AislesView : CustomContentView
     }
 
     /// <summary>
-    /// async void because it is an event handler; the fade is not awaited, so navigation starts at
-    /// once.
+    /// Opens the cart (its web page) on the aisles tab, as the other headers' cart buttons do.
     /// </summary>
     private async void CartButton_Clicked(object sender, EventArgs e)
     {
-        var button = (Button)sender;
-        button.FadeToAndBack();
-        await Navigation.PushAsync(new CartView());
+        await HandleExceptionAsync(() => UseLockAsync(async () =>
+            await InnerNavigation.PushAsync(await _webViewService.GetCartWebViewAsync(), false)));
     }
 }

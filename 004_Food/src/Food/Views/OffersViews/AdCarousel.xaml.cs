@@ -1,5 +1,5 @@
 using System.Collections.ObjectModel;
-using Food.Application.ViewModels.Coupons;
+using Food.Application.ViewModels.Offers.Ads;
 using Food.Components;
 using Food.Definitions.Events;
 using JalbeRa.Controls;

@@ -1,40 +1,30 @@
-using JalbeRa.Definitions.Services;
-using JalbeRa.Definitions.Support;
 using Food.Application.ViewModels.Aisles;
 using Food.Components;
-using static JalbeRa.Controls.Metadata;
 
 namespace Food.Views.OffersViews
 {
     public partial class Header_ConnectedNotMember
     {
         /// <summary>
-        /// Load Dynamic Data
+        /// The aisles drawn from pictures: each aisle's image (its Glyph) fills the button.
         /// </summary>
         object LoadDataTemplate()
         {
-            // Each call builds a new button. The converters use a?. so a null view model gives
-            // empty text and image rather than throwing. The image takes its context from the
-            // enclosing AisleButton and ignores input, so taps reach the button.
-            var aisleButton =
-                new AisleButton
-                {
-                    [IterationObjectProperty] = Binding(nameof(AisleViewModel), Converter:
-                        delegate (AisleViewModel a) { return (AisleViewModel: a, true); }),
-                    FrameBorderColor = Colors.Transparent,
-                    [AisleButton.TextProperty] = Binding(nameof(AisleViewModel.Name), Path: nameof(AisleViewModel.Name), Converter:
-                        delegate (AisleViewModel a) { return (a?.Name, true); }),
-                    ButtonContent = new CustomImage
-                    {
-                        [BindingContextProperty] = Binding(source: new RelativeBindingSource(RelativeBindingSourceMode.FindAncestor, typeof(AisleButton)),
-                         path: nameof(BindingContext)),
-                        HeightRequest = 70,
-                        InputTransparent = true,
-                        [Microsoft.Maui.Controls.Image.SourceProperty] = Binding(nameof(AisleViewModel.Glyph), Path: nameof(AisleViewModel.Glyph),
-                          Converter: delegate (AisleViewModel a) { return (a?.Glyph, true); }),
-                    }
-                };
-            // Every button this builds is wired to the same tap handler.
+            var image = new CustomImage
+            {
+                HeightRequest = 70,
+                InputTransparent = true,
+            };
+            image.SetBinding(BindingContextProperty, new Binding(nameof(BindingContext), source: new RelativeBindingSource(RelativeBindingSourceMode.FindAncestor, typeof(AisleButton))));
+            image.SetBinding(Image.SourceProperty, new Binding(nameof(AisleViewModel.Glyph)));
+
+            var aisleButton = new AisleButton
+            {
+                FrameBorderColor = Colors.Transparent,
+                ButtonContent = image,
+            };
+            aisleButton.SetBinding(JalbeRa.Controls.Metadata.IterationObjectProperty, new Binding("."));
+            aisleButton.SetBinding(AisleButton.TextProperty, new Binding(nameof(AisleViewModel.Name)));
             aisleButton.Clicked += Aisle_Clicked;
             return aisleButton;
         }

@@ -277,7 +277,7 @@ public partial class Header_ConnectedNotMember : CustomContentView, IHeader
         };
         valroliaAislesStack.SetBinding(BindableLayout.ItemsSourceProperty, "DynamicAisles");
         valroliaAislesStack.SetBinding(VisualElement.IsVisibleProperty, "AppContext.IsValroliaApp");
-        BindableLayout.SetItemTemplate(valroliaAislesStack, new DataTemplate(LoadValroliaAisleTemplate));
+        BindableLayout.SetItemTemplate(valroliaAislesStack, CreateAisleTemplate());
 
         var aislesStack = new StackLayout
         {
@@ -290,7 +290,7 @@ public partial class Header_ConnectedNotMember : CustomContentView, IHeader
         aislesVisibility.Bindings.Add(new Binding("EnvConfigs.EnableEcomm"));
         aislesVisibility.Bindings.Add(new Binding("AppContext.IsValroliaApp", converter: StaticConverters.Falsy));
         aislesStack.SetBinding(VisualElement.IsVisibleProperty, aislesVisibility);
-        BindableLayout.SetItemTemplate(aislesStack, new DataTemplate(LoadAisleTemplate));
+        BindableLayout.SetItemTemplate(aislesStack, new DataTemplate(LoadDataTemplate));
 
         var loadedAislesGrid = new Grid { Children = { valroliaAislesStack, aislesStack } };
         loadedAislesGrid.SetBinding(VisualElement.IsVisibleProperty,
@@ -348,7 +348,7 @@ public partial class Header_ConnectedNotMember : CustomContentView, IHeader
         var contentStack = new StackLayout
         {
             Spacing = 0,
-            Children = { headerStack, bottomCurve, deliveryNotifications, storePickUp, new PersonalizedFlyersCarousel() }
+            Children = { headerStack, bottomCurve, deliveryNotifications, storePickUp, new OffersViewProductCarousel.OffersViewProductCarouselView() }
         };
 
         CartIndicator = new CartIndicatorStandalone

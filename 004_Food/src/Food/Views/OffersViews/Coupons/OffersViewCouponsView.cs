@@ -4,7 +4,6 @@ using Food.Application.Services;
 using Food.Application.UseCases.Coupons;
 using Food.Application.UseCases.NewOffers.Coupons;
 using Food.Application.ViewModels.Coupons;
-using Food.Application.ViewModels.Offers.Ads;
 using Food.Components;
 using Food.Definitions.Enums;
 using Food.Definitions.Repositories;
@@ -140,48 +139,26 @@ public partial class OffersViewCouponsView : CustomContentView
     {
         await HandleExceptionAsync(async () =>
         {
-            var coupon = largeCoupon.OffersViewLargeCouponViewModel;
-
-            if (!coupon.IsClipped)
+            // Adds the coupon to the card, or takes it off when it is already there.
+            var coupon = largeCoupon.Coupon;
+            if (coupon.CanBeClipped)
             {
-                // The clipped state is flipped before the server call so the tile updates at once;
-                // if the call throws, the flag stays flipped because nothing here reverts it.
-                largeCoupon.OffersViewLargeCouponViewModel.IsClipped = true;
-
-                // The clip request and the tracking event run together, so a failure in either one
-                // surfaces through the outer handler after both have finished.
-                await Task.WhenAll(
-                    _clipCoupon.ExecuteAsync(coupon.Id, _cancellationToken),
-                    _trackingService.Clip(
-                        coupon.Id.ToString(),
-                        coupon.Title,
-                        coupon.Provider.Name,
-                        coupon.Screen,
-                        coupon.Highlighted,
-                        _cancellationToken)
-                );
+                await _clipCoupon.ExecuteAsync(coupon);
+                _trackingService.TrackCouponClip(GetType(), coupon);
             }
-            else
+            else if (coupon.IsInCart)
             {
-                largeCoupon.OffersViewLargeCouponViewModel.IsClipped = false;
-
-                await Task.WhenAll(
-                    _unclipCoupon.ExecuteAsync(coupon.Id, _cancellationToken),
-                    _trackingService.Unclip(
-                        coupon.Id.ToString(),
-                        coupon.Title,
-                        coupon.Provider.Name,
-                        coupon.Screen,
-                        coupon.Highlighted,
-                        _cancellationToken)
-                );
+                await _unclipCoupon.ExecuteAsync(coupon);
             }
 
-            // The tutorial step is wrapped in its own handler so a settings write failure cannot
-            // mask the clip result; it runs after unclipping too, but only advances while the step
-            // is HowToClip.
             await HandleExceptionAsync(async () => await TutorialCouponHasBeenClippedAsync());
         });
+    }
+
+    private async Task ClipAllCoupons()
+    {
+        await _clipAllCoupons.ExecuteAsync();
+        SetClipAllCouponButton();
     }
 
     private void LoadMoreCouponsButton_Clicked(object sender, System.EventArgs e)
@@ -236,17 +213,8 @@ public partial class OffersViewCouponsView : CustomContentView
     {
         await HandleExceptionAsync(async () =>
         {
-            if (sender is CachedImage image && image.BindingContext is AdViewModel ad)
-            {
-                // Only the ad at carousel position 0 opens, and only when its URL is valid; taps
-                // on any other position are ignored.
-                var isInvalidAd = !ad.ValidUrl || OffersViewCouponsViewModel.Position != 0;
-
-                if (isInvalidAd)
-                    return;
-
-                await _webviewService.NavigateToWebpageAsync(ad.Url, isSingleTask: true, _cancellationToken);
-            }
+            if (sender is CustomButton { BindingContext: AdViewModel { Link: { } link } })
+                await InnerNavigation.PushAsync(_webviewService.GetAdsWebView(link), true);
         });
     }
 
