@@ -20,6 +20,7 @@ namespace Food
             Microsoft.Maui.Controls.DependencyService.Register<IDeepLinkService, DeepLinkService>();
 
             Microsoft.Maui.Controls.DependencyService.Register<IDeepLinkCache, DeepLinkCache>();
+            Microsoft.Maui.Controls.DependencyService.Register<IToastNotificationService, ToastNotificationService>();
 
             // One UserCache instance backs both interfaces, so the gateway user context and the
             // user cache always share state.

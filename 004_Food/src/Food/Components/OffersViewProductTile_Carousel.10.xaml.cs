@@ -4,12 +4,6 @@ namespace Food.Components
 {
     public partial class OffersViewProductTile_Carousel : ContentView
     {
-        public OffersViewProductTile_Carousel()
-        {
-            // Builds the controls declared in the paired XAML; named elements are unset until this
-            // call returns.
-            InitializeComponent();
-        }
 
         private sealed class TupleFactory
         {

@@ -6,10 +6,6 @@ namespace Food.Components;
 
 public partial class OffersViewProductTile_Carousel : ContentView
 {
-	public OffersViewProductTile_Carousel()
-	{
-		InitializeComponent();
-	}
 
 	/// <summary>
 	/// Bindings resolve against the span's BindingContext, which must be a

@@ -7,10 +7,5 @@ namespace Food.Components
 {
 	public partial class OffersViewProductTile_Carousel : ContentView
 	{
-		public OffersViewProductTile_Carousel()
-		{
-			// Builds the XAML tree; BaseCardView is null until this runs.
-			InitializeComponent();
-		}
 	}
 }

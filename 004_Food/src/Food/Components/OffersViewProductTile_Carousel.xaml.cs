@@ -22,15 +22,19 @@ public partial class OffersViewProductTile_Carousel : ContentView
     public static readonly BindableProperty IsLoadingProperty = BindableProperty.Create(nameof(IsLoading), typeof(bool), typeof(OffersViewProductTile_Carousel));
     public static readonly BindableProperty IsLockInUseProperty = BindableProperty.Create(nameof(IsLockInUse), typeof(bool), typeof(OffersViewProductTile_Carousel));
 
-    public OffersViewProductTile_Carousel()
-	{
-		InitializeComponent();
-	}
-
     public OffersViewProductViewModel Product
     {
         get => (OffersViewProductViewModel)GetValue(ProductProperty);
         set => SetValue(ProductProperty, value);
+    }
+
+    public string ProductName => Product?.NameParts is { } parts ? string.Join(" ", parts) : string.Empty;
+
+    protected override void OnPropertyChanged(string propertyName = null)
+    {
+        base.OnPropertyChanged(propertyName);
+        if (propertyName == nameof(Product))
+            OnPropertyChanged(nameof(ProductName));
     }
 
     /// <summary>

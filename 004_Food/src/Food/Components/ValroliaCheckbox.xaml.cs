@@ -23,7 +23,7 @@ public partial class ValroliaCheckbox : CustomContentView
     }
 
     public static readonly BindableProperty ChildAutomationIdProperty =
-        BindableProperty.Create(nameof(ChildAutomationId), typeof(string), typeof(NavigationButton), null, BindingMode.OneWay);
+        BindableProperty.Create(nameof(ChildAutomationId), typeof(string), typeof(ValroliaCheckbox), null, BindingMode.OneWay);
 
     public string ChildAutomationId
     {

@@ -13,6 +13,11 @@ public interface IWebViewService
 
     Task<WebViewView> GetCardRegistrationWebViewAsync();
 
+    /// <summary>
+    /// The AirMiles sign-in page, where a member sees the balances of the linked card.
+    /// </summary>
+    Task<WebViewView> GetAirMilesLoginWebViewAsync();
+
     Task<WebViewView> GetCartWebViewAsync();
 
     Task<WebViewView> GetCheckoutWebViewAsync();

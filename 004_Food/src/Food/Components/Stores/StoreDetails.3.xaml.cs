@@ -7,11 +7,6 @@ namespace Food.Components.Stores;
 
 public partial class StoreDetails : CustomContentView
 {
-    public StoreDetails()
-    {
-        InitializeComponent();
-    }
-
     private sealed class ScheduleDayTemplate
     {
         /// <summary>

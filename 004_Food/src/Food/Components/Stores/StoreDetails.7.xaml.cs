@@ -41,15 +41,6 @@ public partial class StoreDetails : CustomContentView
         BindableProperty.Create(nameof(IsEditMenuVisible),
             typeof(bool), typeof(StoreDetails), false, BindingMode.TwoWay);
 
-    public StoreDetails()
-    {
-        InitializeComponent();
-
-        // The command is set after InitializeComponent and flips IsSelected locally. Because
-        // IsSelected binds two-way, the flip reaches a bound source. A caller may replace the
-        // command and drop this behaviour.
-        ToggleIsSelectedCommand = new Command(() => IsSelected = !IsSelected);
-    }
 
     /// <summary>
     /// Casts the inherited context, so a context of any other type throws InvalidCastException here

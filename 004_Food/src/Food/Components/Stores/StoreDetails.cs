@@ -37,4 +37,9 @@ public partial class StoreDetails : global::JalbeRa.Controls.CustomContentView
 		groupLayout.Children.Add(separator);
 		return groupLayout;
 	}
+
+	/// <summary>
+	/// One service of a category: its title.
+	/// </summary>
+	private object CreateStoreServiceView() => new TemplateHost.ServiceTitleTemplate().LoadDataTemplate();
 }

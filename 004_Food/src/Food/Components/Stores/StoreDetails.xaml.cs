@@ -3,6 +3,7 @@ using System.Linq;
 using System.Threading.Tasks;
 using Food.Application.Caches;
 using Food.Application.Services;
+using Food.Application.UseCases.Stores;
 using Food.Application.ViewModels.Stores;
 using Food.Definitions.Enums;
 using Food.Resources;
@@ -27,6 +28,8 @@ namespace Food.Components.Stores
         /// field.
         /// </summary>
         private static IUserCache _userCache => DependencyService.Get<IUserCache>();
+
+        private static ISavePreferredStore _savePreferredStore => DependencyService.Get<ISavePreferredStore>();
 
         private static IXamarijalbeRaMapService _mapService => DependencyService.Get<IXamarijalbeRaMapService>();
 
@@ -74,6 +77,12 @@ namespace Food.Components.Stores
                     : ScrollOrientation.Neither,
                 mode: BindingMode.OneWay);
             this.InitializeComponent();
+
+            // The command flips IsSelected locally. Because IsSelected binds two-way, the flip reaches a bound
+            // source; a caller may replace the command.
+            ToggleIsSelectedCommand = new Command(() => IsSelected = !IsSelected);
+
+            ScheduleLayout.SetValue(BindableLayout.ItemTemplateProperty, CreateScheduleDayTemplate());
         }
 
         public StoreViewModel Store
@@ -173,7 +182,7 @@ namespace Food.Components.Stores
 
                     // Saved before either event is raised, so handlers see the new preferred
                     // store.
-                    await _userCache.SetPreferredStoreAsync(Store);
+                    await _savePreferredStore.ExecuteAsync(Store);
 
                     if (IsFromProfile)
                     {
@@ -199,7 +208,7 @@ namespace Food.Components.Stores
 
                     // Recorded before the save, so the event is tracked even if the save throws.
                     _trackingService.TrackSavePreferredStore<StoreDetails>();
-                    await _userCache.SetPreferredStoreAsync(Store);
+                    await _savePreferredStore.ExecuteAsync(Store);
 
                     // On this path the panel is left, and IsSaving and the indicator are not
                     // reset.

@@ -94,6 +94,17 @@ public class WebViewService : IWebViewService
     }
 
     /// <summary>
+    /// Gets the AirMiles sign-in webview.
+    /// </summary>
+    /// <returns>The webview.</returns>
+    public async Task<WebViewView?> GetAirMilesLoginWebViewAsync()
+    {
+        var url = await GetUriAsync(WebViewEnum.AirMilesLogin) ?? throw new InvalidOperationException($"No matching url in server response for page type {WebViewEnum.AirMilesLogin}");
+
+        return new WebViewView(new Uri(url), null, true, false, true, false, "", false, true, false, false);
+    }
+
+    /// <summary>
     /// Gets the cart webview.
     /// </summary>
     /// <returns>The webview.</returns>

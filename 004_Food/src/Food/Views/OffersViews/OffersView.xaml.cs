@@ -3,7 +3,6 @@ using System.Windows.Input;
 using Food.Views.OffersViews.Headers;
 using Food.Views.OffersViews.Ads;
 using Food.Views.OffersViews.Coupons;
-using Food.Views.OffersViews.DeliveryNotification;
 using Food.Views.OffersViews.Incentives;
 using Food.Views.OffersViews.OffersViewProductCarousel;
 using Food.Views.OffersViews.StoreProductFinder;

@@ -17,11 +17,14 @@ namespace Food.Views.ProductViews;
 public partial class SearchView : CustomContentView, IHandleStatusBars
 {
     /// <summary>
-    /// Wired to each AisleButton in AisleTemplate; the sender is that button, whose
+    /// Wired to each aisle button of the aisles template; the sender is that button, whose
     /// Metadata.IterationObject holds the tapped AisleViewModel.
     /// </summary>
-    private void AisleButton_Clicked(object? sender, EventArgs e)
+    private async void AisleButton_Clicked(Food.Views.OffersViews.AisleButton sender)
     {
-      
+        // An aisle opens its page of products.
+        if (sender.GetIterationObject() is AisleViewModel aisle)
+            await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.PushAsync(
+                new Food.Views.WebViews.WebViewView(aisle.WebViewUrl, null, true, true, true, true, aisle.Name, false, true, false, false), true)));
     }
 }
