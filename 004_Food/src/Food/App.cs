@@ -17,7 +17,6 @@ using JalbeRa.Definitions.Enums;
 using JalbeRa.Definitions.Exceptions;
 using JalbeRa.Definitions.Helpers;
 using JalbeRa.Definitions.Services;
-using JalbeRa.Management;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;
 using JalbeRa.ViewModels;

@@ -11,7 +11,7 @@ namespace Food.Components;
 /// Map control whose pin selection, info-window closing and pin removal are raised as events for
 /// the platform handler to act on, so shared code never touches native markers.
 /// </summary>
-public class CustomMap : Map
+public class CustomMap : Microsoft.Maui.Controls.Maps.Map
 {
     #region Binding and Properties
 

@@ -1,5 +1,4 @@
 using Food.Resources;
-using Microsoft.Extensions.Localization;
 using FFImageLoading.Maui;
 using Food.Application.ViewModels.Offers;
 using Food.Application.ViewModels.Seller;

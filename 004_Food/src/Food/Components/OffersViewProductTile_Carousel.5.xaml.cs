@@ -1,4 +1,3 @@
-using Food.Definitions.Classes;
 using Food.Gateway.APIClient;
 using Microsoft.Maui.Controls.Xaml;
 using System.Collections.Concurrent;

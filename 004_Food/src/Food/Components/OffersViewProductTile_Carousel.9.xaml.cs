@@ -1,7 +1,5 @@
 using Food.Application.Contracts.Dto.Catalog.Products;
-using Food.Models;
 using Food.Resources;
-using Food.Services.Nomenclature;
 
 namespace Food.Components
 {

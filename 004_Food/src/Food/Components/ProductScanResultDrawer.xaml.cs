@@ -1,13 +1,6 @@
 using Food.Application.ViewModels.Offers;
 using Food.Application.ViewModels.Products;
-using Food.Services.Location;
-using Food.Services.Membership;
-using Food.Services.Offer;
-using Food.Services.Product;
-using Food.Services.Profile;
-using Microsoft.Extensions.Localization;
 using Microsoft.Maui.Controls.Xaml;
-using JalbeRa.Controls.OfflineSwitch;
 using ZXing;
 using ZXing.Net.Maui;
 

@@ -7,8 +7,6 @@ using Food.Application.ViewModels.Stores;
 using Food.Application.Services.Features.Offers;
 using Food.Application.Services.Features.Stores;
 using Food.Extensions;
-using Food.Localization;
-using Food.Resource.Helpers;
 
 namespace Food.Components.Offers;
 

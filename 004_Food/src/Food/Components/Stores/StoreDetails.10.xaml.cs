@@ -8,7 +8,6 @@ using Microsoft.Maui.Graphics;
 using JalbeRa;
 using JalbeRa.Controls;
 
-using PanCardView.Processors;
 
 namespace Food.Components.Stores;
 

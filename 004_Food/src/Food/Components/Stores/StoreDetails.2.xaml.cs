@@ -7,9 +7,7 @@ using Microsoft.Maui.Controls;
 using Microsoft.Maui.Dispatching;
 using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Controls.Enums;
 using JalbeRa.Definitions.Extensions;
-using JalbeRa.Controls.Primitives;
 namespace Food.Components.Stores;
 
 public partial class StoreDetails : CustomContentView

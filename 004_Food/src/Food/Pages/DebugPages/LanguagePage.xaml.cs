@@ -2,7 +2,6 @@ using Food.Application.Services;
 using Food.Resources;
 using JalbeRa.Controls;
 using JalbeRa.Definitions.Enums;
-using JalbeRa.Factories;
 using JalbeRa.Resources.TranslateService;
 
 namespace Food.Pages.DebugPages;

@@ -2,7 +2,6 @@ using Food.Enums;
 using Microsoft.Maui.Controls;
 using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Builders;
 using System.Threading.Tasks;
 using Food.Application.Data.Accounts;
 using Food.Application.Services;

@@ -9,7 +9,6 @@ using Food.Application.ViewModels.Account.ManageCard;
 using Food.Definitions;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Gateway.APIResponse.AirMilesResponses;
 using Food.Definitions.Models.Account;
 using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.Tracking;
@@ -18,7 +17,6 @@ using Food.Pages;
 using Food.Resources.Common;
 using Microsoft.Maui.Controls.Internals;
 using JalbeRa.Controls;
-using JalbeRa.Networking;
 
 namespace Food.Views.AccountViews;
 

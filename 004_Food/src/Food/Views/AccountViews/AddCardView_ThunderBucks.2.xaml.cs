@@ -3,10 +3,7 @@ using Food.Application.ViewModels.Account.ManageCard;
 using Food.Definitions.Enums;
 using Food.Resources;
 using JalbeRa;
-using JalbeRa.Base;
 using JalbeRa.Controls;
-using JalbeRa.Controls.Popup;
-using JalbeRa.Controls.Res;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 

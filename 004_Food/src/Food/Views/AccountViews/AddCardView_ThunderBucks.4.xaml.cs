@@ -8,7 +8,6 @@ using Food.Pages;
 using Food.Resources;
 using Food.Services;
 using JalbeRa.Controls;
-using JalbeRa.Definitions.Animations.Helpers;
 using System;
 
 namespace Food.Views.AccountViews

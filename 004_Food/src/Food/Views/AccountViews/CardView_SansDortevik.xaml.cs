@@ -9,7 +9,6 @@ using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 using JalbeRa.Controls;
 using JalbeRa.Services;
-using JalbeRa.Models.Extensions;
 using JalbeRa.Enums;
 
 namespace Food.Views.AccountViews;

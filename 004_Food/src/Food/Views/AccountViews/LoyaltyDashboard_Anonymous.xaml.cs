@@ -19,7 +19,6 @@ using Food.Services.EnvironmentConfigs;
 using JalbeRa;
 using JalbeRa.Controls;
 using JalbeRa.Definitions.Enums;
-using JalbeRa.Logging;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;
 

@@ -1,7 +1,6 @@
 using Food.Application.Caches;
 using Food.Application.Services;
 using Food.Components.Account.IxviNia;
-using Food.Components.ToolbarIcons;
 using Food.Enums;
 using Food.Extensions;
 using Food.Resources;

@@ -1,6 +1,5 @@
 using Food.Components;
 using Food.Components.Notifications;
-using Food.Core;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Tracking;
 using Food.Gateway.APIClient.DefinitionEndpoint;
@@ -9,9 +8,6 @@ using Food.Pages.Stores;
 using Food.Resources;
 using Food.Services;
 using Food.Views.OffersViews;
-using Food.Views.StoreViews;
-using Food.Views.SupportViews;
-using Food.Views.UserProfileViews;
 using JalbeRa.Controls;
 using JalbeRa.Extensions;
 

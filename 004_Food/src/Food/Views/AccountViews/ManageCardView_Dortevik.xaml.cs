@@ -9,8 +9,6 @@ using JalbeRa.Controls;
 using JalbeRa.Helpers;
 using Food.Pages;
 using Food.Resources;
-using Food.Views.MainViews;
-using Food.Views.SystemViews;
 using Food.Definitions.Models.Orders;
 using Food.Definitions.Models.Stores;
 using Food.Definitions.Models.Account;

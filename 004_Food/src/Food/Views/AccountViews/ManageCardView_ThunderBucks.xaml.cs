@@ -4,7 +4,6 @@ using Food.Application.ViewModels.Account;
 using Food.Definitions.Enums;
 using Food.Resources;
 using JalbeRa.Controls;
-using JalbeRa.Definitions.Animations.Helpers;
 using JalbeRa.Helpers;
 using System;
 

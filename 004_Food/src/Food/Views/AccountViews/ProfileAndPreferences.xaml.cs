@@ -10,7 +10,6 @@ using Food.Pages.Stores;
 using Food.Resources;
 using Food.Services;
 using Food.Services.EnvironmentConfigs;
-using Food.Views.AccountViews.Base;
 using Food.Views.WebViews;
 using Food.Views.OffersViews;
 using JalbeRa.Controls;

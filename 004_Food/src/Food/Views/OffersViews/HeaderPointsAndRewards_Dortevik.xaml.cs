@@ -1,13 +1,10 @@
 using JalbeRa.Helpers;
-using JalbeRa.Logging;
 using Microsoft.Maui.Controls.Internals;
 using Food.Application.Caches;
 using Food.Resources;
-using Food.Services.Cache;
 using JalbeRa;
 using JalbeRa.Controls;
 using JalbeRa.Resources.TranslateService;
-using JalbeRa.Definitions.Resources.ModelTranslation;
 
 namespace Food.Views.OffersViews;
 

@@ -1,7 +1,6 @@
 namespace Food.Views.OffersViews
 {
 	using Food.Application.ViewModels.Aisles;
-	using Food.Definitions.Services;
 	using Food.Resources;
 	using Microsoft.Maui.Controls;
 	using Microsoft.Maui.Controls.Xaml;

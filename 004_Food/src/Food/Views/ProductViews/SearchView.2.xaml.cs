@@ -1,13 +1,8 @@
 using Food.Application.Services;
 using Food.Application.ViewModels.Aisles;
 using Food.Application.ViewModels.Lockers;
-using Food.Components.Events;
-using Food.Views.LockerViews;
-using Food.Views.ProductViews.Items;
 using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Definitions.Results;
-using JalbeRa.Dependencies;
 using JalbeRa.Extensions;
 using System.Runtime.CompilerServices;
 

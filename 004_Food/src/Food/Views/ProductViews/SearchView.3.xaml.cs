@@ -1,12 +1,8 @@
 using Food.Application.Services;
 using Food.Application.ViewModels.Products;
-using Food.Components.Products;
 using Food.Enums;
-using Food.Globalization;
-using Food.Pages.Products;
 using Food.Resources;
 using Food.Services;
-using Food.Views.ProductViews.Base;
 using JalbeRa.Controls;
 using JalbeRa.Definitions.Services;
 using Microsoft.Maui.Controls;

@@ -10,7 +10,6 @@ using System.Threading.Tasks;
 using Food.Resources;
 using JalbeRa.Converters;
 using Food.Services.Events;
-using JalbeRa.Definitions.Services.Types;
 using Food.Application.Caches;
 using JalbeRa.Services;
 

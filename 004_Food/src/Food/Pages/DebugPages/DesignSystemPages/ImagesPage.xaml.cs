@@ -1,4 +1,3 @@
-using Food.Pages.Components;
 using Food.Resources;
 using JalbeRa.Controls;
 

@@ -1,6 +1,5 @@
 namespace Food.Pages.DebugPages.DesignSystemPages;
 
-using Controls.AlienControls;
 using Microsoft.Maui.Graphics;
 
 [XamlCompilation(XamlCompilationOptions.Compile)]

@@ -1,6 +1,5 @@
 using Food.Definitions;
 using JalbeRa.Controls;
-using JalbeRa.Definitions.Controls;
 
 namespace Food.Pages.DebugPages.DesignSystemPages;
 

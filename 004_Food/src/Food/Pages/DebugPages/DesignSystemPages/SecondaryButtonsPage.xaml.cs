@@ -1,6 +1,5 @@
 using Food.Definitions;
 using JalbeRa.Controls;
-using JalbeRa.Definitions.Formatting;
 
 namespace Food.Pages.DebugPages.DesignSystemPages;
 

@@ -1,5 +1,4 @@
 using Food.Components;
-using Food.Components.HeaderImages;
 using JalbeRa;
 using static Microsoft.Maui.Controls.LayoutOptions;
 using static JalbeRa.VisualElementExtensions;

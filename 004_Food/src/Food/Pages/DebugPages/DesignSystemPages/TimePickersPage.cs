@@ -2,10 +2,7 @@ using System.Runtime.CompilerServices;
 using FFImageLoading.Maui;
 using Food.Application.Providers;
 using Food.Definitions;
-using Food.Pages.CardTemplatesPages;
-using Food.ViewModels;
 using JalbeRa;
-using Food.Pages.BarcodePages;
 using Color = Microsoft.Maui.Graphics.Color;
 namespace Food.Pages.DebugPages.DesignSystemPages;
 

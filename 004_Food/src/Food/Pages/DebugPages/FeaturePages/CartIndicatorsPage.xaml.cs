@@ -1,7 +1,6 @@
 using Food.Components;
 using Food.Pages.DebugPages.DesignSystemPages;
 using Food.Resources;
-using Food.Styles;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 using Microsoft.Maui.Graphics;

@@ -1,6 +1,4 @@
-using Food.Pages.Modals;
 using Food.Resources;
-using Food.Styles;
 using Food.Views.OffersViews;
 using Microsoft.Maui.Controls.Xaml;
 using JalbeRa.Controls;

@@ -5,7 +5,6 @@ using System.Threading.Tasks;
 using Food.Application.UseCases.Coupons;
 using Food.Components;
 using Food.Resources;
-using Food.Styles;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 using JalbeRa.Controls;

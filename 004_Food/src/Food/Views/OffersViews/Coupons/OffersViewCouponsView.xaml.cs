@@ -1,7 +1,6 @@
 using Food.Application.Commands.Coupons;
 using Food.Application.ViewModels.Coupons;
 using Food.Components;
-using Food.Services.TrackingService;
 using JalbeRa.Controls;
 using ZXing;
 

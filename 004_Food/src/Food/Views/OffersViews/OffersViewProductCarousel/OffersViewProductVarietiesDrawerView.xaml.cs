@@ -1,7 +1,6 @@
 using Food.Application.ViewModels.Offers.OffersViewProductCarouselViewModel;
 using Food.Application.ViewModels.Offers.OffersViewProductVarietiesDrawer;
 using Food.Components;
-using Food.Converters;
 using JalbeRa.Resources.TranslateService;
 using Food.Application.UseCases.NewOffers.OffersViewProductCarousel;
 using Food.Definitions.Exceptions;
