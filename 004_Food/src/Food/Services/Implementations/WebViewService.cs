@@ -53,7 +53,7 @@ public class WebViewService : IWebViewService
                 {
                     // Up to five retries are allowed. A null result is cached too, so later calls
                     // in that language return null until ClearCache runs.
-                    _cache[_translateService.CurrentLanguage] = values = await _network.RetryIfNeededAsync(async () => await _api.GetPagesAsync(_translateService.CurrentLanguage), maxRetryCount: 5);
+                    _cache[_translateService.CurrentLanguage] = values = await _network.RetryIfNeededAsync(async () => await _api.GetPagesAsync(_translateService.CurrentLanguage), maxAttempts: 5);
                 }
             }
         }
