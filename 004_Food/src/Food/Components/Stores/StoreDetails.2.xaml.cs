@@ -2,7 +2,6 @@ using System;
 using FFImageLoading.Maui;
 using FFImageLoading;
 using Food.Application.ViewModels.Stores;
-using Food.Resources.Strings;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Dispatching;
 using JalbeRa;

@@ -14,7 +14,6 @@ using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.Tracking;
 using Food.Gateway.APIClient.Services;
 using Food.Pages;
-using Food.Resources.Common;
 using Microsoft.Maui.Controls.Internals;
 using JalbeRa.Controls;
 

@@ -1,5 +1,4 @@
 using System.Threading.Tasks;
-using Food.Resources.ColorThemes.Base;
 using Microsoft.Maui.Controls;
 using JalbeRa.Controls;
 using JalbeRa;

@@ -1,4 +1,3 @@
-using Food.Resources.ColorThemes.Base;
 
 namespace Food.Pages.DebugPages.DesignSystemPages;
 

@@ -1,7 +1,7 @@
 using Food.Components;
 using JalbeRa;
 using static Microsoft.Maui.Controls.LayoutOptions;
-using static JalbeRa.VisualElementExtensions;
+using static JalbeRa.Extensions.VisualElementExtensions;
 
 
 namespace Food.Pages.DebugPages.DesignSystemPages;
