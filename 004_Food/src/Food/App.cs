@@ -109,7 +109,7 @@ namespace Food
 
                 // Runs after Resume is raised, on every resume, on top of the once-only check on
                 // first page appearance.
-                await _verifyBiometrySettingsChanged.ExecuteAsync();
+                await _verifyBiometrySettingsChanged.ExecuteAsync(CancellationToken.None);
 
                 // Only on iOS is the current page's appearing logic rerun on resume, whether it is
                 // the top of a NavigationPage root or the root itself.
@@ -136,7 +136,7 @@ namespace Food
                     // Cleared before the await, so a second page appearing while the check is
                     // still running does not start it again.
                     _firstTimeForInstance = false;
-                    await _verifyBiometrySettingsChanged.ExecuteAsync();
+                    await _verifyBiometrySettingsChanged.ExecuteAsync(CancellationToken.None);
                 }
             });
         }

@@ -1,5 +1,6 @@
 using Food.Definitions.Models.Account;
 using System;
+using System.Collections.Generic;
 using System.Threading.Tasks;
 
 namespace Food.Definitions.Repositories;
@@ -12,4 +13,9 @@ public interface IUserSettingsRepository
     Task<UserSettingsModel?> GetUserSettingsAsync(Guid userId);
     Task SaveUserSettingsAsync(UserSettingsModel userSettingsModel);
     Task StoreRecentlyScannedProductSkuAsync(string sku);
+    /// <summary>
+    /// The skus scanned on this device with when each was last scanned, newest first.
+    /// </summary>
+    Task<List<(string sku, DateTime timestamp)>> GetRecentlyScannedProductSkusAsync();
+    Task ClearRecentlyScannedProductSkusAsync();
 }

@@ -34,4 +34,6 @@ public interface IIconService
     string Icon_Aisles_Selected { get; }
     string Icon_QuickShop { get; }
     string Icon_QuickShop_Selected { get; }
+    string Icon_Account { get; }
+    string Icon_Account_Selected { get; }
 }

@@ -118,7 +118,7 @@ public class CustomContentView : ContentView, ICustomContent
 	
 	// locking
 
-	public static BindableProperty IsLockInUseProperty => CustomContentPage.IsLockInUseProperty;
+	public static readonly BindableProperty IsLockInUseProperty = CustomContentPage.IsLockInUseProperty;
 
 	public object LockObject
 	{

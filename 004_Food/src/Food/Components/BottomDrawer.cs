@@ -1,5 +1,7 @@
 using Food.Resources;
 using JalbeRa.Controls;
+using JalbeRa.Definitions.Extensions;
+using JalbeRa.Definitions.Services;
 
 namespace Food.Components;
 
@@ -87,10 +89,19 @@ public class BottomDrawer : CustomContentView
     }
 
     /// <summary>
+    /// Raised when the drawer is being closed (by its owner, a button inside it or a tap on the shade), before it
+    /// goes.
+    /// </summary>
+    public event AsyncHandler? Closing;
+
+    /// <summary>
     /// Leaves the modals of its navigation (wherever it stands among them), or, placed in a view, hides itself.
     /// </summary>
     public async Task CloseAsync()
     {
+        if (Closing is { } closing)
+            await closing.InvokeAsync();
+
         if (InnerNavigation is { } navigation && navigation.ModalStack.Contains(this))
         {
             if (navigation.ModalStack[^1] == this)

@@ -133,6 +133,16 @@ public partial class CanadaPostSuggestionsDropdown : CustomContentView
         });
     }
 
+    /// <summary>
+    /// Drops the search waiting for a pause in the typing, so a late answer cannot reopen the list, and forgets the
+    /// last input so the next search asks again.
+    /// </summary>
+    public void CancelCurrentSearch()
+    {
+        _throttler.Cancel();
+        _lastInput = null;
+    }
+
     public async Task CloseAsync()
     {
         await HandleExceptionAsync(async () =>

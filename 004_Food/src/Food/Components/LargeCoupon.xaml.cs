@@ -202,7 +202,8 @@ public partial class LargeCoupon : CustomContentView, ICouponTile
         // Each 2500 ms run takes step from 0 to 1, so the circle grows and shrinks twice: step
         // 0.25 gives 54, step 0.5 gives 0, and step 0.75 gives 54 again. It repeats while the card
         // is apparent and IsAnimating stays true.
-        await this.AnimateAsync("AnimateButton", step =>
+        // The animation repeats by itself while the predicate holds, so nothing waits on it.
+        this.Animate("AnimateButton", step =>
         {
             // calculates the sin value of step to create a cycling back and forth animation
             // cycling times is 2，activating the trigonometric function sin when input value is 2π
@@ -214,7 +215,7 @@ public partial class LargeCoupon : CustomContentView, ICouponTile
         16,
         _circleAnimationTransitionMs,
         Easing.Linear,
-        () => IsCurrentlyApparent && IsAnimating);
+        repeat: () => IsCurrentlyApparent && IsAnimating);
     }
 
     public void IsAnimatingChanged(bool value)

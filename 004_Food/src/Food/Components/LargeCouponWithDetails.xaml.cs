@@ -1,5 +1,4 @@
 using FFImageLoading;
-using Food.Application.Resources;
 using Food.Application.Services;
 using Food.Application.ViewModels.Coupons;
 using Food.Helpers;

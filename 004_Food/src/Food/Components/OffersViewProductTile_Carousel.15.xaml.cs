@@ -1,7 +1,6 @@
 using Food.Resources;
 using FFImageLoading.Maui;
 using Food.Application.ViewModels.Offers;
-using Food.Application.ViewModels.Seller;
 using Microsoft.Maui.Controls.Xaml;
 using JalbeRa;
 

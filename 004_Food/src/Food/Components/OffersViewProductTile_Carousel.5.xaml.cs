@@ -1,4 +1,3 @@
-using Food.Gateway.APIClient;
 using Microsoft.Maui.Controls.Xaml;
 using System.Collections.Concurrent;
 using System = global::System;

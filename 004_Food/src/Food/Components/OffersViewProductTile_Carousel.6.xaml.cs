@@ -1,4 +1,5 @@
 using Food.Application.ViewModels.Offers;
+using Food.Application.ViewModels.Offers.ProductsCarouselViewModel;
 
 namespace Food.Components
 {
@@ -27,10 +28,10 @@ namespace Food.Components
                     };
 
                     // Bind properties to the data properties.
-                    label.SetBinding(Label.TextProperty, new Binding(nameof(ProductsCarouselViewModel.ProductLinePartViewModel.Text)));
+                    label.SetBinding(Label.TextProperty, new Binding(nameof(ProductLinePartViewModel.Text)));
                     // Each line part carries its own decoration, such as a struck-through old
                     // price.
-                    label.SetBinding(Label.TextDecorationsProperty, new Binding(nameof(ProductsCarouselViewModel.ProductLinePartViewModel.TextDecorations)));
+                    label.SetBinding(Label.TextDecorationsProperty, new Binding(nameof(ProductLinePartViewModel.TextDecorations)));
 
                     // With zero padding, the label's 12-unit side margin gives the only gap inside
                     // the stroke.

@@ -1,5 +1,6 @@
 using Food.Application.Enums;
 using Food.Application.ViewModels.Offers;
+using Food.Application.ViewModels.Offers.ProductsCarouselViewModel;
 using Microsoft.Maui.Controls;
 
 namespace Food.Components;
@@ -14,9 +15,9 @@ public partial class OffersViewProductTile_Carousel : ContentView
 	private static Span CreateProductLinePartSpan()
 	{
 		var span = new Span();
-		span.SetBinding(Span.TextProperty, static (ProductsCarouselViewModel.ProductLinePartViewModel part) => part.Text);
+		span.SetBinding(Span.TextProperty, static (ProductLinePartViewModel part) => part.Text);
 		// Bound per part, so a struck-through old price leaves the other parts undecorated.
-		span.SetBinding(Span.TextDecorationsProperty, static (ProductsCarouselViewModel.ProductLinePartViewModel part) => part.TextDecorations);
+		span.SetBinding(Span.TextDecorationsProperty, static (ProductLinePartViewModel part) => part.TextDecorations);
 		return span;
 	}
 }

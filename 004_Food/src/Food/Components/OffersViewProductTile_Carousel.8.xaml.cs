@@ -1,4 +1,3 @@
-using Food.Gateway;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 using Microsoft.Maui.Layouts;

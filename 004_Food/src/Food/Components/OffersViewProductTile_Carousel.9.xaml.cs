@@ -1,4 +1,3 @@
-using Food.Application.Contracts.Dto.Catalog.Products;
 using Food.Resources;
 
 namespace Food.Components

@@ -161,26 +161,26 @@ public partial class ResizableBottomDrawer : Grid
         nameof(IsMinimized),
         typeof(bool),
         typeof(ResizableBottomDrawer),
-        bindingMode: BindingMode.OneWayToSource);
+        defaultBindingMode: BindingMode.OneWayToSource);
 
     private static readonly BindableProperty IsMaximizedProperty = BindableProperty.Create(
         nameof(IsMaximized),
         typeof(bool),
         typeof(ResizableBottomDrawer),
-        bindingMode: BindingMode.OneWayToSource,
+        defaultBindingMode: BindingMode.OneWayToSource,
         propertyChanged: static (x, _, v) => ((ResizableBottomDrawer)x).MaximizedStateChanged?.Invoke((bool)v));
 
     private static readonly BindableProperty IsPanningProperty = BindableProperty.Create(
         nameof(IsPanning),
         typeof(bool),
         typeof(ResizableBottomDrawer),
-        bindingMode: BindingMode.OneWayToSource);
+        defaultBindingMode: BindingMode.OneWayToSource);
 
     private static readonly BindableProperty IsPanningFromMaximizedStateProperty = BindableProperty.Create(
         nameof(IsPanningFromMaximizedState),
         typeof(bool),
         typeof(ResizableBottomDrawer),
-        bindingMode: BindingMode.OneWayToSource);
+        defaultBindingMode: BindingMode.OneWayToSource);
 
     private static readonly BindableProperty AllowFullyMaximizedStateProperty = BindableProperty.Create(
         nameof(AllowFullyMaximizedState),

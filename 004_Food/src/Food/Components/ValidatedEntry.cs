@@ -45,7 +45,11 @@ public class ValidatedEntry : CustomContentView
         Entry.SetBinding(StyleProperty, new Binding(nameof(EntryStyle), source: this));
         Entry.SetBinding(CustomEntry.BackgroundColorProperty, new Binding(nameof(EntryBackgroundColor), source: this));
         Entry.TextChanged += (_, e) => TextChanged?.Invoke(this, e);
-        Entry.Unfocused += (_, e) => Unfocused?.Invoke(this, e);
+        Entry.Unfocused += (_, e) =>
+        {
+            if (!_unfocusingWithoutValidation)
+                Unfocused?.Invoke(this, e);
+        };
 
         var label = new Label { Style = StaticStyle.FieldLabelNormal };
         label.SetBinding(Microsoft.Maui.Controls.Label.TextProperty, new Binding(nameof(Label), source: this));
@@ -59,6 +63,25 @@ public class ValidatedEntry : CustomContentView
     }
 
     public CustomEntry Entry { get; }
+
+    private bool _unfocusingWithoutValidation;
+
+    /// <summary>
+    /// Takes the focus from the field without raising Unfocused, so the checks its owner runs on leaving the field
+    /// do not run (a value filled in by code, e.g. a chosen address).
+    /// </summary>
+    public void UnfocusWithoutValidation()
+    {
+        _unfocusingWithoutValidation = true;
+        try
+        {
+            Entry.Unfocus();
+        }
+        finally
+        {
+            _unfocusingWithoutValidation = false;
+        }
+    }
 
     public string Text { get => (string)GetValue(TextProperty); set => SetValue(TextProperty, value); }
     public string Placeholder { get => (string)GetValue(PlaceholderProperty); set => SetValue(PlaceholderProperty, value); }

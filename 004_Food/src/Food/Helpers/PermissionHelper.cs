@@ -84,7 +84,7 @@ public static class PermissionHelper<TPermission> where TPermission : Permission
             {
                 PermissionStatus.Granted => PermissionResultEnum.Granted,
                 PermissionStatus.Denied => PermissionResultEnum.Denied,
-                _ => PermissionResultEnum.Unknown,
+                _ => PermissionResultEnum.Unkown,
             };
         }
         return PermissionResultEnum.Granted;

@@ -61,7 +61,7 @@ public partial class FullScreenCardPage : CustomContentPage, IHandleStatusBars
             // Status bars are only changed on iOS.
             if (DeviceInfo.Platform == DevicePlatform.iOS)
             {
-                    await CustomApp.ConfigureStatusBarsAsync(false, Colors.White, Enums.StatusBarTextStyleEnum.Dark, null);
+                    await CustomApp.ConfigureStatusBarsAsync(false, Colors.White, JalbeRa.Enums.StatusBarTextStyleEnum.Dark, null);
                 
             }
         });

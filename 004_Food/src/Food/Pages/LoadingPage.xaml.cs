@@ -96,7 +96,7 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
 
 	public async Task SetupStatusBars()
 	{
-		await CustomApp.ConfigureStatusBarsAsync(isLightTheme: true, backgroundColor: LoadingBackgroundColor, StatusBarTextStyleEnum.Light);
+		await CustomApp.ConfigureStatusBarsAsync(false, LoadingBackgroundColor, StatusBarTextStyleEnum.Light);
 	}
 
 	protected override async Task OnCustomAppearing()

@@ -1,5 +1,6 @@
 using Food.Definitions.Enums;
 using JalbeRa.Controls;
+using JalbeRa.Controls.Extensions;
 using JalbeRa.Interfaces;
 
 namespace Food.Pages;
@@ -152,7 +153,7 @@ public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleSt
                             // into place; with a height of 70, progress 0.5 gives -35.
                             Header.TranslationY = (1 - i) * -Header.Height;
                         },
-                        easing: Transitions.GentleScaleInFadeInEasing,
+                        easing: Easing.SinOut,
                         onFinish: (_, final) =>
                         {
                             if (final) Header.TranslationY = 0;

@@ -582,11 +582,11 @@ public partial class MasterPage
                 {
                     NavigationStackEnum.Normal => manager.CurrentNavigationStackType,
                     NavigationStackEnum.Home => NavigationStackEnum.Offers,
-                    NavigationStackEnum.FlyerStack => NavigationStackEnum.Flyer,
                     NavigationStackEnum.Ecomm or NavigationStackEnum.Search => NavigationStackEnum.Aisles,
                     NavigationStackEnum.Purchases or NavigationStackEnum.Favorites => NavigationStackEnum.QuickShop,
-                    NavigationStackEnum.AccountStack or NavigationStackEnum.AccountPage or NavigationStackEnum.Account_Loyalty
-                        or NavigationStackEnum.Profile or NavigationStackEnum.Program => NavigationStackEnum.Account,
+                    // TruffleHog_1 is where a newly linked card sends the user: the account tab and its card.
+                    NavigationStackEnum.Account_Loyalty or NavigationStackEnum.Profile or NavigationStackEnum.Program
+                        or NavigationStackEnum.TruffleHog_1 => NavigationStackEnum.Account,
                     _ => navigationStackEnum,
                 };
                 return manager.Stacks.FirstOrDefault(x => x.NavigationType == tab);

@@ -23,7 +23,6 @@ namespace Food.Pages
             HideSoftInputOnTapped = true;
             NavigationPage.SetBackButtonTitle(this, "");
             NavigationPage.SetHasNavigationBar(this, false);
-            Visual = VisualMarker.Material;
 
             var rootLayout = new Grid
             {

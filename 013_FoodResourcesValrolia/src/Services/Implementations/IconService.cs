@@ -49,5 +49,7 @@ namespace Food.Resources.Valrolia.Services.Implementations
         public string Icon_Aisles_Selected => "icon_aisles_selected";
         public string Icon_QuickShop => "icon_quick_shop";
         public string Icon_QuickShop_Selected => "icon_quick_shop_selected";
+        public string Icon_Account => "icon_account";
+        public string Icon_Account_Selected => "icon_account_selected";
     }
 }

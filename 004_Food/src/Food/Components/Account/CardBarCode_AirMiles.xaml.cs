@@ -1,10 +1,6 @@
 using Food.Application.Caches;
-using Food.Application.Unions;
 using Food.Application.ViewModels.Account;
 using Food.Definitions.Enums;
-using Food.Gateway.Interfaces;
-using Food.Gateway.Requests;
-using Food.Gateway.Responses;
 using Food.Helpers;
 using Food.Resources;
 using JalbeRa.Controls;
@@ -35,7 +31,7 @@ public partial class CardBarCode_AirMiles : CustomContentView
     {
         // The binding is set before InitializeComponent so the XAML sees a card number from its
         // first layout. OneWay means edits to FormattedCardNumber never write back to the cache.
-        BindingHelper.SetBinding(this, FormattedCardNumberProperty, x => x.UserCache.PrimaryCardNumber, x => x.FormatCardNumber(LoyaltyProgramEnum.AirMiles), mode: BindingMode.OneWay);
+        BindingHelper.SetBinding(this, FormattedCardNumberProperty, x => x.UserCache.PrimaryCardNumber, number => CardViewModel.FormatCardNumber(number, LoyaltyProgramEnum.AirMiles), mode: BindingMode.OneWay);
 
         InitializeComponent();
     }

@@ -1,10 +1,6 @@
 using Food.Application.Caches;
-using Food.Application.Unions;
 using Food.Application.ViewModels.Account;
 using Food.Definitions.Enums;
-using Food.Gateway.Interfaces;
-using Food.Gateway.Requests;
-using Food.Gateway.Responses;
 using Food.Helpers;
 using Food.Resources;
 using JalbeRa.Controls;
@@ -31,7 +27,7 @@ public partial class CardBarCode_ThunderBucks : CustomContentView
     {
         // Same source as the Air Miles card, formatted for ThunderBucks instead. It is bound ahead
         // of InitializeComponent so the markup has a value when it first binds.
-        BindingHelper.SetBinding(this, FormattedCardNumberProperty, x => x.UserCache.PrimaryCardNumber, x => x.FormatCardNumber(LoyaltyProgramEnum.ThunderBucks), mode: BindingMode.OneWay);
+        BindingHelper.SetBinding(this, FormattedCardNumberProperty, x => x.UserCache.PrimaryCardNumber, number => CardViewModel.FormatCardNumber(number, LoyaltyProgramEnum.ThunderBucks), mode: BindingMode.OneWay);
 
         InitializeComponent();
     }

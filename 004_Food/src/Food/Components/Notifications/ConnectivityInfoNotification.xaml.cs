@@ -91,13 +91,13 @@ public partial class ConnectivityInfoNotification : CustomContentView
             // The short delay allows a layout pass, so Height is measured before it is used as the
             // starting offset.
             await Task.Delay(1);
-            await TranslateTo(0, Height, 0);
+            await this.TranslateTo(0, Height, 0);
 
             InputTransparent = false;
             Opacity = 1;
 
             // Slides up from its own height to its place over 250 ms.
-            await TranslateTo(0, 0, 250, Easing.Linear);
+            await this.TranslateTo(0, 0, 250, Easing.Linear);
         }));
     }
 }

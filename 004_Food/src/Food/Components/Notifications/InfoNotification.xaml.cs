@@ -19,7 +19,7 @@ public partial class InfoNotification
 	public static readonly BindableProperty InnerContentProperty = BindableProperty.Create(nameof(InnerContent),
 	typeof(View),
 	typeof(InfoNotification),
-	bindingMode: BindingMode.OneWay);
+	defaultBindingMode: BindingMode.OneWay);
 
 	public View InnerContent
 	{
@@ -31,7 +31,7 @@ public partial class InfoNotification
 		typeof(bool),
 		typeof(InfoNotification),
 		defaultValue: true,
-		bindingMode: BindingMode.OneWay);
+		defaultBindingMode: BindingMode.OneWay);
 
 	public bool IsDismissable
 	{
@@ -43,7 +43,7 @@ public partial class InfoNotification
 		typeof(bool),
 		typeof(InfoNotification),
 		defaultValue: true,
-		bindingMode: BindingMode.OneWay);
+		defaultBindingMode: BindingMode.OneWay);
 
 	public bool TapDismissesNotification
 	{
@@ -55,7 +55,7 @@ public partial class InfoNotification
 		typeof(int),
 		typeof(InfoNotification),
 		defaultValue: 0,
-		bindingMode: BindingMode.OneWay);
+		defaultBindingMode: BindingMode.OneWay);
 
 	public int BorderCornerRadius
 	{

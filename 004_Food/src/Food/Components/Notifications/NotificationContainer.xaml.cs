@@ -84,7 +84,7 @@ public partial class NotificationContainer : CustomContentView
 
     #endregion
 
-    public async Task AddAsync(View dialog) => await this.HandleExceptionAsync(async () =>
+    public async Task AddAsync(View dialog) => await HandleExceptionAsync(async () =>
     {
         await UseMainThreadAsync(() => this.Container.Children.Add(dialog));
     });

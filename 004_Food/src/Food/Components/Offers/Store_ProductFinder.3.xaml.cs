@@ -4,8 +4,6 @@ using Microsoft.Maui.Controls.Xaml;
 using Food.Components.Stores;
 using Food.Application.ViewModels.Offers;
 using Food.Application.ViewModels.Stores;
-using Food.Application.Services.Features.Offers;
-using Food.Application.Services.Features.Stores;
 using Food.Extensions;
 
 namespace Food.Components.Offers;

@@ -1,6 +1,7 @@
 using Food.Application.ViewModels.Stores;
 using Food.Components.Stores;
 using Food.Definitions.Models.Tracking;
+using Food.Application.Helpers;
 using Food.Helpers;
 using Food.Resources;
 using Microsoft.Maui.Controls.Xaml;

@@ -1,7 +1,5 @@
-using Food.Application.Models.Stores;
 using Food.Application.ViewModels.Stores;
 using Food.Resources;
-using Food.Views.Stores;
 using Microsoft.Maui.Controls.Shapes;
 using JalbeRa.Controls;
 

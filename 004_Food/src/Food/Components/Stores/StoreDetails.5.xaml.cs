@@ -1,9 +1,3 @@
-using Food.Application.Infra.Services;
-using Food.Application.State.Stores;
-using Food.Definitions.Base;
-using Food.Definitions.Businesses;
-using Food.Gateway.HTTPServices.Info;
-using Food.Services.Apis;
 using Microsoft.Maui.Controls.Xaml;
 using JalbeRa.Controls;
 

@@ -207,7 +207,7 @@ namespace Food.Components.Stores
                     SaveAsFavActivityIndicator.IsVisible = SaveAsFavActivityIndicator.IsRunning = IsSaving = true;
 
                     // Recorded before the save, so the event is tracked even if the save throws.
-                    _trackingService.TrackSavePreferredStore<StoreDetails>();
+                    _trackingService.TrackStoreSaveAsFavourite(typeof(StoreDetails));
                     await _savePreferredStore.ExecuteAsync(Store);
 
                     // On this path the panel is left, and IsSaving and the indicator are not

@@ -182,7 +182,7 @@ public partial class OnboardingPage_Dortevik : CustomContentPage, IHandleStatusB
 		await HandleExceptionAsync(async () =>
 		{
 			// Configure status bars
-			await CustomApp.ConfigureStatusBarsAsync(false, BackgroundColor);
+			await CustomApp.ConfigureStatusBarsAsync(false, BackgroundColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
 		});
     }
 }

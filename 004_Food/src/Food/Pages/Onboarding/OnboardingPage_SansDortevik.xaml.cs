@@ -112,7 +112,7 @@ public partial class OnboardingPage_SansDortevik : CustomContentPage, IHandleSta
                        {
                            // Not awaited, so appearing is never delayed by tracking, and a failure
                            // in that task is not seen by HandleException.
-                           _ = _trackingService.TrackLoyaltyBenefits(GetType());
+                           _trackingService.TrackLoyaltyBenefits(GetType());
                        }
            );
 
@@ -123,7 +123,7 @@ public partial class OnboardingPage_SansDortevik : CustomContentPage, IHandleSta
     {
         await HandleExceptionAsync(async () =>
                                   {
-                                      await CustomApp.ConfigureStatusBarsAsync(false, this.BackgroundColor);
+                                      await CustomApp.ConfigureStatusBarsAsync(false, this.BackgroundColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
                                   }
             );
     }

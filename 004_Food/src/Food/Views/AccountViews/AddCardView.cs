@@ -3,7 +3,6 @@ using Microsoft.Maui.Controls;
 using JalbeRa;
 using JalbeRa.Controls;
 using System.Threading.Tasks;
-using Food.Application.Data.Accounts;
 using Food.Application.Services;
 using Food.Application.Caches;
 namespace Food.Views.AccountViews

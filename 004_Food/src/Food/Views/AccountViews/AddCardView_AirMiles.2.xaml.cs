@@ -1,5 +1,4 @@
 using Food.Application.Enums;
-using Food.Application.ExternalServices.Common;
 using Food.Application.ViewModels;
 using Food.Application.ViewModels.Account;
 using Food.Application.ViewModels.Account.ManageCard;
@@ -7,8 +6,6 @@ using Food.Components;
 using Food.Components.Notifications;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Cards;
-using Food.Gateway.APIClient.APIInterfaces.Cards;
-using Food.Gateway.APIClient.APIInterfaces.Common;
 using Food.Pages;
 using Food.Resources;
 using Microsoft.Maui;
@@ -122,7 +119,6 @@ public partial class AddCardView_AirMiles : CustomContentView
         CardNumberEntry = new ValidatedEntry
         {
             VerticalOptions = LayoutOptions.FillAndExpand,
-            Visual = VisualMarker.Material,
         };
         CardNumberEntry.SetValue(ValidatedEntry.EntryBackgroundColorProperty, StaticResource.LightBackgroundColor);
         CardNumberEntry.SetBinding(ValidatedEntry.EntryStyleProperty, new Binding("Vm.CardNumberEntryStyle"));

@@ -1,7 +1,5 @@
 using Food.Application.Enums;
-using Food.Application.Messages;
 using Food.Application.ViewModels.Account.ManageCard;
-using Food.Application.ViewModels.App;
 using Food.Views.WebViews;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Layouts;
@@ -9,7 +7,6 @@ using JalbeRa.Controls;
 using JalbeRa.Validation;
 using System.Collections.Immutable;
 using System.Text.RegularExpressions;
-using Food.Application.Keys;
 using Food.Application.ViewModels.Account;
 using Food.Definitions.Enums;
 

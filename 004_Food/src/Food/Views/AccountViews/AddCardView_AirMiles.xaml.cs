@@ -1,7 +1,4 @@
-using Food.Application.Cache;
 using Food.Application.Caches;
-using Food.Application.Definitions;
-using Food.Application.Definitions.Services;
 using Food.Application.Enums;
 using Food.Application.UseCases.Account;
 using Food.Application.ViewModels.Account.ManageCard;
@@ -300,7 +297,7 @@ public partial class AddCardView_AirMiles : CustomContentView
                     Vm.PostalCode = address.PostalCode;
                     AddressCompletion.CancelCurrentSearch();
                     (AddressCompletion as View).IsVisible = false;
-                    AddressLine1Entry.Entry.UnfocusWithoutValidation();
+                    AddressLine1Entry.UnfocusWithoutValidation();
                 });
                 await Task.CompletedTask;
                 // Refocusing happens outside WithoutAddressCompletion, after the entry was

@@ -15,6 +15,8 @@ using JalbeRa.Controls;
 using JalbeRa.Definitions.Extensions;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Extensions;
+using JalbeRa.Services;
+using Food.Definitions.Models.Cards;
 using ZXing.Net.Maui;
 
 namespace Food.Views.AccountViews;

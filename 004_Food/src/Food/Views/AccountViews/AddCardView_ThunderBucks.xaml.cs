@@ -121,7 +121,6 @@ public partial class AddCardView_ThunderBucks : CustomContentView
         CardNumberEntry = new ValidatedEntry
         {
             Margin = new Thickness(40, 0),
-            Visual = VisualMarker.Material
         };
         CardNumberEntry.SetValue(ValidatedEntry.EntryBackgroundColorProperty, StaticResource.LightBackgroundColor);
         CardNumberEntry.SetBinding(ValidatedEntry.EntryStyleProperty, new Binding("Vm.CardNumberEntryStyle"));

@@ -99,7 +99,7 @@ public partial class CardView_Dortevik : CustomContentView, IHandleStatusBars
     {
         await HandleExceptionAsync(async () =>
         {
-            await CustomApp.ConfigureStatusBarsAsync(false, StaticResource.WhiteColor);
+            await CustomApp.ConfigureStatusBarsAsync(false, StaticResource.WhiteColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
         });
     }
 

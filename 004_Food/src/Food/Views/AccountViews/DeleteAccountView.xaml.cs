@@ -63,7 +63,7 @@ public partial class DeleteAccountView : CustomContentView
             {
                 // The handle is disposed when this lambda exits, so the indicator stops on both
                 // the early returns below and the success path.
-                await using IndicatorHandleAsync indicatorHandle = await ((CustomButton)sender).UseIndicatorAsync(DeleteSubmitActivityIndicator);
+                await using var indicatorHandle = await ((CustomButton)sender).UseIndicatorAsync(DeleteSubmitActivityIndicator);
                 // Known refusals are shown in the error label and tracked, then the return skips
                 // the confirmation drawer; any other exception goes on to HandleExceptionAsync.
                 try

@@ -48,7 +48,7 @@ public partial class LegalMentions : CustomContentView
     protected override Task OnCustomAppearing()
     {
         // Tracking is not awaited, so appearing completes without waiting for it.
-        _ = HandleException(() => _trackingService.TrackAccountProfileLegal(GetType()));
+        HandleException(() => _trackingService.TrackAccountProfileLegal(GetType()));
         return Task.CompletedTask;
     }
 

@@ -2,7 +2,6 @@ using Food.Components;
 using Food.Components.Notifications;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Tracking;
-using Food.Gateway.APIClient.DefinitionEndpoint;
 using Food.Pages;
 using Food.Pages.Stores;
 using Food.Resources;
@@ -40,7 +39,7 @@ public partial class LoyaltyDashboard_NotMember_ThunderBucks : CustomContentView
             // already under way.
             await UseLockAsync(async () =>
             {
-                await CustomApp.ConfigureStatusBarsAsync(false, StaticResource.WhiteColor);
+                await CustomApp.ConfigureStatusBarsAsync(false, StaticResource.WhiteColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
             });
         });
     }

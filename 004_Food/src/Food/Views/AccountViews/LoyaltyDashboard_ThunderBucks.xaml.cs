@@ -108,9 +108,9 @@ public partial class LoyaltyDashboard_ThunderBucks : IHandleStatusBars
         {
             await UseLockAsync(async () =>
             {
-                // Opens directly on the coupons tab.
+                // Opens directly on the second tab, the rewards (where the coupons are).
                 var cardView =
-                    new CardView_ThunderBucks(Application.Enums.CardView_ThunderBucks_TabEnum.CouponsTabActiveSelected);
+                    new CardView_ThunderBucks(Application.Enums.CardView_ThunderBucks_TabEnum.Rewards);
                 
                 await InnerNavigation.PushAsync(cardView, false);
             });

@@ -26,10 +26,8 @@ namespace Food.Views.AccountViews
         {
             // The binding is set before InitializeComponent so the XAML already sees
             // FormattedCardNumber wired up; formatting uses the AIR_MILES rules.
-            this.SetBinding(
-                source: _ => _.UserCache.User.PrimaryCard.Number,
-                targetProperty: FormattedCardNumberProperty,
-                converter: _ => CardViewModel.FormatCardNumber(_, Definitions.Enums.LoyaltyProgramEnum.AirMiles));
+            BindingHelper.SetBinding(this, FormattedCardNumberProperty, x => x.UserCache.User.PrimaryCard.Number,
+                number => CardViewModel.FormatCardNumber(number, Definitions.Enums.LoyaltyProgramEnum.AirMiles));
 
             this.InitializeComponent();
         }

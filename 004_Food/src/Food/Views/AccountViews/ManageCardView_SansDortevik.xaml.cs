@@ -1,3 +1,4 @@
+using JalbeRa.Helpers;
 using Food.Application.Caches;
 using Food.Application.ViewModels.Account;
 using Food.Definitions.Enums;
@@ -18,10 +19,10 @@ public partial class ManageCardView_SansDortevik : CustomContentView, IManageCar
         // loads. Each card is wrapped with the Pass_1 program, and only the card at index 0 is
         // flagged as main. IndexOf uses the list's equality, so a duplicate of the first card is
         // also flagged. A null card list yields an empty list.
-        SetBinding(
+        BindingHelper.SetBinding(this,
             CardsProperty,
             x => x.UserCache.User.Cards,
-            converter: (cards) => cards?.Select(card => new CardViewModel(card, LoyaltyProgramEnum.Pass_1, cards.IndexOf(card) == 0)).ToList() ?? []
+            (cards) => cards?.Select(card => new CardViewModel(card, LoyaltyProgramEnum.Pass_1, cards.IndexOf(card) == 0)).ToList() ?? []
             );
         InitializeComponent();
         BindingContext = this;

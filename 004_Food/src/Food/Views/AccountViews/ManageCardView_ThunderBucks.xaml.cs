@@ -26,10 +26,8 @@ namespace Food.Views.AccountViews
         {
             // Same binding as the Air Miles view, but formatted with the THUNDERBUCKS rules; it is
             // set before InitializeComponent.
-            this.SetBinding(
-                source: _ => _.UserCache.User.PrimaryCard.Number,
-                targetProperty: FormattedCardNumberProperty,
-                converter: _ => CardViewModel.FormatCardNumber(_, LoyaltyProgramEnum.ThunderBucks));
+            BindingHelper.SetBinding(this, FormattedCardNumberProperty, x => x.UserCache.User.PrimaryCard.Number,
+                number => CardViewModel.FormatCardNumber(number, LoyaltyProgramEnum.ThunderBucks));
 
             this.InitializeComponent();
         }

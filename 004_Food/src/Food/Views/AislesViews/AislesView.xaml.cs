@@ -1,5 +1,4 @@
 using Food.Application.ViewModels.Aisles;
-using Food.Application.ViewModels.Categories;
 using Food.Resources;
 using Microsoft.Maui;
 using Microsoft.Maui.Controls;

@@ -1,5 +1,5 @@
 using System.Collections.ObjectModel;
-using Food.Application.ViewModels.Offers.Ads;
+using Food.Application.ViewModels.Coupons;
 using Food.Components;
 using JalbeRa.Controls;
 

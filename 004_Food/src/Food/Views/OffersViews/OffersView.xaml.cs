@@ -14,8 +14,6 @@ using Food.Application.Services;
 using Food.Extensions;
 using Food.Services.EnvironmentConfigs;
 using Food.Services.Events;
-using Food.Application.Messages.SearchUserMessage;
-using Food.Application.Messages.StoreIdMessage;
 using Food.Definitions.Enums;
 using Food.Resources;
 using Food.Services;
@@ -140,7 +138,7 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
             if (OffersViewHeader != null)
                 tasks.Add(OffersViewHeader.OnRefreshRequested());
             if (DeliveryNotification != null)
-                tasks.Add(DeliveryNotification.OnRefreshRequested());
+                tasks.Add(DeliveryNotification.InvokeRefreshRequestedAsync());
             if (ProductCarousel != null && _envConfigs!.EnableEcomm)
                 tasks.Add(ProductCarousel.OnRefreshRequested());
             if (AdCarousel != null && _envConfigs!.EnableAds)
@@ -224,7 +222,7 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
           await OffersViewHeader.OnRefreshRequested();
         
         if (DeliveryNotification != null)
-            await DeliveryNotification.OnRefreshRequested();
+            await DeliveryNotification.InvokeRefreshRequestedAsync();
         
         if(ProductCarousel != null && _envConfigs!.EnableEcomm)
           await ProductCarousel.OnRefreshRequested();

@@ -1,13 +1,10 @@
-using Food.Application.DependancyInjection;
 using Food.Application.Services;
-using Food.Application.UseCases.Apps;
 using Food.Application.UseCases.NewOffers.OrderProgressDrawer;
 using Food.Application.ViewModels.Offers;
 using Food.Application.ViewModels.Offers.OrderProgressDrawer;
 using Food.Application.ViewModels.Orders;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Orders;
-using Food.Gateway.APIClient;
 using Food.Resources;
 using Food.Services;
 using Food.Views.WebViews;

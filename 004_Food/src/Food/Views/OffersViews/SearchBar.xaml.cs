@@ -24,7 +24,7 @@ public partial class SearchBar : CustomContentView
     /// Screen-absolute Y of the bar's bottom edge, for example an offset of 120 and height 84 give
     /// 204.
     /// </summary>
-    public double BottomY => GetAbsoluteOffset().Y + Height;
+    public double BottomY => this.GetAbsoluteOffset().Y + Height;
 
     /// <summary>
     /// Exposed as an instance property so the XAML can bind AppContext.IsValroliaApp to show the
@@ -54,7 +54,7 @@ public partial class SearchBar : CustomContentView
                 // instead.
                 if (await PermissionHelper<Microsoft.Maui.ApplicationModel.Permissions.Camera>.IsPermissionGrantedAsync())
                 {
-                    await InnerNavigation.PushAsync(new ScanProductBarCodeView(), withAnimation: false);
+                    await InnerNavigation.PushAsync(new ScanProductBarCodeView(), animated: false);
                 }
                 else
                 {

@@ -1,6 +1,5 @@
 using Food.Application.Services;
 using Food.Application.ViewModels.Aisles;
-using Food.Application.ViewModels.Lockers;
 using JalbeRa;
 using JalbeRa.Controls;
 using JalbeRa.Extensions;

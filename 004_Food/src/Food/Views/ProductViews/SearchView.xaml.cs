@@ -1,7 +1,6 @@
 using System.Runtime.CompilerServices;
 using Microsoft.Maui;
 using Microsoft.Maui.Controls;
-using Food.Application.ViewModels.ProductViewModels.SearchViewModels;
 using Food.Application.ViewModels.Aisles;
 #nullable disable 
 namespace Food.Views.ProductViews;

@@ -84,7 +84,7 @@ public partial class QuickShopView_Anonymous : CustomContentView
 
     private async void LoginButton_Clicked(object sender, EventArgs e) => await HandleExceptionAsync(async () =>
     {
-        await UseLockAsync(async () => await Navigation.PushAsync(new LoadingPage(isLoginPage: true)));
+        await UseLockAsync(async () => await Navigation.PushAsync(new LoadingPage(isLoginPrompt: true)));
     });
 
     private async void CreateAccountButton_Clicked(object sender, EventArgs e) => await HandleExceptionAsync(async () =>
@@ -112,7 +112,7 @@ public partial class QuickShopView_Anonymous : CustomContentView
     private async void CartButton_Clicked(object sender, EventArgs e) => await HandleExceptionAsync(async () =>
     {
         // The cart button leads to the login page too, since a shopper must sign in to see a cart.
-        await UseLockAsync(async () => await Navigation.PushAsync(new LoadingPage(isLoginPage: true)));
+        await UseLockAsync(async () => await Navigation.PushAsync(new LoadingPage(isLoginPrompt: true)));
     });
 
     private void UpdateTotalProductCount() => TotalProductCount = _cartCache.TotalProductCount.ToString();

@@ -51,8 +51,7 @@ public partial class QuickShopView_Connected
         });
 
     public async Task SetupStatusBars() => await CustomApp.ConfigureStatusBarsAsync(
-        systemIsLightTheme: false,
-        statusBarColorNoLongerSetBecauseNotSupported: StaticResource.WhiteColor);
+        false, StaticResource.WhiteColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
 
     private Chip CurrentTabInit()
     {
@@ -79,9 +78,9 @@ public partial class QuickShopView_Connected
         = BindableProperty<QuickShopView_Connected>
             .Create(x
                 => x.CurrentTab,
-            initialValue: null,
+            defaultValue: null,
             defaultBindingMode: BindingMode.OneWayToSource,
-            @new: async (quickShopView, old, @new) =>
+            propertyChanged: async (quickShopView, old, @new) =>
             {
                 await HandleExceptionAsync(
                     async () =>
@@ -216,7 +215,7 @@ public partial class QuickShopView_Connected
     private async Task RefreshDeliveryNotification() => await HandleExceptionAsync(
         async () =>
         {
-            await DeliveryNotification.OnRefreshRequested();
+            await DeliveryNotification.InvokeRefreshRequestedAsync();
             // The notice is refreshed before the tab is reloaded with refresh set.
             await LoadTab(true);
         });

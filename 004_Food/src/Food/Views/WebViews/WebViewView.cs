@@ -81,7 +81,7 @@ public class WebViewView : CustomContentView
         this.SetHasBottomMenu(hasBottomMenu);
         this.SetHasBackButton(hasBackButton);
         if (hasSearchBar)
-            this.SetTitleView(new SearchBar());
+            this.SetTitleView(new Food.Views.OffersViews.SearchBar());
         if (hasCloseButton)
             this.SetToolbarItemsView(CreateCloseButton());
 

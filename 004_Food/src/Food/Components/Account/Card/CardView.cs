@@ -1,5 +1,4 @@
 using Food.Application.Caches;
-using Food.Application.ViewModels.Users;
 using Food.Definitions.Enums;
 using Food.Views.AccountViews;
 using JalbeRa.Controls;

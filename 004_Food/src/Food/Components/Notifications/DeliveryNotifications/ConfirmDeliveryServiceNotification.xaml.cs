@@ -1,3 +1,7 @@
+using Food.Application.ViewModels.DeliveryNotifications;
+using Food.Definitions.Models.Tracking;
+using JalbeRa.Definitions.Extensions;
+
 namespace Food.Components.Notifications.DeliveryNotifications;
 
 [XamlCompilation(XamlCompilationOptions.Compile)]

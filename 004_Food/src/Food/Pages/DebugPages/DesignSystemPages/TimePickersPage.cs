@@ -1,6 +1,5 @@
 using System.Runtime.CompilerServices;
 using FFImageLoading.Maui;
-using Food.Application.Providers;
 using Food.Definitions;
 using JalbeRa;
 using Color = Microsoft.Maui.Graphics.Color;

@@ -43,12 +43,22 @@ public partial class ExceptionPage : CustomContentPage
 		=> HandleException(() => Console.WriteLine((null as object).ToString()));
 
 	public void WithHandleNativeExceptionButton_Clicked(object sender, EventArgs args) =>
-		HandleException(() => throw new Java.Lang.RuntimeException("Test Android Native Crash"));
+		HandleException(() => throw CreateNativeException());
 
 	/// <summary>
 	/// Throws a Java RuntimeException from the handler with no wrapper, unlike the button above
 	/// that routes the same exception through HandleException.
 	/// </summary>
 	public void WithoutHandleNativeExceptionButton_Clicked(object sender, EventArgs args) =>
-		throw new Java.Lang.RuntimeException("Test Android Native Crash");
+		throw CreateNativeException();
+
+	/// <summary>
+	/// A Java exception on Android; elsewhere (no Java runtime) a managed one with the same message.
+	/// </summary>
+	private static Exception CreateNativeException() =>
+#if ANDROID
+		new Java.Lang.RuntimeException("Test Android Native Crash");
+#else
+		new InvalidOperationException("Test Android Native Crash");
+#endif
 }

@@ -20,7 +20,7 @@ public class OffersViewAdCarouselView : CustomContentView
     {
         _carousel.Clicked += async (sender, _) => await HandleExceptionAsync(() => UseLockAsync(async () =>
         {
-            if (sender is Food.Application.ViewModels.Offers.Ads.AdViewModel { Link: { } link })
+            if (sender is Food.Application.ViewModels.Coupons.AdViewModel { Link: { } link })
                 await InnerNavigation.PushAsync(_webViewService.GetAdsWebView(link), true);
         }));
         Content = _carousel;

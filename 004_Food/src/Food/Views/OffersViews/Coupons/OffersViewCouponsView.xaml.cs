@@ -1,4 +1,3 @@
-using Food.Application.Commands.Coupons;
 using Food.Application.ViewModels.Coupons;
 using Food.Components;
 using JalbeRa.Controls;

@@ -1,6 +1,5 @@
 using Food.Application.Helpers;
 using Food.Application.Services;
-using Food.Application.UseCases.Command.Favourites.ToggleFavourites;
 using Food.Application.UseCases.NewOffers.OffersViewProductCarousel;
 using Food.Application.ViewModels.Offers.OffersViewProductCarouselViewModel;
 using Food.Components;
