@@ -1,5 +1,3 @@
-using Food.Application.Caches;
-using Food.Application.Services;
 using Food.Definitions.Enums;
 using Food.Definitions.Gateways;
 using Food.Resources;
@@ -9,6 +7,7 @@ using JalbeRa.Definitions.Enums;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;
 using Microsoft.Maui.Controls;
+using Food.Tests.Resources;
 using Xunit;
 
 namespace Food.Tests.Screens;
@@ -17,7 +16,7 @@ namespace Food.Tests.Screens;
 /// WebViewService's URLs: the server's page map per language (fetched once per language until ClearCache), its
 /// "{sku}", "{orderId}" and "{keyword}" slots, and the legal pages built on the data server's address.
 /// </summary>
-[Collection(ScreensCollection.Name)]
+[Collection(DependencyServiceCollection.Name)]
 public class WebViewServiceTests
 {
     private readonly Dictionary<LanguageEnum, int> _fetches = new();
@@ -40,28 +39,27 @@ public class WebViewServiceTests
 
     public WebViewServiceTests()
     {
+        var api = ScreensApp.Start();
+        api.Answer<Dictionary<WebViewEnum, string>>(nameof(IApiGateway.GetPagesAsync), args =>
+        {
+            var language = (LanguageEnum)args[0]!;
+            _fetches[language] = _fetches.GetValueOrDefault(language) + 1;
+            return new Dictionary<WebViewEnum, string>(language == LanguageEnum.French ? FrenchPages : EnglishPages);
+        });
+
+        // The language the user chose, the network (retries happen on a phone's connection) and the environment's
+        // addresses are stood in for; the rest is the program's own.
         DependencyService.RegisterSingleton(Fake<ITranslateService>.Create(Fake.ByName(new Dictionary<string, Func<object?[], object?>>
         {
             ["CurrentLanguage"] = _ => _language,
         })));
         DependencyService.RegisterSingleton(Fake<INetworkService>.Create((method, args) =>
             method.Name == nameof(INetworkService.RetryIfNeededAsync) ? ((Delegate)args[0]!).DynamicInvoke() : Fake.Unhandled));
-        DependencyService.RegisterSingleton(Fake<IApiGateway>.Create(Fake.ByName(new Dictionary<string, Func<object?[], object?>>
-        {
-            [nameof(IApiGateway.GetPagesAsync)] = args =>
-            {
-                var language = (LanguageEnum)args[0]!;
-                _fetches[language] = _fetches.GetValueOrDefault(language) + 1;
-                return Task.FromResult(new Dictionary<WebViewEnum, string>(language == LanguageEnum.French ? FrenchPages : EnglishPages));
-            },
-        })));
         DependencyService.RegisterSingleton(Fake<IEnvironmentConfigsService>.Create(Fake.ByName(new Dictionary<string, Func<object?[], object?>>
         {
             ["DataServerBaseUrl"] = _ => new Uri("https://data.test/"),
             ["ManageMyAccountUrl"] = _ => new Uri("https://sso.test/manage"),
         })));
-        DependencyService.RegisterSingleton(Fake<IFirebaseTrackingService>.Create((_, _) => Fake.Unhandled));
-        DependencyService.RegisterSingleton(Fake<IUserCache>.Create((_, _) => Fake.Unhandled));
     }
 
     #region The server's page map

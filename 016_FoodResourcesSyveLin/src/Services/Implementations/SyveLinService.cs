@@ -227,8 +227,6 @@ namespace Food.Resources.SyveLin.Services.Implementations
         public string Icon_Account_Selected => "icon_account_selected";
         public string Icon_Aisles_Selected => "icon_aisles_selected";
         public string Icon_QuickShop_Selected => "icon_quick_shop_selected";
-        public string Icon_Account => "icon_account";
-        public string Icon_Account_Selected => "icon_account_selected";
         public string Icon_ProductFinder => "icon_find_my_product";
         /// <summary>
         /// Built on every read from the current language's two-letter ISO code, so the name follows
