@@ -3,6 +3,7 @@ using Food.Valrolia.Pages.LoadingPage;
 using Food.Pages;
 using Food.Services;
 using Food.Views.OffersViews.Footers;
+using LoadingPage = Food.Valrolia.Pages.LoadingPage.LoadingPage;
 
 namespace Food.Valrolia;
 

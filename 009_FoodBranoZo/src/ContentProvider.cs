@@ -6,6 +6,8 @@ using Food.BranoZo.Pages.LoadingPage;
 using Food.Pages;
 using Food.Services;
 using Food.Views.OffersViews.Footers;
+using BottomMenu = Food.BranoZo.Components.BottomMenu.BottomMenu;
+using LoadingPage = Food.BranoZo.Pages.LoadingPage.LoadingPage;
 
 namespace Food.BranoZo;
 

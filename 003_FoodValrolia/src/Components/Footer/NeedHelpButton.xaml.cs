@@ -1,13 +1,11 @@
 using Food.Application.Services;
 using Food.Resources;
 using Food.Services;
-using Food.Services.Abstract;
 using Food.Services.Implementations;
 using Food.Views.OffersViews.Footers;
 
 using JalbeRa.Controls;
 using JalbeRa.Services;
-using JalbeRa.Validators;
 
 namespace Food.Valrolia.Components.Footer;
 

@@ -1,6 +1,5 @@
 using Food.Application.Services;
 using Food.Services.Implementations;
-using Food.ViewModels;
 
 namespace Food.Valrolia.Pages.LoadingPage;
 

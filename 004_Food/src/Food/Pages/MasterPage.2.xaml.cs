@@ -20,6 +20,11 @@ public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleSt
     public static double HeaderHeight = 56;
 
     /// <summary>
+    /// The debug menu's button (MaintenancePage) shows in every build but production.
+    /// </summary>
+    public static bool ShowDebugButton => DependencyService.Get<Food.Services.BuildConfigs.IBuildConfigsService>()?.Build != "Prod";
+
+    /// <summary>
     /// Every property here defaults to TwoWay, so a binding on any of them also writes changes made
     /// on the page back to its source.
     /// </summary>

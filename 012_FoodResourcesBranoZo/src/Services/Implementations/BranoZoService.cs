@@ -166,6 +166,7 @@ namespace Food.Resources.BranoZo.Services.Implementations
         public string ImageBackground_NaturesSignature => "img_bg_natures_signature";
         public string ImageBackground_UnlimitedDelivery => "img_bg_unlimited_delivery";
         public string ImageBackground_AirMiles_Card_NoInfo => "img_air_miles_card_no_info";
+        public string ImageBackground_Blueberries => "img_bg_blueberries";
         public string ImageBackground_AirMiles_Card => "img_air_miles_card";
         public string ImageBackground_AirMiles_Card_Rotated => "img_air_miles_card_rotated";
         public string ImageBackground_AirMiles_Ellipse_Card => "img_air_miles_ellipse_card";
