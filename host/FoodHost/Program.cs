@@ -7,6 +7,8 @@
 // FOOD_SERVER_URL points the app at the server stand-in; FOOD_HOST_DATA names the app's data folder
 // (default ~/.local/share/FoodHost/<head>).
 using System.Reflection;
+using System.Runtime.CompilerServices;
+using System.Text.RegularExpressions;
 using FoodHost;
 using JalbeRa.Controls.Popups.Services.Implementations;
 using JalbeRa.Definitions.Enums;
@@ -35,6 +37,7 @@ sealed class Host
 
     readonly HostDispatcher _main = new();
     readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
+    readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
     List<(Element Element, string Text)> _actions = [];
     Devices _devices;
     IMauiContext _context;
@@ -108,33 +111,55 @@ sealed class Host
             Console.Write(_shown = text);
     }
 
-    static void Describe(Element element, List<string> lines, List<(Element, string)> actions)
+    void Describe(Element element, List<string> lines, List<(Element, string)> actions)
     {
         if (element is VisualElement { IsVisible: false })
             return;
         void Act(string text) { actions.Add((element, text)); lines.Add($"[{actions.Count}] {text}"); }
-        var inner = lines;
-        if (element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any())
-            inner = [];
+        var tappable = element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any()
+                       || element.Parent is SelectableItemsView { SelectionMode: not SelectionMode.None };
+        var inner = tappable ? [] : lines;
         switch (element)
         {
             case Button button: Act($"button: {Clean(button.Text)}"); break;
             case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
-            case Label label when Clean(label.FormattedText?.ToString() ?? label.Text) is { Length: > 0 } text: lines.Add(text); break;
+            case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
-        foreach (var child in ((IVisualTreeElement)element).GetVisualChildren().OfType<Element>())
+        foreach (var child in Children(element))
             Describe(child, inner, actions);
-        if (inner != lines)
-        {
+        if (tappable)
             Act("tap: " + string.Join(" | ", inner));
+    }
+
+    /// <summary>An items view's items are made from its template, as the platform's list does for the rows it shows.</summary>
+    IEnumerable<Element> Children(Element element)
+    {
+        if (element is not ItemsView items)
+            return ((IVisualTreeElement)element).GetVisualChildren().OfType<Element>();
+        var made = _items.GetOrCreateValue(items);
+        var source = items.ItemsSource?.Cast<object>().ToList() ?? [];
+        foreach (var gone in made.Keys.Except(source).ToList())
+        {
+            items.RemoveLogicalChild(made[gone]);
+            made.Remove(gone);
         }
+        foreach (var item in source.Where(item => !made.ContainsKey(item)))
+        {
+            var template = items.ItemTemplate is DataTemplateSelector selector ? selector.SelectTemplate(item, items) : items.ItemTemplate;
+            var view = template?.CreateContent() as Element ?? new Label { Text = item?.ToString() };
+            view.BindingContext = item;
+            items.AddLogicalChild(view);
+            made[item] = view;
+        }
+        return source.Count > 0 ? source.Select(item => made[item])
+            : items.EmptyView is Element empty ? [empty] : items.EmptyView is string text ? [new Label { Text = text }] : [];
     }
 
     /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>
-    static string Clean(string text) => string.Join(" ", new string((text ?? "").Where(c => c is < '\uE000' or > '\uF8FF').ToArray())
-        .Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+    static string Clean(string text, bool html = false) => string.Join(" ", new string((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
+        .Where(c => c is < '\uE000' or > '\uF8FF').ToArray()).Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
 
     void Command(string line)
     {
@@ -184,6 +209,10 @@ sealed class Host
             toggle.IsToggled = !toggle.IsToggled;
         else if (element is CheckBox box)
             box.IsChecked = !box.IsChecked;
+        else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Single } list)
+            list.SelectedItem = element.BindingContext;
+        else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Multiple } many && !many.SelectedItems.Remove(element.BindingContext))
+            many.SelectedItems.Add(element.BindingContext);
         else if (element is View view)
             foreach (var tap in view.GestureRecognizers.OfType<TapGestureRecognizer>())
                 SendTapped.Invoke(tap, [view, null]);
