@@ -7,6 +7,8 @@ using Food.Application.ViewModels.Stores;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
 using Food.Definitions.Models.Account;
+using Food.Definitions.Models.Cart;
+using Food.Definitions.Models.Orders;
 using Food.Definitions.Models.Stores;
 using Food.Services;
 using Food.Services.EnvironmentConfigs;
@@ -17,8 +19,8 @@ using Xunit;
 namespace Food.Tests.Application;
 
 /// <summary>
-/// The account jobs' use cases (M6 preferred store, M30 unlink a card, M32 AirMiles balance) and the
-/// services 005 registers for the jobs that resolve them.
+/// The account jobs' use cases (M6 preferred store, M24 delivery notifications, M30 unlink a card,
+/// M32 AirMiles balance) and the services 005 registers for the jobs that resolve them.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class AccountTests : IDisposable
@@ -107,5 +109,31 @@ public class AccountTests : IDisposable
         Assert.Equal(12L, _api.CallsTo("SetPreferredStoreAsync").Single()[0]);
         Assert.Equal(12L, UserCache.User!.PreferredStore!.Id);
         Assert.Equal(12L, (long)_api.CallsTo("GetProductFinderWebviewUrl").Single()[0]!);
+    }
+
+    [Fact]
+    public async Task DeliveryNotifications_ShowTheBookedDelivery_OrElseAPickupAtTheStoreWhenThereIsNoCart()
+    {
+        await App.SignInAsync();
+        _api.Answer<List<StoreModel>>("GetAllStoresAsync", _ => [new(App.Store.Id, LoyaltyProgramEnum.None, 1, "Main", "1 Main St", "Main St",
+            "Montreal", ProvinceEnum.Quebec, "H2X1Y4", null, null, 0, 0, false, false, true, false, true, null, null, 0, new Dictionary<string, StoreServiceModel>())]);
+        _api.Answer<List<StoreServiceDescriptionModel>>("GetAllStoreServicesAsync", _ => []);
+        _api.Answer<List<StoreServiceCategoryDescriptionModel>>("GetAllStoreServiceCategoriesAsync", _ => []);
+        var start = new DateTime(2026, 12, 16, 9, 0, 0);
+        _api.Answer<(int, int, DeliveryInfoModel?, long)>("GetCartAsync", _ => (2, 1,
+            new DeliveryInfoModel(DeliveryServiceTypeEnum.Regular, "h2x1y4", "1 Main St", "Montreal", "Main", start, start.AddHours(2)), App.Store.Id));
+
+        var booked = Assert.Single(await App.Get<IGetDeliveryNotifications>().ExecuteAsync(null, null));
+
+        Assert.Equal("Delivery to H2X 1Y4", booked.FirstLine);
+        Assert.Equal("16/12/2026, 9h to 11h", booked.SecondLine);
+
+        _api.Fail("GetCartAsync", new CartException("Cart does not exist"));
+        _api.Answer<(List<OrderModel>, bool, int)>("GetOrderHistoryAsync", _ => ([], false, 0));
+
+        var pickup = Assert.Single(await App.Get<IGetDeliveryNotifications>().ExecuteAsync(null, null, forceRefetch: true));
+
+        Assert.Equal("Pickup at Main?", pickup.FirstLine);
+        Assert.Null(pickup.SecondLine);
     }
 }
