@@ -17,7 +17,6 @@ using JalbeRa.Definitions.Enums;
 using JalbeRa.Definitions.Exceptions;
 using JalbeRa.Definitions.Helpers;
 using JalbeRa.Definitions.Services;
-using JalbeRa.Management;
 using JalbeRa.Resources.TranslateService;
 using JalbeRa.Services;
 using JalbeRa.ViewModels;
@@ -110,7 +109,7 @@ namespace Food
 
                 // Runs after Resume is raised, on every resume, on top of the once-only check on
                 // first page appearance.
-                await _verifyBiometrySettingsChanged.ExecuteAsync();
+                await _verifyBiometrySettingsChanged.ExecuteAsync(CancellationToken.None);
 
                 // Only on iOS is the current page's appearing logic rerun on resume, whether it is
                 // the top of a NavigationPage root or the root itself.
@@ -137,7 +136,7 @@ namespace Food
                     // Cleared before the await, so a second page appearing while the check is
                     // still running does not start it again.
                     _firstTimeForInstance = false;
-                    await _verifyBiometrySettingsChanged.ExecuteAsync();
+                    await _verifyBiometrySettingsChanged.ExecuteAsync(CancellationToken.None);
                 }
             });
         }

@@ -1,6 +1,7 @@
 using Food.Application.ViewModels.Stores;
 using Food.Components.Stores;
 using Food.Definitions.Models.Tracking;
+using Food.Application.Helpers;
 using Food.Helpers;
 using Food.Resources;
 using Microsoft.Maui.Controls.Xaml;
@@ -69,27 +70,6 @@ public partial class Store_ProductFinder : CustomContentView
     }
     #endregion
 
-    #region Declarations
-    public Application.ViewModels.Stores.StoreViewModel UserStore
-    {
-        get => (Application.ViewModels.Stores.StoreViewModel)GetValue(UserStoreProperty);
-    }
-
-    public IReadOnlyList<View> ScheduleParts
-    {
-        get => (IReadOnlyList<View>)GetValue(SchedulePartsProperty);
-    }
-
-    public IReadOnlyList<View> StoreWithoutProductFinderScheduleParts
-    {
-        get => (IReadOnlyList<View>)GetValue(StoreWithoutProductFinderSchedulePartsProperty);
-    }
-
-    public bool IsStoreOpen
-    {
-        get => (bool)GetValue(IsStoreOpenProperty);
-    }
-    #endregion
 
     #region Events/Xaml Events
     async void ProductFinderAisleButton_Clicked(object sender, EventArgs e)

@@ -1,18 +1,12 @@
 using Food.Application.Enums;
-using Food.Application.Messages;
 using Food.Application.ViewModels.Account.ManageCard;
-using Food.Application.ViewModels.App;
-using Food.Views.LoyaltyProgramViews;
 using Food.Views.WebViews;
-using Food.Views.ZXing;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Layouts;
 using JalbeRa.Controls;
-using JalbeRa.Exceptions;
 using JalbeRa.Validation;
 using System.Collections.Immutable;
 using System.Text.RegularExpressions;
-using Food.Application.Keys;
 using Food.Application.ViewModels.Account;
 using Food.Definitions.Enums;
 
@@ -35,10 +29,8 @@ public partial class AddCardView_AirMiles : CustomContentView
 	private static readonly BindableProperty OptinWebViewProperty = BindableProperty<AddCardView_AirMiles>.Create<WebViewView>(x => x.OptinWebView, (WebViewView)null, null, null, null, null, BindingMode.OneWay);
 
 	/// <summary>
-	/// CreateVm supplies the default, so each instance gets its own view model from that factory.
+	/// CreateViewModel supplies the default, so each instance gets its own view model from that factory.
 	/// </summary>
-	private static readonly BindableProperty VmProperty = BindableProperty<AddCardView_AirMiles>.Create<AddCardViewModel_AirMiles>(x => x.Vm, CreateVm, null, null, null, null, BindingMode.OneWay);
+	private static readonly BindableProperty VmProperty = BindableProperty<AddCardView_AirMiles>.Create<AddCardViewModel_AirMiles>(x => x.Vm, CreateViewModel, null, null, null, null, BindingMode.OneWay);
 
-	public AddAirMilesCardStepEnum Step { get; set; }
-	public AddCardViewModel_AirMiles Vm { get; set; }
 }

@@ -3,22 +3,16 @@ using System.Runtime.CompilerServices;
 using System.Runtime.ExceptionServices;
 using Food.Application.Enums;
 using Food.Application.Helpers;
-using Food.Application.ViewHelpers;
-using Food.Application.ViewHelpers.PrefillHelpers;
 using Food.Application.ViewModels.Account.ManageCard;
 using Food.Definitions;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
-using Food.Definitions.Gateway.APIResponse.AirMilesResponses;
 using Food.Definitions.Models.Account;
 using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.Tracking;
-using Food.Gateway.APIClient.Services;
 using Food.Pages;
-using Food.Resources.Common;
 using Microsoft.Maui.Controls.Internals;
 using JalbeRa.Controls;
-using JalbeRa.Networking;
 
 namespace Food.Views.AccountViews;
 
@@ -29,7 +23,7 @@ public partial class AddCardView_AirMiles : CustomContentView
     /// known linking error sets the view-model message and re-enables back navigation. Any other
     /// exception also re-enables it, then is rethrown.
     /// </summary>
-    private async void LinkButton_Clicked(object? sender, EventArgs? e)
+    private async Task LinkButton_Clicked(object? sender, EventArgs? e)
     {
         // The indicator handle is disposed on every exit path, including returns and rethrows, so
         // the button indicator never stays active.

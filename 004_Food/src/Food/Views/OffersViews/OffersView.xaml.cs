@@ -3,7 +3,6 @@ using System.Windows.Input;
 using Food.Views.OffersViews.Headers;
 using Food.Views.OffersViews.Ads;
 using Food.Views.OffersViews.Coupons;
-using Food.Views.OffersViews.DeliveryNotification;
 using Food.Views.OffersViews.Incentives;
 using Food.Views.OffersViews.OffersViewProductCarousel;
 using Food.Views.OffersViews.StoreProductFinder;
@@ -15,8 +14,6 @@ using Food.Application.Services;
 using Food.Extensions;
 using Food.Services.EnvironmentConfigs;
 using Food.Services.Events;
-using Food.Application.Messages.SearchUserMessage;
-using Food.Application.Messages.StoreIdMessage;
 using Food.Definitions.Enums;
 using Food.Resources;
 using Food.Services;
@@ -141,7 +138,7 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
             if (OffersViewHeader != null)
                 tasks.Add(OffersViewHeader.OnRefreshRequested());
             if (DeliveryNotification != null)
-                tasks.Add(DeliveryNotification.OnRefreshRequested());
+                tasks.Add(DeliveryNotification.InvokeRefreshRequestedAsync());
             if (ProductCarousel != null && _envConfigs!.EnableEcomm)
                 tasks.Add(ProductCarousel.OnRefreshRequested());
             if (AdCarousel != null && _envConfigs!.EnableAds)
@@ -225,7 +222,7 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
           await OffersViewHeader.OnRefreshRequested();
         
         if (DeliveryNotification != null)
-            await DeliveryNotification.OnRefreshRequested();
+            await DeliveryNotification.InvokeRefreshRequestedAsync();
         
         if(ProductCarousel != null && _envConfigs!.EnableEcomm)
           await ProductCarousel.OnRefreshRequested();
