@@ -1,5 +1,3 @@
-using Food.Definitions.Classes;
-using Food.Gateway.APIClient;
 using Microsoft.Maui.Controls.Xaml;
 using System.Collections.Concurrent;
 using System = global::System;
@@ -13,7 +11,6 @@ using Size = Microsoft.Maui.Graphics.Size;
 
 namespace Food.Components;
 
-[XamlFilePath("Components\\Products\\OffersViewProductTile_Carousel.xaml")]
 public partial class OffersViewProductTile_Carousel : ContentView
 {
 }

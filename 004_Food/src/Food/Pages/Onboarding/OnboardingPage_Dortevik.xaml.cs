@@ -4,13 +4,11 @@ using Food.Definitions.Enums;
 using Food.Definitions.Repositories;
 using Food.Resources;
 using Food.Services.AppConfigs;
-using Food.Services.WebService;
 using Food.Views.AccountViews;
 using JalbeRa.Controls;
 using JalbeRa.Converters;
 using JalbeRa.Definitions.Enums;
 using JalbeRa.Helpers;
-using JalbeRa.Listeners;
 using JalbeRa.Resources.TranslateService;
 using Food.Resources;
 using System.Runtime.CompilerServices;
@@ -184,7 +182,7 @@ public partial class OnboardingPage_Dortevik : CustomContentPage, IHandleStatusB
 		await HandleExceptionAsync(async () =>
 		{
 			// Configure status bars
-			await CustomApp.ConfigureStatusBarsAsync(false, BackgroundColor);
+			await CustomApp.ConfigureStatusBarsAsync(false, BackgroundColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
 		});
     }
 }

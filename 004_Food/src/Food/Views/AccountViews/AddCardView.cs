@@ -2,9 +2,7 @@ using Food.Enums;
 using Microsoft.Maui.Controls;
 using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Builders;
 using System.Threading.Tasks;
-using Food.Application.Data.Accounts;
 using Food.Application.Services;
 using Food.Application.Caches;
 namespace Food.Views.AccountViews
@@ -20,7 +18,12 @@ namespace Food.Views.AccountViews
         /// </summary>
         public static JalbeRa.Controls.CustomContentView ForStoreLoyalty(TaskCompletionSource<bool> tcs = null)
         {
-            return new AddCardView_Dortevik(tcs);
+            return _userCache.User?.StoreLoyalty switch
+            {
+                Definitions.Enums.LoyaltyProgramEnum.AirMiles => new AddCardView_AirMiles(tcs),
+                Definitions.Enums.LoyaltyProgramEnum.ThunderBucks => new AddCardView_ThunderBucks(tcs),
+                _ => new AddCardView_Dortevik(tcs),
+            };
         }
     }
 }

@@ -1,4 +1,3 @@
-using Food.Actions;
 using Food.Application.Enums;
 using Food.Application.ViewModels.Account.ManageCard;
 using Food.Components;
@@ -8,14 +7,10 @@ using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.CanadaPost;
 using Food.Pages;
 using Food.Resources;
-using Food.Services.Abstractions.Loyalty;
-using Food.Services.Extensions;
-using Food.Views.Abstractions;
 using Microsoft.Maui;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Graphics;
 using JalbeRa.Controls;
-using JalbeRa.Controls.ModalPage;
 using JalbeRa.Converters;
 using JalbeRa.Definitions.Services;
 using JalbeRa.Extensions;
@@ -32,6 +27,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
         // Binding paths such as "Step", "IsLockInUse" and "Vm.*" resolve against this view, so the
         // view must be its own binding context.
         BindingContext = this;
+        SetUpSteps();
     }
 
     /// <summary>
@@ -61,6 +57,9 @@ public partial class AddCardView_ThunderBucks : CustomContentView
         var totalStepSpan = new Span { Style = StaticStyle.Subtitle2 };
         totalStepSpan.SetBinding(Span.TextProperty, new Binding("TotalStepIndicator"));
 
+        var stepProgress = new CircleProgressIndicator { HeightRequest = 32, WidthRequest = 32, HorizontalOptions = LayoutOptions.Center };
+        stepProgress.SetBinding(CircleProgressIndicator.ProgressProperty, new Binding("Step", converter: CustomConverter.Create<AddThunderBucksCardStepEnum, double>(step => ((int)step + 1) / 2d)));
+        Resources["CircleProgressIndicator"] = stepProgress;
         var stepLabel = new Label
         {
             HorizontalTextAlignment = TextAlignment.Center,
@@ -122,7 +121,6 @@ public partial class AddCardView_ThunderBucks : CustomContentView
         CardNumberEntry = new ValidatedEntry
         {
             Margin = new Thickness(40, 0),
-            Visual = VisualMarker.Material
         };
         CardNumberEntry.SetValue(ValidatedEntry.EntryBackgroundColorProperty, StaticResource.LightBackgroundColor);
         CardNumberEntry.SetBinding(ValidatedEntry.EntryStyleProperty, new Binding("Vm.CardNumberEntryStyle"));
@@ -514,6 +512,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
                 Children =
                 {
                     headerImage,
+                    stepProgress,
                     stepLabel,
                     new Grid { Children = { cardNumberStep, Step3 } }
                 }
@@ -607,8 +606,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
 
     private async void SubscribeToNewsletter_Clicked(object sender, TappedEventArgs e)
     {
-        // Tapping the newsletter text opens the subscription form link rather than toggling the
-        // checkbox.
-        await GetCurrentModalPage().ShowLinkConfirmation(StaticConstant.ThunderBucks_NewsletterSubscriptionFormUrl);
+        // Tapping the newsletter text toggles the checkbox beside it.
+        await UseLockAsync(() => Task.FromResult(Vm.SubscribeToNewsletter = !Vm.SubscribeToNewsletter));
     }
 }

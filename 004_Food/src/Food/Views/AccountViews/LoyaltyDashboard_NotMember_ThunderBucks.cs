@@ -1,17 +1,12 @@
 using Food.Components;
 using Food.Components.Notifications;
-using Food.Core;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Tracking;
-using Food.Gateway.APIClient.DefinitionEndpoint;
 using Food.Pages;
 using Food.Pages.Stores;
 using Food.Resources;
 using Food.Services;
 using Food.Views.OffersViews;
-using Food.Views.StoreViews;
-using Food.Views.SupportViews;
-using Food.Views.UserProfileViews;
 using JalbeRa.Controls;
 using JalbeRa.Extensions;
 
@@ -44,7 +39,7 @@ public partial class LoyaltyDashboard_NotMember_ThunderBucks : CustomContentView
             // already under way.
             await UseLockAsync(async () =>
             {
-                await CustomApp.ConfigureStatusBarsAsync(false, StaticResource.WhiteColor);
+                await CustomApp.ConfigureStatusBarsAsync(false, StaticResource.WhiteColor, JalbeRa.Enums.StatusBarTextStyleEnum.Dark);
             });
         });
     }
