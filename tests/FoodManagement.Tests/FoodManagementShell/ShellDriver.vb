@@ -33,14 +33,19 @@ Friend Class ShellDriver
         End Get
     End Property
 
-    ''' <summary>Types text into the named field of the view, as the user does: focus, text, and on to the next field.</summary>
-    Public Shared Sub Type(ByVal view As Control, ByVal name As String, ByVal text As String)
+    ''' <summary>Changes a field of the view as the user does: focus, change, and on to the next field.</summary>
+    Private Shared Sub Edit(ByVal view As Control, ByVal name As String, ByVal change As Action(Of Control))
         Dim field As Control = view.Controls.Find(name, True).Single()
         field.Focus()
-        field.Text = text
+        change(field)
         Application.DoEvents()
         view.SelectNextControl(field, True, True, True, True)
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>Types text into the named field of the view.</summary>
+    Public Shared Sub Type(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Edit(view, name, Sub(field) field.Text = text)
     End Sub
 
     Public Function Find(Of T As Control)(ByVal name As String) As T
@@ -68,24 +73,17 @@ Friend Class ShellDriver
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Picks the entry of that text in the named list of the view, and goes on to the next field.</summary>
+    ''' <summary>Picks the entry of that text in the named list of the view.</summary>
     Public Shared Sub Pick(ByVal view As Control, ByVal name As String, ByVal text As String)
-        Dim combo As ComboBox = DirectCast(view.Controls.Find(name, True).Single(), ComboBox)
-        combo.Focus()
-        combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
-        Application.DoEvents()
-        view.SelectNextControl(combo, True, True, True, True)
-        Application.DoEvents()
+        Edit(view, name, Sub(field)
+                             Dim combo As ComboBox = DirectCast(field, ComboBox)
+                             combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
+                         End Sub)
     End Sub
 
-    ''' <summary>Picks the date in the named date picker of the view, and goes on to the next field.</summary>
+    ''' <summary>Picks the date in the named date picker of the view.</summary>
     Public Shared Sub PickDate(ByVal view As Control, ByVal name As String, ByVal value As Date)
-        Dim picker As DateTimePicker = DirectCast(view.Controls.Find(name, True).Single(), DateTimePicker)
-        picker.Focus()
-        picker.Value = value
-        Application.DoEvents()
-        view.SelectNextControl(picker, True, True, True, True)
-        Application.DoEvents()
+        Edit(view, name, Sub(field) DirectCast(field, DateTimePicker).Value = value)
     End Sub
 
     ''' <summary>Clicks the named link of the view.</summary>
