@@ -1306,13 +1306,15 @@ public partial class ApiGateway : IApiGateway, IDisposable
 
     /// <summary>
     /// Asks the website's maintenance address: it answers 503 Service Unavailable while the
-    /// servers are in maintenance. Retry prompts and expired-session handling are off.
+    /// servers are in maintenance; any other answer means they are not. No answer is an error, with
+    /// retry prompts and expired-session handling off. (The app checks maintenance on every
+    /// unhandled HTTP error, so this call raises none itself.)
     /// </summary>
     public async Task<bool> GetServerInMaintenance(CancellationToken cancellationToken = default)
     {
         var response = await HandleHttpExceptionsAsync(()
             => Clients.ServerMaintenance()
-                .AllowHttpStatus(503)
+                .AllowAnyHttpStatus()
                 .GetAsync(cancellationToken: cancellationToken),
             false,
             false);

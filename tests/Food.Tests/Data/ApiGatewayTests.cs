@@ -170,8 +170,8 @@ public class ApiGatewayTests : IDisposable
 
     [Theory]
     [InlineData(503, true)]
-    [InlineData(200, false)]
-    public async Task TheServerIsInMaintenance_WhileItsMaintenanceAddressAnswers503(int status, bool inMaintenance)
+    [InlineData(404, false)]
+    public async Task TheServerIsInMaintenance_OnlyWhileItsMaintenanceAddressAnswers503(int status, bool inMaintenance)
     {
         _server.Answer = (_, path) => path == "/maintenance" ? (status, "") : (404, "");
 
