@@ -1,6 +1,5 @@
 using System.Reflection;
 using Food.Application.Caches;
-using Food.Application.Caches.Implementations;
 using Food.Application.ViewModels.Products;
 using Food.Application.ViewModels.User;
 using Food.Definitions.Enums;
@@ -15,7 +14,7 @@ namespace Food.Tests.Application;
 
 /// <summary>
 /// The grocery app's services as the BranoZo head registers them (JalbeRa, Food.Services, the brand,
-/// 004's one user cache, 005, the resources). The outside world stands behind two stand-ins: the
+/// 004 with its one user cache, 005, the resources). The outside world stands behind two stand-ins: the
 /// API gateway answers what a test scripts, and the user's stored copy is kept in memory.
 /// </summary>
 internal static class App
@@ -27,9 +26,7 @@ internal static class App
         global::JalbeRa.DependencyInjection.Inject();
         Food.Services.DependencyInjection.Inject();
         Food.Services.BranoZo.DependencyInjection.Inject();
-        var userCache = new UserCache();
-        DependencyService.RegisterSingleton<IAppGatewayUserContext>(userCache);
-        DependencyService.RegisterSingleton<IUserCache>(userCache);
+        Food.DependencyInjection.Inject();
         Food.Application.DependencyInjection.Inject();
         Food.Resources.DependencyInjection.Inject();
         Food.Resources.BranoZo.DependencyInjection.Inject();
