@@ -1,8 +1,6 @@
 using Food.Resources;
-using Microsoft.Extensions.Localization;
 using FFImageLoading.Maui;
 using Food.Application.ViewModels.Offers;
-using Food.Application.ViewModels.Seller;
 using Microsoft.Maui.Controls.Xaml;
 using JalbeRa;
 

@@ -132,6 +132,8 @@ namespace Food.Resources.BranoZo.Services.Implementations
         public string Icon_Aisles_Selected => "icon_aisles_selected";
         public string Icon_QuickShop => "icon_quick_shop";
         public string Icon_QuickShop_Selected => "icon_quick_shop_selected";
+        public string Icon_Account => "icon_account";
+        public string Icon_Account_Selected => "icon_account_selected";
     }
 
     public class ImageBackgroundService : IImageBackgroundService
@@ -164,6 +166,7 @@ namespace Food.Resources.BranoZo.Services.Implementations
         public string ImageBackground_NaturesSignature => "img_bg_natures_signature";
         public string ImageBackground_UnlimitedDelivery => "img_bg_unlimited_delivery";
         public string ImageBackground_AirMiles_Card_NoInfo => "img_air_miles_card_no_info";
+        public string ImageBackground_Blueberries => "img_bg_blueberries";
         public string ImageBackground_AirMiles_Card => "img_air_miles_card";
         public string ImageBackground_AirMiles_Card_Rotated => "img_air_miles_card_rotated";
         public string ImageBackground_AirMiles_Ellipse_Card => "img_air_miles_ellipse_card";

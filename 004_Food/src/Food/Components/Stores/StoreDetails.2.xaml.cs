@@ -2,14 +2,11 @@ using System;
 using FFImageLoading.Maui;
 using FFImageLoading;
 using Food.Application.ViewModels.Stores;
-using Food.Resources.Strings;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Dispatching;
 using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Controls.Enums;
 using JalbeRa.Definitions.Extensions;
-using JalbeRa.Controls.Primitives;
 namespace Food.Components.Stores;
 
 public partial class StoreDetails : CustomContentView

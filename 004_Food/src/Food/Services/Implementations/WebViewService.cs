@@ -53,7 +53,7 @@ public class WebViewService : IWebViewService
                 {
                     // Up to five retries are allowed. A null result is cached too, so later calls
                     // in that language return null until ClearCache runs.
-                    _cache[_translateService.CurrentLanguage] = values = await _network.RetryIfNeededAsync(async () => await _api.GetPagesAsync(_translateService.CurrentLanguage), maxRetryCount: 5);
+                    _cache[_translateService.CurrentLanguage] = values = await _network.RetryIfNeededAsync(async () => await _api.GetPagesAsync(_translateService.CurrentLanguage), maxAttempts: 5);
                 }
             }
         }
@@ -91,6 +91,17 @@ public class WebViewService : IWebViewService
         var tracking = _trackingService.GetWebViewTrackingPageIdCardCreate();
 
         return new WebViewView(uri, tracking, true, false, true, false, "", false, true, false, false);
+    }
+
+    /// <summary>
+    /// Gets the AirMiles sign-in webview.
+    /// </summary>
+    /// <returns>The webview.</returns>
+    public async Task<WebViewView?> GetAirMilesLoginWebViewAsync()
+    {
+        var url = await GetUriAsync(WebViewEnum.AirMilesLogin) ?? throw new InvalidOperationException($"No matching url in server response for page type {WebViewEnum.AirMilesLogin}");
+
+        return new WebViewView(new Uri(url), null, true, false, true, false, "", false, true, false, false);
     }
 
     /// <summary>

@@ -1,18 +1,11 @@
 using Food.Application.Enums;
-using Food.Application.ExternalServices.Common;
 using Food.Application.ViewModels;
 using Food.Application.ViewModels.Account;
 using Food.Application.ViewModels.Account.ManageCard;
 using Food.Components;
 using Food.Components.Notifications;
 using Food.Definitions.Enums;
-using Food.Definitions.Exceptions.Application;
-using Food.Definitions.Exceptions.Infrastructure;
-using Food.Definitions.Helpers;
 using Food.Definitions.Models.Cards;
-using Food.Definitions.Models.Validations;
-using Food.Gateway.APIClient.APIInterfaces.Cards;
-using Food.Gateway.APIClient.APIInterfaces.Common;
 using Food.Pages;
 using Food.Resources;
 using Microsoft.Maui;
@@ -54,15 +47,6 @@ public partial class AddCardView_AirMiles : CustomContentView
     private CanadaPostSuggestionsDropdown AddressCompletion;
     private CustomButton ScrollToBottomButton;
 
-    /// <summary>
-    /// Constructeur.
-    /// </summary>
-    public AddCardView_AirMiles()
-    {
-        // Sets this view as its own BindingContext, so every "Vm.*", "Step" and "IsLockInUse" path
-        // resolves against this class's properties.
-        InitializeComponent();
-    }
 
     /// <summary>
     /// Step1 and Step2 share one grid cell and show only while Step equals their enum value. The
@@ -135,7 +119,6 @@ public partial class AddCardView_AirMiles : CustomContentView
         CardNumberEntry = new ValidatedEntry
         {
             VerticalOptions = LayoutOptions.FillAndExpand,
-            Visual = VisualMarker.Material,
         };
         CardNumberEntry.SetValue(ValidatedEntry.EntryBackgroundColorProperty, StaticResource.LightBackgroundColor);
         CardNumberEntry.SetBinding(ValidatedEntry.EntryStyleProperty, new Binding("Vm.CardNumberEntryStyle"));

@@ -3,10 +3,7 @@ using Food.Application.ViewModels.Account.ManageCard;
 using Food.Definitions.Enums;
 using Food.Resources;
 using JalbeRa;
-using JalbeRa.Base;
 using JalbeRa.Controls;
-using JalbeRa.Controls.Popup;
-using JalbeRa.Controls.Res;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 
@@ -23,7 +20,7 @@ public partial class AddCardView_ThunderBucks : CustomContentView
     public static readonly BindableProperty StepProperty = BindableProperty<AddCardView_ThunderBucks>.Create<AddThunderBucksCardStepEnum>(
         view => view.Step,
         default(AddThunderBucksCardStepEnum),
-        (view, value) => view.OnStepChanged(value),
+        (view, oldValue, value) => view.OnStepChanged(oldValue, value),
         null,
         null,
         null,

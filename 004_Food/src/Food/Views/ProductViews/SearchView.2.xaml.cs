@@ -1,13 +1,7 @@
 using Food.Application.Services;
 using Food.Application.ViewModels.Aisles;
-using Food.Application.ViewModels.Lockers;
-using Food.Components.Events;
-using Food.Views.LockerViews;
-using Food.Views.ProductViews.Items;
 using JalbeRa;
 using JalbeRa.Controls;
-using JalbeRa.Definitions.Results;
-using JalbeRa.Dependencies;
 using JalbeRa.Extensions;
 using System.Runtime.CompilerServices;
 
@@ -17,11 +11,14 @@ namespace Food.Views.ProductViews;
 public partial class SearchView : CustomContentView, IHandleStatusBars
 {
     /// <summary>
-    /// Wired to each AisleButton in AisleTemplate; the sender is that button, whose
+    /// Wired to each aisle button of the aisles template; the sender is that button, whose
     /// Metadata.IterationObject holds the tapped AisleViewModel.
     /// </summary>
-    private void AisleButton_Clicked(object? sender, EventArgs e)
+    private async void AisleButton_Clicked(Food.Views.OffersViews.AisleButton sender)
     {
-      
+        // An aisle opens its page of products.
+        if (sender.GetIterationObject() is AisleViewModel aisle)
+            await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.PushAsync(
+                new Food.Views.WebViews.WebViewView(aisle.WebViewUrl, null, true, true, true, true, aisle.Name, false, true, false, false), true)));
     }
 }
