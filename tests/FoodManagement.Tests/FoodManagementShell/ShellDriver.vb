@@ -15,6 +15,7 @@ Friend Class ShellDriver
     ''' <summary>The text of each message box answered, in order.</summary>
     Public ReadOnly MessageBoxes As New List(Of String)
     Private ReadOnly _answers As New Queue(Of String)
+    Private ReadOnly _dialogs As New Queue(Of Func(Of Form, Boolean))
     Private ReadOnly _timer As New Timer() With {.Interval = 50}
 
     Public Sub New()
@@ -133,7 +134,20 @@ Friend Class ShellDriver
         _answers.Enqueue(buttonText)
     End Sub
 
+    ''' <summary>When a window of type T comes up (a modal popup), the user does this in it.</summary>
+    Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        _dialogs.Enqueue(Function(form As Form)
+                             If Not TypeOf form Is T Then Return False
+                             action(DirectCast(form, T))
+                             Return True
+                         End Function)
+    End Sub
+
     Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
+        If _dialogs.Count > 0 AndAlso Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Visible AndAlso _dialogs.Peek()(f)) Then
+            _dialogs.Dequeue()
+            Return
+        End If
         Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox"))
         If box Is Nothing Then
             Return

@@ -1,0 +1,37 @@
+Imports System.Windows.Forms
+Imports TALMEBEX.CodeController.Services
+Imports TALMEBEX.FoodManagement.Food
+
+''' <summary>Job V4 from the shell: a container's details, its unit of measure and the size calculator.</summary>
+Public Class ContainerDetailsJobTests
+
+    <Fact>
+    Public Sub ContainerTakesAUnitFromTheCodesAndTheCalculatedSize()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            ShellDriver.ClickNavigator(view, "Edit")
+
+            Dim units As ComboBox = DirectCast(view.Controls.Find("cboUnitOfMeasure", True).Single(), ComboBox)
+            Assert.Equal(New CodeService().GetCodeList(46, True).cCodeList.Select(Function(c) c.LongDc), units.Items.Cast(Of Object)().Select(Function(i) units.GetItemText(i)))
+            ShellDriver.Pick(view, "cboUnitOfMeasure", "Half Gallons")
+
+            ' 2 quarts are 64 ounces.
+            driver.WhenShown(Of CalculateSizePopUp)(
+                Sub(popup)
+                    popup.Controls.Find("txtNumber", True).Single().Text = "2"
+                    DirectCast(popup.Controls.Find("cboUnit", True).Single(), ComboBox).SelectedValue = CalculateSizePopUp.UnitType.Quarts
+                    DirectCast(popup.Controls.Find("btnClose", True).Single(), Button).PerformClick()
+                End Sub)
+            DirectCast(view.Controls.Find("btnCalcSizeUnitsPerContainer", True).Single(), Button).PerformClick()
+            Assert.Equal("64", view.Controls.Find("txtUnitsPerContainer", True).Single().Text)
+
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Dim container = driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ProdContainerList(0)
+            Assert.Equal("HGAL", container.ContainerSizeCd)
+            Assert.Equal(64D, container.UnitsPerContainerNr)
+        End Using
+    End Sub
+
+End Class
