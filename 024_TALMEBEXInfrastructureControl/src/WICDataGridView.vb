@@ -38,6 +38,28 @@ Public Class WICDataGridView
         MyBase.OnCurrentCellChanged(e)
     End Sub
 
+    ''' <summary>A list column shows the DisplayMember of the entry whose ValueMember is the cell's value (Mono's grid shows the value).</summary>
+    Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
+        MyBase.OnCellFormatting(e)
+        Dim column As DataGridViewComboBoxColumn = TryCast(If(e.ColumnIndex < 0, Nothing, Me.Columns(e.ColumnIndex)), DataGridViewComboBoxColumn)
+        If column Is Nothing OrElse e.FormattingApplied OrElse e.Value Is Nothing OrElse String.IsNullOrEmpty(column.DisplayMember) OrElse Not TypeOf column.DataSource Is IEnumerable Then Return
+        For Each entry As Object In DirectCast(column.DataSource, IEnumerable)
+            If Object.Equals(MemberValue(entry, column.ValueMember), e.Value) Then
+                e.Value = MemberValue(entry, column.DisplayMember)
+                e.FormattingApplied = True
+                Return
+            End If
+        Next
+    End Sub
+
+    ''' <summary>A date entered in a date column is written to the row's entity's DateTimeOffset too.</summary>
+    Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
+        MyBase.OnCellValueChanged(e)
+        If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso TypeOf Me.Columns(e.ColumnIndex) Is DataGridViewDatePickerColumn AndAlso TypeOf Me(e.ColumnIndex, e.RowIndex).Value Is Date Then
+            WriteOffsetDate(Me.Rows(e.RowIndex).DataBoundItem, Me.Columns(e.ColumnIndex).DataPropertyName, CDate(Me(e.ColumnIndex, e.RowIndex).Value))
+        End If
+    End Sub
+
     Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
         _rowEditing = -1
         MyBase.OnDataSourceChanged(e)

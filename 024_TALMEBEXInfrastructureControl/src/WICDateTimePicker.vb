@@ -130,23 +130,11 @@ Public Class WICDateTimePicker
         WriteOffsetDate()
     End Sub
 
-    ''' <summary>
-    ''' The entities keep each date twice: the Date the picker is bound to (EffectiveDtDate) and the
-    ''' DateTimeOffset that goes to the server and tells whether the entity changed (EffectiveDt). The date the
-    ''' user picks or clears is written to the second one too.
-    ''' </summary>
+    ''' <summary>The date the user picks or clears is written to the bound entity's DateTimeOffset too.</summary>
     Private Sub WriteOffsetDate()
         Dim binding As Binding = Me.DataBindings("DateOnly")
         If binding Is Nothing OrElse binding.BindingManagerBase Is Nothing OrElse binding.BindingManagerBase.Position < 0 Then Return
-        Dim field As String = binding.BindingMemberInfo.BindingField
-        Dim item As Object = binding.BindingManagerBase.Current
-        Dim offsetDate As Reflection.PropertyInfo = If(field.EndsWith("Date"), item.GetType().GetProperty(field.Substring(0, field.Length - 4)), Nothing)
-        If offsetDate Is Nothing OrElse Not offsetDate.CanWrite Then Return
-        If offsetDate.PropertyType Is GetType(DateTimeOffset) Then
-            offsetDate.SetValue(item, If(_date = Date.MinValue, Nothing, New DateTimeOffset(_date)), Nothing)
-        ElseIf offsetDate.PropertyType Is GetType(DateTimeOffset?) Then
-            offsetDate.SetValue(item, If(_date = Date.MinValue, Nothing, New DateTimeOffset?(New DateTimeOffset(_date))), Nothing)
-        End If
+        MemberValues.WriteOffsetDate(binding.BindingManagerBase.Current, binding.BindingMemberInfo.BindingField, _date)
     End Sub
 
     Protected Overrides Sub OnValueChanged(ByVal eventargs As EventArgs)

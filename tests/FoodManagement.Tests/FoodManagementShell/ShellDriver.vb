@@ -87,6 +87,35 @@ Friend Class ShellDriver
         Edit(view, name, Sub(field) DirectCast(field, DateTimePicker).Value = value)
     End Sub
 
+    ''' <summary>Edits a cell of the grid as the user does: the cell becomes current, is edited and left.</summary>
+    Public Shared Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal value As Object)
+        grid.Focus()
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        grid.BeginEdit(True)
+        If TypeOf grid.EditingControl Is DateTimePicker Then
+            DirectCast(grid.EditingControl, DateTimePicker).Value = CDate(value)
+        Else
+            grid.EditingControl.Text = CStr(value)
+        End If
+        grid.NotifyCurrentCellDirty(True)
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the named button or radio button of the view.</summary>
+    Public Shared Sub Click(ByVal view As Control, ByVal name As String)
+        Dim control As Control = view.Controls.Find(name, True).Single()
+        ' A click moves the focus to the button first (a cell being edited is left).
+        control.Focus()
+        Application.DoEvents()
+        If TypeOf control Is RadioButton Then
+            DirectCast(control, RadioButton).PerformClick()
+        Else
+            DirectCast(control, Button).PerformClick()
+        End If
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Clicks the named link of the view.</summary>
     Public Shared Sub ClickLink(ByVal view As Control, ByVal name As String)
         Dim link As LinkLabel = DirectCast(view.Controls.Find(name, True).Single(), LinkLabel)

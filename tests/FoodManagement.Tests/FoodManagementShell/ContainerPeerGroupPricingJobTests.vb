@@ -1,0 +1,46 @@
+Imports System.Windows.Forms
+Imports TALMEBEX.FoodManagement.Food
+
+''' <summary>Job V5 from the shell: a container's prices per peer group.</summary>
+Public Class ContainerPeerGroupPricingJobTests
+
+    <Fact>
+    Public Sub PricesAreAddedForEveryPeerGroupCheckedForTheirDatesAndSaved()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodePeerGroupPricing")
+            Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            Assert.Equal(4, grid.RowCount)
+
+            ' A row added in the full history needs its peer group; removed again after the confirmation.
+            ShellDriver.Click(view, "rdoPeerGroupHistory")
+            ShellDriver.Click(view, "btnAddRow")
+            Assert.Equal(5, grid.RowCount)
+            Assert.Contains("PG# is required.", driver.Messages)
+            driver.Answer("Yes")
+            ShellDriver.Click(view, "btnRemoveRow")
+            Assert.Equal({"Delete the selected Peer Group Pricing Entry?"}, driver.MessageBoxes)
+            Assert.Equal(4, grid.RowCount)
+
+            ' One new row for each peer group, effective today: the most recent prices.
+            ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+            Assert.Equal(4, grid.RowCount)
+            Assert.All(grid.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.Equal(Today, CDate(r.Cells("dtmEffectiveDate").Value)))
+
+            ' A second price of peer group 1 on a day it already has one is refused.
+            ShellDriver.EditCell(grid, 0, "dtmEffectiveDate", #1/1/2024#)
+            Assert.Contains("Container Peer Group Pricing for peer group 1 effective 01/01/2024 is entered more than once.", driver.Messages)
+            ShellDriver.EditCell(grid, 0, "dtmEffectiveDate", Today.AddDays(1))
+
+            For row As Integer = 0 To 3
+                ShellDriver.EditCell(grid, row, "txtPrice", (4.4D + row / 10D).ToString())
+            Next
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes.Skip(1))
+            Dim prices = driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ProdContainerList(0).ContainerPeerGroupList
+            Assert.Equal(8, prices.Length)
+            Assert.Equal(4.4D, prices.Single(Function(p) p.EffectiveDt.Date = Today.AddDays(1)).PriceAmt)
+        End Using
+    End Sub
+
+End Class
