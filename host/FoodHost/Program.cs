@@ -43,6 +43,7 @@ sealed class Host
     IMauiContext _context;
     Window _window;
     string _shown;
+    int _reported;
 
     public void Run(string head, Func<Action<MauiAppBuilder>, MauiApp> createMauiApp)
     {
@@ -100,6 +101,13 @@ sealed class Host
 
     void Show()
     {
+        // What the app hands its crash reporting (its exception handler's reports) prints as it comes.
+        foreach (var error in Microsoft.AppCenter.Crashes.Crashes.TrackedErrors.Skip(_reported))
+        {
+            _reported++;
+            var cause = error.Exception.GetBaseException();
+            Say($"crash report: {cause.GetType().Name}: {cause.Message} {cause.StackTrace?.Split('\n').FirstOrDefault()?.Trim()}");
+        }
         var page = ShownPage();
         if (page is null)
             return;

@@ -15,6 +15,7 @@ public static class Server
         builder.Services.ConfigureHttpJsonOptions(o => o.SerializerOptions.DefaultIgnoreCondition = JsonIgnoreCondition.WhenWritingNull);
         var seed = SeedData.Load(builder.Configuration["seed"] ?? Path.Combine(AppContext.BaseDirectory, "FoodApiData.json"));
         var state = new ServerState(seed) { Maintenance = builder.Configuration.GetValue<bool>("maintenance") };
+        builder.Services.AddSingleton(state);
         var app = builder.Build();
         WebApi.Map(app, state);
         MobileApi.Map(app, state);

@@ -63,7 +63,7 @@ public class StoreViewModel : BaseViewModel
 
     public string FormattedNameWithProvince => $"{Name} ({(Province == ProvinceEnum.Ontario ? "ON" : "QC")})";
 
-    public string FormattedStreetAddress => CivicAddress;
+    public string FormattedStreetAddress => $"{CivicAddress} {Street}";
 
     public string FormattedCityPostalCodeAddress => $"{City}, {PostalCode}";
 }

@@ -18,8 +18,10 @@ namespace Food.Pages.Onboarding
         public static async Task<bool> IsNeededAsync()
         {
             // A missing setting (null) counts as not seen, so the introduction shows on first run
-            // until the flag is saved as true.
-            var seen = await _appSettings.GetAsync(BoolAppSettingEnum.Onboarding_Seen) ?? false;
+            // until the page of the current program saves its flag as true.
+            var seen = await _appSettings.GetAsync(_userCache.LoyaltyProgram == LoyaltyProgramEnum.SansDortevik
+                ? BoolAppSettingEnum.IsIntroductionProgramReadAndConfirmed
+                : BoolAppSettingEnum.MemberCouponFirstScreenUsed) ?? false;
             return !seen;
         }
 
