@@ -1,7 +1,8 @@
 // The host's stand-in for what Android's MAUI platform layer gives the app: the main thread (a dispatcher over one
 // work queue, with its synchronization context) and handlers for the window and the pages. A handler here has no
 // native view: it lets MAUI treat the page as shown (alerts reach the window) and finishes each navigation the
-// NavigationPage asks for, as the native navigation would once its animation ends.
+// NavigationPage asks for, as the native navigation would once its animation ends. The application's handler gives
+// every element its MauiContext (and so its animation manager), also one not yet shown.
 using System.Collections.Concurrent;
 using Microsoft.Maui.Handlers;
 
@@ -81,6 +82,11 @@ public sealed class HostWindowHandler() : ElementHandler<IWindow, object>(new Pr
     protected override object CreatePlatformElement() => new();
 }
 
+public sealed class HostApplicationHandler() : ElementHandler<IApplication, object>(new PropertyMapper<IApplication, HostApplicationHandler>())
+{
+    protected override object CreatePlatformElement() => new();
+}
+
 public sealed class HostPageHandler() : ViewHandler<IView, object>(new PropertyMapper<IView, HostPageHandler>(), Commands)
 {
     static readonly CommandMapper<IView, HostPageHandler> Commands = new()
@@ -96,7 +102,12 @@ public sealed class HostPageHandler() : ViewHandler<IView, object>(new PropertyM
     {
         if (element is null || element.Handler is not null)
             return;
-        IElementHandler handler = element is Microsoft.Maui.Controls.Window ? new HostWindowHandler() : new HostPageHandler();
+        IElementHandler handler = element switch
+        {
+            Microsoft.Maui.Controls.Application => new HostApplicationHandler(),
+            Microsoft.Maui.Controls.Window => new HostWindowHandler(),
+            _ => new HostPageHandler(),
+        };
         handler.SetMauiContext(context);
         element.Handler = handler;
     }

@@ -64,6 +64,7 @@ sealed class Host
         _main.Dispatch(() =>
         {
             var app = mauiApp.Services.GetRequiredService<IApplication>();
+            HostPageHandler.Attach((Element)app, _context);
             _window = (Window)app.CreateWindow(new ActivationState(_context));
             HostPageHandler.Attach(_window, _context);
             Show();
