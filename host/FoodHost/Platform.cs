@@ -1,8 +1,7 @@
 // The host's stand-in for what Android's MAUI platform layer gives the app: the main thread (a dispatcher over one
-// work queue, with its synchronization context) and handlers for the window and the pages. A handler here has no
+// work queue, with its synchronization context) and handlers for the application, the window and the pages. A handler here has no
 // native view: it lets MAUI treat the page as shown (alerts reach the window) and finishes each navigation the
-// NavigationPage asks for, as the native navigation would once its animation ends. The application's handler gives
-// every element its MauiContext (and so its animation manager), also one not yet shown.
+// NavigationPage asks for, as the native navigation would once its animation ends.
 using System.Collections.Concurrent;
 using Microsoft.Maui.Handlers;
 
@@ -82,6 +81,7 @@ public sealed class HostWindowHandler() : ElementHandler<IWindow, object>(new Pr
     protected override object CreatePlatformElement() => new();
 }
 
+/// <summary>The application's handler: its MAUI context is the one views not yet shown fall back to (their animations).</summary>
 public sealed class HostApplicationHandler() : ElementHandler<IApplication, object>(new PropertyMapper<IApplication, HostApplicationHandler>())
 {
     protected override object CreatePlatformElement() => new();
@@ -104,8 +104,8 @@ public sealed class HostPageHandler() : ViewHandler<IView, object>(new PropertyM
             return;
         IElementHandler handler = element switch
         {
-            Microsoft.Maui.Controls.Application => new HostApplicationHandler(),
             Microsoft.Maui.Controls.Window => new HostWindowHandler(),
+            Microsoft.Maui.Controls.Application => new HostApplicationHandler(),
             _ => new HostPageHandler(),
         };
         handler.SetMauiContext(context);
