@@ -38,6 +38,8 @@ sealed class Host
     readonly HostDispatcher _main = new();
     readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
     readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
+    readonly ConditionalWeakTable<WebView, Tuple<string, string>> _webPages = new();
+    static readonly HttpClient WebClient = new(new HttpClientHandler { UseCookies = false });
     List<(Element Element, string Text)> _actions = [];
     Devices _devices;
     IMauiContext _context;
@@ -126,12 +128,45 @@ sealed class Host
             case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
+            case WebView web: inner.Add("web view: " + WebPage(web)); break;
             case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
         foreach (var child in Children(element))
             Describe(child, inner, actions);
         if (tappable)
             Act("tap: " + string.Join(" | ", inner));
+    }
+
+    /// <summary>What a web view shows. The platform's web view loads its address once, with the app's session cookies
+    /// (IApiGateway.Cookies, the web session the app's pages share), and tells the view it navigated.</summary>
+    string WebPage(WebView web)
+    {
+        var url = (web.Source as UrlWebViewSource)?.Url;
+        if (url is null)
+            return "(no page)";
+        if (_webPages.TryGetValue(web, out var page) && page.Item1 == url)
+            return page.Item2;
+        _webPages.AddOrUpdate(web, Tuple.Create(url, url + " (loading)"));
+        var navigating = new WebNavigatingEventArgs(WebNavigationEvent.NewPage, web.Source, url);
+        ((IWebViewController)web).SendNavigating(navigating);
+        if (navigating.Cancel)
+            return url + " (not loaded: the app took it)";
+        var request = new HttpRequestMessage(HttpMethod.Get, url);
+        var cookies = DependencyService.Get<Food.Definitions.Gateways.IApiGateway>()?.Cookies.Where(c => c.Domain == request.RequestUri!.Host) ?? [];
+        request.Headers.Add("Cookie", string.Join("; ", cookies.Select(c => $"{c.Name}={c.Value}")));
+        WebClient.SendAsync(request).ContinueWith(async answer =>
+        {
+            var (text, result) = answer.IsCompletedSuccessfully
+                ? ($"{(int)answer.Result.StatusCode}: {Clean(Regex.Match(await answer.Result.Content.ReadAsStringAsync(), "<body.*", RegexOptions.Singleline).Value, true)}",
+                    answer.Result.IsSuccessStatusCode ? WebNavigationResult.Success : WebNavigationResult.Failure)
+                : (answer.Exception!.GetBaseException().Message, WebNavigationResult.Failure);
+            _main.Dispatch(() =>
+            {
+                _webPages.AddOrUpdate(web, Tuple.Create(url, $"{url} {text}"));
+                ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
+            });
+        });
+        return url + " (loading)";
     }
 
     /// <summary>An items view's items are made from its template, as the platform's list does for the rows it shows.</summary>
