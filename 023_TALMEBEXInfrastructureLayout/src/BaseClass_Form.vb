@@ -64,6 +64,37 @@ Public Class BaseClass_Form
     End Sub
 
     ''' <summary>
+    ''' When a binding source reports its current item changed (ResetCurrentItem, or a value a binding wrote),
+    ''' the controls bound to it show the item's values again, as .NET's CurrencyManager has them do and Mono's
+    ''' does not.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        Dim sources As New HashSet(Of BindingSource)
+        Dim controls As New Stack(Of Control)({Me})
+        While controls.Count > 0
+            Dim control As Control = controls.Pop()
+            For Each binding As Binding In control.DataBindings
+                If TypeOf binding.DataSource Is BindingSource AndAlso sources.Add(DirectCast(binding.DataSource, BindingSource)) Then
+                    AddHandler DirectCast(binding.DataSource, BindingSource).ListChanged, AddressOf OnSourceListChanged
+                End If
+            Next
+            For Each child As Control In control.Controls
+                controls.Push(child)
+            Next
+        End While
+    End Sub
+
+    Private Shared Sub OnSourceListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
+        Dim source As BindingSource = DirectCast(sender, BindingSource)
+        If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.NewIndex = source.Position Then
+            For Each binding As Binding In source.CurrencyManager.Bindings
+                binding.ReadValue()
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Gives a binding source its DataMember again, with no data source until the view binds one. Mono's
     ''' BindingSource drops a DataMember that the designer sets together with a type as DataSource (it looks the
     ''' member up on System.Type itself); the views call this after InitializeComponent.

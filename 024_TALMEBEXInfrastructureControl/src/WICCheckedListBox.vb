@@ -25,10 +25,13 @@ Public Class WICCheckedListBox
 
     Public Sub SetBindingSource(Of TItem, TSelected)(ByVal items As IList(Of TItem), ByVal selected As IList(Of TSelected))
         _binding = True
+        ' Emptying the data source empties DisplayMember as well.
+        Dim display As String = Me.DisplayMember
         Try
             Me.DataSource = Nothing
             Me.Items.Clear()
             If items Is Nothing Then Return
+            Me.DisplayMember = display
             Me.DataSource = items
             Dim chosen As New List(Of Object)
             If selected IsNot Nothing Then

@@ -44,7 +44,8 @@ Public Class FoodSubcategoryJobTests
                 ShellDriver.ClickNavigator(view, "Edit")
                 ShellDriver.ClickLink(view, "llblManufacturer")
                 Assert.Equal("nodeDetails", driver.SelectedNode)
-                Assert.Equal(driver.Server.GetFoods().ManufacturerList.Single(Function(m) m.Name = "Dairy Best Farms").ID, driver.Shell.RootWorkItem.State("ManufacturerID"))
+                ' Outside formula categories a subcategory has no manufacturer of its own: none is handed on.
+                Assert.Null(driver.Shell.RootWorkItem.State("ManufacturerID"))
             End Using
         Finally
             Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", Nothing)

@@ -82,6 +82,17 @@ Friend Class ShellDriver
                          End Sub)
     End Sub
 
+    ''' <summary>Opens the named list of the view, chooses the entry of that text and closes it, as the user does.</summary>
+    Public Shared Sub Choose(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Edit(view, name, Sub(field)
+                             Dim combo As ComboBox = DirectCast(field, ComboBox)
+                             Dim raise = Sub(method As String) GetType(ComboBox).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(combo, {EventArgs.Empty})
+                             raise("OnDropDown")
+                             combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
+                             raise("OnSelectionChangeCommitted")
+                         End Sub)
+    End Sub
+
     ''' <summary>Picks the date in the named date picker of the view.</summary>
     Public Shared Sub PickDate(ByVal view As Control, ByVal name As String, ByVal value As Date)
         Edit(view, name, Sub(field) DirectCast(field, DateTimePicker).Value = value)

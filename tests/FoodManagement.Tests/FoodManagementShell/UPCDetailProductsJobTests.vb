@@ -1,0 +1,63 @@
+Imports System.Windows.Forms
+Imports TALMEBEX.FoodManagement.Food
+
+''' <summary>Job V6 from the shell: a container's UPC detail products.</summary>
+Public Class UPCDetailProductsJobTests
+
+    <Fact>
+    Public Sub UPCsAreSortedFilteredAddedGivenAPLTypesSavedAndLeadToTheirManufacturer()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            Assert.Equal({"Dairy Best Whole Milk, Gallon 011110220011", "Dairy Best Whole Milk, Half Gallon 011110220028"}, ShellDriver.NavigatorItems(view))
+            ShellDriver.Click(view, "rdoByUPCNumber")
+            Assert.Equal({"011110220011 Dairy Best Whole Milk, Gallon", "011110220028 Dairy Best Whole Milk, Half Gallon"}, ShellDriver.NavigatorItems(view))
+            ShellDriver.Click(view, "rdoByDescription")
+
+            ' Cheese: the Colby Jack ended in 2023.
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Assert.Equal({"Dairy Best Mild Cheddar, 16 oz 041556120019"}, ShellDriver.NavigatorItems(view))
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            Assert.Equal({"Dairy Best Colby Jack, 16 oz 041556120026"}, ShellDriver.NavigatorItems(view))
+            ShellDriver.Click(view, "rdoIncludeAll")
+            Assert.Equal(2, ShellDriver.NavigatorItems(view).Length)
+            ShellDriver.Click(view, "rdoIncludeActiveOnly")
+
+            ' A new UPC: changing the format of an entered UPC is confirmed first (declined here); without
+            ' peer-group prices it can't be saved yet.
+            ShellDriver.ClickNavigator(view, "Add")
+            Dim apl As CheckedListBox = DirectCast(view.Controls.Find("cblAPLType", True).Single(), CheckedListBox)
+            Assert.Equal({"Standard APL"}, apl.CheckedItems.Cast(Of Object)().Select(Function(i) apl.GetItemText(i)))
+            ShellDriver.Type(view, "txtDescription", "Dairy Best Swiss, 16 oz")
+            ShellDriver.Choose(view, "cboUPCFormat", "UPC-A (12 digits)")
+            ShellDriver.Type(view, "txtUPCNumber", "041556120033")
+            driver.Answer("No")
+            ShellDriver.Choose(view, "cboUPCFormat", "UPC-E (8 digits)")
+            Assert.Equal("Changing the format clears the UPC/PLU number. Continue?", driver.MessageBoxes.Single())
+            Assert.Equal("041556120033", view.Controls.Find("txtUPCNumber", True).Single().Text)
+            ShellDriver.Type(view, "txtUnits", "16")
+            ShellDriver.Pick(view, "cboInfoManufacturer", "Dairy Best Farms")
+            driver.Answer("OK")
+            driver.Save()
+            Assert.StartsWith("Peer group pricing must be entered for every peer group.", driver.MessageBoxes.Last())
+            Assert.EndsWith("Peer group pricing must be entered for the new UPC/PLU 041556120033 before saving.", driver.MessageBoxes.Last())
+            driver.Answer("Yes")
+            ShellDriver.ClickNavigator(view, "Delete")
+            Assert.Equal("Delete this UPC/PLU?", driver.MessageBoxes.Last())
+            Assert.Equal({"Dairy Best Mild Cheddar, 16 oz 041556120019"}, ShellDriver.NavigatorItems(view))
+
+            ' An APL type added to a saved UPC.
+            ShellDriver.ClickNavigator(view, "Edit")
+            apl.SetItemChecked(1, True)
+            driver.Save()
+            Dim cheddar = driver.Server.GetFoods().FoodCategoryList(1).ProductList(0).ProdContainerList(0).DetailProductList.Single(Function(d) d.UPC = "041556120019")
+            Assert.Equal({"0001", "0002"}, cheddar.DetailProductAPLTypeList.Select(Function(t) t.APLTypeCd).OrderBy(Function(c) c))
+
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.ClickLink(view, "llblInfoManufacturer")
+            Assert.Equal("nodeDetails", driver.SelectedNode)
+            Assert.Equal(cheddar.Man_ID, driver.Shell.RootWorkItem.State("ManufacturerID"))
+        End Using
+    End Sub
+
+End Class
