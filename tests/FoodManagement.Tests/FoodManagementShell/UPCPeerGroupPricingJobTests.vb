@@ -1,0 +1,41 @@
+Imports System.Windows.Forms
+Imports TALMEBEX.FoodManagement.Food
+
+''' <summary>Job V7 from the shell: the prices per peer group of a UPC (EBT).</summary>
+Public Class UPCPeerGroupPricingJobTests
+
+    <Fact>
+    Public Sub NewUPCIsPricedForEveryPeerGroupAndSavedWithItsPrices()
+        Using driver As New ShellDriver()
+            ' A new UPC of the whole milk container, priced on the next screen before it is saved.
+            driver.SelectNode("nodeProductDetails")
+            Dim details As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ShellDriver.ClickNavigator(details, "Add")
+            ShellDriver.Type(details, "txtDescription", "Dairy Best Whole Milk, Quart")
+            ShellDriver.Choose(details, "cboUPCFormat", "UPC-A (12 digits)")
+            ShellDriver.Type(details, "txtUPCNumber", "011110220035")
+            ShellDriver.Type(details, "txtUnits", "0.25")
+            ShellDriver.Pick(details, "cboInfoManufacturer", "Dairy Best Farms")
+
+            driver.SelectNode("nodeEBTPeerGroupPricing")
+            Dim view As UPCPeerGroupPricingView = driver.View(Of UPCPeerGroupPricingView)()
+            ShellDriver.ClickNavigator(view, ">")
+            ShellDriver.ClickNavigator(view, ">")
+            Assert.Equal("011110220035", DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem.UPC)
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            Assert.Equal(0, grid.RowCount)
+
+            ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+            Assert.Equal(4, grid.RowCount)
+            For row As Integer = 0 To 3
+                ShellDriver.EditCell(grid, row, "txtPrice", (1.19D + row / 10D).ToString())
+            Next
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Dim quart = driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ProdContainerList(0).DetailProductList.Single(Function(d) d.UPC = "011110220035")
+            Assert.Equal("Dairy Best Whole Milk, Quart", quart.Description)
+            Assert.Equal({1.19D, 1.29D, 1.39D, 1.49D}, quart.DetailProductPeerGroupList.Select(Function(p) p.PriceAmt).OrderBy(Function(p) p))
+        End Using
+    End Sub
+
+End Class
