@@ -308,7 +308,17 @@ namespace Food.Application.Services.Implementations
                 // membership and tracking loading, while the newly cached user stays in place.
                 if (await _networkService.RetryIfNeededAsync<bool>(async () =>
                 {
-                    return await _api.LoadAuthenticatedSessionIdAsync();
+                    try
+                    {
+                        return await _api.LoadAuthenticatedSessionIdAsync();
+                    }
+                    catch (MustAcceptTermsAndConditionsException ex)
+                    {
+                        // As at account creation: the terms open in the external browser.
+                        await _browser.OpenAsync(ex.WebViewToOpen, BrowserLaunchMode.External);
+                        _trackingService.TrackOutboutLink(viewType, ex);
+                        return false;
+                    }
                 }))
                     return new AuthenticatedSessionModel(false, false);
 

@@ -28,6 +28,12 @@ public class StoreViewModel : BaseViewModel
         Schedule = model.Schedule?.Days?
             .Where(x => x.Value.From != x.Value.To)
             .ToDictionary(x => x.Key, x => new StoreScheduleDayViewModel(x.Key, x.Value));
+        // The store's services, one group per category description.
+        Services = model.Services?
+            .Select(x => new StoreServiceViewModel(x.Key, x.Value))
+            .GroupBy(x => x.Subtitle)
+            .Select(x => new StoreServicesCategoryGroup(x))
+            .ToList() ?? [];
     }
 
     public StoreViewModel(MinimalStoreModel model)
@@ -58,6 +64,11 @@ public class StoreViewModel : BaseViewModel
     /// Opening hours of the days the store opens; null when the hours are not known.
     /// </summary>
     public IReadOnlyDictionary<DayOfWeek, StoreScheduleDayViewModel>? Schedule { get; }
+
+    /// <summary>
+    /// The services by category; empty when built from the minimal store.
+    /// </summary>
+    public IReadOnlyList<StoreServicesCategoryGroup> Services { get; } = [];
 
     public TimeZoneInfo Timezone => _easternTime;
 

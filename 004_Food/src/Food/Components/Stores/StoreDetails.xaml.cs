@@ -35,8 +35,16 @@ namespace Food.Components.Stores
 
         private static IFirebaseTrackingService _trackingService => DependencyService.Get<IFirebaseTrackingService>();
 
+        private static IStoresService _storesService => DependencyService.Get<IStoresService>();
+
+        private static JalbeRa.Resources.TranslateService.ITranslateService _translateService => DependencyService.Get<JalbeRa.Resources.TranslateService.ITranslateService>();
+
         public static readonly BindableProperty StoreProperty =
-            BindableProperty.Create(nameof(Store), typeof(StoreViewModel), typeof(StoreDetails));
+            BindableProperty.Create(nameof(Store), typeof(StoreViewModel), typeof(StoreDetails),
+                propertyChanged: (bindable, _, _) => ((StoreDetails)bindable).LoadSpecialDays());
+
+        public static readonly BindableProperty SpecialDaysProperty =
+            BindableProperty.Create(nameof(SpecialDays), typeof(IReadOnlyList<string>), typeof(StoreDetails));
 
         public static readonly BindableProperty IsScrollableProperty =
             BindableProperty.Create(nameof(IsScrollable), typeof(bool), typeof(StoreDetails), true);
@@ -83,6 +91,37 @@ namespace Food.Components.Stores
             ToggleIsSelectedCommand = new Command(() => IsSelected = !IsSelected);
 
             ScheduleLayout.SetValue(BindableLayout.ItemTemplateProperty, CreateScheduleDayTemplate());
+            ServicesLayout.SetValue(BindableLayout.ItemTemplateProperty, new DataTemplate(CreateServicesCategoryGroupView));
+        }
+
+        /// <summary>
+        /// The store's special days (holidays and other days off its weekly hours), one line each.
+        /// </summary>
+        public IReadOnlyList<string> SpecialDays
+        {
+            get => (IReadOnlyList<string>)GetValue(SpecialDaysProperty);
+            set => SetValue(SpecialDaysProperty, value);
+        }
+
+        private async void LoadSpecialDays()
+        {
+            await HandleExceptionAsync(async () =>
+            {
+                SpecialDays = null;
+                if (Store is not { } store)
+                    return;
+
+                var days = await _storesService.GetStoreSpecialSchedules(store.Id);
+                if (Store != store)
+                    return;
+
+                SpecialDays = days?.Where(day => day.Special).Select(day =>
+                {
+                    var hours = new StoreScheduleDayViewModel(day.Date.DayOfWeek, day.HourFrom, day.HourTo);
+                    return day.Date.ToString(GenericTextResource.DateFormat_FullDateWithDayOfTheWeek, _translateService.DateFormatter) + " : "
+                        + (day.OpenDay ? $"{hours.FromLabel} - {hours.ToLabel}" : AccountTextResource.Store_Closed);
+                }).ToList();
+            });
         }
 
         public StoreViewModel Store

@@ -90,7 +90,7 @@ public class StoreSelectionPage : CustomContentPage
                 var name = new Label { Style = StaticStyle.H5Label };
                 name.SetBinding(Label.TextProperty, nameof(StoreViewModel.Name));
                 var address = new Label { Style = StaticStyle.BodySmall, TextColor = StaticResource.GrayTextColor };
-                address.SetBinding(Label.TextProperty, nameof(StoreViewModel.CivicAddress));
+                address.SetBinding(Label.TextProperty, nameof(StoreViewModel.FormattedStreetAddress));
                 return new VerticalStackLayout { Padding = new Thickness(16, 12), Children = { name, address } };
             }),
         };
