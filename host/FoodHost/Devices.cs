@@ -1,9 +1,11 @@
 // Stand-ins for the phone's device services: the host's part, as Android provides them; the app's own code registers
-// none of them. Each reports on the console what the app asked of it and answers as a phone would: online, browser,
-// map, phone and share requests opened, a fingerprint that answers as it is told, the camera reader that sees the
-// barcode it is shown. Preferences and secure storage keep their values in files in the app's data folder, so they
-// last from one start to the next, as on a phone.
+// none of them. Each reports on the console what the app asked of it and answers as a phone would: online (no server
+// answers while the network is off), browser, map, phone and share requests opened, a fingerprint that answers as it
+// is told, the camera reader that sees the barcode it is shown. Preferences and secure storage keep their values in
+// files in the app's data folder, so they last from one start to the next, as on a phone.
 using System.Globalization;
+using System.Net;
+using System.Net.Sockets;
 using System.Text.Json;
 using JalbeRa.Definitions.Enums;
 using JalbeRa.Definitions.Models;
@@ -19,9 +21,12 @@ namespace FoodHost;
 public sealed class Devices(string appName, string version, string dataFolder, Action<string> report)
     : IConnectivity, IDeviceInfo, IAppInfo, IVersionTracking, IBrowser, ILauncher, IShare, IPhoneDialer, IMap, IGeolocation,
       IBiometricService, IOrientationService, IBrightnessService, ISystemBarsService, INavigationBarService,
-      IAndroidWindowSetSoftInputMode, IParentWindowLocatorService
+      IAndroidWindowSetSoftInputMode, IParentWindowLocatorService, IWebProxy
 {
     NetworkAccess _network = NetworkAccess.Internet;
+
+    /// <summary>A port of this machine that takes no connection: where requests go while the network is off.</summary>
+    readonly Socket _nowhere = new(SocketType.Stream, ProtocolType.Tcp);
 
     /// <summary>What the fingerprint reader answers next (the user's finger).</summary>
     public FingerprintAuthenticationResultStatus Fingerprint { get; set; } = FingerprintAuthenticationResultStatus.Succeeded;
@@ -37,6 +42,9 @@ public sealed class Devices(string appName, string version, string dataFolder, A
         foreach (var type in new[] { typeof(IConnectivity), typeof(IDeviceInfo), typeof(IAppInfo), typeof(IVersionTracking), typeof(IBrowser),
                      typeof(ILauncher), typeof(IShare), typeof(IPhoneDialer), typeof(IMap), typeof(IGeolocation) })
             services.AddSingleton(type, this);
+        // The app's HTTP clients go through the system's default proxy: while the network is off, nothing answers them.
+        _nowhere.Bind(new IPEndPoint(IPAddress.Loopback, 0));
+        HttpClient.DefaultProxy = this;
     }
 
     /// <summary>The JalbeRa services whose Android implementations are out of the build, registered through
@@ -66,6 +74,9 @@ public sealed class Devices(string appName, string version, string dataFolder, A
     IEnumerable<ConnectionProfile> IConnectivity.ConnectionProfiles => _network == NetworkAccess.Internet ? [ConnectionProfile.WiFi] : [];
     NetworkAccess IConnectivity.NetworkAccess => _network;
     public event EventHandler<ConnectivityChangedEventArgs> ConnectivityChanged;
+    Uri IWebProxy.GetProxy(Uri destination) => new($"http://127.0.0.1:{((IPEndPoint)_nowhere.LocalEndPoint!).Port}/");
+    bool IWebProxy.IsBypassed(Uri host) => _network == NetworkAccess.Internet;
+    ICredentials IWebProxy.Credentials { get; set; }
     string IDeviceInfo.Model => "FoodHost";
     string IDeviceInfo.Manufacturer => "FoodHost";
     string IDeviceInfo.Name => "FoodHost";

@@ -32,7 +32,7 @@ return 0;
 sealed class Host
 {
     const string Help = "commands: page | tap N|text | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
-                        + " | scan code | network on|off | rotate 0|90|180|270 | quit";
+                        + " | scan code | link url | network on|off | rotate 0|90|180|270 | quit";
     static readonly MethodInfo SendTapped = typeof(TapGestureRecognizer).GetMethod("SendTapped", BindingFlags.NonPublic | BindingFlags.Instance);
 
     readonly HostDispatcher _main = new();
@@ -115,6 +115,12 @@ sealed class Host
             return;
         var actions = new List<(Element, string)>();
         var lines = new List<string>();
+        // The navigation bar's back arrow, where the page's navigation bar shows one.
+        if (page.Parent is NavigationPage bar && bar.Navigation.NavigationStack.Count > 1 && NavigationPage.GetHasNavigationBar(page) && NavigationPage.GetHasBackButton(page))
+        {
+            actions.Add((bar, "navigation bar: back"));
+            lines.Add($"[{actions.Count}] navigation bar: back");
+        }
         Describe(page, lines, actions);
         var text = $"== {page.GetType().FullName} {Clean(page.Title)}\n" + string.Concat(lines.Select(l => $"   {l}\n"));
         _actions = actions;
@@ -132,11 +138,18 @@ sealed class Host
         var inner = tappable ? [] : lines;
         switch (element)
         {
-            case Button button: Act($"button: {Clean(button.Text)}"); break;
+            case Button button: Act($"button: {Name(button)}"); break;
+            case Picker picker: Act($"picker: {Clean(picker.SelectedIndex < 0 ? "" : picker.Items[picker.SelectedIndex])} ({string.Join(" | ", picker.Items.Select(i => Clean(i)))})"); break;
             case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
+            case RadioButton radio: Act($"radio: {(radio.IsChecked ? "on" : "off")} {Clean(radio.Content as string)}"); break;
+            case DatePicker date: inner.Add($"date: {date.Date:yyyy-MM-dd}"); break;
+            case TimePicker time: inner.Add($"time: {time.Time:hh\\:mm}"); break;
+            case Slider slider: inner.Add($"slider: {slider.Value} ({slider.Minimum} to {slider.Maximum})"); break;
+            case ProgressBar: inner.Add("progress bar"); break;
             case WebView web: inner.Add("web view: " + WebPage(web)); break;
+            case Image { Source: { } source }: inner.Add($"image: {source switch { FileImageSource f => f.File, UriImageSource u => u.Uri, FontImageSource g => Clean(g.Glyph), _ => source.GetType().Name }}"); break;
             case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
         foreach (var child in Children(element))
@@ -177,6 +190,11 @@ sealed class Host
         return url + " (loading)";
     }
 
+    /// <summary>A button as a user reads it: its text, else its icon, else the first text of the layout it lies over.</summary>
+    static string Name(Button button) => Clean(button.Text) is { Length: > 0 } text ? text
+        : Clean((button.ImageSource as FontImageSource)?.Glyph) is { Length: > 0 } icon ? icon
+        : ((IVisualTreeElement)button.Parent)?.GetVisualTreeDescendants().OfType<Label>().Where(l => l.IsVisible).Select(l => Clean(l.Text)).FirstOrDefault(t => t.Length > 0) ?? "";
+
     /// <summary>An items view's items are made from its template, as the platform's list does for the rows it shows.</summary>
     IEnumerable<Element> Children(Element element)
     {
@@ -210,12 +228,14 @@ sealed class Host
         var words = line.Trim().Split(' ', 3, StringSplitOptions.RemoveEmptyEntries);
         Element Target() => words.Length < 2 ? null
             : int.TryParse(words[1], out var n) ? (n >= 1 && n <= _actions.Count ? _actions[n - 1].Element : null)
-            : _actions.FirstOrDefault(a => a.Text.EndsWith(string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase)).Element;
+            : _actions.OrderBy(a => !a.Text.EndsWith(": " + string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase))
+                .FirstOrDefault(a => a.Text.EndsWith(string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase)).Element;
         switch (words.FirstOrDefault()?.ToLowerInvariant())
         {
             case null or "page": _shown = null; Show(); break;
             case "tap": Tap(Target()); break;
             case "type" when Target() is InputView input && words.Length == 3: input.Text = words[2]; break;
+            case "type" when Target() is Picker picker && words.Length == 3: picker.SelectedIndex = picker.Items.IndexOf(picker.Items.FirstOrDefault(i => Clean(i) == words[2])); break;
             case "send" when Target() is Entry entry: ((IEntryController)entry).SendCompleted(); break;
             case "send" when Target() is SearchBar search: ((ISearchBarController)search).OnSearchButtonPressed(); break;
             case "ok" or "cancel" when _alerts.Count > 0:
@@ -236,6 +256,7 @@ sealed class Host
                 foreach (var reader in ((IVisualTreeElement)ShownPage()).GetVisualTreeDescendants().OfType<CameraBarcodeReaderView>())
                     Say($"camera: sees {words[1]}, reported: {reader.Detect(new BarcodeResult(words[1], (BarcodeFormat)((int)reader.Options.Formats & -(int)reader.Options.Formats)))}");
                 break;
+            case "link" when words.Length == 2: Application.Current!.SendOnAppLinkRequestReceived(new Uri(words[1])); _ = DependencyService.Get<Food.Services.IDeepLinkService>().HandleAppLinkNavigation(); break;
             case "network" when words.Length == 2: _devices.SetNetwork(words[1] == "on"); break;
             case "rotate" when words.Length == 2 && Enum.TryParse<DeviceRotation>("Rotation" + words[1], out var rotation): _devices.Rotate(rotation); break;
             case "quit": Environment.Exit(0); break;
@@ -247,12 +268,16 @@ sealed class Host
     {
         if (element is VisualElement { IsEnabled: false } or VisualElement { InputTransparent: true })
             Say("it does not take the tap now");
+        else if (element is NavigationPage navigation)
+            navigation.SendBackButtonPressed();
         else if (element is Button button)
             ((IButtonController)button).SendClicked();
         else if (element is Switch toggle)
             toggle.IsToggled = !toggle.IsToggled;
         else if (element is CheckBox box)
             box.IsChecked = !box.IsChecked;
+        else if (element is RadioButton radio)
+            radio.IsChecked = true;
         else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Single } list)
             list.SelectedItem = element.BindingContext;
         else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Multiple } many && !many.SelectedItems.Remove(element.BindingContext))

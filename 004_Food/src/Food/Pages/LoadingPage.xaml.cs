@@ -113,6 +113,8 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
             var stillLoading = true;
 
 			await _userCache.LoadAsync();
+			// The toggles saved on the debug page (SQLite) take effect from this start on.
+			await _loadFeatureToggles.ExecuteAsync(_cancellationToken);
 
 			// Under maintenance nothing else on this page runs.
 			if (await _checkServerMaintenance.ExecuteAsync(_cancellationToken))

@@ -20,9 +20,15 @@ public partial class MasterPage : CustomContentPage, IInnerNavigation, IHandleSt
     public static double HeaderHeight = 56;
 
     /// <summary>
-    /// The debug menu's button (MaintenancePage) shows in every build but production.
+    /// The debug menu's button (MaintenancePage) shows in debug builds, as the app's other debug-only code
+    /// (#if DEBUG, [Conditional("DEBUG")]); every brand's build configuration is "Prod".
     /// </summary>
-    public static bool ShowDebugButton => DependencyService.Get<Food.Services.BuildConfigs.IBuildConfigsService>()?.Build != "Prod";
+    public static bool ShowDebugButton =>
+#if DEBUG
+        true;
+#else
+        false;
+#endif
 
     /// <summary>
     /// Every property here defaults to TwoWay, so a binding on any of them also writes changes made

@@ -8,6 +8,7 @@ using System.Linq;
 using System.Threading.Tasks;
 using Food.Application.Caches;
 using Food.Application.Services;
+using Food.Application.Services.Implementations;
 using Food.Application.ViewModels.Account;
 using Food.Definitions.Configs;
 using Food.Definitions.Enums;
@@ -229,8 +230,34 @@ public partial class SimulationPage : JalbeRa.Controls.CustomContentPage
         return base.OnCustomAppearing();
     }
 
+    /// <summary>
+    /// Applies the choice: the environment, the gateway (the server's, or the fake one with or without account data,
+    /// wrapped slow or flaky), the app version outside production and, for a simulated first use, the local data
+    /// wiped. The app then starts again from its first page, signed out, on the new setup.
+    /// </summary>
     private async void ConfirmButton_Clicked(object sender, EventArgs e)
     {
+        await HandleExceptionAsync(async () => await UseLockAsync(async () =>
+        {
+            _envInjection.InjectEnvironmentConfigs(SelectedEnvironment);
+            DependencyService.RegisterSingleton(Wrap<IApiGateway>(UseMock
+                ? new FakeApiGateway(!UseFakeAccountData, userWasMember: WasMember, storeHasProductFinder: StoreHasProductFinder, testsUI: (IsTestUI, SelectedTestUIScenario?.Value))
+                : new ApiGateway()));
+            DependencyService.RegisterSingleton<IAppVersionService>(SelectedEnvironment != "Prod" && !string.IsNullOrWhiteSpace(Version)
+                ? new FakeAppVersionService(Version)
+                : new AppVersionService());
+            _webViewService.ClearCache();
+            await _stores.ClearDataAsync();
+
+            if (ClearLocalData)
+            {
+                await _userCache.ClearAsync();
+                foreach (var setting in Enum.GetValues<BoolAppSettingEnum>())
+                    await _appSettings.SetAsync(setting, false);
+            }
+
+            await App.SignOutAsync();
+        }));
     }
 
     /// <summary>
