@@ -189,12 +189,15 @@ sealed class Host
             items.AddLogicalChild(view);
             made[item] = view;
         }
+        // A carousel shows the item at its position, which the platform makes its current item.
+        if (items is CarouselView carousel && source.Count > 0 && !Equals(carousel.CurrentItem, source[Math.Clamp(carousel.Position, 0, source.Count - 1)]))
+            carousel.CurrentItem = source[Math.Clamp(carousel.Position, 0, source.Count - 1)];
         return source.Count > 0 ? source.Select(item => made[item])
             : items.EmptyView is Element empty ? [empty] : items.EmptyView is string text ? [new Label { Text = text }] : [];
     }
 
     /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>
-    static string Clean(string text, bool html = false) => string.Join(" ", new string((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
+    static string Clean(string text, bool html = false) => string.Join(" ", new string((html ? System.Net.WebUtility.HtmlDecode(Regex.Replace(text ?? "", "<[^>]*>", " ")) : text ?? "")
         .Where(c => c is < '\uE000' or > '\uF8FF').ToArray()).Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
 
     void Command(string line)
@@ -207,7 +210,7 @@ sealed class Host
         {
             case null or "page": _shown = null; Show(); break;
             case "tap": Tap(Target()); break;
-            case "type" when Target() is InputView input && words.Length == 3: input.Text = words[2]; break;
+            case "type" when Target() is InputView input: input.Text = words.Length == 3 ? words[2] : ""; break;
             case "send" when Target() is Entry entry: ((IEntryController)entry).SendCompleted(); break;
             case "send" when Target() is SearchBar search: ((ISearchBarController)search).OnSearchButtonPressed(); break;
             case "ok" or "cancel" when _alerts.Count > 0:

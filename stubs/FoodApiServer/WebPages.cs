@@ -80,7 +80,10 @@ public static class WebPages
                     : $"<p>Pickup: {E(s.Store(session!.StoreId)?.Name)}</p>{Entries(s, c, cart.Entries)}"
                       + (c.Account == null ? "<p>Sign in to place the order.</p>" : "<form method=\"post\"><button>Place the order</button></form>"));
             case "flyer":
-                return Html(title, Products(s, c, s.Seed.Products.Where(x => x.Flyer)));
+                // The flyer of the session's store.
+                var flyerStore = s.Store(session?.StoreId);
+                return flyerStore == null ? Html(title, "<p>No store chosen.</p>")
+                    : Html($"{title} - {flyerStore.Name}", Products(s, c, s.Seed.Products.Where(x => x.Flyer)));
             case "product":
                 return s.Products.TryGetValue(v["sku"], out var p)
                     ? Html(p.Name[lang], $"<img src=\"{E(c.Abs($"images/products/{p.Sku}.png"))}\"><p>{E(p.Brand)} - {E(p.Format)}</p>"

@@ -46,7 +46,7 @@ public partial class CouponDetailsView
     {
         _coupon = coupon;
         // The text is derived from CurrentCoupon.Status, which the carousel fills one way to
-        // source as the user swipes. CAN_CARD and IN_WALLET read as add; every other status reads
+        // source as the user swipes. Available and IN_WALLET read as add; every other status reads
         // as remove.
         BindingHelper.SetBinding<CouponDetailsView, CouponStatusEnum, string>(this, ClipButtonTextProperty, x => x.CurrentCoupon.Status, GetClipButtonTextFromStatus, BindingMode.OneWay);
         
@@ -109,7 +109,7 @@ public partial class CouponDetailsView
     {
         return status switch
         {
-            CouponStatusEnum.CAN_CARD => OffersTextResource.CouponDetails_AddToMyCard,
+            CouponStatusEnum.Available => OffersTextResource.CouponDetails_AddToMyCard,
             CouponStatusEnum.IN_WALLET => OffersTextResource.CouponDetails_AddToMyCard,
             _ => OffersTextResource.CouponDetails_RemoveFromMyCard
         };
@@ -126,17 +126,17 @@ public partial class CouponDetailsView
                 // Disposing the handle at the end of this scope ends the indicator even when the
                 // clip or unclip call throws.
                 await using var handleAsync = await (sender as CustomButton).UseIndicatorAsync(ClipUnclipActivityIndicator);
-                // Only CAN_CARD and IN_CARD do anything; IN_WALLET and any other status fall
+                // Only Available and Clipped do anything; IN_WALLET and any other status fall
                 // through with no call, though the button text still shows add or remove for them.
                 switch (CurrentCoupon.Status)
                 {
-                    case CouponStatusEnum.CAN_CARD:
+                    case CouponStatusEnum.Available:
                         // The clip is tracked before the call runs, so an add that then throws is
                         // still reported.
                         _trackingService.TrackCouponClip(GetType(), CurrentCoupon);
                         await _clipCoupon.ExecuteAsync(CurrentCoupon);
                         break;
-                    case CouponStatusEnum.IN_CARD:
+                    case CouponStatusEnum.Clipped:
                         await _unclipCoupon.ExecuteAsync(CurrentCoupon);
                         break;
                 }

@@ -20,6 +20,7 @@ public partial class OffersViewCouponsView : CustomContentView
                 _trackingService.TrackCouponClipAll(GetType());
                 await _clipAllCoupons.ExecuteAsync();
                 SetClipAllCouponButton();
+                OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
             }
         });
     }
@@ -35,10 +36,8 @@ public partial class OffersViewCouponsView : CustomContentView
         });
     }
 
-    private async void CouponClipped(object sender, System.EventArgs e)
+    private async Task CouponClipped(OffersViewLargeCoupon largeCoupon)
     {
-        // This cast runs before the lock, so any other sender type throws here.
-        OffersViewLargeCoupon largeCoupon = (OffersViewLargeCoupon)sender;
         await UseLockAsync(async () =>
 		{
             // Any other status changes nothing here, but the button and counts below are still
