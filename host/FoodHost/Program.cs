@@ -126,6 +126,7 @@ sealed class Host
             case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
+            case BarcodeGeneratorView code: inner.Add($"barcode: {Read(code)}"); break;
             case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
         foreach (var child in Children(element))
@@ -156,6 +157,24 @@ sealed class Host
         }
         return source.Count > 0 ? source.Select(item => made[item])
             : items.EmptyView is Element empty ? [empty] : items.EmptyView is string text ? [new Label { Text = text }] : [];
+    }
+
+    /// <summary>What a scanner reads off the barcode the view draws (its bars, in a white margin), or "none".</summary>
+    static string Read(BarcodeGeneratorView view)
+    {
+        var bars = view.Encode(400, 100);
+        if (bars is null)
+            return "none";
+        const int margin = 20;
+        int width = bars.Width + 2 * margin, height = bars.Height + 2 * margin;
+        var gray = Enumerable.Repeat((byte)255, width * height).ToArray();
+        for (var y = 0; y < bars.Height; y++)
+            for (var x = 0; x < bars.Width; x++)
+                if (bars[x, y])
+                    gray[(y + margin) * width + x + margin] = 0;
+        var image = new ZXing.BinaryBitmap(new ZXing.Common.HybridBinarizer(new ZXing.RGBLuminanceSource(gray, width, height, ZXing.RGBLuminanceSource.BitmapFormat.Gray8)));
+        var result = new ZXing.MultiFormatReader().decode(image);
+        return result is null ? "unreadable" : $"{result.BarcodeFormat} {result.Text}";
     }
 
     /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>

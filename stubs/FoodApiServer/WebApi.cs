@@ -159,11 +159,14 @@ public static class WebApi
             var error = s.CheckCard(c.Account!, http.Request.Query["card-number"], postalCode, out var card);
             if (error != null)
                 return Fail(http, 400, error, CardMessage(error));
-            var askPostalCode = string.IsNullOrWhiteSpace(postalCode) && card!.Seed.PostalCode != null;
+            // A partner program's card (legacy) goes on to the account's address check, where its holder's address
+            // and postal code are filled in; the brand's card asks for the postal code it was issued with first.
+            var legacy = card!.Seed.Legacy;
+            var askPostalCode = !legacy && string.IsNullOrWhiteSpace(postalCode) && card.Seed.PostalCode != null;
             return Results.Json(new
             {
                 askPostalCode,
-                nextStep = askPostalCode ? "validate" : "link",
+                nextStep = legacy ? "accountAddressCheck" : askPostalCode ? "validate" : "link",
                 showConsent = !card!.Consent,
                 cardAddress = askPostalCode ? null : ApiShapes.CardAddress(card.Address),
                 personalInfo = askPostalCode ? null : new { birthYear = card.Seed.BirthYear }

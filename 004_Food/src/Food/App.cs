@@ -82,6 +82,7 @@ namespace Food
             _events.OnCacheDataInvalidated += OnCacheDataInvalidated;
             _events.OnLanguageChanged += lang => OnCacheDataInvalidated();
             _events.OnRotated += OnOrientationChanged;
+            _orientation.OnOrientationChanged += _events.Rotated;
             _events.OnBiometrySettingsChanged += OnBiometrySettingsChanged;
             _events.OnServerMaintenance += OnServerMaintenanceAsync;
             _events.OnUnhandledHttpError += OnUnhandledHttpError;

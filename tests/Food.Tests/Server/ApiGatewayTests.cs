@@ -45,7 +45,7 @@ public class ApiGatewayTests : ApiServerTestBase
 
         Assert.Equal(("FakeFirstName", "fake@test.com", 6140L), (details.FirstName, details.Email, storeId));
         Assert.Equal(LoyaltyProgramEnum.Dortevik, loyalty);
-        Assert.Equal("6046000000000011", (await Api.GetCardsAsync())!.Cards.Single().Number);
+        Assert.Equal("606171100000000000011", (await Api.GetCardsAsync())!.Cards.Single().Number);
 
         User.AccessToken = "otherAccessToken";
         var terms = await Assert.ThrowsAsync<MustAcceptTermsAndConditionsException>(Api.LoadAuthenticatedSessionIdAsync);
@@ -60,16 +60,16 @@ public class ApiGatewayTests : ApiServerTestBase
         Assert.Null(await Api.GetCardsAsync());
 
         await Assert.ThrowsAsync<InvalidCardException>(() => Api.ValidateCardAsync("123", ""));
-        await Assert.ThrowsAsync<CardAlreadyLinkedToAnotherAccountException>(() => Api.ValidateCardAsync("6046000000000037", ""));
-        await Assert.ThrowsAsync<PostalCodeDoesNotMatchCardException>(() => Api.ValidateCardAsync("6046000000000029", "K1P 5J9"));
-        Assert.Equal(CardValidationStepEnum.Validate, (await Api.ValidateCardAsync("6046000000000029", ""))!.NextStep);
+        await Assert.ThrowsAsync<CardAlreadyLinkedToAnotherAccountException>(() => Api.ValidateCardAsync("606171100000000000037", ""));
+        await Assert.ThrowsAsync<PostalCodeDoesNotMatchCardException>(() => Api.ValidateCardAsync("606171100000000000029", "K1P 5J9"));
+        Assert.Equal(CardValidationStepEnum.Validate, (await Api.ValidateCardAsync("606171100000000000029", ""))!.NextStep);
 
         var noAddress = new CardAddressModel("", null, "", "", ProvinceEnum.Quebec, null, null);
         await Assert.ThrowsAsync<AddressRequiredException>(() => Api.LinkLegacyCardAsync("80087654321", "", noAddress, false));
-        var membership = await Api.LinkDortevikCardAsync("6046000000000029", "H2J 2B2", 1990, noAddress, true);
+        var membership = await Api.LinkDortevikCardAsync("606171100000000000029", "H2J 2B2", 1990, noAddress, true);
 
         Assert.Equal(250u, membership!.DortevikPoints);
-        await Assert.ThrowsAsync<AccountAlreadyHasCardException>(() => Api.ValidateCardAsync("7000000000001", ""));
+        await Assert.ThrowsAsync<AccountAlreadyHasCardException>(() => Api.ValidateCardAsync("40000000001", ""));
     }
 
     [Fact]

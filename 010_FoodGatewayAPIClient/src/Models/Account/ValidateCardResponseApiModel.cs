@@ -19,12 +19,7 @@ namespace Food.Gateway.APIClient.Models.Account
         {
             var showConsent = ShowConsent;
             // The step name ignores case; null or an unknown name gives None.
-            CardValidationStepEnum nextStep = NextStep?.ToLowerInvariant() switch
-            {
-                "validate" => CardValidationStepEnum.Validate,
-                "link" => CardValidationStepEnum.Link,
-                _ => CardValidationStepEnum.None
-            };
+            CardValidationStepEnum nextStep = Enum.TryParse(NextStep, true, out CardValidationStepEnum step) ? step : CardValidationStepEnum.None;
 
             return new CardValidationResponseModel(
                 showConsent,

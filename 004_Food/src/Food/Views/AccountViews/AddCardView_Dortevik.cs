@@ -4,6 +4,7 @@ using Food.Application.ViewModels.Account.ManageCard;
 using Food.Components;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
+using Food.Definitions.Models.Cards;
 using Food.Pages;
 using Food.Resources;
 using JalbeRa.Controls;
@@ -12,12 +13,14 @@ using JalbeRa.Converters;
 namespace Food.Views.AccountViews;
 
 /// <summary>
-/// Links a Dortevik card to the account: the card number, then the postal code, year of birth and address the
-/// program asks for. A waiting caller gets true once the card is linked; otherwise the account tab opens on it.
+/// Links a Dortevik card to the account: the card number, then the postal code the server validates the card with
+/// (its answer fills in the profile), then the year of birth, address and phone the program asks for. Once the card
+/// is linked the confirmation page shows; it answers a waiting caller or opens the account tab.
 /// </summary>
 public class AddCardView_Dortevik : CustomContentView
 {
     private static ILinkDortevikCardToAccount _linkDortevikCardToAccount => DependencyService.Get<ILinkDortevikCardToAccount>();
+    private static IValidateCard _validateCard => DependencyService.Get<IValidateCard>();
 
     private readonly TaskCompletionSource<bool> _tcs;
 
@@ -40,21 +43,32 @@ public class AddCardView_Dortevik : CustomContentView
             new Label { Style = StaticStyle.BodyMedium, Text = AccountTextResource.AddCard_Dortevik_Description },
             cardNumber, next);
 
-        var link = new CustomButton { Style = StaticStyle.MediumPrimaryButtonLight, Text = AccountTextResource.AddCard_Dortevik_JoinTheProgram };
-        link.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(LinkAsync));
-        var profileStep = StepLayout(AddDortevikCardStepEnum.EnterPostalCode,
+        var validate = new CustomButton { Style = StaticStyle.MediumPrimaryButtonLight, Text = AccountTextResource.Button_Continue };
+        validate.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(ValidatePostalCodeAsync));
+        var postalCodeStep = StepLayout(AddDortevikCardStepEnum.EnterPostalCode,
             new Label { Style = StaticStyle.H2Label, Text = AccountTextResource.AddCard_Dortevik_Profile_Title },
             Field(AccountTextResource.AddCard_MyPostalCode, nameof(Vm.PostalCode), nameof(Vm.PostalCodeMessage), nameof(Vm.PostalCodeHasError), Keyboard.Text),
+            validate);
+
+        var province = new CustomPicker { Title = AccountTextResource.AddCard_Dortevik_Profile_Province, ItemDisplayBinding = new Binding("DisplayValue") };
+        province.SetBinding(Picker.ItemsSourceProperty, "Vm.ProvinceOptions");
+        province.SetBinding(Picker.SelectedItemProperty, new Binding("Vm.SelectedProvince", BindingMode.TwoWay));
+        var link = new CustomButton { Style = StaticStyle.MediumPrimaryButtonLight, Text = AccountTextResource.AddCard_Dortevik_JoinTheProgram };
+        link.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(LinkAsync));
+        var profileStep = StepLayout(AddDortevikCardStepEnum.CompleteProfile,
+            new Label { Style = StaticStyle.H2Label, Text = AccountTextResource.AddCard_Dortevik_Profile_MyProfile },
             Field(AccountTextResource.AddCard_Dortevik_Profile_YearOfBirth, nameof(Vm.BirthYear), nameof(Vm.BirthYearMessage), nameof(Vm.BirthYearHasError), Keyboard.Numeric),
             Field(AccountTextResource.AddCard_Dortevik_Profile_Address, nameof(Vm.AddressLine1), nameof(Vm.AddressLine1Message), nameof(Vm.AddressLine1HasError), Keyboard.Text),
             Field(AccountTextResource.AddCard_Dortevik_Profile_City, nameof(Vm.City), nameof(Vm.CityMessage), nameof(Vm.CityHasError), Keyboard.Text),
+            province,
+            Field(AccountTextResource.AddCard_Dortevik_Profile_MobilePhone, nameof(Vm.MobilePhone), nameof(Vm.PhoneValidationMessage), nameof(Vm.PhoneValidationHasError), Keyboard.Telephone),
             link);
 
         var error = new Label { Style = StaticStyle.LabelAsValidationMessageError };
         error.SetBinding(Label.TextProperty, "Vm.ValidationErrorMessage");
         error.SetBinding(IsVisibleProperty, new Binding("Vm.ValidationErrorMessage", converter: StaticConverters.Truthy));
 
-        Content = new CustomScrollView { Content = new VerticalStackLayout { Padding = new Thickness(16), Spacing = 16, Children = { cardStep, profileStep, error } } };
+        Content = new CustomScrollView { Content = new VerticalStackLayout { Padding = new Thickness(16), Spacing = 16, Children = { cardStep, postalCodeStep, profileStep, error } } };
         BindingContext = this;
     }
 
@@ -67,14 +81,14 @@ public class AddCardView_Dortevik : CustomContentView
     }
 
     /// <summary>
-    /// Back from the details returns to the card number.
+    /// Back goes one step back, to the card number at the most.
     /// </summary>
     public override bool OnBackButtonPressed()
     {
         if (Step == AddDortevikCardStepEnum.EnterCardNumber)
             return false;
 
-        Step = AddDortevikCardStepEnum.EnterCardNumber;
+        Step -= 1;
         return true;
     }
 
@@ -85,6 +99,31 @@ public class AddCardView_Dortevik : CustomContentView
 
         Vm.ValidationErrorMessage = null;
         Step = AddDortevikCardStepEnum.EnterPostalCode;
+    }
+
+    /// <summary>
+    /// The server checks the card with the postal code; its answer fills in what it knows of the card's holder.
+    /// </summary>
+    private async Task ValidatePostalCodeAsync()
+    {
+        if (!await Vm.PostalCodeValidation.ValidateAsync(false, true))
+            return;
+
+        CardValidationResponseModel validation;
+        try
+        {
+            validation = await _validateCard.ExecuteAsync(Vm.CleanedCardNumber, Vm.PostalCode);
+        }
+        catch (Exception e) when (e is AccountAlreadyHasCardException or CardAlreadyLinkedToAnotherAccountException
+                                      or InvalidCardException or PostalCodeDoesNotMatchCardException)
+        {
+            Vm.ValidationErrorMessage = e.Message;
+            return;
+        }
+
+        Vm.ValidationErrorMessage = null;
+        Vm.Prefill(validation?.CardAddress, validation?.PersonalInfo);
+        Step = AddDortevikCardStepEnum.CompleteProfile;
     }
 
     private async Task LinkAsync()
@@ -104,15 +143,7 @@ public class AddCardView_Dortevik : CustomContentView
             return;
         }
 
-        if (_tcs is not null)
-        {
-            _tcs.TrySetResult(true);
-            return;
-        }
-
-        var masterPage = new MasterPage();
-        await masterPage.SwitchToTabAsync(NavigationStackEnum.Account, true);
-        await App.NavigateToPageAsync(masterPage);
+        await Navigation.PushAsync(new ConfirmationCardLinkPage_Dortevik(_tcs));
     }
 
     private View StepLayout(AddDortevikCardStepEnum step, params View[] views)
