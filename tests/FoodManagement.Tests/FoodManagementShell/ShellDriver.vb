@@ -15,6 +15,7 @@ Friend Class ShellDriver
     ''' <summary>The text of each message box answered, in order.</summary>
     Public ReadOnly MessageBoxes As New List(Of String)
     Private ReadOnly _answers As New Queue(Of String)
+    Private ReadOnly _dialogs As New Queue(Of Func(Of Form, Boolean))
     Private ReadOnly _timer As New Timer() With {.Interval = 50}
 
     Public Sub New()
@@ -81,9 +82,49 @@ Friend Class ShellDriver
                          End Sub)
     End Sub
 
+    ''' <summary>Opens the named list of the view, chooses the entry of that text and closes it, as the user does.</summary>
+    Public Shared Sub Choose(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Edit(view, name, Sub(field)
+                             Dim combo As ComboBox = DirectCast(field, ComboBox)
+                             Dim raise = Sub(method As String) GetType(ComboBox).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(combo, {EventArgs.Empty})
+                             raise("OnDropDown")
+                             combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
+                             raise("OnSelectionChangeCommitted")
+                         End Sub)
+    End Sub
+
     ''' <summary>Picks the date in the named date picker of the view.</summary>
     Public Shared Sub PickDate(ByVal view As Control, ByVal name As String, ByVal value As Date)
         Edit(view, name, Sub(field) DirectCast(field, DateTimePicker).Value = value)
+    End Sub
+
+    ''' <summary>Edits a cell of the grid as the user does: the cell becomes current, is edited and left.</summary>
+    Public Shared Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal value As Object)
+        grid.Focus()
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        grid.BeginEdit(True)
+        If TypeOf grid.EditingControl Is DateTimePicker Then
+            DirectCast(grid.EditingControl, DateTimePicker).Value = CDate(value)
+        Else
+            grid.EditingControl.Text = CStr(value)
+        End If
+        grid.NotifyCurrentCellDirty(True)
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the named button or radio button of the view.</summary>
+    Public Shared Sub Click(ByVal view As Control, ByVal name As String)
+        Dim control As Control = view.Controls.Find(name, True).Single()
+        ' A click moves the focus to the button first (a cell being edited is left).
+        control.Focus()
+        Application.DoEvents()
+        If TypeOf control Is RadioButton Then
+            DirectCast(control, RadioButton).PerformClick()
+        Else
+            DirectCast(control, Button).PerformClick()
+        End If
+        Application.DoEvents()
     End Sub
 
     ''' <summary>Clicks the named link of the view.</summary>
@@ -133,7 +174,20 @@ Friend Class ShellDriver
         _answers.Enqueue(buttonText)
     End Sub
 
+    ''' <summary>When a window of type T comes up (a modal popup), the user does this in it.</summary>
+    Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        _dialogs.Enqueue(Function(form As Form)
+                             If Not TypeOf form Is T Then Return False
+                             action(DirectCast(form, T))
+                             Return True
+                         End Function)
+    End Sub
+
     Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
+        If _dialogs.Count > 0 AndAlso Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Visible AndAlso _dialogs.Peek()(f)) Then
+            _dialogs.Dequeue()
+            Return
+        End If
         Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox"))
         If box Is Nothing Then
             Return
