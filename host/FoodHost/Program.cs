@@ -6,6 +6,7 @@
 //   FoodHost Valrolia|BranoZo
 // FOOD_SERVER_URL points the app at the server stand-in; FOOD_HOST_DATA names the app's data folder
 // (default ~/.local/share/FoodHost/<head>).
+using System.Net;
 using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
@@ -39,6 +40,7 @@ sealed class Host
     readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
     readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
     readonly ConditionalWeakTable<WebView, Tuple<string, string>> _webPages = new();
+    readonly ConditionalWeakTable<WebView, List<Button>> _webLinks = new();
     static readonly HttpClient WebClient = new(new HttpClientHandler { UseCookies = false });
     List<(Element Element, string Text)> _actions = [];
     Devices _devices;
@@ -126,6 +128,11 @@ sealed class Host
     {
         if (element is VisualElement { IsVisible: false })
             return;
+        // The screen's layout pass: an element shown gets its size (the one it asks for, else a nominal one).
+#pragma warning disable CS0618
+        if (element is VisualElement { Width: < 0 } shown)
+            shown.Layout(new Rect(0, 0, shown.WidthRequest > 0 ? shown.WidthRequest : 360, shown.HeightRequest > 0 ? shown.HeightRequest : 40));
+#pragma warning restore CS0618
         void Act(string text) { actions.Add((element, text)); lines.Add($"[{actions.Count}] {text}"); }
         var tappable = element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any()
                        || element.Parent is SelectableItemsView { SelectionMode: not SelectionMode.None };
@@ -137,7 +144,11 @@ sealed class Host
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
             case BarcodeGeneratorView code: inner.Add($"barcode: {Read(code)}"); break;
-            case WebView web: inner.Add("web view: " + WebPage(web)); break;
+            case WebView web:
+                inner.Add("web view: " + WebPage(web));
+                foreach (var link in _webLinks.TryGetValue(web, out var links) ? links : [])
+                    Describe(link, inner, actions);
+                break;
             case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
         foreach (var child in Children(element))
@@ -146,8 +157,9 @@ sealed class Host
             Act("tap: " + string.Join(" | ", inner));
     }
 
-    /// <summary>What a web view shows. The platform's web view loads its address once, with the app's session cookies
-    /// (IApiGateway.Cookies, the web session the app's pages share), and tells the view it navigated.</summary>
+    /// <summary>What a web view shows. The platform's web view loads its address once, with the cookies the app handed
+    /// it (WebView.Cookies: the app's session) and those the site sets, and tells the view it navigated. Each link of
+    /// the page is an action that loads the page it leads to.</summary>
     string WebPage(WebView web)
     {
         var url = (web.Source as UrlWebViewSource)?.Url;
@@ -161,17 +173,27 @@ sealed class Host
         if (navigating.Cancel)
             return url + " (not loaded: the app took it)";
         var request = new HttpRequestMessage(HttpMethod.Get, url);
-        var cookies = DependencyService.Get<Food.Definitions.Gateways.IApiGateway>()?.Cookies.Where(c => c.Domain == request.RequestUri!.Host) ?? [];
-        request.Headers.Add("Cookie", string.Join("; ", cookies.Select(c => $"{c.Name}={c.Value}")));
+        var cookies = web.Cookies ??= new CookieContainer();
+        request.Headers.Add("Cookie", cookies.GetCookieHeader(request.RequestUri!));
         WebClient.SendAsync(request).ContinueWith(async answer =>
         {
+            var html = answer.IsCompletedSuccessfully ? Regex.Match(await answer.Result.Content.ReadAsStringAsync(), "<body.*", RegexOptions.Singleline).Value : "";
+            foreach (var set in answer.IsCompletedSuccessfully && answer.Result.Headers.TryGetValues("Set-Cookie", out var sets) ? sets : [])
+                cookies.SetCookies(request.RequestUri!, set);
             var (text, result) = answer.IsCompletedSuccessfully
-                ? ($"{(int)answer.Result.StatusCode}: {Clean(Regex.Match(await answer.Result.Content.ReadAsStringAsync(), "<body.*", RegexOptions.Singleline).Value, true)}",
+                ? ($"{(int)answer.Result.StatusCode}: {Clean(html, true)}",
                     answer.Result.IsSuccessStatusCode ? WebNavigationResult.Success : WebNavigationResult.Failure)
                 : (answer.Exception!.GetBaseException().Message, WebNavigationResult.Failure);
             _main.Dispatch(() =>
             {
                 _webPages.AddOrUpdate(web, Tuple.Create(url, $"{url} {text}"));
+                _webLinks.AddOrUpdate(web, Regex.Matches(html, "<a [^>]*href=\"([^\"]*)\"[^>]*>(.*?)</a>", RegexOptions.Singleline).Select(link =>
+                {
+                    var to = new Uri(new Uri(url), WebUtility.HtmlDecode(link.Groups[1].Value)).AbsoluteUri;
+                    var button = new Button { Text = "link: " + Clean(link.Groups[2].Value, true) };
+                    button.Clicked += (_, _) => web.Source = new UrlWebViewSource { Url = to };
+                    return button;
+                }).ToList());
                 ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
             });
         });
@@ -220,9 +242,16 @@ sealed class Host
         return result is null ? "unreadable" : $"{result.BarcodeFormat} {result.Text}";
     }
 
-    /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>
-    static string Clean(string text, bool html = false) => string.Join(" ", new string((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
-        .Where(c => c is < '\uE000' or > '\uF8FF').ToArray()).Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+    /// <summary>The text as a user reads it: an icon-font glyph (a private-use character) as the icon's name in the app's
+    /// resources (StaticResource.Glyph_X as &lt;X&gt;) or left out, spaces collapsed.</summary>
+    static string Clean(string text, bool html = false) => string.Join(" ", string.Concat((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
+        .Select(c => c is < '\uE000' or > '\uF8FF' ? c.ToString() : Glyphs.Value.TryGetValue(c, out var icon) ? $" <{icon}> " : ""))
+        .Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+
+    static readonly Lazy<Dictionary<char, string>> Glyphs = new(() => typeof(Food.Resources.StaticResource)
+        .GetProperties(BindingFlags.Public | BindingFlags.Static).Where(p => p.Name.StartsWith("Glyph_") && p.PropertyType == typeof(string))
+        .Select(p => { try { return (Name: p.Name[6..], Glyph: (string)p.GetValue(null)); } catch (TargetInvocationException) { return default; } })
+        .Where(g => g.Glyph?.Length == 1).GroupBy(g => g.Glyph[0]).ToDictionary(g => g.Key, g => g.First().Name));
 
     void Command(string line)
     {

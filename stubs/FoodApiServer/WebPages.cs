@@ -65,7 +65,8 @@ public static class WebPages
         switch (page.Kind)
         {
             case "cart":
-                return Html(title, cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries));
+                return Html(title, cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries)
+                    + (cart.Entries.Count == 0 ? "" : $"<p><a href=\"{E(c.Abs(s.PagePath("checkout", lang)))}\">{E(s.Seed.Pages.First(x => x.Kind == "checkout").Title[lang])}</a></p>"));
             case "checkout" when post && c.Account != null && cart!.Entries.Count > 0:
                 var order = new Order
                 {

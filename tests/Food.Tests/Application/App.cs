@@ -76,6 +76,7 @@ public class ScriptedApiGateway : DispatchProxy
         Calls.Add((method!.Name, args ?? []));
         return _answers.TryGetValue(method.Name, out var answer)
             ? answer(args ?? [])
+            : method.Name == "get_" + nameof(IApiGateway.Cookies) ? Array.Empty<System.Net.Cookie>() // a web view asks: no session yet
             : throw new InvalidOperationException($"No answer scripted for {method.Name}");
     }
 }

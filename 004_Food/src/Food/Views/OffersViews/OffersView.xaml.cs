@@ -53,6 +53,13 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
           _ = OffersViewVerticalStackLayout.Children.Remove(AdCarousel);
         }
 
+        // The shop-online banner stands where the carousel would, in the apps that sell nothing in the app (as in
+        // Header_ConnectedNotMember).
+        if (!_appContext!.IsBranoZoOrSyveLin || _envConfigs.EnableEcomm)
+        {
+          _ = OffersViewVerticalStackLayout.Children.Remove(StorePickUp);
+        }
+
         // The section is removed only when a user exists and is not a member. With no user the
         // coupons stay visible, but the refresh methods skip them because a missing user counts as
         // not a member.

@@ -85,7 +85,10 @@ public class WebViewView : CustomContentView
         if (hasCloseButton)
             this.SetToolbarItemsView(CreateCloseButton());
 
-        _webView = new AdvancedCustomWebView { Source = new UrlWebViewSource { Url = uri.AbsoluteUri } };
+        // The site knows the app's session by the cookies the API set (JSESSIONID): the web view sends them too.
+        _webView = new AdvancedCustomWebView { Source = new UrlWebViewSource { Url = uri.AbsoluteUri }, Cookies = new System.Net.CookieContainer() };
+        foreach (var cookie in DependencyService.Get<Food.Definitions.Gateways.IApiGateway>().Cookies)
+            _webView.Cookies.Add(cookie);
         _webView.Navigating += WebView_Navigating;
         _webView.Navigated += WebView_Navigated;
         _webView.MessageReceived += WebView_MessageReceived;

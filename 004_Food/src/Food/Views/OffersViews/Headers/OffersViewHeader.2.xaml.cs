@@ -36,6 +36,8 @@ namespace Food.Views.OffersViews.Headers
         private static IUserCache _userCache => DependencyService.Get<IUserCache>();
         private static ICartCache _cartCache => DependencyService.Get<ICartCache>();
         private static IWebViewService _webViewService => DependencyService.Get<IWebViewService>();
+        private static Food.Application.Services.ICartService _cartService => DependencyService.Get<Food.Application.Services.ICartService>();
+        private static Food.Services.Events.IEventsService _events => DependencyService.Get<Food.Services.Events.IEventsService>();
 
         public static readonly BindableProperty OffersViewHeaderViewModelProperty = BindableProperty.Create(
             nameof(OffersViewHeaderViewModel), typeof(OffersViewHeaderViewModel), typeof(OffersViewHeader),
@@ -74,11 +76,21 @@ namespace Food.Views.OffersViews.Headers
 
         protected override async Task OnCustomAppearing()
         {
+            // The cart count follows the cart while the header is shown (adds, quantity changes and removals).
+            _events.OnUpdateCart += UpdateTotalProductCount;
             await UseLoadingAsync(LoadAsync);
 
             if (_firstTimeForInstance)
                 await RunTutorialAsync();
         }
+
+        protected override Task OnCustomDisappearing()
+        {
+            _events.OnUpdateCart -= UpdateTotalProductCount;
+            return Task.CompletedTask;
+        }
+
+        private void UpdateTotalProductCount() => TotalProductCount = _cartCache.TotalProductCount.ToString();
 
         public new Task OnRefreshRequested() => UseLoadingAsync(LoadAsync);
 
@@ -86,6 +98,9 @@ namespace Food.Views.OffersViews.Headers
         {
             var header = await _getHeaderData.ExecuteAsync(OffersViewHeaderViewModel, _cancellationToken);
             var aisles = header.EnableEcomm ? await _getHeaderAisles.ExecuteAsync(_cancellationToken) : [];
+            // The count shown is the cart's at the server (GetCartAsync, once until forced).
+            if (header.EnableEcomm)
+                await _cartService.LoadAsync();
 
             await UseMainThreadAsync(() =>
             {
