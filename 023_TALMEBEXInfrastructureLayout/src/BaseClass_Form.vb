@@ -64,9 +64,10 @@ Public Class BaseClass_Form
     End Sub
 
     ''' <summary>
-    ''' When a binding source reports its current item changed (ResetCurrentItem, or a value a binding wrote),
-    ''' the controls bound to it show the item's values again, as .NET's CurrencyManager has them do and Mono's
-    ''' does not.
+    ''' .NET's BindingSource reports its current item changed (ListChanged ItemChanged) when a property of that
+    ''' item is set through its descriptor (a binding writing a control's value), and .NET's CurrencyManager
+    ''' then shows the item's values again in the bound controls; Mono's do neither. The views revalidate on
+    ''' that report, so their binding sources are given both here.
     ''' </summary>
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         MyBase.OnLoad(e)
@@ -76,7 +77,7 @@ Public Class BaseClass_Form
             Dim control As Control = controls.Pop()
             For Each binding As Binding In control.DataBindings
                 If TypeOf binding.DataSource Is BindingSource AndAlso sources.Add(DirectCast(binding.DataSource, BindingSource)) Then
-                    AddHandler DirectCast(binding.DataSource, BindingSource).ListChanged, AddressOf OnSourceListChanged
+                    WatchCurrentItem(DirectCast(binding.DataSource, BindingSource))
                 End If
             Next
             For Each child As Control In control.Controls
@@ -85,13 +86,31 @@ Public Class BaseClass_Form
         End While
     End Sub
 
-    Private Shared Sub OnSourceListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
-        Dim source As BindingSource = DirectCast(sender, BindingSource)
-        If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.NewIndex = source.Position Then
-            For Each binding As Binding In source.CurrencyManager.Bindings
-                binding.ReadValue()
-            Next
-        End If
+    Private Shared Sub WatchCurrentItem(ByVal source As BindingSource)
+        Dim watched As Object = Nothing
+        Dim onValueChanged As EventHandler = Sub(s, e) source.ResetCurrentItem()
+        Dim watch As Action = Sub()
+                                  If watched IsNot Nothing Then
+                                      For Each prop As PropertyDescriptor In TypeDescriptor.GetProperties(watched)
+                                          prop.RemoveValueChanged(watched, onValueChanged)
+                                      Next
+                                  End If
+                                  watched = If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, source.Current)
+                                  If watched IsNot Nothing Then
+                                      For Each prop As PropertyDescriptor In TypeDescriptor.GetProperties(watched)
+                                          prop.AddValueChanged(watched, onValueChanged)
+                                      Next
+                                  End If
+                              End Sub
+        AddHandler source.CurrentChanged, Sub(s, e) watch()
+        AddHandler source.ListChanged, Sub(s As Object, e As ListChangedEventArgs)
+                                           If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.NewIndex = source.Position Then
+                                               For Each binding As Binding In source.CurrencyManager.Bindings
+                                                   binding.ReadValue()
+                                               Next
+                                           End If
+                                       End Sub
+        watch()
     End Sub
 
     ''' <summary>

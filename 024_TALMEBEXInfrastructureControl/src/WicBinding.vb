@@ -28,16 +28,4 @@ Public Class WicBinding
         Me.DataSourceNullValue = Nothing
     End Sub
 
-    ''' <summary>
-    ''' Once the control's value is written to the current item, its binding source reports the item as changed
-    ''' (ListChanged ItemChanged), as .NET's BindingSource does for items without change events; the views
-    ''' revalidate on that report, and Mono's BindingSource does not make it.
-    ''' </summary>
-    Protected Overrides Sub OnBindingComplete(ByVal e As BindingCompleteEventArgs)
-        MyBase.OnBindingComplete(e)
-        If e.BindingCompleteContext = BindingCompleteContext.DataSourceUpdate AndAlso e.BindingCompleteState = BindingCompleteState.Success AndAlso TypeOf DataSource Is BindingSource Then
-            DirectCast(DataSource, BindingSource).ResetCurrentItem()
-        End If
-    End Sub
-
 End Class

@@ -48,6 +48,8 @@ Namespace TALMEBEX.Infrastructure.Library.UI
                     AddHandler DirectCast(part, Form).FormClosed, Sub(s, e) window.Close()
                 End If
                 AddHandler part.Disposed, Sub(s, e) window.Close()
+                ' Mono's modal loop disables every other open form, the smart part inside the window too.
+                AddHandler window.Shown, Sub(s, e) part.Enabled = True
                 AddHandler window.FormClosing, Sub(s As Object, e As FormClosingEventArgs)
                                                    If e.CloseReason = CloseReason.UserClosing AndAlso Not _canClose AndAlso Not part.IsDisposed Then
                                                        e.Cancel = True

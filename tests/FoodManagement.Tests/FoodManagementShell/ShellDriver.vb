@@ -184,7 +184,8 @@ Friend Class ShellDriver
     End Sub
 
     Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
-        If _dialogs.Count > 0 AndAlso Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Visible AndAlso _dialogs.Peek()(f)) Then
+        ' A popup the module shows in its "ModalWindows" workspace sits inside the window that workspace opens.
+        If _dialogs.Count > 0 AndAlso Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).SelectMany(Function(f) {f}.Concat(Descendants(Of Form)(f))).Any(Function(f) _dialogs.Peek()(f)) Then
             _dialogs.Dequeue()
             Return
         End If
