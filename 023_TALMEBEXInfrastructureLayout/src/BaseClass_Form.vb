@@ -64,6 +64,56 @@ Public Class BaseClass_Form
     End Sub
 
     ''' <summary>
+    ''' .NET's BindingSource reports its current item changed (ListChanged ItemChanged) when a property of that
+    ''' item is set through its descriptor (a binding writing a control's value), and .NET's CurrencyManager
+    ''' then shows the item's values again in the bound controls; Mono's do neither. The views revalidate on
+    ''' that report, so their binding sources are given both here.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        MyBase.OnLoad(e)
+        Dim sources As New HashSet(Of BindingSource)
+        Dim controls As New Stack(Of Control)({Me})
+        While controls.Count > 0
+            Dim control As Control = controls.Pop()
+            For Each binding As Binding In control.DataBindings
+                If TypeOf binding.DataSource Is BindingSource AndAlso sources.Add(DirectCast(binding.DataSource, BindingSource)) Then
+                    WatchCurrentItem(DirectCast(binding.DataSource, BindingSource))
+                End If
+            Next
+            For Each child As Control In control.Controls
+                controls.Push(child)
+            Next
+        End While
+    End Sub
+
+    Private Shared Sub WatchCurrentItem(ByVal source As BindingSource)
+        Dim watched As Object = Nothing
+        Dim onValueChanged As EventHandler = Sub(s, e) source.ResetCurrentItem()
+        Dim watch As Action = Sub()
+                                  If watched IsNot Nothing Then
+                                      For Each prop As PropertyDescriptor In TypeDescriptor.GetProperties(watched)
+                                          prop.RemoveValueChanged(watched, onValueChanged)
+                                      Next
+                                  End If
+                                  watched = If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, source.Current)
+                                  If watched IsNot Nothing Then
+                                      For Each prop As PropertyDescriptor In TypeDescriptor.GetProperties(watched)
+                                          prop.AddValueChanged(watched, onValueChanged)
+                                      Next
+                                  End If
+                              End Sub
+        AddHandler source.CurrentChanged, Sub(s, e) watch()
+        AddHandler source.ListChanged, Sub(s As Object, e As ListChangedEventArgs)
+                                           If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.NewIndex = source.Position Then
+                                               For Each binding As Binding In source.CurrencyManager.Bindings
+                                                   binding.ReadValue()
+                                               Next
+                                           End If
+                                       End Sub
+        watch()
+    End Sub
+
+    ''' <summary>
     ''' Gives a binding source its DataMember again, with no data source until the view binds one. Mono's
     ''' BindingSource drops a DataMember that the designer sets together with a type as DataSource (it looks the
     ''' member up on System.Type itself); the views call this after InitializeComponent.
