@@ -1,7 +1,7 @@
 // Stand-ins for the phone's device services: the host's part, as Android provides them; the app's own code registers
 // none of them. Each reports on the console what the app asked of it and answers as a phone would: online, browser,
-// map, phone and share requests opened, a fingerprint that answers as it is told, the camera reader that sees the
-// barcode it is shown. Preferences and secure storage keep their values in files in the app's data folder, so they
+// map, phone and share requests opened, a fingerprint and permission requests that answer as they are told, the
+// camera reader that sees the barcode it is shown. Preferences and secure storage keep their values in files in the app's data folder, so they
 // last from one start to the next, as on a phone.
 using System.Globalization;
 using System.Text.Json;
@@ -19,12 +19,23 @@ namespace FoodHost;
 public sealed class Devices(string appName, string version, string dataFolder, Action<string> report)
     : IConnectivity, IDeviceInfo, IAppInfo, IVersionTracking, IBrowser, ILauncher, IShare, IPhoneDialer, IMap, IGeolocation,
       IBiometricService, IOrientationService, IBrightnessService, ISystemBarsService, INavigationBarService,
-      IAndroidWindowSetSoftInputMode, IParentWindowLocatorService
+      IAndroidWindowSetSoftInputMode, IParentWindowLocatorService, IPermissionsService
 {
     NetworkAccess _network = NetworkAccess.Internet;
 
     /// <summary>What the fingerprint reader answers next (the user's finger).</summary>
     public FingerprintAuthenticationResultStatus Fingerprint { get; set; } = FingerprintAuthenticationResultStatus.Succeeded;
+
+    /// <summary>What the user answers when the app asks for a permission (granted unless told), and what was answered.</summary>
+    public PermissionStatus PermissionAnswer { get; set; } = PermissionStatus.Granted;
+    readonly Dictionary<Type, PermissionStatus> _permissions = [];
+
+    /// <summary>The user answers the next requests so, and the answers given before are taken back (as in the phone's settings).</summary>
+    public void SetPermission(bool granted)
+    {
+        PermissionAnswer = granted ? PermissionStatus.Granted : PermissionStatus.Denied;
+        lock (_permissions) _permissions.Clear();
+    }
 
     /// <summary>Where the phone is (Montreal unless told).</summary>
     public Location Location { get; set; } = new(45.5019, -73.5674);
@@ -50,6 +61,7 @@ public sealed class Devices(string appName, string version, string dataFolder, A
         DependencyService.RegisterSingleton<INavigationBarService>(this);
         DependencyService.RegisterSingleton<IAndroidWindowSetSoftInputMode>(this);
         DependencyService.RegisterSingleton<IParentWindowLocatorService>(this);
+        DependencyService.RegisterSingleton<IPermissionsService>(this);
     }
 
     public void SetNetwork(bool online)
@@ -125,6 +137,19 @@ public sealed class Devices(string appName, string version, string dataFolder, A
     event EventHandler<GeolocationListeningFailedEventArgs> IGeolocation.ListeningFailed { add { } remove { } }
     Task<bool> IGeolocation.StartListeningForegroundAsync(GeolocationListeningRequest request) => Task.FromResult(false);
     void IGeolocation.StopListeningForeground() { }
+
+    // Permissions: asked once, then the answer stands.
+    public bool IsRequestingPermission { get; set; }
+    Task<PermissionStatus> IPermissionsService.CheckStatusAsync<TPermission>()
+    {
+        lock (_permissions) return Task.FromResult(_permissions.GetValueOrDefault(typeof(TPermission), PermissionStatus.Unknown));
+    }
+    Task<PermissionStatus> IPermissionsService.RequestAsync<TPermission>()
+    {
+        report($"permission: the app asks for {typeof(TPermission).Name}: {PermissionAnswer}");
+        lock (_permissions) _permissions[typeof(TPermission)] = PermissionAnswer;
+        return Task.FromResult(PermissionAnswer);
+    }
 
     // Fingerprint reader
     Task<FingerprintAvailability> IBiometricService.GetAvailabilityAsync(bool allowAlternativeAuthentication) => Task.FromResult(FingerprintAvailability.Available);

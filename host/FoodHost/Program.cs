@@ -33,7 +33,7 @@ return 0;
 sealed class Host
 {
     const string Help = "commands: page | tap N|text | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
-                        + " | scan code | network on|off | rotate 0|90|180|270 | quit";
+                        + " | scan code | permission grant|deny | network on|off | rotate 0|90|180|270 | quit";
     static readonly MethodInfo SendTapped = typeof(TapGestureRecognizer).GetMethod("SendTapped", BindingFlags.NonPublic | BindingFlags.Instance);
 
     readonly HostDispatcher _main = new();
@@ -287,6 +287,7 @@ sealed class Host
                 foreach (var reader in ((IVisualTreeElement)ShownPage()).GetVisualTreeDescendants().OfType<CameraBarcodeReaderView>())
                     Say($"camera: sees {words[1]}, reported: {reader.Detect(new BarcodeResult(words[1], (BarcodeFormat)((int)reader.Options.Formats & -(int)reader.Options.Formats)))}");
                 break;
+            case "permission" when words.Length == 2: _devices.SetPermission(words[1] == "grant"); break;
             case "network" when words.Length == 2: _devices.SetNetwork(words[1] == "on"); break;
             case "rotate" when words.Length == 2 && Enum.TryParse<DeviceRotation>("Rotation" + words[1], out var rotation): _devices.Rotate(rotation); break;
             case "quit": Environment.Exit(0); break;

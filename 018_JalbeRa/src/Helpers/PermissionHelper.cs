@@ -33,7 +33,7 @@ public static class PermissionHelper<TPermission> where TPermission : Permission
     {
         try
         {
-            var permissionStatus = await Permissions.CheckStatusAsync<TPermission>();
+            var permissionStatus = await _permissionsService.CheckStatusAsync<TPermission>();
 
             // The system dialog is requested only when the permission is not already granted.
             if (permissionStatus != PermissionStatus.Granted)
@@ -41,7 +41,7 @@ public static class PermissionHelper<TPermission> where TPermission : Permission
                 // The flag is set before the system dialog appears and is never cleared here.
                 _permissionsService.IsRequestingPermission = true;
 
-                var requestResults = await Permissions.RequestAsync<TPermission>();
+                var requestResults = await _permissionsService.RequestAsync<TPermission>();
 
                 if (requestResults == PermissionStatus.Granted)
                 {
@@ -85,11 +85,11 @@ public static class PermissionHelper<TPermission> where TPermission : Permission
     {
         try
         {
-            var permissionStatus = await Permissions.CheckStatusAsync<TPermission>();
+            var permissionStatus = await _permissionsService.CheckStatusAsync<TPermission>();
 
             if (permissionStatus != PermissionStatus.Granted)
             {
-                var requestResults = await Permissions.RequestAsync<TPermission>();
+                var requestResults = await _permissionsService.RequestAsync<TPermission>();
 
                 if (requestResults == PermissionStatus.Granted)
                 {

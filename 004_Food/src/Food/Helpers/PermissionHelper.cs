@@ -8,6 +8,8 @@ namespace Food.Helpers;
 /// <typeparam name="TPermission">The permission to check/ask.</typeparam>
 public static class PermissionHelper<TPermission> where TPermission : Permissions.BasePermission, new()
 {
+    private static JalbeRa.Services.IPermissionsService _permissionsService => DependencyService.Get<JalbeRa.Services.IPermissionsService>();
+
     /// <summary>
     /// Verifies the permission status and asks for permission only if needed.
     /// </summary>
@@ -73,10 +75,10 @@ public static class PermissionHelper<TPermission> where TPermission : Permission
     {
         // A request is made only when the permission is not already granted, so repeat calls skip
         // the prompt.
-        if (await Permissions.CheckStatusAsync<TPermission>() != PermissionStatus.Granted)
+        if (await _permissionsService.CheckStatusAsync<TPermission>() != PermissionStatus.Granted)
         {
             // ConfigureAwait(false) means the rest of this method may run off the main thread.
-            var status = await Permissions.RequestAsync<TPermission>().ConfigureAwait(false);
+            var status = await _permissionsService.RequestAsync<TPermission>().ConfigureAwait(false);
 
             // Any status other than granted or denied, such as restricted or limited, maps to
             // Unknown.
