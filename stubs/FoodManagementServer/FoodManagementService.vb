@@ -33,9 +33,15 @@ Public Class FoodManagementService
         End Get
     End Property
 
+    ''' <summary>The catalogue, its UPCs without their peer-group prices: the module reads those of a UPC with
+    ''' GetDetailProduct when it shows them, and all of them with GetDetailProductsReadOnly for the full UPC file.</summary>
     Public Function GetFoods() As FoodDatasetEntity Implements IFoodManagementProxyService.GetFoods
         SyncLock _lock
-            Return CatalogueObjects.DeepCopy(_catalogue)
+            Dim foods As FoodDatasetEntity = CatalogueObjects.DeepCopy(_catalogue)
+            For Each product As DetailProduct In foods.FoodCategoryList.SelectMany(Function(c) c.ProductList).SelectMany(Function(p) p.ProdContainerList).SelectMany(Function(c) c.DetailProductList)
+                product.DetailProductPeerGroupList = {}
+            Next
+            Return foods
         End SyncLock
     End Function
 

@@ -13,8 +13,7 @@ Public Class FoodManagementServerTests
         milk.isChanged = True
         Dim container = milk.ProductList(0).ProdContainerList(0)
         Dim gallon = container.DetailProductList(0)
-        Dim removedPrice = gallon.DetailProductPeerGroupList(0)
-        gallon.DetailProductPeerGroupList = gallon.DetailProductPeerGroupList.Skip(1).ToArray()
+        Dim removedPrice As New DetailProductPeerGroup With {.ID = server.GetDetailProduct(gallon.ID).DetailProductReadOnlyList(0).DetailProductPeerGroupReadOnlyList(0).ID}
         gallon.DetailProductPeerGroupDeletedList = {removedPrice}
         Dim added As New DetailProduct With {.ID = Guid.NewGuid(), .PCon_ID = container.ID, .UPC = "011110220035", .Description = "Dairy Best Whole Milk, Quart", .isNew = True}
         container.DetailProductList = container.DetailProductList.Concat({added}).ToArray()
@@ -30,8 +29,9 @@ Public Class FoodManagementServerTests
         Dim reloadedContainer = reloadedMilk.ProductList(0).ProdContainerList(0)
         Assert.Equal(3, reloadedContainer.DetailProductList.Length)
         Assert.False(reloadedContainer.DetailProductList.Single(Function(p) p.ID = added.ID).isNew)
-        Assert.DoesNotContain(reloadedContainer.DetailProductList(0).DetailProductPeerGroupList, Function(p) p.ID = removedPrice.ID)
-        Assert.Equal(3, reloadedContainer.DetailProductList(0).DetailProductPeerGroupList.Length)
+        Dim reloadedPrices = server.GetDetailProduct(gallon.ID).DetailProductReadOnlyList(0).DetailProductPeerGroupReadOnlyList
+        Assert.DoesNotContain(reloadedPrices, Function(p) p.ID = removedPrice.ID)
+        Assert.Equal(3, reloadedPrices.Length)
     End Sub
 
     <Fact>

@@ -19,11 +19,15 @@ Public Class UPCPeerGroupPricingJobTests
 
             driver.SelectNode("nodeEBTPeerGroupPricing")
             Dim view As UPCPeerGroupPricingView = driver.View(Of UPCPeerGroupPricingView)()
-            ShellDriver.ClickNavigator(view, ">")
-            ShellDriver.ClickNavigator(view, ">")
-            Assert.Equal("011110220035", DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem.UPC)
             Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
-            Assert.Equal(0, grid.RowCount)
+            Dim prices = Function() grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("txtPrice").FormattedValue)).ToArray()
+            ' The screen opens on the UPC the user left, still without prices.
+            Assert.Equal("011110220035", DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem.UPC)
+            Assert.Empty(prices())
+            ' The half gallon's prices, read from the server for the UPC shown.
+            ShellDriver.ClickNavigator(view, "<")
+            Assert.Equal({"2.49000", "2.39000", "2.29000", "2.59000"}, prices())
+            ShellDriver.ClickNavigator(view, ">")
 
             ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
             Assert.Equal(4, grid.RowCount)
@@ -34,7 +38,8 @@ Public Class UPCPeerGroupPricingJobTests
             Assert.Empty(driver.MessageBoxes)
             Dim quart = driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ProdContainerList(0).DetailProductList.Single(Function(d) d.UPC = "011110220035")
             Assert.Equal("Dairy Best Whole Milk, Quart", quart.Description)
-            Assert.Equal({1.19D, 1.29D, 1.39D, 1.49D}, quart.DetailProductPeerGroupList.Select(Function(p) p.PriceAmt).OrderBy(Function(p) p))
+            Dim saved = driver.Server.GetDetailProduct(quart.ID).DetailProductReadOnlyList.Single().DetailProductPeerGroupReadOnlyList
+            Assert.Equal({1.19D, 1.29D, 1.39D, 1.49D}, saved.Select(Function(p) p.PriceAmt).OrderBy(Function(p) p))
         End Using
     End Sub
 
