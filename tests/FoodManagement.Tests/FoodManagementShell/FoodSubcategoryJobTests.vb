@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
@@ -10,11 +9,7 @@ Public Class FoodSubcategoryJobTests
 
     <Fact>
     Public Sub FISubcategoriesAreEditedAddedAndLeadToTheirManufacturer()
-        Dim data As String = Path.GetTempFileName()
-        File.WriteAllText(data, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ControllerData.xml")) _
-            .Replace("name=""System.FoodBenefitDeliveryMethod"" character=""EBT""", "name=""System.FoodBenefitDeliveryMethod"" character=""FI"""))
-        Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
-        Try
+        Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
             Using driver As New ShellDriver()
                 driver.SelectNode("nodeSubcategoryDetails")
                 Assert.Empty(driver.Find(Of Panel)("pnlWorkspace").Controls)
@@ -47,10 +42,7 @@ Public Class FoodSubcategoryJobTests
                 ' Outside formula categories a subcategory has no manufacturer of its own: none is handed on.
                 Assert.Null(driver.Shell.RootWorkItem.State("ManufacturerID"))
             End Using
-        Finally
-            Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", Nothing)
-            File.Delete(data)
-        End Try
+        End Using
     End Sub
 
     <Fact>

@@ -19,36 +19,29 @@ Public Class FullUPCFileJobTests
 
     <Fact>
     Public Sub FileOfTheOpenUPCsAndTheirPricesIsWrittenOrItsSendingRequested()
-        Dim data As String = Path.GetTempFileName()
-        Try
-            Using driver As New ShellDriver()
-                Dim status As New List(Of String)
-                Submit(driver, True, status)
+        Using driver As New ShellDriver()
+            Dim status As New List(Of String)
+            Submit(driver, True, status)
 
-                Dim trace = driver.Server.FileTraces.Single()
-                Dim lines As String() = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "upcfiles", trace.FileNm))
-                ' The five UPCs in force, each with the price now in force for each of its peer groups
-                ' (the Colby Jack ended in 2023).
-                Assert.Equal({"00000011110220011", "00000011110220028", "00000070781000049", "00000041556120019", "00000036000201017"},
-                             lines.Where(Function(l) l.StartsWith("D4")).Select(Function(l) l.Substring(8, 17)))
-                Assert.Equal({"D4", "DP", "DP", "DP", "DP"}, lines.Take(5).Select(Function(l) l.Substring(0, 2)))
-                Assert.Equal("DP00000200000011110220011" & "20240101" & "01" & "0000474" & "001", lines(1))
-                Assert.Equal(16, lines.Length)
-                Assert.Equal("16 records written", trace.ProcessRtnDesc)
-                Assert.Equal({"File Finished"}, status)
+            Dim trace = driver.Server.FileTraces.Single()
+            Dim lines As String() = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "upcfiles", trace.FileNm))
+            ' The five UPCs in force, each with the price now in force for each of its peer groups
+            ' (the Colby Jack ended in 2023).
+            Assert.Equal({"00000011110220011", "00000011110220028", "00000070781000049", "00000041556120019", "00000036000201017"},
+                         lines.Where(Function(l) l.StartsWith("D4")).Select(Function(l) l.Substring(8, 17)))
+            Assert.Equal({"D4", "DP", "DP", "DP", "DP"}, lines.Take(5).Select(Function(l) l.Substring(0, 2)))
+            Assert.Equal("DP00000200000011110220011" & "20240101" & "01" & "0000474" & "001", lines(1))
+            Assert.Equal(16, lines.Length)
+            Assert.Equal("16 records written", trace.ProcessRtnDesc)
+            Assert.Equal({"File Finished"}, status)
 
-                ' With online delivery the server is asked to send the file.
-                File.WriteAllText(data, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ControllerData.xml")) _
-                    .Replace("name=""EBT.EBTDeliveryMethod"" character=""Smart Card""", "name=""EBT.EBTDeliveryMethod"" character=""Online"""))
-                Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
+            ' With online delivery the server is asked to send the file.
+            Using ShellDriver.SystemParameter("EBT.EBTDeliveryMethod", "Online")
                 Submit(driver, False, status)
-                Assert.Equal("Full UPC file requested", driver.Server.FileTraces.Last().ProcessRtnDesc)
-                Assert.Equal(2, driver.Server.FileTraces.Length)
             End Using
-        Finally
-            Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", Nothing)
-            File.Delete(data)
-        End Try
+            Assert.Equal("Full UPC file requested", driver.Server.FileTraces.Last().ProcessRtnDesc)
+            Assert.Equal(2, driver.Server.FileTraces.Length)
+        End Using
     End Sub
 
 End Class

@@ -27,6 +27,30 @@ Friend Class ShellDriver
         Application.DoEvents()
     End Sub
 
+    ''' <summary>
+    ''' Until disposed, the controllers read a copy of ControllerData.xml in which the system parameter has that
+    ''' character value (through TALMEBEX_CONTROLLER_DATA).
+    ''' </summary>
+    Public Shared Function SystemParameter(ByVal name As String, ByVal value As String) As IDisposable
+        Dim data As String = IO.Path.GetTempFileName()
+        Dim parameter As New Text.RegularExpressions.Regex("(<Parameter name=""" & Text.RegularExpressions.Regex.Escape(name) & """ character="")[^""]*")
+        IO.File.WriteAllText(data, parameter.Replace(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ControllerData.xml")), "${1}" & value))
+        Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
+        Return New Restore(data)
+    End Function
+
+    Private Class Restore
+        Implements IDisposable
+        Private ReadOnly _data As String
+        Public Sub New(ByVal data As String)
+            _data = data
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", Nothing)
+            IO.File.Delete(_data)
+        End Sub
+    End Class
+
     ''' <summary>The Food Management server's stand-in the shell registered.</summary>
     Public ReadOnly Property Server As FoodManagementServer.FoodManagementService
         Get
