@@ -76,6 +76,27 @@ public sealed class HostDispatcher : IDispatcher, IDispatcherProvider
     }
 }
 
+/// <summary>The animations' clock: as the platform's, it ticks on the main thread, where the animated views live (a tick
+/// waits for the one before it to have run).</summary>
+public sealed class HostTicker(IDispatcher dispatcher) : Microsoft.Maui.Animations.ITicker
+{
+    System.Threading.Timer _timer;
+    int _pending;
+
+    public bool IsRunning => _timer != null;
+    public bool SystemEnabled => true;
+    public int MaxFps { get; set; } = 60;
+    public Action Fire { get; set; }
+
+    public void Start() => _timer ??= new System.Threading.Timer(_ =>
+    {
+        if (Interlocked.Exchange(ref _pending, 1) == 0)
+            dispatcher.Dispatch(() => { _pending = 0; if (IsRunning) Fire?.Invoke(); });
+    }, null, 0, 1000 / MaxFps);
+
+    public void Stop() { _timer?.Dispose(); _timer = null; }
+}
+
 public sealed class HostWindowHandler() : ElementHandler<IWindow, object>(new PropertyMapper<IWindow, HostWindowHandler>())
 {
     protected override object CreatePlatformElement() => new();

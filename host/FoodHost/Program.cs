@@ -63,6 +63,7 @@ sealed class Host
         {
             _devices.Register(builder.Services);
             builder.Services.AddKeyedSingleton<Func<Page, AlertArguments, Task<bool>>>("Microsoft.Maui.Controls.DisplayAlert", (_, _) => Alert);
+            builder.Services.AddSingleton<Microsoft.Maui.Animations.ITicker>(new HostTicker(_main));
         });
         _devices.RegisterJalbeRa();
         _context = new MauiContext(mauiApp.Services.CreateScope().ServiceProvider);

@@ -60,6 +60,7 @@ public class StoreSelectionPage : CustomContentPage
     private readonly TaskCompletionSource<bool> _tcs;
     private readonly bool _mustSelectStore;
     private readonly StoreDetails _storeDetails;
+    private bool _storeSelected;
 
     public StoreSelectionPage(TaskCompletionSource<bool> tcs, bool mustSelectStore = false, bool showBackButton = false, bool isFromProfile = false)
     {
@@ -152,10 +153,15 @@ public class StoreSelectionPage : CustomContentPage
         });
     }
 
+    /// <summary>
+    /// The page leaves before the caller hears of the store, so the caller's next page (the join invitation,
+    /// the onboarding) is pushed over the page below it, not popped in its place.
+    /// </summary>
     private async Task OnStoreSelectedAsync()
     {
-        _tcs?.TrySetResult(true);
+        _storeSelected = true;
         await UseMainThreadAsync(() => Navigation.PopAsync());
+        _tcs?.TrySetResult(true);
     }
 
     /// <summary>
@@ -191,7 +197,7 @@ public class StoreSelectionPage : CustomContentPage
     protected override Task OnCustomDisappearing()
     {
         // Leaving by the navigation bar's back button answers the caller too.
-        if (!Navigation.NavigationStack.Contains(this))
+        if (!_storeSelected && !Navigation.NavigationStack.Contains(this))
             _tcs?.TrySetResult(false);
         return Task.CompletedTask;
     }
