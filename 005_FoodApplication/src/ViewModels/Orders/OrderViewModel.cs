@@ -190,7 +190,8 @@ public class OrderViewModel : BaseViewModel
     /// Throws if DeliveryInfo is null, although the address properties guard it with null checks.
     /// </summary>
     public bool IsDelivery =>
-        DeliveryInfo.DeliveryServiceType is not (DeliveryServiceTypeEnum.PICK_UP or DeliveryServiceTypeEnum.IN_STORE);
+        DeliveryInfo.DeliveryServiceType is not (DeliveryServiceTypeEnum.PICK_UP or DeliveryServiceTypeEnum.IN_STORE
+            or DeliveryServiceTypeEnum.Pickup or DeliveryServiceTypeEnum.MpriorityPickup);
 
     public string DeliveryIcon =>
         DeliveryInfo.DeliveryServiceType switch
@@ -215,19 +216,23 @@ public class OrderViewModel : BaseViewModel
 
     /// <summary>
     /// Payment failures and merchant rejections still count as in progress, and cancelled orders
-    /// are placed on the last step next to completed ones.
+    /// are placed on the last step next to completed ones. The order history's statuses take the
+    /// step of their place in an order's course: placed, picked and paid, on its way, delivered.
     /// </summary>
     private OrderProgressStepEnum GetProgressStep(OrderStatusEnum status)
     {
         return status switch
         {
-            OrderStatusEnum.SCHEDULED => OrderProgressStepEnum.Scheduled,
+            OrderStatusEnum.SCHEDULED or OrderStatusEnum.Open or OrderStatusEnum.Closed => OrderProgressStepEnum.Scheduled,
             OrderStatusEnum.IN_PROGRESS or OrderStatusEnum.PARTIALLY_REFUNDED or OrderStatusEnum.PAYMENT_FAILED
-                or OrderStatusEnum.ACCEPTED or OrderStatusEnum.REJECTED_MERCHANT => OrderProgressStepEnum
+                or OrderStatusEnum.ACCEPTED or OrderStatusEnum.REJECTED_MERCHANT
+                or OrderStatusEnum.PendingPicking or OrderStatusEnum.StagedPendingPayment
+                or OrderStatusEnum.StagedPendingPaymentCorrection or OrderStatusEnum.Paid => OrderProgressStepEnum
                     .InProgress,
-            OrderStatusEnum.READY_FOR_PICKUP or OrderStatusEnum.DISPATCHED or OrderStatusEnum.READY_TO_DISPATCH =>
-                OrderProgressStepEnum.Ready,
-            OrderStatusEnum.Completed or OrderStatusEnum.Cancelled => OrderProgressStepEnum.Delivered,
+            OrderStatusEnum.READY_FOR_PICKUP or OrderStatusEnum.DISPATCHED or OrderStatusEnum.READY_TO_DISPATCH
+                or OrderStatusEnum.StagedPendingDelivery or OrderStatusEnum.InDelivery
+                or OrderStatusEnum.PendingRedelivery => OrderProgressStepEnum.Ready,
+            OrderStatusEnum.Completed or OrderStatusEnum.Cancelled or OrderStatusEnum.Delivered => OrderProgressStepEnum.Delivered,
             _ => OrderProgressStepEnum.Unknown
         };
     }

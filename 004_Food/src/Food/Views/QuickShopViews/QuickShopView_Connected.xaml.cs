@@ -25,6 +25,16 @@ public partial class QuickShopView_Connected
     private static IEventsService _events => DependencyService.Get<IEventsService>();
     private static IWebViewService _webviewService => DependencyService.Get<IWebViewService>();
 
+    public QuickShopView_Connected()
+    {
+        // The tabs' visibility is read once by the XAML, so it is set before the view is built.
+        ShowUsualsTab = _userCache.User?.AuthenticationStatus.IsMember() is true;
+        ShowPreviousPurchasesTab = true;
+        InitializeComponent();
+        BindingContext = this;
+        CurrentTab = CurrentTabInit();
+    }
+
     public IAppContext AppContext => _appContext;
 
     public IEnvironmentConfigsService EnvConfigs => _env;

@@ -7,6 +7,7 @@ using Food.Application.ViewModels.Products;
 using Food.Application.ViewModels.QuickShop;
 using Food.Components;
 using Food.Resources;
+using Food.Views.AccountViews;
 using JalbeRa.Controls;
 using JalbeRa.Converters;
 
@@ -36,8 +37,14 @@ public abstract class QuickShopProductsTab<TItem> : CustomContentView
         list.SetBinding(BindableLayout.ItemsSourceProperty, new Binding(nameof(Items), source: this));
         BindableLayout.SetItemTemplate(list, new DataTemplate(itemView));
 
-        Content = new CustomScrollView { Content = new VerticalStackLayout { Children = { empty, list } } };
+        Body = new VerticalStackLayout { Children = { empty, list } };
+        Content = new CustomScrollView { Content = Body };
     }
+
+    /// <summary>
+    /// The tab's scrolled content: the message when there is nothing, then the list.
+    /// </summary>
+    protected VerticalStackLayout Body { get; }
 
     public ObservableCollection<TItem> Items { get; } = new();
 
@@ -82,30 +89,78 @@ public class QuickShopView_Connected_Usuals() : QuickShopProductsTab<ProductView
 }
 
 /// <summary>
-/// The products of the user's previous orders.
+/// The products of the user's previous orders, a page at a time: "Show more" asks for the next page while the server
+/// has more. "My orders" opens the order history.
 /// </summary>
-public class QuickShopView_Connected_PreviousPurchases() : QuickShopProductsTab<ProductViewModel>(
-    QuickShopTextResource.Connected_NoPreviousOrders_Title, QuickShopTextResource.Connected_NoPreviousOrders_Description, () => ProductTile("."))
+public class QuickShopView_Connected_PreviousPurchases : QuickShopProductsTab<ProductViewModel>
 {
     private static IStreamPreviouslyPurchasedProducts _streamPreviouslyPurchasedProducts => DependencyService.Get<IStreamPreviouslyPurchasedProducts>();
 
-    protected override async Task<IReadOnlyList<ProductViewModel>> GetItemsAsync(bool refresh) =>
-        (await _streamPreviouslyPurchasedProducts.ExecuteAsync(refresh, loadMore: false, pageIndex: 0, _cancellationToken)).products;
+    private List<ProductViewModel>? _loaded;
+    private int _page;
+    private bool _hasMore;
+
+    public QuickShopView_Connected_PreviousPurchases()
+        : base(QuickShopTextResource.Connected_NoPreviousOrders_Title, QuickShopTextResource.Connected_NoPreviousOrders_Description, () => ProductTile("."))
+    {
+        var myOrders = new CustomButton { Style = StaticStyle.SmallTextButtonLight, Text = QuickShopTextResource.Connected_PreviousOrders_MyOrders, HorizontalOptions = LayoutOptions.End };
+        myOrders.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.PushAsync(new LoyaltyDashboard_IxviNia_History(), true)));
+        Body.Insert(0, myOrders);
+
+        var showMore = new CustomButton { Style = StaticStyle.MediumSecondaryButtonLight, Text = QuickShopTextResource.Connected_PreviousOrders_ShowMore, Margin = new Thickness(16, 0, 16, 16) };
+        showMore.SetBinding(IsVisibleProperty, new Binding(nameof(HasMore), source: this));
+        showMore.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(LoadMoreAsync));
+        Body.Add(showMore);
+    }
+
+    /// <summary>
+    /// Whether the server has a page after those shown.
+    /// </summary>
+    public bool HasMore
+    {
+        get => _hasMore;
+        private set { _hasMore = value; OnPropertyChanged(); }
+    }
+
+    protected override async Task<IReadOnlyList<ProductViewModel>> GetItemsAsync(bool refresh)
+    {
+        var (products, hasMore) = await _streamPreviouslyPurchasedProducts.ExecuteAsync(refresh, loadMore: false, pageIndex: 1, _cancellationToken);
+        // The use case answers with the list it keeps, the pages already added to it included, unless it asked the
+        // server again, which starts over at the first page.
+        if (!ReferenceEquals(products, _loaded))
+            _page = 1;
+        _loaded = products;
+        HasMore = hasMore;
+        return products;
+    }
+
+    private async Task LoadMoreAsync()
+    {
+        var (products, hasMore) = await _streamPreviouslyPurchasedProducts.ExecuteAsync(false, loadMore: true, pageIndex: _page + 1, _cancellationToken);
+        _page++;
+        HasMore = hasMore;
+        await UseMainThreadAsync(() =>
+        {
+            foreach (var product in products)
+                Items.Add(product);
+        });
+    }
 }
 
 /// <summary>
-/// The user's favourites, each with a box to select it; the bar under the tab adds the selected ones to the
-/// cart or exports the list.
+/// The user's favourites grouped by aisle, each aisle folding open or shut when its name is tapped, each product with
+/// a box to select it; the bar under the tab adds the selected ones to the cart or exports the list.
 /// </summary>
-public class QuickShopView_Connected_Favourites : QuickShopProductsTab<CheckableProductViewModel>
+public class QuickShopView_Connected_Favourites : QuickShopProductsTab<CollapsibleAisleGroupViewModel>
 {
-    private static IGetAllFavourites _getAllFavourites => DependencyService.Get<IGetAllFavourites>();
+    private static IGetGroupedFavourites _getGroupedFavourites => DependencyService.Get<IGetGroupedFavourites>();
     private static IAddAllSelectedProductsToCart _addAllSelectedProductsToCart => DependencyService.Get<IAddAllSelectedProductsToCart>();
 
     public QuickShopView_Connected_Favourites()
-        : base(QuickShopTextResource.Connected_NoFavourites_Title, QuickShopTextResource.Connected_NoFavourites_Description, FavouriteRow)
+        : base(QuickShopTextResource.Connected_NoFavourites_Title, QuickShopTextResource.Connected_NoFavourites_Description, AisleGroup)
     {
         var addToCart = new CustomButton { Style = StaticStyle.MediumPrimaryButtonLight, Text = QuickShopTextResource.Connected_Favourites_AddToCart };
+        addToCart.SetBinding(IsEnabledProperty, new Binding($"{nameof(Vm)}.{nameof(Vm.HasSelectedFavourites)}", source: this));
         addToCart.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(() => _addAllSelectedProductsToCart.ExecuteAsync(Vm)));
         var export = new CustomButton { Style = StaticStyle.MediumSecondaryButtonLight, Text = QuickShopTextResource.Connected_Favourites_Export };
         export.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.PushModalAsync(new QuickShop_ExportFavouritesDrawer(Vm))));
@@ -115,15 +170,50 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Checkable
         this.SetInjectContentIntoAncestor(bar);
     }
 
-    public QuickShopFavouritesViewModel Vm { get; } = new();
+    public QuickShopFavouritesViewModel Vm { get; } = new() { IsGroupedFavourites = true };
 
-    protected override async Task<IReadOnlyList<CheckableProductViewModel>> GetItemsAsync(bool refresh) =>
-        await _getAllFavourites.ExecuteAsync(refresh, _cancellationToken);
-
-    protected override Task OnLoadedAsync(IReadOnlyList<CheckableProductViewModel> items)
+    protected override async Task<IReadOnlyList<CollapsibleAisleGroupViewModel>> GetItemsAsync(bool refresh)
     {
-        Vm.AllFavourites = new ObservableCollection<CheckableProductViewModel>(items);
+        var groups = new List<CollapsibleAisleGroupViewModel>();
+        await foreach (var group in _getGroupedFavourites.ExecuteAsync(_cancellationToken))
+            groups.Add(group);
+        return groups;
+    }
+
+    protected override Task OnLoadedAsync(IReadOnlyList<CollapsibleAisleGroupViewModel> items)
+    {
+        // The selection is counted again each time a box is ticked or cleared.
+        foreach (var product in items.SelectMany(x => x.Products))
+            product.PropertyChanged += (_, e) =>
+            {
+                if (e.PropertyName == nameof(CheckableProductViewModel.IsChecked))
+                    Vm.UpdateFavouriteSelectionState();
+            };
+        Vm.GroupedFavourites = new ObservableCollection<CollapsibleAisleGroupViewModel>(items);
         return Task.CompletedTask;
+    }
+
+    private static View AisleGroup()
+    {
+        var name = new Label { Style = StaticStyle.H5Label };
+        name.SetBinding(Label.TextProperty, nameof(CollapsibleAisleGroupViewModel.AisleName));
+        var arrow = new Label { FontFamily = StaticResource.FontCustomIcons, Text = StaticResource.Glyph_IconArrowBottom, VerticalOptions = LayoutOptions.Center };
+        arrow.SetBinding(RotationProperty, nameof(CollapsibleAisleGroupViewModel.ArrowRotationDegrees));
+        var header = new Grid { ColumnDefinitions = { new ColumnDefinition(GridLength.Star), new ColumnDefinition(GridLength.Auto) }, Children = { name, arrow } };
+        Grid.SetColumn(arrow, 1);
+        var tap = new TapGestureRecognizer();
+        tap.Tapped += (sender, _) =>
+        {
+            if (((BindableObject)sender!).BindingContext is CollapsibleAisleGroupViewModel group)
+                group.IsToggled = !group.IsToggled;
+        };
+        header.GestureRecognizers.Add(tap);
+
+        var products = new VerticalStackLayout { Spacing = 12 };
+        products.SetBinding(BindableLayout.ItemsSourceProperty, nameof(CollapsibleAisleGroupViewModel.Products));
+        products.SetBinding(IsVisibleProperty, nameof(CollapsibleAisleGroupViewModel.IsToggled));
+        BindableLayout.SetItemTemplate(products, new DataTemplate(FavouriteRow));
+        return new VerticalStackLayout { Spacing = 12, Children = { header, products } };
     }
 
     private static View FavouriteRow()

@@ -23,9 +23,9 @@ public class OrdersCompleteHistory : CustomContentView
         pagination.SetBinding(Pagination.CurrentPageProperty, "Vm.CurrentPage");
         pagination.SetBinding(Pagination.NextButtonIsEnabledProperty, "Vm.CanGoNext");
         pagination.SetBinding(Pagination.PreviousButtonIsEnabledProperty, "Vm.CanGoPrevious");
-        pagination.ChangePageClicked += (_, page) => HandleException(() => Vm.ChangeCompletedOrdersPage(page));
-        pagination.NextButtonClicked += (_, _) => HandleException(() => Vm.ChangeCompletedOrdersPage(Vm.CurrentPage + 1));
-        pagination.PreviousButtonClicked += (_, _) => HandleException(() => Vm.ChangeCompletedOrdersPage(Vm.CurrentPage - 1));
+        pagination.ChangePageClicked += (_, page) => HandleException(() => ShowPage(page));
+        pagination.NextButtonClicked += (_, _) => HandleException(() => ShowPage(Vm.CurrentPage + 1));
+        pagination.PreviousButtonClicked += (_, _) => HandleException(() => ShowPage(Vm.CurrentPage - 1));
 
         var none = new Label { Style = StaticStyle.BodySmall, Text = AccountTextResource.OrdersHistory_NoOrders };
         none.SetBinding(IsVisibleProperty, new MultiBinding
@@ -64,6 +64,15 @@ public class OrdersCompleteHistory : CustomContentView
             var vm = await _initializeOrdersCompleteHistory.ExecuteAsync(_cancellationToken);
             await UseMainThreadAsync(() => Vm = vm);
         });
+
+    /// <summary>
+    /// The view model shows a page only when asked for it, and the page number it holds follows apart.
+    /// </summary>
+    private void ShowPage(int page)
+    {
+        Vm.CurrentPage = page;
+        Vm.ChangeCompletedOrdersPage(page);
+    }
 
     private static View Section(string title, string orders, string hasOrders)
     {
