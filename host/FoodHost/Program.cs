@@ -6,6 +6,7 @@
 //   FoodHost Valrolia|BranoZo
 // FOOD_SERVER_URL points the app at the server stand-in; FOOD_HOST_DATA names the app's data folder
 // (default ~/.local/share/FoodHost/<head>).
+using System.Net;
 using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
@@ -32,17 +33,21 @@ return 0;
 sealed class Host
 {
     const string Help = "commands: page | tap N|text | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
-                        + " | scan code | network on|off | rotate 0|90|180|270 | quit";
+                        + " | scan code | link url | permission grant|deny | network on|off | rotate 0|90|180|270 | quit";
     static readonly MethodInfo SendTapped = typeof(TapGestureRecognizer).GetMethod("SendTapped", BindingFlags.NonPublic | BindingFlags.Instance);
 
     readonly HostDispatcher _main = new();
     readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
     readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
+    readonly ConditionalWeakTable<WebView, Tuple<string, string>> _webPages = new();
+    readonly ConditionalWeakTable<WebView, List<Button>> _webLinks = new();
+    static readonly HttpClient WebClient = new(new HttpClientHandler { UseCookies = false });
     List<(Element Element, string Text)> _actions = [];
     Devices _devices;
     IMauiContext _context;
     Window _window;
     string _shown;
+    int _reported;
 
     public void Run(string head, Func<Action<MauiAppBuilder>, MauiApp> createMauiApp)
     {
@@ -64,6 +69,7 @@ sealed class Host
         _main.Dispatch(() =>
         {
             var app = mauiApp.Services.GetRequiredService<IApplication>();
+            HostPageHandler.Attach((Element)app, _context);
             _window = (Window)app.CreateWindow(new ActivationState(_context));
             HostPageHandler.Attach(_window, _context);
             Show();
@@ -99,11 +105,24 @@ sealed class Host
 
     void Show()
     {
+        // What the app hands its crash reporting (its exception handler's reports) prints as it comes.
+        foreach (var error in Microsoft.AppCenter.Crashes.Crashes.TrackedErrors.Skip(_reported))
+        {
+            _reported++;
+            var cause = error.Exception.GetBaseException();
+            Say($"crash report: {cause.GetType().Name}: {cause.Message} {cause.StackTrace?.Split('\n').FirstOrDefault()?.Trim()}");
+        }
         var page = ShownPage();
         if (page is null)
             return;
         var actions = new List<(Element, string)>();
         var lines = new List<string>();
+        // The navigation bar's back arrow, where the page's navigation bar shows one.
+        if (page.Parent is NavigationPage bar && bar.Navigation.NavigationStack.Count > 1 && NavigationPage.GetHasNavigationBar(page) && NavigationPage.GetHasBackButton(page))
+        {
+            actions.Add((bar, "navigation bar: back"));
+            lines.Add($"[{actions.Count}] navigation bar: back");
+        }
         Describe(page, lines, actions);
         var text = $"== {page.GetType().FullName} {Clean(page.Title)}\n" + string.Concat(lines.Select(l => $"   {l}\n"));
         _actions = actions;
@@ -115,16 +134,34 @@ sealed class Host
     {
         if (element is VisualElement { IsVisible: false })
             return;
+        // The screen's layout pass: an element shown gets its size (the one it asks for, else a nominal one).
+#pragma warning disable CS0618
+        if (element is VisualElement { Width: < 0 } shown)
+            shown.Layout(new Rect(0, 0, shown.WidthRequest > 0 ? shown.WidthRequest : 360, shown.HeightRequest > 0 ? shown.HeightRequest : 40));
+#pragma warning restore CS0618
         void Act(string text) { actions.Add((element, text)); lines.Add($"[{actions.Count}] {text}"); }
         var tappable = element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any()
                        || element.Parent is SelectableItemsView { SelectionMode: not SelectionMode.None };
         var inner = tappable ? [] : lines;
         switch (element)
         {
-            case Button button: Act($"button: {Clean(button.Text)}"); break;
+            case Button button: Act($"button: {Name(button)}"); break;
+            case Picker picker: Act($"picker: {Clean(picker.SelectedIndex < 0 ? "" : picker.Items[picker.SelectedIndex])} ({string.Join(" | ", picker.Items.Select(i => Clean(i)))})"); break;
             case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
+            case RadioButton radio: Act($"radio: {(radio.IsChecked ? "on" : "off")} {Clean(radio.Content as string)}"); break;
+            case DatePicker date: inner.Add($"date: {date.Date:yyyy-MM-dd}"); break;
+            case TimePicker time: inner.Add($"time: {time.Time:hh\\:mm}"); break;
+            case Slider slider: inner.Add($"slider: {slider.Value} ({slider.Minimum} to {slider.Maximum})"); break;
+            case ProgressBar: inner.Add("progress bar"); break;
+            case Image { Source: { } source }: inner.Add($"image: {source switch { FileImageSource f => f.File, UriImageSource u => u.Uri, FontImageSource g => Clean(g.Glyph), _ => source.GetType().Name }}"); break;
+            case BarcodeGeneratorView code: inner.Add($"barcode: {Read(code)}"); break;
+            case WebView web:
+                inner.Add("web view: " + WebPage(web));
+                foreach (var link in _webLinks.TryGetValue(web, out var links) ? links : [])
+                    Describe(link, inner, actions);
+                break;
             case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
         foreach (var child in Children(element))
@@ -132,6 +169,54 @@ sealed class Host
         if (tappable)
             Act("tap: " + string.Join(" | ", inner));
     }
+
+    /// <summary>What a web view shows. The platform's web view loads its address once, with the cookies the app handed
+    /// it (WebView.Cookies: the app's session) and those the site sets, and tells the view it navigated. Each link of
+    /// the page is an action that loads the page it leads to.</summary>
+    string WebPage(WebView web)
+    {
+        var url = (web.Source as UrlWebViewSource)?.Url;
+        if (url is null)
+            return "(no page)";
+        if (_webPages.TryGetValue(web, out var page) && page.Item1 == url)
+            return page.Item2;
+        _webPages.AddOrUpdate(web, Tuple.Create(url, url + " (loading)"));
+        var navigating = new WebNavigatingEventArgs(WebNavigationEvent.NewPage, web.Source, url);
+        ((IWebViewController)web).SendNavigating(navigating);
+        if (navigating.Cancel)
+            return url + " (not loaded: the app took it)";
+        var request = new HttpRequestMessage(HttpMethod.Get, url);
+        var cookies = web.Cookies ??= new CookieContainer();
+        request.Headers.Add("Cookie", cookies.GetCookieHeader(request.RequestUri!));
+        WebClient.SendAsync(request).ContinueWith(async answer =>
+        {
+            var html = answer.IsCompletedSuccessfully ? Regex.Match(await answer.Result.Content.ReadAsStringAsync(), "<body.*", RegexOptions.Singleline).Value : "";
+            foreach (var set in answer.IsCompletedSuccessfully && answer.Result.Headers.TryGetValues("Set-Cookie", out var sets) ? sets : [])
+                cookies.SetCookies(request.RequestUri!, set);
+            var (text, result) = answer.IsCompletedSuccessfully
+                ? ($"{(int)answer.Result.StatusCode}: {Clean(html, true)}",
+                    answer.Result.IsSuccessStatusCode ? WebNavigationResult.Success : WebNavigationResult.Failure)
+                : (answer.Exception!.GetBaseException().Message, WebNavigationResult.Failure);
+            _main.Dispatch(() =>
+            {
+                _webPages.AddOrUpdate(web, Tuple.Create(url, $"{url} {text}"));
+                _webLinks.AddOrUpdate(web, Regex.Matches(html, "<a [^>]*href=\"([^\"]*)\"[^>]*>(.*?)</a>", RegexOptions.Singleline).Select(link =>
+                {
+                    var to = new Uri(new Uri(url), WebUtility.HtmlDecode(link.Groups[1].Value)).AbsoluteUri;
+                    var button = new Button { Text = "link: " + Clean(link.Groups[2].Value, true) };
+                    button.Clicked += (_, _) => web.Source = new UrlWebViewSource { Url = to };
+                    return button;
+                }).ToList());
+                ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
+            });
+        });
+        return url + " (loading)";
+    }
+
+    /// <summary>A button as a user reads it: its text, else its icon, else the first text of the layout it lies over.</summary>
+    static string Name(Button button) => Clean(button.Text) is { Length: > 0 } text ? text
+        : Clean((button.ImageSource as FontImageSource)?.Glyph) is { Length: > 0 } icon ? icon
+        : ((IVisualTreeElement)button.Parent)?.GetVisualTreeDescendants().OfType<Label>().Where(l => l.IsVisible).Select(l => Clean(l.Text)).FirstOrDefault(t => t.Length > 0) ?? "";
 
     /// <summary>An items view's items are made from its template, as the platform's list does for the rows it shows.</summary>
     IEnumerable<Element> Children(Element element)
@@ -153,25 +238,55 @@ sealed class Host
             items.AddLogicalChild(view);
             made[item] = view;
         }
+        // A carousel shows the item at its position, which the platform makes its current item.
+        if (items is CarouselView carousel && source.Count > 0 && !Equals(carousel.CurrentItem, source[Math.Clamp(carousel.Position, 0, source.Count - 1)]))
+            carousel.CurrentItem = source[Math.Clamp(carousel.Position, 0, source.Count - 1)];
         return source.Count > 0 ? source.Select(item => made[item])
             : items.EmptyView is Element empty ? [empty] : items.EmptyView is string text ? [new Label { Text = text }] : [];
     }
 
-    /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>
-    static string Clean(string text, bool html = false) => string.Join(" ", new string((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
-        .Where(c => c is < '\uE000' or > '\uF8FF').ToArray()).Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+    /// <summary>What a scanner reads off the barcode the view draws (its bars, in a white margin), or "none".</summary>
+    static string Read(BarcodeGeneratorView view)
+    {
+        var bars = view.Encode(400, 100);
+        if (bars is null)
+            return "none";
+        const int margin = 20;
+        int width = bars.Width + 2 * margin, height = bars.Height + 2 * margin;
+        var gray = Enumerable.Repeat((byte)255, width * height).ToArray();
+        for (var y = 0; y < bars.Height; y++)
+            for (var x = 0; x < bars.Width; x++)
+                if (bars[x, y])
+                    gray[(y + margin) * width + x + margin] = 0;
+        var image = new ZXing.BinaryBitmap(new ZXing.Common.HybridBinarizer(new ZXing.RGBLuminanceSource(gray, width, height, ZXing.RGBLuminanceSource.BitmapFormat.Gray8)));
+        var result = new ZXing.MultiFormatReader().decode(image);
+        return result is null ? "unreadable" : $"{result.BarcodeFormat} {result.Text}";
+    }
+
+    /// <summary>The text as a user reads it: an icon-font glyph (a private-use character) as the icon's name in the app's
+    /// resources (StaticResource.Glyph_X as &lt;X&gt;) or left out, spaces collapsed.</summary>
+    static string Clean(string text, bool html = false) => string.Join(" ", string.Concat((html ? System.Net.WebUtility.HtmlDecode(Regex.Replace(text ?? "", "<[^>]*>", " ")) : text ?? "")
+        .Select(c => c is < '\uE000' or > '\uF8FF' ? c.ToString() : Glyphs.Value.TryGetValue(c, out var icon) ? $" <{icon}> " : ""))
+        .Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+
+    static readonly Lazy<Dictionary<char, string>> Glyphs = new(() => typeof(Food.Resources.StaticResource)
+        .GetProperties(BindingFlags.Public | BindingFlags.Static).Where(p => p.Name.StartsWith("Glyph_") && p.PropertyType == typeof(string))
+        .Select(p => { try { return (Name: p.Name[6..], Glyph: (string)p.GetValue(null)); } catch (TargetInvocationException) { return default; } })
+        .Where(g => g.Glyph?.Length == 1).GroupBy(g => g.Glyph[0]).ToDictionary(g => g.Key, g => g.First().Name));
 
     void Command(string line)
     {
         var words = line.Trim().Split(' ', 3, StringSplitOptions.RemoveEmptyEntries);
         Element Target() => words.Length < 2 ? null
             : int.TryParse(words[1], out var n) ? (n >= 1 && n <= _actions.Count ? _actions[n - 1].Element : null)
-            : _actions.FirstOrDefault(a => a.Text.EndsWith(string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase)).Element;
+            : _actions.OrderBy(a => !a.Text.EndsWith(": " + string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase))
+                .FirstOrDefault(a => a.Text.EndsWith(string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase)).Element;
         switch (words.FirstOrDefault()?.ToLowerInvariant())
         {
             case null or "page": _shown = null; Show(); break;
             case "tap": Tap(Target()); break;
-            case "type" when Target() is InputView input && words.Length == 3: input.Text = words[2]; break;
+            case "type" when Target() is InputView input: input.Text = words.Length == 3 ? words[2] : ""; break;
+            case "type" when Target() is Picker picker && words.Length == 3: picker.SelectedIndex = picker.Items.IndexOf(picker.Items.FirstOrDefault(i => Clean(i) == words[2])); break;
             case "send" when Target() is Entry entry: ((IEntryController)entry).SendCompleted(); break;
             case "send" when Target() is SearchBar search: ((ISearchBarController)search).OnSearchButtonPressed(); break;
             case "ok" or "cancel" when _alerts.Count > 0:
@@ -192,6 +307,8 @@ sealed class Host
                 foreach (var reader in ((IVisualTreeElement)ShownPage()).GetVisualTreeDescendants().OfType<CameraBarcodeReaderView>())
                     Say($"camera: sees {words[1]}, reported: {reader.Detect(new BarcodeResult(words[1], (BarcodeFormat)((int)reader.Options.Formats & -(int)reader.Options.Formats)))}");
                 break;
+            case "link" when words.Length == 2: Application.Current!.SendOnAppLinkRequestReceived(new Uri(words[1])); _ = DependencyService.Get<Food.Services.IDeepLinkService>().HandleAppLinkNavigation(); break;
+            case "permission" when words.Length == 2: _devices.SetPermission(words[1] == "grant"); break;
             case "network" when words.Length == 2: _devices.SetNetwork(words[1] == "on"); break;
             case "rotate" when words.Length == 2 && Enum.TryParse<DeviceRotation>("Rotation" + words[1], out var rotation): _devices.Rotate(rotation); break;
             case "quit": Environment.Exit(0); break;
@@ -203,12 +320,16 @@ sealed class Host
     {
         if (element is VisualElement { IsEnabled: false } or VisualElement { InputTransparent: true })
             Say("it does not take the tap now");
+        else if (element is NavigationPage navigation)
+            navigation.SendBackButtonPressed();
         else if (element is Button button)
             ((IButtonController)button).SendClicked();
         else if (element is Switch toggle)
             toggle.IsToggled = !toggle.IsToggled;
         else if (element is CheckBox box)
             box.IsChecked = !box.IsChecked;
+        else if (element is RadioButton radio)
+            radio.IsChecked = true;
         else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Single } list)
             list.SelectedItem = element.BindingContext;
         else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Multiple } many && !many.SelectedItems.Remove(element.BindingContext))

@@ -65,7 +65,8 @@ public static class WebPages
         switch (page.Kind)
         {
             case "cart":
-                return Html(title, cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries));
+                return Html(title, cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries)
+                    + (cart.Entries.Count == 0 ? "" : $"<p><a href=\"{E(c.Abs(s.PagePath("checkout", lang)))}\">{E(s.Seed.Pages.First(x => x.Kind == "checkout").Title[lang])}</a></p>"));
             case "checkout" when post && c.Account != null && cart!.Entries.Count > 0:
                 var order = new Order
                 {
@@ -80,7 +81,10 @@ public static class WebPages
                     : $"<p>Pickup: {E(s.Store(session!.StoreId)?.Name)}</p>{Entries(s, c, cart.Entries)}"
                       + (c.Account == null ? "<p>Sign in to place the order.</p>" : "<form method=\"post\"><button>Place the order</button></form>"));
             case "flyer":
-                return Html(title, Products(s, c, s.Seed.Products.Where(x => x.Flyer)));
+                // The flyer of the session's store.
+                var flyerStore = s.Store(session?.StoreId);
+                return flyerStore == null ? Html(title, "<p>No store chosen.</p>")
+                    : Html($"{title} - {flyerStore.Name}", Products(s, c, s.Seed.Products.Where(x => x.Flyer)));
             case "product":
                 return s.Products.TryGetValue(v["sku"], out var p)
                     ? Html(p.Name[lang], $"<img src=\"{E(c.Abs($"images/products/{p.Sku}.png"))}\"><p>{E(p.Brand)} - {E(p.Format)}</p>"
