@@ -46,8 +46,11 @@ internal static class App
     }
 
     public static Task<ProductViewModel> ProductAsync(string sku, int maxQuantity = 10)
-        => ProductViewModel.FromModel(new ProductModel(null, new ProductModel.AddToCartModel(false, false, 1, "EA", 1, maxQuantity, null),
-            null, null, null, null, false, null, null, null, null, null, null, null, [], null, sku, null, null, null, false, null, null));
+        => ProductViewModel.FromModel(Product(sku, maxQuantity));
+
+    public static ProductModel Product(string sku, int maxQuantity = 10)
+        => new(null, new ProductModel.AddToCartModel(false, false, 1, "EA", 1, maxQuantity, null),
+            null, null, null, null, false, null, null, null, null, null, null, null, [], null, sku, null, null, null, false, null, null);
 }
 
 /// <summary>
