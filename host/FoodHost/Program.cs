@@ -41,6 +41,7 @@ sealed class Host
     readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
     readonly ConditionalWeakTable<WebView, Tuple<string, string>> _webPages = new();
     readonly ConditionalWeakTable<WebView, List<Button>> _webLinks = new();
+    readonly ConditionalWeakTable<WebView, string> _webPosts = new();
     static readonly HttpClient WebClient = new(new HttpClientHandler { UseCookies = false });
     List<(Element Element, string Text)> _actions = [];
     Devices _devices;
@@ -159,20 +160,22 @@ sealed class Host
 
     /// <summary>What a web view shows. The platform's web view loads its address once, with the cookies the app handed
     /// it (WebView.Cookies: the app's session) and those the site sets, and tells the view it navigated. Each link of
-    /// the page is an action that loads the page it leads to.</summary>
+    /// the page is an action that loads the page it leads to, each button of a form one that sends the form.</summary>
     string WebPage(WebView web)
     {
         var url = (web.Source as UrlWebViewSource)?.Url;
         if (url is null)
             return "(no page)";
-        if (_webPages.TryGetValue(web, out var page) && page.Item1 == url)
+        var post = _webPosts.TryGetValue(web, out var posted) && posted == url;
+        if (_webPages.TryGetValue(web, out var page) && page.Item1 == url && !post)
             return page.Item2;
+        _webPosts.Remove(web);
         _webPages.AddOrUpdate(web, Tuple.Create(url, url + " (loading)"));
         var navigating = new WebNavigatingEventArgs(WebNavigationEvent.NewPage, web.Source, url);
         ((IWebViewController)web).SendNavigating(navigating);
         if (navigating.Cancel)
             return url + " (not loaded: the app took it)";
-        var request = new HttpRequestMessage(HttpMethod.Get, url);
+        var request = new HttpRequestMessage(post ? HttpMethod.Post : HttpMethod.Get, url);
         var cookies = web.Cookies ??= new CookieContainer();
         request.Headers.Add("Cookie", cookies.GetCookieHeader(request.RequestUri!));
         WebClient.SendAsync(request).ContinueWith(async answer =>
@@ -193,7 +196,20 @@ sealed class Host
                     var button = new Button { Text = "link: " + Clean(link.Groups[2].Value, true) };
                     button.Clicked += (_, _) => web.Source = new UrlWebViewSource { Url = to };
                     return button;
-                }).ToList());
+                }).Concat(Regex.Matches(html, "<form([^>]*)>.*?<button[^>]*>(.*?)</button>", RegexOptions.Singleline).Select(form =>
+                {
+                    var action = Regex.Match(form.Groups[1].Value, "action=\"([^\"]*)\"") is { Success: true } a ? a.Groups[1].Value : url;
+                    var to = new Uri(new Uri(url), WebUtility.HtmlDecode(action)).AbsoluteUri;
+                    var button = new Button { Text = Clean(form.Groups[2].Value, true) };
+                    button.Clicked += (_, _) =>
+                    {
+                        if (form.Groups[1].Value.Contains("method=\"post\""))
+                            _webPosts.AddOrUpdate(web, to);
+                        _webPages.Remove(web);
+                        web.Source = new UrlWebViewSource { Url = to };
+                    };
+                    return button;
+                })).ToList());
                 ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
             });
         });
@@ -244,7 +260,7 @@ sealed class Host
 
     /// <summary>The text as a user reads it: an icon-font glyph (a private-use character) as the icon's name in the app's
     /// resources (StaticResource.Glyph_X as &lt;X&gt;) or left out, spaces collapsed.</summary>
-    static string Clean(string text, bool html = false) => string.Join(" ", string.Concat((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
+    static string Clean(string text, bool html = false) => string.Join(" ", string.Concat((html ? WebUtility.HtmlDecode(Regex.Replace(text ?? "", "<[^>]*>", " ")) : text ?? "")
         .Select(c => c is < '\uE000' or > '\uF8FF' ? c.ToString() : Glyphs.Value.TryGetValue(c, out var icon) ? $" <{icon}> " : ""))
         .Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
 

@@ -20,6 +20,8 @@ public class Cart
 {
     public readonly List<Entry> Entries = new();
     public int NextNumber;
+    /// <summary>The pickup time slot booked on the website's time-slot page, if any.</summary>
+    public DateTime? Slot;
     public int TotalProducts => Entries.Sum(x => x.Qty);
     public int TotalDifferentProducts => Entries.Count;
 }

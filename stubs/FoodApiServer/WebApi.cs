@@ -304,7 +304,7 @@ public static class WebApi
         // -- Cart: the signed-in account's, or the anonymous session's; only a store that sells online has one. --
         api.MapGet("carts", (HttpContext http, string lang) => Web(s, http, lang, false, c =>
             HasCart(s, c.Session!)
-                ? Results.Json(ApiShapes.Cart(s, c, c.Session!.Id, s.CartOf(c.Session!), c.Session!.StoreId, "PICKUP", null))
+                ? Results.Json(ApiShapes.Cart(s, c, c.Session!.Id, s.CartOf(c.Session!), c.Session!.StoreId, "PICKUP", s.CartOf(c.Session!).Slot))
                 : Fail(http, 400, "WAPIECRT001", "The store doesn't sell online: no cart")));
 
         api.MapPost("carts/entries", async (HttpContext http, string lang) =>

@@ -106,8 +106,13 @@ public static class WebPages
                 return Html(title, Account(s, c.Account));
             case "timeslots":
                 var store = s.Store(session?.StoreId);
-                return Html(title, store == null ? "<p>No store chosen.</p>" : $"<p>{E(store.Name)}</p><ul>" + string.Concat(ApiShapes.Days(s, store, 3)
-                    .Where(d => d.OpenDay).Select(d => $"<li>{E(d.Date[..10])}: {E(d.HourFrom)} - {E(d.HourTo)}</li>")) + "</ul>");
+                // Booking a day's first hour (POST ?slot=...) puts that pickup slot on the cart.
+                if (post && cart != null && DateTime.TryParse(http.Request.Query["slot"], out var slot))
+                    cart.Slot = slot;
+                return Html(title, store == null ? "<p>No store chosen.</p>" : $"<p>{E(store.Name)}</p>"
+                    + (cart?.Slot is { } booked ? $"<p>Booked: {booked:yyyy-MM-dd HH:mm}</p>" : "") + "<ul>" + string.Concat(ApiShapes.Days(s, store, 3)
+                    .Where(d => d.OpenDay).Select(d => $"<li>{E(d.Date[..10])}: {E(d.HourFrom)} - {E(d.HourTo)}"
+                        + (cart == null ? "" : $"<form method=\"post\" action=\"?slot={E(d.Date[..10])}T{E(d.HourFrom)}\"><button>Book</button></form>") + "</li>")) + "</ul>");
             case "terms":
                 var account = s.Accounts.FirstOrDefault(x => $"{x.Id}" == v["account"]);
                 if (account != null && post)

@@ -9,14 +9,10 @@ public enum DeliveryServiceTypeEnum
     Regular,
     Priority,
     Basic,
-    Pickup,
     PickupRegular,
     PickUpStore,
     Cornershop,
     PickupCornershop,
-    HomeDelivery,
-    Mpriority,
-    MpriorityPickup,
     ValroliaPriority,
     DELIVERY,
     IN_STORE,
@@ -24,4 +20,10 @@ public enum DeliveryServiceTypeEnum
     ON_DEMAND,
     SCO,
     SAMEDAY,
+
+    // The cart API's names (CartApiModel) of the services the delivery notifications name otherwise.
+    HomeDelivery = Regular,
+    Mpriority = Priority,
+    MpriorityPickup = Basic,
+    Pickup = PickUpStore,
 }
