@@ -21,6 +21,7 @@ public sealed class HostSession : IAsyncDisposable
     readonly string _url;
     Process _host;
     StreamReader _output;
+    Task<string?>? _reading;
     string _shown = "";
 
     HostSession(WebApplication app, string url, DirectoryInfo data) => (_app, _url, _data) = (app, url, data);
@@ -64,6 +65,7 @@ public sealed class HostSession : IAsyncDisposable
         };
         _host = Process.Start(start)!;
         _output = _host.StandardOutput;
+        _reading = null;
         _shown = "";
     }
 
@@ -75,7 +77,7 @@ public sealed class HostSession : IAsyncDisposable
     }
 
     /// <summary>Waits for the first page printed from now on that starts with <paramref name="pageLine"/> and holds
-    /// every one of <paramref name="texts"/>, and returns it.</summary>
+    /// every one of <paramref name="texts"/>, and returns it whole.</summary>
     public Task<string> WaitForPageAsync(string pageLine, params string[] texts) =>
         WaitAsync(line => _shown.StartsWith(pageLine) && texts.All(_shown.Contains), $"{pageLine} with {string.Join(", ", texts)}");
 
@@ -86,17 +88,33 @@ public sealed class HostSession : IAsyncDisposable
     async Task<string> WaitAsync(Func<string, bool> match, string what)
     {
         var timeout = Task.Delay(Timeout);
-        for (string? line; (line = await await Task.WhenAny(_output.ReadLineAsync(), timeout.ContinueWith(_ => (string?)null))) != null;)
+        for (string? line; (line = await await Task.WhenAny(NextLine(), timeout.ContinueWith(_ => (string?)null))) != null;)
         {
+            _reading = null;
             if (line.StartsWith("-- "))
                 Reported.Add(line);
             else
                 _shown = line.StartsWith("== ") ? line + "\n" : _shown + line + "\n";
+            if (match(line) && line.StartsWith("-- "))
+                return line;
             if (match(line))
-                return line.StartsWith("-- ") ? line : _shown;
+            {
+                // The rest of the page, printed with it at once (the next page's first line waits for the next call).
+                while (await Task.WhenAny(NextLine(), Task.Delay(300)) == _reading && _reading.Result is { } more && !more.StartsWith("== "))
+                {
+                    _reading = null;
+                    if (more.StartsWith("-- "))
+                        Reported.Add(more);
+                    else
+                        _shown += more + "\n";
+                }
+                return _shown;
+            }
         }
         throw new TimeoutException($"{Head} did not show {what}; last shown:\n{_shown}\nreported:\n{string.Join("\n", Reported)}");
     }
+
+    Task<string?> NextLine() => _reading ??= _output.ReadLineAsync();
 
     void StopHost()
     {

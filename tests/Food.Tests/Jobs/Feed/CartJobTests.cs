@@ -1,0 +1,74 @@
+using Food.Resources;
+using Food.Tests.Start;
+using Xunit;
+
+namespace Food.Tests.Jobs.Feed;
+
+/// <summary>
+/// Jobs M11 (add to the cart, change a quantity, remove) and M13 (the cart and the checkout pages, the cart count), from
+/// the feed's carousel and header, against the stand-in's cart.
+/// </summary>
+public class CartJobTests
+{
+    private const string Bananas = "20000001", Cheddar = "20000008";
+
+    private static string Count(int count) => $"<IconCart>\n   {count}\n";
+
+    private static int Quantity(HostSession app, string sku) => app.Account().Cart.Entries.SingleOrDefault(x => x.Sku == sku)?.Qty ?? 0;
+
+    [Fact]
+    public async Task SignedIn_TheCountAndTheServersCartFollowEachAddChangeAndRemoval()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var feed = await Feed.OpenAsync(app);
+
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(1));
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Cheddar))}");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(2));
+        Assert.Equal((1, 1), (Quantity(app, Bananas), Quantity(app, Cheddar)));
+
+        app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3));
+        app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(4));
+        Assert.Equal(3, Quantity(app, Cheddar));
+
+        // At one, the stepper's decrement is the bin: the product leaves the cart.
+        app.Send($"tap {Feed.Action(feed, "<IconDelete>", after: app.Name(Bananas))}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3));
+        Assert.Equal([Cheddar], app.Account().Cart.Entries.Select(x => x.Sku));
+    }
+
+    [Fact]
+    public async Task Anonymous_AddingAsksToSignIn()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var feed = await Feed.OpenAsync(app, signIn: false);
+
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>")}");
+
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Feed.Fr(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn"));
+        Assert.All(app.Server.Sessions.Values, x => Assert.Empty(app.Server.CartOf(x).Entries));
+    }
+
+    [Fact]
+    public async Task TheCartButton_OpensTheCartPageOfTheServersCart_WhoseCountTheHeaderShows_AndItsCheckout()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        app.Server.Add(app.Account().Cart, Bananas, 1, false, null, null);
+        app.Server.Add(app.Account().Cart, Cheddar, 3, false, null, null);
+        var feed = await Feed.OpenAsync(app, shown: Count(4));
+
+        app.Send($"tap {Feed.ActionBefore(feed, "<IconCart>")}");
+
+        var cart = await app.WaitForPageAsync("== Food.Pages.MasterPage", "web view: ", "/cart 200: ");
+        Assert.Contains($"1 {app.Name(Bananas)}", cart);
+        Assert.Contains($"3 {app.Name(Cheddar)}", cart);
+        var checkout = app.Server.Seed.Pages.Single(x => x.Kind == "checkout");
+        app.Send($"tap link: {checkout.Title.Fr}");
+
+        var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", $"/{checkout.Path.Fr} 200: ");
+        Assert.Contains($"3 {app.Name(Cheddar)}", page);
+    }
+}

@@ -1,0 +1,75 @@
+using System.Globalization;
+using System.Text.RegularExpressions;
+using Food.Resources;
+using Food.Services.Implementations;
+using Food.Tests.Start;
+using FoodApiServer;
+
+namespace Food.Tests.Jobs.Feed;
+
+/// <summary>
+/// The offers feed as its user reaches it from the app's start: signed in with the stand-in's seeded account (the
+/// project's FakeSsoService) or skipping, at one of the stand-in's stores, past the first-run onboarding. The app then
+/// speaks French (its default setting), the stand-in's products too.
+/// </summary>
+internal static class Feed
+{
+    public const long Store = 6140;
+
+    private static readonly CultureInfo French = new("fr-CA");
+
+    public static string Fr(System.Resources.ResourceManager resources, string name) => resources.GetString(name, French)!;
+
+    public static string Name(this HostSession app, string sku) => app.Server.Products[sku].Name.Fr;
+
+    public static Account Account(this HostSession app) => app.Server.Accounts.Single(x => x.Token == FakeSsoService.FakeAccessToken);
+
+    /// <summary>Signs in (or skips) from the greeting, chooses the store, goes past the onboarding and returns the
+    /// feed once it is loaded (where the app sells online: its aisles, notification and carousel) and shows the texts
+    /// <paramref name="shown"/>.</summary>
+    public static async Task<string> OpenAsync(HostSession app, bool signIn = true, bool carousel = true, params string[] shown)
+    {
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send($"tap {(signIn ? OffersTextResource.LoadingPage_SignInPage_LogIn : OffersTextResource.LoadingPage_SignInPage_Skip)}");
+        var store = app.Server.Store(Store)!.Name;
+        var stores = await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
+        app.Send($"tap {Action(stores, store)}");
+        var select = Fr(AccountTextResource.ResourceManager, "StoreDetails_SelectButton");
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", select);
+        app.Send($"tap {select}");
+        var seeOffers = Fr(OffersTextResource.ResourceManager, "OnboardingPage_Dortevik_SeeMyOffers");
+        await app.WaitForPageAsync("== Food.Pages.Onboarding", seeOffers);
+        app.Send($"tap {seeOffers}");
+        // The sections above the carousel (the header's aisles, the signed-in user's delivery notification) load on their
+        // own: the feed's actions keep their numbers once they are in.
+        string[] loaded = carousel ? [.. app.Server.Seed.Aisles.Select(x => x.Name.Fr), .. app.Server.Seed.Products.Where(x => x.Flyer).Select(x => x.Name.Fr)] : [];
+        if (carousel && signIn)
+            loaded = [.. loaded, Fr(OffersTextResource.ResourceManager, "DeliveryServiceNotification_ModifyMyService")];
+        return await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. loaded, .. shown]);
+    }
+
+    /// <summary>The number of the first action on <paramref name="page"/> whose line holds (or, when
+    /// <paramref name="whole"/>, ends with) <paramref name="text"/>, at or after the first line that holds
+    /// <paramref name="after"/>.</summary>
+    public static int Action(string page, string text, string? after = null, bool whole = false)
+    {
+        var lines = page.Split('\n');
+        var from = after is null ? 0 : Array.FindIndex(lines, x => x.Contains(after));
+        return lines.Skip(from).Select(x => Regex.Match(x, @"\[(\d+)\] .*" + Regex.Escape(text) + (whole ? "$" : "")))
+            .Where(x => x.Success).Select(x => int.Parse(x.Groups[1].Value)).First();
+    }
+
+    /// <summary>The number of the last action before the first line that holds <paramref name="text"/> (a tile's heart
+    /// before its name, the cart button before its icon).</summary>
+    public static int ActionBefore(string page, string text)
+    {
+        var lines = page.Split('\n');
+        return lines.Take(Array.FindIndex(lines, x => x.Contains(text))).Select(x => Regex.Match(x, @"\[(\d+)\] "))
+            .Where(x => x.Success).Select(x => int.Parse(x.Groups[1].Value)).Last();
+    }
+
+    /// <summary>The page's lines from the one that holds <paramref name="text"/>, that one and the next
+    /// <paramref name="count"/>.</summary>
+    public static string Around(string page, string text, int count = 6)
+        => string.Join("\n", page.Split('\n').SkipWhile(x => !x.Contains(text)).Take(count + 1));
+}

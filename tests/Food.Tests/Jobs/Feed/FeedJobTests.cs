@@ -1,0 +1,65 @@
+using Food.Resources;
+using Food.Tests.Start;
+using Xunit;
+
+namespace Food.Tests.Jobs.Feed;
+
+/// <summary>
+/// Jobs M8 (the offers feed), M9 (a product's varieties) and M10 (a product's page), each head started as the README
+/// says, the user going through the screens.
+/// </summary>
+public class FeedJobTests
+{
+    [Fact]
+    public async Task TheFeed_ShowsTheStoreAndThePersonalizedFlyerOfTheStandIn()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var feed = await Feed.OpenAsync(app);
+
+        Assert.Contains(app.Server.Store(Feed.Store)!.Name, feed);
+        foreach (var product in app.Server.Seed.Products)
+            Assert.Equal(product.Flyer, feed.Contains(product.Name.Fr));
+    }
+
+    [Fact]
+    public async Task WhereTheAppSellsNothingOnline_ShopOnlineOpensTheWebsiteInTheBrowser()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        var shopOnline = Feed.Fr(OffersTextResource.ResourceManager, "StorePickUp_Button");
+        var feed = await Feed.OpenAsync(app, carousel: false, shown: shopOnline);
+
+        Assert.DoesNotContain("<IconCartPlus>", feed);
+        app.Send($"tap {shopOnline}");
+
+        Assert.Contains("browser: opens https://www.branozo.example/", await app.WaitForReportAsync("browser:"));
+    }
+
+    [Fact]
+    public async Task AProductWithVarieties_OpensTheDrawerOfItsVariants()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var feed = await Feed.OpenAsync(app);
+        var varieties = Feed.Fr(AislesTextResource.ResourceManager, "ProductTile_OtherVarieties");
+        var apples = app.Server.Seed.Products.Where(x => x.Variant == "APPLES").Select(x => x.Name.Fr).ToArray();
+
+        Assert.Single(feed.Split('\n'), x => x.EndsWith(varieties));
+        app.Send($"tap {Feed.Action(feed, varieties)}");
+
+        var title = Feed.Fr(AislesTextResource.ResourceManager, "ProductTile_OtherVarieties_Plural").Replace("{count}", $"{apples.Length}");
+        var drawer = Feed.Around(await app.WaitForPageAsync("== Food.Pages.MasterPage", title), title, 20);
+        Assert.All(apples, x => Assert.Contains(x, drawer));
+    }
+
+    [Fact]
+    public async Task ATile_OpensItsProductsPage()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var feed = await Feed.OpenAsync(app);
+        var bananas = app.Name("20000001");
+
+        app.Send($"tap {Feed.Action(feed, "button: ", after: bananas, whole: true)}");
+
+        var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", "web view: ", "/products/20000001 200: ");
+        Assert.Contains(bananas, page);
+    }
+}
