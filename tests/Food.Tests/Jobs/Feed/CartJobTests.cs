@@ -60,7 +60,7 @@ public class CartJobTests
         app.Server.Add(app.Account().Cart, Cheddar, 3, false, null, null);
         var feed = await Feed.OpenAsync(app, shown: Count(4));
 
-        app.Send($"tap {Feed.ActionBefore(feed, "<IconCart>")}");
+        app.Send($"tap {Feed.Action(feed, "button: <IconCart>")}");
 
         var cart = await app.WaitForPageAsync("== Food.Pages.MasterPage", "web view: ", "/cart 200: ");
         Assert.Contains($"1 {app.Name(Bananas)}", cart);

@@ -48,23 +48,22 @@ internal static class Feed
         return await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. loaded, .. shown]);
     }
 
-    /// <summary>The number of the first action on <paramref name="page"/> whose line holds (or, when
-    /// <paramref name="whole"/>, ends with) <paramref name="text"/>, at or after the first line that holds
-    /// <paramref name="after"/>.</summary>
-    public static int Action(string page, string text, string? after = null, bool whole = false)
+    /// <summary>The number of the first action on <paramref name="page"/> whose line holds <paramref name="text"/>, after
+    /// the first line that reads <paramref name="after"/> (a label of that text).</summary>
+    public static int Action(string page, string text, string? after = null)
     {
         var lines = page.Split('\n');
-        var from = after is null ? 0 : Array.FindIndex(lines, x => x.Contains(after));
-        return lines.Skip(from).Select(x => Regex.Match(x, @"\[(\d+)\] .*" + Regex.Escape(text) + (whole ? "$" : "")))
+        var from = after is null ? 0 : Array.FindIndex(lines, x => x.Trim() == after);
+        return lines.Skip(from).Select(x => Regex.Match(x, @"\[(\d+)\] .*" + Regex.Escape(text)))
             .Where(x => x.Success).Select(x => int.Parse(x.Groups[1].Value)).First();
     }
 
-    /// <summary>The number of the last action before the first line that holds <paramref name="text"/> (a tile's heart
-    /// before its name, the cart button before its icon).</summary>
+    /// <summary>The number of the last action before the first line that reads <paramref name="text"/> (a tile's heart
+    /// before its name).</summary>
     public static int ActionBefore(string page, string text)
     {
         var lines = page.Split('\n');
-        return lines.Take(Array.FindIndex(lines, x => x.Contains(text))).Select(x => Regex.Match(x, @"\[(\d+)\] "))
+        return lines.Take(Array.FindIndex(lines, x => x.Trim() == text)).Select(x => Regex.Match(x, @"\[(\d+)\] "))
             .Where(x => x.Success).Select(x => int.Parse(x.Groups[1].Value)).Last();
     }
 

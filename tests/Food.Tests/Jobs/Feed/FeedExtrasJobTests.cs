@@ -33,7 +33,7 @@ public class FeedExtrasJobTests
         var modify = Feed.Fr(OffersTextResource.ResourceManager, "DeliveryServiceNotification_ModifyMyService");
         var feed = await Feed.OpenAsync(app, shown: modify);
 
-        app.Send($"tap {Feed.Action(feed, "button: ", after: modify, whole: true)}");
+        app.Send($"tap {Feed.Action(feed, "button: ", after: modify)}");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", "/timeslots 200: ");
         app.Send("tap Book");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", "Booked");

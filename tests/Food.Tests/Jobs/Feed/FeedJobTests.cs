@@ -1,3 +1,4 @@
+using System.Globalization;
 using Food.Resources;
 using Food.Tests.Start;
 using Xunit;
@@ -17,8 +18,9 @@ public class FeedJobTests
         var feed = await Feed.OpenAsync(app);
 
         Assert.Contains(app.Server.Store(Feed.Store)!.Name, feed);
+        // A carousel tile: the product's name over its price.
         foreach (var product in app.Server.Seed.Products)
-            Assert.Equal(product.Flyer, feed.Contains(product.Name.Fr));
+            Assert.Equal(product.Flyer, feed.Contains($"   {product.Name.Fr}\n   {app.Server.PriceOf(product).ToString(CultureInfo.InvariantCulture)}\n"));
     }
 
     [Fact]
@@ -57,7 +59,7 @@ public class FeedJobTests
         var feed = await Feed.OpenAsync(app);
         var bananas = app.Name("20000001");
 
-        app.Send($"tap {Feed.Action(feed, "button: ", after: bananas, whole: true)}");
+        app.Send($"tap {Feed.Action(feed, $"button: {bananas}", after: bananas)}");
 
         var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", "web view: ", "/products/20000001 200: ");
         Assert.Contains(bananas, page);
