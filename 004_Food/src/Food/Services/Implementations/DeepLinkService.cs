@@ -53,7 +53,7 @@ namespace Food.Services.Implementations
             // even with no pending link or no active session. Otherwise a link is handled only for
             // a user with an active session, once the master page exists or the store-selection
             // page is showing for a new user.
-            if (_deepLinkCache.CurrentAppLink is not null && _userCache.User is not null && _userCache.User.AuthenticationStatus.HasSessionActive() && (App.MasterPage is not null || isFromStoreSelectionDeeplink) || currentLoadingPage is not null)
+            if (_deepLinkCache.CurrentAppLink is not null && _userCache.User is not null && _userCache.User.AuthenticationStatus.IsASession() && (App.MasterPage is not null || isFromStoreSelectionDeeplink) || currentLoadingPage is not null)
             {
                 // The tutorial stays off for every link except home, which turns it back on.
                 CanShowTutorial = false;
