@@ -13,14 +13,6 @@ namespace JalbeRa.Definitions.Enums
         TooManyAttempts,
         UnknownError,
         NotAvailable,
-        Denied,
-        /// <summary>
-        /// The app, not the user, stopped the prompt.
-        /// </summary>
-        ApplicationCanceled,
-
-        // The names the app reads the same results under.
-        FallbackTriggered = FallbackRequested,
-        Lockout = TooManyAttempts
+        Denied
     }
 }

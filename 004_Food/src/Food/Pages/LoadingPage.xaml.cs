@@ -276,7 +276,7 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
 					case FingerprintAuthenticationResultStatus.FallbackRequested:
 					case FingerprintAuthenticationResultStatus.Canceled:
 						break;
-                    case FingerprintAuthenticationResultStatus.Lockout:
+                    case FingerprintAuthenticationResultStatus.TooManyAttempts:
                         await DisplayAlert(string.Empty, OffersTextResource.LoadingPage_SignInPage_BiometricTooManyAttempts, GenericTextResource.Ok);
                         break;
 					default:

@@ -59,7 +59,7 @@ namespace Food.Gateway.APIClient.Models.Aisles
             return new AisleModel
             (
                 Id,
-                Name = _translateService.CurrentLanguage == LanguageEnum.fr ? Name : StringHelper.ConvertPascalToSentenceCase(Name),
+                Name = _translateService.CurrentLanguage == LanguageEnum.French ? Name : StringHelper.ConvertPascalToSentenceCase(Name),
                 new Uri(Flurl.Url.Combine(webviewsBase.ToString(), AislesTextResource.WebviewUriPart_BeforeAisles, Url))
             );
         }
@@ -72,7 +72,7 @@ namespace Food.Gateway.APIClient.Models.Aisles
             return new AisleTreeModel
             (
                 Id,
-                Name = _translateService.CurrentLanguage == LanguageEnum.fr ? Name : StringHelper.ConvertPascalToSentenceCase(Name),
+                Name = _translateService.CurrentLanguage == LanguageEnum.French ? Name : StringHelper.ConvertPascalToSentenceCase(Name),
                 new Uri(Flurl.Url.Combine(webviewsBase.ToString(), AislesTextResource.WebviewUriPart_BeforeAisles, Url)),
                 Children?.OrderBy(x => x.Position)?.Select(x => x.ToTree(webviewsBase))
             );

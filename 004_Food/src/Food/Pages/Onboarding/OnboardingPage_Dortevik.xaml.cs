@@ -149,7 +149,7 @@ public partial class OnboardingPage_Dortevik : CustomContentPage, IHandleStatusB
 			var appLanguage = _translateService.CurrentLanguage;
             var storeType = _appConfigService.StoreType;
 
-			return appLanguage == LanguageEnum.En
+			return appLanguage == LanguageEnum.English
 				? storeType == FoodStoreEnum.SyveLin
 					? StaticResource.ImageBackground_SyveLin_Dortevik_Phone_EN
 					: StaticResource.ImageBackground_PhoneAppScreen_Red_EN

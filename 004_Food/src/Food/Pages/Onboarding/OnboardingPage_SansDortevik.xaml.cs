@@ -36,7 +36,7 @@ public partial class OnboardingPage_SansDortevik : CustomContentPage, IHandleSta
             // Every language other than English uses the French picture.
             return _translateService.CurrentLanguage switch
             {
-                LanguageEnum.Anglophone => StaticResource.ImageBackground_PhoneAppScreen_Sm_EN,
+                LanguageEnum.English => StaticResource.ImageBackground_PhoneAppScreen_Sm_EN,
                 _ => StaticResource.ImageBackground_PhoneAppScreen_Sm_FR,
             };
         }

@@ -62,7 +62,7 @@ public partial class AppSettingsView : JalbeRa.Controls.CustomContentView
 			// CheckedChanged fires for the button being unchecked as well, so only the newly
 			// checked one starts a language change.
 			if (e.Value)
-				await SetLanguageAsync(LanguageEnum.en);
+				await SetLanguageAsync(LanguageEnum.English);
 		});
 	}
 
@@ -71,7 +71,7 @@ public partial class AppSettingsView : JalbeRa.Controls.CustomContentView
 		await HandleExceptionAsync(async () =>	
 		{
 			if (e.Value)
-				await SetLanguageAsync(LanguageEnum.fr);
+				await SetLanguageAsync(LanguageEnum.French);
 		});
 	}
 
@@ -82,10 +82,10 @@ public partial class AppSettingsView : JalbeRa.Controls.CustomContentView
 	{
 		switch (_translateService.CurrentLanguage)
 		{
-			case LanguageEnum.en:
+			case LanguageEnum.English:
 				EnglishRadioButton.IsChecked = true;
 				break;
-			case LanguageEnum.fr:
+			case LanguageEnum.French:
 				FrenchRadioButton.IsChecked = true;
 				break;
 		}
