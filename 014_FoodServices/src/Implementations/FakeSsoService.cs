@@ -46,12 +46,12 @@ namespace Food.Services.Implementations
         }
 
         /// <summary>
-        /// Always signs in a fixed test user with a new id and marks it logged on, replacing any
-        /// current user.
+        /// The signed-in user's token, as the silent sign-in gives it; with nobody signed in, a fixed
+        /// test user with a new id, marked logged on.
         /// </summary>
         public Task<UserContext> GetBiometricTokenSilentAsync()
         {
-            _connectedUser = new UserContext
+            _connectedUser ??= new UserContext
             {
                 IsLoggedOn = true,
                 UserId = Guid.NewGuid(),

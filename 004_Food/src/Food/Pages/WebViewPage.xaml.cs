@@ -146,18 +146,18 @@ public partial class WebViewPage : JalbeRa.Controls.CustomContentPage
 
     #region Event handlers
     /// <summary>
-    /// Unlike the hardware key, the result is ignored here, so this button only steps back inside
-    /// the web content and never pops the page.
+    /// Steps back inside the web content; at its first page the page is left, as the hardware key does.
     /// </summary>
-    private void BackButton_Clicked(object sender, EventArgs e)
+    private async void BackButton_Clicked(object sender, EventArgs e)
     {
-        HandleException(()=>
+        await HandleExceptionAsync(async ()=>
         {
             // The lock drives IsLockInUse, which the toolbar buttons bind to InputTransparent, so
             // repeated taps are dropped while a call runs.
-            UseLock(()=>
+            await UseLockAsync(async ()=>
             {
-                WebView.OnBackButtonPressed();
+                if (!WebView.OnBackButtonPressed())
+                    await Navigation.PopAsync();
             });
         });
     }

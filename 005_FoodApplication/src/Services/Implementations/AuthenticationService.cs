@@ -314,10 +314,11 @@ namespace Food.Application.Services.Implementations
                     }
                     catch (MustAcceptTermsAndConditionsException ex)
                     {
-                        // As at account creation: the terms open in the external browser.
+                        // As at account creation the terms open in the external browser; without a
+                        // session the sign-in ends unauthenticated, as for the answer above.
                         await _browser.OpenAsync(ex.WebViewToOpen, BrowserLaunchMode.External);
                         _trackingService.TrackOutboutLink(viewType, ex);
-                        return false;
+                        return true;
                     }
                 }))
                     return new AuthenticatedSessionModel(false, false);

@@ -1,4 +1,5 @@
 using System.Collections.ObjectModel;
+using Food.Application.Services;
 using Food.Application.UseCases.Stores;
 using Food.Application.ViewModels.Stores;
 using Food.Components.Stores;
@@ -56,6 +57,7 @@ public class StoreSelectionPage : CustomContentPage
 {
     private static IGetActiveStores _getActiveStores => DependencyService.Get<IGetActiveStores>();
     private static ISearchActiveStores _searchActiveStores => DependencyService.Get<ISearchActiveStores>();
+    private static IStoresService _storesService => DependencyService.Get<IStoresService>();
 
     private readonly TaskCompletionSource<bool> _tcs;
     private readonly bool _mustSelectStore;
@@ -138,9 +140,10 @@ public class StoreSelectionPage : CustomContentPage
                 ? _getActiveStores.ExecuteAsync()
                 : _searchActiveStores.ExecuteAsync(Vm.SearchText.Trim());
 
+            // A store found by the search is shown as the store list holds it, with its services' descriptions.
             var found = new List<StoreViewModel>();
             await foreach (var store in stores.WithCancellation(_cancellationToken))
-                found.Add(new StoreViewModel(store));
+                found.Add(new StoreViewModel(await _storesService.GetStoreAsync(store.Id) ?? store));
 
             await UseMainThreadAsync(() =>
             {

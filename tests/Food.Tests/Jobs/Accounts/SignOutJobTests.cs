@@ -1,0 +1,62 @@
+using Food.Resources;
+using Food.Tests.Jobs.Feed;
+using Food.Tests.Start;
+using FoodApiServer;
+using Food.Services.Implementations;
+using Xunit;
+using static Food.Tests.Jobs.Accounts.Accounts;
+
+namespace Food.Tests.Jobs.Accounts;
+
+/// <summary>
+/// Jobs M35 (delete the account), M36 (sign out) and M44 (an expired session signs out), each head started as the
+/// README says, the user going through the screens.
+/// </summary>
+public class SignOutJobTests
+{
+    [Fact]
+    public async Task DeletingTheAccount_RemovesItOnTheServer_AndSignsOut()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
+        await DeleteAsync(app);
+
+        var gotIt = Account("DeleteAccount_InfoDrawer_GotIt");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Account("DeleteAccount_InfoDrawer_Title"));
+        app.Send($"tap {gotIt}");
+
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_SignUp"));
+        Assert.DoesNotContain(app.Server.Accounts, x => x.Token == FakeSsoService.FakeAccessToken);
+    }
+
+    [Fact]
+    public async Task SigningOut_ReturnsToTheGreeting_AndTheNextStartStaysThere()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
+        await OpenProfileAsync(app);
+
+        app.Send($"tap {Account("ProfileAndPreferences_LogOut")}");
+        // The greeting, with the biometric sign-in turned on at the sign-in.
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", "<IconFingerprint>");
+
+        app.Restart();
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", "<IconFingerprint>");
+    }
+
+    [Fact]
+    public async Task ASessionTheServerNoLongerKnows_ShowsTheExpiredAlert_AndSignsOut()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.Feed.OpenAsync(app, signIn: false, carousel: false, shown: Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        lock (app.Server)
+            app.Server.Sessions.Clear();
+
+        app.Send($"tap {Fr(GenericTextResource.ResourceManager, "Menu_Aisles")}");
+
+        Assert.Contains(Fr(GenericTextResource.ResourceManager, "Error_SessionExpired_Message"), await app.WaitForReportAsync("alert:"));
+        app.Send("ok");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_Skip"));
+    }
+}
