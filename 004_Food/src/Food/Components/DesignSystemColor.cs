@@ -14,10 +14,27 @@ public class DesignSystemColor : ContentView
         nameof(Color), typeof(Color), typeof(DesignSystemColor), Colors.Transparent,
         propertyChanged: (b, _, _) => ((DesignSystemColor)b).OnPropertyChanged(nameof(ColorHex)));
 
+    /// <summary>
+    /// Draws a thin outline round the swatch, for a colour as light as the page behind it (white).
+    /// </summary>
+    public static readonly BindableProperty HasBorderProperty = BindableProperty.Create(
+        nameof(HasBorder), typeof(bool), typeof(DesignSystemColor), false,
+        propertyChanged: (b, _, value) => ((DesignSystemColor)b)._swatch.StrokeThickness = (bool)value ? 1 : 0);
+
+    private readonly Border _swatch;
+
     public DesignSystemColor()
     {
-        var swatch = new BoxView { WidthRequest = 64, HeightRequest = 64, CornerRadius = 8, HorizontalOptions = LayoutOptions.Center };
-        swatch.SetBinding(BoxView.ColorProperty, new Binding(nameof(Color), source: this));
+        var swatch = _swatch = new Border
+        {
+            StrokeThickness = 0,
+            WidthRequest = 64,
+            HeightRequest = 64,
+            HorizontalOptions = LayoutOptions.Center,
+            Stroke = StaticResource.StrokeColor,
+            StrokeShape = new Microsoft.Maui.Controls.Shapes.RoundRectangle { CornerRadius = 8 },
+        };
+        swatch.SetBinding(BackgroundColorProperty, new Binding(nameof(Color), source: this));
         var name = new Label { Style = StaticStyle.BodySmall, HorizontalTextAlignment = TextAlignment.Center };
         name.SetBinding(Label.TextProperty, new Binding(nameof(ColorName), source: this));
         var hex = new Label { Style = StaticStyle.BodyXSmall, HorizontalTextAlignment = TextAlignment.Center, TextColor = StaticResource.GrayTextColor };
@@ -35,6 +52,12 @@ public class DesignSystemColor : ContentView
     {
         get => (Color)GetValue(ColorProperty);
         set => SetValue(ColorProperty, value);
+    }
+
+    public bool HasBorder
+    {
+        get => (bool)GetValue(HasBorderProperty);
+        set => SetValue(HasBorderProperty, value);
     }
 
     public string ColorHex => Color?.ToArgbHex() ?? string.Empty;

@@ -393,6 +393,11 @@ public partial class MasterPage
 
     public IEnumerable<CustomContentView> CurrentStack => _navigationManager.Current.Stack;
 
+    /// <summary>
+    /// The tab shown (one of the five; the other names of NavigationStackEnum lead to these).
+    /// </summary>
+    public NavigationStackEnum CurrentTab => _navigationManager.CurrentNavigationStackType;
+
     public IReadOnlyList<CustomContentView> ModalStack => Modals;
 
     public Task PushAsync(CustomContentView view, bool animated = false) =>

@@ -16,23 +16,26 @@ public partial class Store_ProductFinder : CustomContentView
     public Store_ProductFinder()
     {
         // A missing preferred store maps to a null UserStore, and the schedule and open-state
-        // bindings below all derive from UserStore.
+        // bindings below all derive from UserStore. All four are one way: these values are read from the user's
+        // store, and nothing here may write the user's store back (a TwoWay binding would set the user's preferred
+        // store to what the converter gives back, null).
         BindingHelper.SetBinding(this, UserStoreProperty,
-            (Store_ProductFinder x) => x.UserCache.User.PreferredStore, store => store == null ? null : new StoreViewModel(store), BindingMode.TwoWay);
+            (Store_ProductFinder x) => x.UserCache.User.PreferredStore, store => store == null ? null : new StoreViewModel(store), BindingMode.OneWay);
 
         // ToList builds the parts once per store change, so the bound list is not rebuilt on each
         // read.
         BindingHelper.SetBinding(this, SchedulePartsProperty,
-            (Store_ProductFinder x) => x.UserStore, x => StoreScheduleHelper.BuildTodayScheduleTimeParts(x).ToList(), BindingMode.TwoWay);
+            (Store_ProductFinder x) => x.UserStore, x => x is null ? [] : StoreScheduleHelper.BuildTodayScheduleTimeParts(x).ToList(), BindingMode.OneWay);
 
         // Same source as ScheduleParts but a separate call, so this layout gets its own list.
         BindingHelper.SetBinding(this, StoreWithoutProductFinderSchedulePartsProperty,
-            (Store_ProductFinder x) => x.UserStore, x => StoreScheduleHelper.BuildTodayScheduleTimeParts(x).ToList(), BindingMode.TwoWay);
+            (Store_ProductFinder x) => x.UserStore, x => x is null ? [] : StoreScheduleHelper.BuildTodayScheduleTimeParts(x).ToList(), BindingMode.OneWay);
 
         // Open state is checked against UTC now only when UserStore changes, so it does not flip
-        // on its own as opening hours pass while the view stays shown.
+        // on its own as opening hours pass while the view stays shown. The user's preferred store as cached has no
+        // opening hours: a store without them is not shown as open.
         BindingHelper.SetBinding(this, IsStoreOpenProperty,
-            (Store_ProductFinder x) => x.UserStore, x => StoreScheduleHelper.IsStoreOpen(x, DateTime.UtcNow), BindingMode.TwoWay);
+            (Store_ProductFinder x) => x.UserStore, x => x?.Schedule is not null && StoreScheduleHelper.IsStoreOpen(x, DateTime.UtcNow), BindingMode.OneWay);
 
         InitializeComponent();
     }

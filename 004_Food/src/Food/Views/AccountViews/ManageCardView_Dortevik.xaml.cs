@@ -40,7 +40,7 @@ public partial class ManageCardView_Dortevik : CustomContentView, IManageCardVie
         // XAML shows the wallet button only for that one. IndexOf returns the first match, so a
         // duplicate card would get the first card's flag. A null card list gives an empty list
         // instead of null.
-        BindingHelper.SetBinding<ManageCardView_Dortevik, IReadOnlyList<CardModel>, List<CardViewModel>>(this, CardsProperty, x => x.UserCache.User.Cards, cards => cards?.Select(card => new CardViewModel(card, LoyaltyProgramEnum.Rbc, cards.IndexOf(card) == 0)).ToList() ?? new(0), BindingMode.TwoWay);
+        BindingHelper.SetBinding<ManageCardView_Dortevik, IReadOnlyList<CardModel>, List<CardViewModel>>(this, CardsProperty, x => x.UserCache.User.Cards, cards => cards?.Select(card => new CardViewModel(card, LoyaltyProgramEnum.Rbc, cards.IndexOf(card) == 0)).ToList() ?? new(0), BindingMode.OneWay);
         InitializeComponent();
         BindingContext = this;
     }

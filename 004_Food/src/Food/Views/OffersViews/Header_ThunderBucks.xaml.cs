@@ -97,7 +97,12 @@ public partial class Header_ThunderBucks : CustomContentView, IHeader
         // is true and the image otherwise.
         if (_appContext.IsBranoZoApp)
         {
-            BackgroundBorder.Style = StaticStyle.ThunderBucksBackgroundStyle;
+            // The brand's background style may be for the border itself or for a picture in it.
+            var style = StaticStyle.ThunderBucksBackgroundStyle;
+            if (style.TargetType.IsAssignableFrom(typeof(Border)))
+                BackgroundBorder.Style = style;
+            else
+                BackgroundBorder.Content = new Image { Style = style, InputTransparent = true };
         }
         else
         {

@@ -1,6 +1,7 @@
 using Food.Application.Caches;
 using Food.Application.Services;
 using Food.Components;
+using Food.Extensions;
 using Food.Components.Notifications;
 using JalbeRa.Definitions.Services;
 using Food.Resources;
@@ -26,6 +27,25 @@ public partial class QuickShopView_Connected
     private static IWebViewService _webviewService => DependencyService.Get<IWebViewService>();
 
     public IAppContext AppContext => _appContext;
+
+    /// <summary>
+    /// The tabs a user has: the usuals only for a member (the XAML also asks for the Valrolia app), previous
+    /// purchases for all (the XAML also asks for online grocery). The first tab is CurrentTabInit's.
+    /// </summary>
+    public QuickShopView_Connected()
+    {
+        ShowUsualsTab = _userCache.User?.AuthenticationStatus.IsMember() is true;
+        ShowPreviousPurchasesTab = true;
+
+        InitializeComponent();
+        this.TrackViewLoadingTime();
+        BindingContext = this;
+
+        var first = CurrentTabInit();
+        foreach (var tab in new[] { UsualsTab, PreviousPurchasesTab, FavouritesTab })
+            tab.IsActive = tab == first;
+        CurrentTab = first;
+    }
 
     public IEnvironmentConfigsService EnvConfigs => _env;
 

@@ -35,10 +35,11 @@ public partial class OffersViewCouponsView : CustomContentView
         });
     }
 
-    private async void CouponClipped(object sender, System.EventArgs e)
+    /// <summary>
+    /// A tile's clip button (OffersViewLargeCoupon.Clipped): clips an available coupon, unclips a clipped one.
+    /// </summary>
+    private async Task CouponClipped(OffersViewLargeCoupon largeCoupon) => await HandleExceptionAsync(async () =>
     {
-        // This cast runs before the lock, so any other sender type throws here.
-        OffersViewLargeCoupon largeCoupon = (OffersViewLargeCoupon)sender;
         await UseLockAsync(async () =>
 		{
             // Any other status changes nothing here, but the button and counts below are still
@@ -65,5 +66,5 @@ public partial class OffersViewCouponsView : CustomContentView
             OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
             OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.AvailableCouponsText));
         });
-    }
+    });
 }
