@@ -25,9 +25,6 @@ namespace Food.Tests.Screens;
 [Collection(DependencyServiceCollection.Name)]
 public class DeepLinkServiceTests(MemberApp member) : IClassFixture<MemberApp>, IAsyncLifetime
 {
-    private static readonly NavigationStackEnum[] Tabs =
-        [NavigationStackEnum.Offers, NavigationStackEnum.Flyer, NavigationStackEnum.Aisles, NavigationStackEnum.QuickShop, NavigationStackEnum.Account];
-
     private static MasterPage Master => Food.App.MasterPage!;
 
     private AuthenticationStatus _signedInAs;
@@ -40,19 +37,14 @@ public class DeepLinkServiceTests(MemberApp member) : IClassFixture<MemberApp>, 
     /// </summary>
     public async Task InitializeAsync()
     {
-        await member.App.OnMainAsync(async () =>
+        await member.App.OnMainAsync(() =>
         {
             var user = DependencyService.Get<IUserCache>().User!;
             _signedInAs = user.AuthenticationStatus;
             user.AuthenticationStatus = AuthenticationStatus.CustomerWithSession;
-            await member.App.Window.Page!.Navigation.PopToRootAsync(false);
-            while (Master.ModalStack.Count > 0)
-                await Master.PopModalAsync();
-            foreach (var tab in Tabs)
-                await Master.SwitchToTabAsync(tab, thenPopToRoot: true);
-            await Master.SwitchToTabAsync(NavigationStackEnum.Account);
+            return Task.CompletedTask;
         });
-        await member.App.SettleAsync();
+        await member.ResetAsync(NavigationStackEnum.Account);
     }
 
     public Task DisposeAsync() => member.App.OnMainAsync(() =>

@@ -29,18 +29,7 @@ public class MasterPageTests(MemberApp member) : IClassFixture<MemberApp>, IAsyn
     private Task OnMain(Func<Task> work) => member.App.OnMainAsync(work);
 
     /// <summary>Each test starts on the Offers tab, every tab at its root, no modal.</summary>
-    public async Task InitializeAsync()
-    {
-        await OnMain(async () =>
-        {
-            while (Master.ModalStack.Count > 0)
-                await Master.PopModalAsync();
-            foreach (var tab in Tabs)
-                await Master.SwitchToTabAsync(tab, thenPopToRoot: true);
-            await Master.SwitchToTabAsync(NavigationStackEnum.Offers);
-        });
-        await member.App.SettleAsync();
-    }
+    public Task InitializeAsync() => member.ResetAsync(NavigationStackEnum.Offers);
 
     public Task DisposeAsync() => Task.CompletedTask;
 

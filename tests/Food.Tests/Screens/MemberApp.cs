@@ -103,5 +103,23 @@ public sealed class MemberApp : IAsyncLifetime
         });
     }
 
+    /// <summary>The main page as a test starts on it: nothing over it, no modal, every tab at its root, the given tab
+    /// shown.</summary>
+    public async Task ResetAsync(NavigationStackEnum shownTab)
+    {
+        await App.OnMainAsync(async () =>
+        {
+            await App.Window.Page!.Navigation.PopToRootAsync(false);
+            var master = Food.App.MasterPage!;
+            while (master.ModalStack.Count > 0)
+                await master.PopModalAsync();
+            foreach (var tab in new[] { NavigationStackEnum.Offers, NavigationStackEnum.Flyer, NavigationStackEnum.Aisles,
+                         NavigationStackEnum.QuickShop, NavigationStackEnum.Account })
+                await master.SwitchToTabAsync(tab, thenPopToRoot: true);
+            await master.SwitchToTabAsync(shownTab);
+        });
+        await App.SettleAsync();
+    }
+
     public async Task DisposeAsync() => await App.DisposeAsync();
 }
