@@ -7,6 +7,8 @@
 // FOOD_SERVER_URL points the app at the server stand-in; FOOD_HOST_DATA names the app's data folder
 // (default ~/.local/share/FoodHost/<head>).
 using System.Reflection;
+using System.Runtime.CompilerServices;
+using System.Text.RegularExpressions;
 using FoodHost;
 using JalbeRa.Controls.Popups.Services.Implementations;
 using JalbeRa.Definitions.Enums;
@@ -35,11 +37,15 @@ sealed class Host
 
     readonly HostDispatcher _main = new();
     readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
+    readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
+    readonly ConditionalWeakTable<WebView, Tuple<string, string>> _webPages = new();
+    static readonly HttpClient WebClient = new(new HttpClientHandler { UseCookies = false });
     List<(Element Element, string Text)> _actions = [];
     Devices _devices;
     IMauiContext _context;
     Window _window;
     string _shown;
+    int _reported;
 
     public void Run(string head, Func<Action<MauiAppBuilder>, MauiApp> createMauiApp)
     {
@@ -61,6 +67,7 @@ sealed class Host
         _main.Dispatch(() =>
         {
             var app = mauiApp.Services.GetRequiredService<IApplication>();
+            HostPageHandler.Attach((Element)app, _context);
             _window = (Window)app.CreateWindow(new ActivationState(_context));
             HostPageHandler.Attach(_window, _context);
             Show();
@@ -96,6 +103,13 @@ sealed class Host
 
     void Show()
     {
+        // What the app hands its crash reporting (its exception handler's reports) prints as it comes.
+        foreach (var error in Microsoft.AppCenter.Crashes.Crashes.TrackedErrors.Skip(_reported))
+        {
+            _reported++;
+            var cause = error.Exception.GetBaseException();
+            Say($"crash report: {cause.GetType().Name}: {cause.Message} {cause.StackTrace?.Split('\n').FirstOrDefault()?.Trim()}");
+        }
         var page = ShownPage();
         if (page is null)
             return;
@@ -108,33 +122,107 @@ sealed class Host
             Console.Write(_shown = text);
     }
 
-    static void Describe(Element element, List<string> lines, List<(Element, string)> actions)
+    void Describe(Element element, List<string> lines, List<(Element, string)> actions)
     {
         if (element is VisualElement { IsVisible: false })
             return;
         void Act(string text) { actions.Add((element, text)); lines.Add($"[{actions.Count}] {text}"); }
-        var inner = lines;
-        if (element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any())
-            inner = [];
+        var tappable = element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any()
+                       || element.Parent is SelectableItemsView { SelectionMode: not SelectionMode.None };
+        var inner = tappable ? [] : lines;
         switch (element)
         {
             case Button button: Act($"button: {Clean(button.Text)}"); break;
             case InputView input: Act($"entry: {Clean(input.Text)} ({Clean(input.Placeholder)})"); break;
             case Switch toggle: Act($"switch: {(toggle.IsToggled ? "on" : "off")}"); break;
             case CheckBox box: Act($"checkbox: {(box.IsChecked ? "on" : "off")}"); break;
-            case Label label when Clean(label.FormattedText?.ToString() ?? label.Text) is { Length: > 0 } text: lines.Add(text); break;
+            case BarcodeGeneratorView code: inner.Add($"barcode: {Read(code)}"); break;
+            case WebView web: inner.Add("web view: " + WebPage(web)); break;
+            case Label label when Clean(label.FormattedText?.ToString() ?? label.Text, label.TextType == TextType.Html) is { Length: > 0 } text: inner.Add(text); break;
         }
-        foreach (var child in ((IVisualTreeElement)element).GetVisualChildren().OfType<Element>())
+        foreach (var child in Children(element))
             Describe(child, inner, actions);
-        if (inner != lines)
-        {
+        if (tappable)
             Act("tap: " + string.Join(" | ", inner));
+    }
+
+    /// <summary>What a web view shows. The platform's web view loads its address once, with the app's session cookies
+    /// (IApiGateway.Cookies, the web session the app's pages share), and tells the view it navigated.</summary>
+    string WebPage(WebView web)
+    {
+        var url = (web.Source as UrlWebViewSource)?.Url;
+        if (url is null)
+            return "(no page)";
+        if (_webPages.TryGetValue(web, out var page) && page.Item1 == url)
+            return page.Item2;
+        _webPages.AddOrUpdate(web, Tuple.Create(url, url + " (loading)"));
+        var navigating = new WebNavigatingEventArgs(WebNavigationEvent.NewPage, web.Source, url);
+        ((IWebViewController)web).SendNavigating(navigating);
+        if (navigating.Cancel)
+            return url + " (not loaded: the app took it)";
+        var request = new HttpRequestMessage(HttpMethod.Get, url);
+        var cookies = DependencyService.Get<Food.Definitions.Gateways.IApiGateway>()?.Cookies.Where(c => c.Domain == request.RequestUri!.Host) ?? [];
+        request.Headers.Add("Cookie", string.Join("; ", cookies.Select(c => $"{c.Name}={c.Value}")));
+        WebClient.SendAsync(request).ContinueWith(async answer =>
+        {
+            var (text, result) = answer.IsCompletedSuccessfully
+                ? ($"{(int)answer.Result.StatusCode}: {Clean(Regex.Match(await answer.Result.Content.ReadAsStringAsync(), "<body.*", RegexOptions.Singleline).Value, true)}",
+                    answer.Result.IsSuccessStatusCode ? WebNavigationResult.Success : WebNavigationResult.Failure)
+                : (answer.Exception!.GetBaseException().Message, WebNavigationResult.Failure);
+            _main.Dispatch(() =>
+            {
+                _webPages.AddOrUpdate(web, Tuple.Create(url, $"{url} {text}"));
+                ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
+            });
+        });
+        return url + " (loading)";
+    }
+
+    /// <summary>An items view's items are made from its template, as the platform's list does for the rows it shows.</summary>
+    IEnumerable<Element> Children(Element element)
+    {
+        if (element is not ItemsView items)
+            return ((IVisualTreeElement)element).GetVisualChildren().OfType<Element>();
+        var made = _items.GetOrCreateValue(items);
+        var source = items.ItemsSource?.Cast<object>().ToList() ?? [];
+        foreach (var gone in made.Keys.Except(source).ToList())
+        {
+            items.RemoveLogicalChild(made[gone]);
+            made.Remove(gone);
         }
+        foreach (var item in source.Where(item => !made.ContainsKey(item)))
+        {
+            var template = items.ItemTemplate is DataTemplateSelector selector ? selector.SelectTemplate(item, items) : items.ItemTemplate;
+            var view = template?.CreateContent() as Element ?? new Label { Text = item?.ToString() };
+            view.BindingContext = item;
+            items.AddLogicalChild(view);
+            made[item] = view;
+        }
+        return source.Count > 0 ? source.Select(item => made[item])
+            : items.EmptyView is Element empty ? [empty] : items.EmptyView is string text ? [new Label { Text = text }] : [];
+    }
+
+    /// <summary>What a scanner reads off the barcode the view draws (its bars, in a white margin), or "none".</summary>
+    static string Read(BarcodeGeneratorView view)
+    {
+        var bars = view.Encode(400, 100);
+        if (bars is null)
+            return "none";
+        const int margin = 20;
+        int width = bars.Width + 2 * margin, height = bars.Height + 2 * margin;
+        var gray = Enumerable.Repeat((byte)255, width * height).ToArray();
+        for (var y = 0; y < bars.Height; y++)
+            for (var x = 0; x < bars.Width; x++)
+                if (bars[x, y])
+                    gray[(y + margin) * width + x + margin] = 0;
+        var image = new ZXing.BinaryBitmap(new ZXing.Common.HybridBinarizer(new ZXing.RGBLuminanceSource(gray, width, height, ZXing.RGBLuminanceSource.BitmapFormat.Gray8)));
+        var result = new ZXing.MultiFormatReader().decode(image);
+        return result is null ? "unreadable" : $"{result.BarcodeFormat} {result.Text}";
     }
 
     /// <summary>The text as a user reads it: icon-font glyphs (private-use characters) left out, spaces collapsed.</summary>
-    static string Clean(string text) => string.Join(" ", new string((text ?? "").Where(c => c is < '\uE000' or > '\uF8FF').ToArray())
-        .Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
+    static string Clean(string text, bool html = false) => string.Join(" ", new string((html ? Regex.Replace(text ?? "", "<[^>]*>", " ") : text ?? "")
+        .Where(c => c is < '\uE000' or > '\uF8FF').ToArray()).Split((char[])null, StringSplitOptions.RemoveEmptyEntries));
 
     void Command(string line)
     {
@@ -184,6 +272,10 @@ sealed class Host
             toggle.IsToggled = !toggle.IsToggled;
         else if (element is CheckBox box)
             box.IsChecked = !box.IsChecked;
+        else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Single } list)
+            list.SelectedItem = element.BindingContext;
+        else if (element.Parent is SelectableItemsView { SelectionMode: SelectionMode.Multiple } many && !many.SelectedItems.Remove(element.BindingContext))
+            many.SelectedItems.Add(element.BindingContext);
         else if (element is View view)
             foreach (var tap in view.GestureRecognizers.OfType<TapGestureRecognizer>())
                 SendTapped.Invoke(tap, [view, null]);

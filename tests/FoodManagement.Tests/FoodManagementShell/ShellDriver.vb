@@ -15,6 +15,7 @@ Friend Class ShellDriver
     ''' <summary>The text of each message box answered, in order.</summary>
     Public ReadOnly MessageBoxes As New List(Of String)
     Private ReadOnly _answers As New Queue(Of String)
+    Private ReadOnly _dialogs As New Queue(Of Func(Of Form, Boolean))
     Private ReadOnly _timer As New Timer() With {.Interval = 50}
 
     Public Sub New()
@@ -33,14 +34,19 @@ Friend Class ShellDriver
         End Get
     End Property
 
-    ''' <summary>Types text into the named field of the view, as the user does: focus, text, and on to the next field.</summary>
-    Public Shared Sub Type(ByVal view As Control, ByVal name As String, ByVal text As String)
+    ''' <summary>Changes a field of the view as the user does: focus, change, and on to the next field.</summary>
+    Private Shared Sub Edit(ByVal view As Control, ByVal name As String, ByVal change As Action(Of Control))
         Dim field As Control = view.Controls.Find(name, True).Single()
         field.Focus()
-        field.Text = text
+        change(field)
         Application.DoEvents()
         view.SelectNextControl(field, True, True, True, True)
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>Types text into the named field of the view.</summary>
+    Public Shared Sub Type(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Edit(view, name, Sub(field) field.Text = text)
     End Sub
 
     Public Function Find(Of T As Control)(ByVal name As String) As T
@@ -52,15 +58,79 @@ Friend Class ShellDriver
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(Of Control)(c))).OfType(Of T)()
     End Function
 
-    ''' <summary>The texts the record navigator's list shows (the first navigator of the view, or the one named).</summary>
-    Public Shared Function NavigatorItems(ByVal view As Control, Optional ByVal index As Integer = 0) As String()
-        Dim combo As ComboBox = Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).ElementAt(index).cboNavigator.ComboBox
+    Private Shared Function Navigator(ByVal view As Control, ByVal name As String) As TALMEBEX.Infrastructure.Layout.BaseNavigator
+        Return Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).Single(Function(n) n.Name = name)
+    End Function
+
+    ''' <summary>The texts the list of a record navigator of the view shows (the view's own one unless named).</summary>
+    Public Shared Function NavigatorItems(ByVal view As Control, Optional ByVal name As String = "baseNavigatorUserControl") As String()
+        Dim combo As ComboBox = Navigator(view, name).cboNavigator.ComboBox
         Return combo.Items.Cast(Of Object)().Select(Function(item) combo.GetItemText(item)).ToArray()
     End Function
 
     ''' <summary>Presses the button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
-    Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal index As Integer = 0)
-        Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).ElementAt(index).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+    Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal name As String = "baseNavigatorUserControl")
+        Navigator(view, name).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Picks the entry of that text in the named list of the view.</summary>
+    Public Shared Sub Pick(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Edit(view, name, Sub(field)
+                             Dim combo As ComboBox = DirectCast(field, ComboBox)
+                             combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
+                         End Sub)
+    End Sub
+
+    ''' <summary>Opens the named list of the view, chooses the entry of that text and closes it, as the user does.</summary>
+    Public Shared Sub Choose(ByVal view As Control, ByVal name As String, ByVal text As String)
+        Edit(view, name, Sub(field)
+                             Dim combo As ComboBox = DirectCast(field, ComboBox)
+                             Dim raise = Sub(method As String) GetType(ComboBox).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(combo, {EventArgs.Empty})
+                             raise("OnDropDown")
+                             combo.SelectedIndex = Enumerable.Range(0, combo.Items.Count).Single(Function(i) combo.GetItemText(combo.Items(i)) = text)
+                             raise("OnSelectionChangeCommitted")
+                         End Sub)
+    End Sub
+
+    ''' <summary>Picks the date in the named date picker of the view.</summary>
+    Public Shared Sub PickDate(ByVal view As Control, ByVal name As String, ByVal value As Date)
+        Edit(view, name, Sub(field) DirectCast(field, DateTimePicker).Value = value)
+    End Sub
+
+    ''' <summary>Edits a cell of the grid as the user does: the cell becomes current, is edited and left.</summary>
+    Public Shared Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal value As Object)
+        grid.Focus()
+        grid.CurrentCell = grid.Rows(row).Cells(column)
+        grid.BeginEdit(True)
+        If TypeOf grid.EditingControl Is DateTimePicker Then
+            DirectCast(grid.EditingControl, DateTimePicker).Value = CDate(value)
+        Else
+            grid.EditingControl.Text = CStr(value)
+        End If
+        grid.NotifyCurrentCellDirty(True)
+        grid.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the named button or radio button of the view.</summary>
+    Public Shared Sub Click(ByVal view As Control, ByVal name As String)
+        Dim control As Control = view.Controls.Find(name, True).Single()
+        ' A click moves the focus to the button first (a cell being edited is left).
+        control.Focus()
+        Application.DoEvents()
+        If TypeOf control Is RadioButton Then
+            DirectCast(control, RadioButton).PerformClick()
+        Else
+            DirectCast(control, Button).PerformClick()
+        End If
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks the named link of the view.</summary>
+    Public Shared Sub ClickLink(ByVal view As Control, ByVal name As String)
+        Dim link As LinkLabel = DirectCast(view.Controls.Find(name, True).Single(), LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
         Application.DoEvents()
     End Sub
 
@@ -104,15 +174,31 @@ Friend Class ShellDriver
         _answers.Enqueue(buttonText)
     End Sub
 
+    ''' <summary>When a window of type T comes up (a modal popup), the user does this in it.</summary>
+    Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        _dialogs.Enqueue(Function(form As Form)
+                             If Not TypeOf form Is T Then Return False
+                             action(DirectCast(form, T))
+                             Return True
+                         End Function)
+    End Sub
+
     Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As EventArgs)
+        ' A popup the module shows in its "ModalWindows" workspace sits inside the window that workspace opens.
+        If _dialogs.Count > 0 AndAlso Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).SelectMany(Function(f) {f}.Concat(Descendants(Of Form)(f))).Any(Function(f) _dialogs.Peek()(f)) Then
+            _dialogs.Dequeue()
+            Return
+        End If
         Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name.Contains("MessageBox"))
-        If box Is Nothing OrElse _answers.Count = 0 Then
+        If box Is Nothing Then
             Return
         End If
         ' Mono's message box draws its text itself and keeps it in a field.
-        MessageBoxes.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)).Trim())
-        Dim answer As String = _answers.Dequeue()
-        box.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = answer).PerformClick()
+        Dim text As String = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)).Trim()
+        Dim buttons = box.Controls.OfType(Of Button)().ToDictionary(Function(b) b.Text.Replace("&", ""))
+        ' A box the test did not expect is recorded as such and closed with its last button.
+        MessageBoxes.Add(If(_answers.Count = 0, "Unexpected: " & text, text))
+        buttons(If(_answers.Count = 0, buttons.Keys.Last(), _answers.Dequeue())).PerformClick()
     End Sub
 
     ''' <summary>Closes the shell's window as its close box does; True when it closed.</summary>
