@@ -40,7 +40,8 @@ namespace Food.Tests.Screens;
 public sealed class MemberApp : IAsyncLifetime
 {
     public HeadlessApp App { get; private set; } = null!;
-    public MasterPage Master { get; private set; } = null!;
+    /// <summary>The main page shown now (the sign-in's last steps may open a new one after the first).</summary>
+    public MasterPage Master => Food.App.MasterPage!;
     public Type FirstPage { get; private set; } = null!;
 
     private ProductViewModel _product = null!;
@@ -88,7 +89,7 @@ public sealed class MemberApp : IAsyncLifetime
     {
         App = await HeadlessApp.StartAsync();
         FirstPage = (await App.WaitForAsync<Page>(page => page is LoadingPage)).GetType();
-        Master = await App.EnterAsMemberAsync();
+        await App.EnterAsMemberAsync();
         await App.SettleAsync();
         await App.OnMainAsync(async () =>
         {
