@@ -15,7 +15,7 @@ public class DesignSystemColor : ContentView
         propertyChanged: (b, _, _) => ((DesignSystemColor)b).OnPropertyChanged(nameof(ColorHex)));
 
     /// <summary>
-    /// Draws a thin outline round the swatch, for a colour as light as the page behind it (white).
+    /// A swatch as light as the page (White) gets a stroke around it.
     /// </summary>
     public static readonly BindableProperty HasBorderProperty = BindableProperty.Create(
         nameof(HasBorder), typeof(bool), typeof(DesignSystemColor), false,
@@ -25,21 +25,18 @@ public class DesignSystemColor : ContentView
 
     public DesignSystemColor()
     {
-        var swatch = _swatch = new Border
+        var swatch = new BoxView { WidthRequest = 64, HeightRequest = 64, CornerRadius = 8 };
+        swatch.SetBinding(BoxView.ColorProperty, new Binding(nameof(Color), source: this));
+        _swatch = new Border
         {
-            StrokeThickness = 0,
-            WidthRequest = 64,
-            HeightRequest = 64,
-            HorizontalOptions = LayoutOptions.Center,
-            Stroke = StaticResource.StrokeColor,
+            Content = swatch, StrokeThickness = 0, Stroke = StaticResource.StrokeColor, HorizontalOptions = LayoutOptions.Center,
             StrokeShape = new Microsoft.Maui.Controls.Shapes.RoundRectangle { CornerRadius = 8 },
         };
-        swatch.SetBinding(BackgroundColorProperty, new Binding(nameof(Color), source: this));
         var name = new Label { Style = StaticStyle.BodySmall, HorizontalTextAlignment = TextAlignment.Center };
         name.SetBinding(Label.TextProperty, new Binding(nameof(ColorName), source: this));
         var hex = new Label { Style = StaticStyle.BodyXSmall, HorizontalTextAlignment = TextAlignment.Center, TextColor = StaticResource.GrayTextColor };
         hex.SetBinding(Label.TextProperty, new Binding(nameof(ColorHex), source: this));
-        Content = new VerticalStackLayout { Padding = new Thickness(8), Spacing = 4, WidthRequest = 110, Children = { swatch, name, hex } };
+        Content = new VerticalStackLayout { Padding = new Thickness(8), Spacing = 4, WidthRequest = 110, Children = { _swatch, name, hex } };
     }
 
     public string ColorName
@@ -48,16 +45,16 @@ public class DesignSystemColor : ContentView
         set => SetValue(ColorNameProperty, value);
     }
 
-    public Color Color
-    {
-        get => (Color)GetValue(ColorProperty);
-        set => SetValue(ColorProperty, value);
-    }
-
     public bool HasBorder
     {
         get => (bool)GetValue(HasBorderProperty);
         set => SetValue(HasBorderProperty, value);
+    }
+
+    public Color Color
+    {
+        get => (Color)GetValue(ColorProperty);
+        set => SetValue(ColorProperty, value);
     }
 
     public string ColorHex => Color?.ToArgbHex() ?? string.Empty;

@@ -20,6 +20,7 @@ public partial class OffersViewCouponsView : CustomContentView
                 _trackingService.TrackCouponClipAll(GetType());
                 await _clipAllCoupons.ExecuteAsync();
                 SetClipAllCouponButton();
+                OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
             }
         });
     }
@@ -35,10 +36,7 @@ public partial class OffersViewCouponsView : CustomContentView
         });
     }
 
-    /// <summary>
-    /// A tile's clip button (OffersViewLargeCoupon.Clipped): clips an available coupon, unclips a clipped one.
-    /// </summary>
-    private async Task CouponClipped(OffersViewLargeCoupon largeCoupon) => await HandleExceptionAsync(async () =>
+    private async Task CouponClipped(OffersViewLargeCoupon largeCoupon)
     {
         await UseLockAsync(async () =>
 		{
@@ -66,5 +64,5 @@ public partial class OffersViewCouponsView : CustomContentView
             OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
             OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.AvailableCouponsText));
         });
-    });
+    }
 }
