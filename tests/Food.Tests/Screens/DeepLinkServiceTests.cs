@@ -2,7 +2,6 @@ using Food.Application.Caches;
 using Food.Application.ViewModels.Aisles;
 using Food.Caches;
 using Food.Definitions.Enums;
-using Food.Definitions.Models.Aisles;
 using Food.Definitions.Gateways;
 using Food.Pages;
 using Food.Pages.Stores;
@@ -165,13 +164,9 @@ public class DeepLinkServiceTests(MemberApp member) : IClassFixture<MemberApp>, 
     [Fact]
     public async Task AnAisleLinkOpensThatAisleOnTheAislesTabWhenTheAislesAreKnown()
     {
-        // The links name the root aisles by the grocer's numbers (dairy and eggs: 000008); the API stand-in's aisles
-        // carry slugs, so its dairy aisle is given that number here.
-        var aisles = await member.App.OnMainAsync(async () =>
-        {
-            var dairy = (await DependencyService.Get<IApiGateway>().GetAllAislesAsync()).Single(a => a.Id == "dairy-eggs");
-            return (IReadOnlyList<AisleTreeViewModel>)[AisleTreeViewModel.FromBusiness(new AisleTreeModel("000008", dairy.Name, dairy.WebViewUrl, dairy.Sub))];
-        });
+        // The links name the root aisles by the grocer's numbers (dairy and eggs: 000008), as the API's aisles do.
+        var aisles = await member.App.OnMainAsync(async () => (IReadOnlyList<AisleTreeViewModel>)
+            (await DependencyService.Get<IApiGateway>().GetAllAislesAsync()).Select(AisleTreeViewModel.FromBusiness).ToList());
 
         await FollowAsync("en/aisles/dairy-eggs", aisles);
         Assert.Equal(NavigationStackEnum.Aisles, await OnMain(() => Master.CurrentTab));
