@@ -73,6 +73,8 @@ public class Card
     public string Status = "ACTIVE";
     public bool Consent;
     public AddressSeed? Address;
+    /// <summary>When the holder last signed in to the AirMiles partner (linking the card, or its sign-in page).</summary>
+    public DateTime? AirMilesSignIn;
 }
 
 public record Device(string Id, Account Owner, string Name, string PublicKey);
@@ -91,6 +93,8 @@ public class ServerState
     public readonly Dictionary<string, string> Challenges = new();
     public readonly Dictionary<string, int> Searches;
     public bool Maintenance;
+    /// <summary>How long an AirMiles partner sign-in lasts.</summary>
+    public TimeSpan AirMilesSession = TimeSpan.FromMinutes(30);
     private long _nextId = 1000;
 
     public ServerState(SeedData seed)
@@ -225,6 +229,9 @@ public class ServerState
             return "WAPIECRD006";
         return null;
     }
+
+    /// <summary>The card's AirMiles partner sign-in is still on.</summary>
+    public bool HasAirMilesSession(Card card) => card.AirMilesSignIn is { } at && DateTime.Now - at < AirMilesSession;
 
     public decimal PriceOf(ProductSeed product) => product.SalePrice ?? product.Price;
 

@@ -138,7 +138,8 @@ public static class WebApi
                 var store = s.Store(body?.StoreId);
                 if (store == null)
                     return Fail(http, 400, "WAPIEACC003", $"Unknown store {body?.StoreId}");
-                if (c.Account?.LoyaltyProgram is 1 or 2 or 3 && store.LoyaltyProgram != c.Account.LoyaltyProgram)
+                // A member shops in the stores of the program of the card: without an active card any store will do.
+                if (c.Account?.LoyaltyProgram is 1 or 2 or 3 && store.LoyaltyProgram != c.Account.LoyaltyProgram && s.CardsOf(c.Account).Any())
                     return Fail(http, 403, "WAPIEACC004", "The store's loyalty program is not the account's");
                 if (c.Account != null)
                     c.Account.StoreId = store.Id;
@@ -158,7 +159,7 @@ public static class WebApi
             string? postalCode = http.Request.Query["postal-code"];
             var error = s.CheckCard(c.Account!, http.Request.Query["card-number"], postalCode, out var card);
             if (error != null)
-                return Fail(http, 400, error, CardMessage(error));
+                return Fail(http, 400, error, CardMessage(error, c.Lang));
             // A partner program's card (legacy) goes on to the account's address check, where its holder's address
             // and postal code are filled in; the brand's card asks for the postal code it was issued with first.
             var legacy = card!.Seed.Legacy;
@@ -182,13 +183,13 @@ public static class WebApi
                 var status = body?.PersonalInfo == null ? 500 : 400;
                 var error = s.CheckCard(c.Account!, body?.CardNumber, body?.PostalCode, out var card);
                 if (error != null)
-                    return Fail(http, status, error, CardMessage(error));
+                    return Fail(http, status, error, CardMessage(error, c.Lang));
                 var a = body!.Address;
                 var address = string.IsNullOrWhiteSpace(a?.Address1) ? card!.Address
                     : new AddressSeed(a.Address1!, a.Address2, a.City ?? "", a.ProvinceId ?? "", a.PostalCode ?? body.PostalCode ?? "");
                 if (address == null)
-                    return Fail(http, status, "WAPIECRD011", CardMessage("WAPIECRD011"));
-                (card!.Owner, card.Consent, card.Address) = (c.Account, body.ConsentToCommunications, address);
+                    return Fail(http, status, "WAPIECRD011", CardMessage("WAPIECRD011", c.Lang));
+                (card!.Owner, card.Consent, card.Address, card.AirMilesSignIn) = (c.Account, body.ConsentToCommunications, address, DateTime.Now);
                 c.Account!.LoyaltyProgram = card.Seed.Program;
                 c.Account.Address ??= address;
                 return Results.Json(ApiShapes.Membership(s, c.Account));
@@ -227,11 +228,14 @@ public static class WebApi
             return Web(s, http, lang, true, c => { c.Account!.Ereceipt = body?.Consent == true; return Results.Ok(); });
         });
 
-        // 95 cash miles are worth 10 $.
+        // 95 cash miles are worth 10 $. The balance is the partner's: it needs the holder's AirMiles sign-in, made when
+        // the card is linked or on the AirMiles sign-in page, which lasts AirMilesSession.
         api.MapGet("cards/air-miles/balance", (HttpContext http, string lang) => Web(s, http, lang, true, c =>
-            s.CardsOf(c.Account!).FirstOrDefault(x => x.Seed.Program == 2) is { } card
-                ? Results.Json(new { cashBalance = card.Seed.CashBalance, dreamBalance = card.Seed.DreamBalance, availableDollarAmount = card.Seed.CashBalance / 95 * 10 })
-                : Fail(http, 401, "WAPIECRD018", "Link an AirMiles card first")));
+            s.CardsOf(c.Account!).FirstOrDefault(x => x.Seed.Program == 2) is not { } card
+                ? Fail(http, 401, "WAPIECRD018", "Link an AirMiles card first")
+                : !s.HasAirMilesSession(card)
+                    ? Fail(http, 500, "WAPIECRD010", c.Lang == "fr" ? "La session AIR MILES a expiré" : "The AIR MILES session has expired")
+                    : Results.Json(new { cashBalance = card.Seed.CashBalance, dreamBalance = card.Seed.DreamBalance, availableDollarAmount = card.Seed.CashBalance / 95 * 10 })));
 
         // -- Aisles --
         api.MapGet("categories/aisles", (HttpContext http, string lang, bool? firstLevelOnly) => Web(s, http, lang, false, c =>
@@ -461,6 +465,12 @@ public static class WebApi
             var card = s.CardsOf(c.Account!).FirstOrDefault();
             if (card == null)
                 return Fail(http, 404, "WAPIEWAL004", "The account has no card");
+            // The wallet's members are the brand's own program's: a partner program's card (legacy) has none there.
+            if (card.Seed.Legacy)
+                return Results.Json(new
+                {
+                    messages = new[] { new { code = "WAPIEWAL002", text = c.Lang == "fr" ? "Aucun membre du portefeuille pour cette carte" : "No wallet member for this card", fieldName = "cardNumber", severity = "ERROR" } }
+                }, statusCode: 400);
             var pass = JsonSerializer.SerializeToUtf8Bytes(new { cardNumber = card.Seed.Number, program = card.Seed.Program, name = $"{c.Account!.FirstName} {c.Account.LastName}" });
             return Results.Json(new { googlePass = Convert.ToBase64String(pass).TrimEnd('=').Replace('+', '-').Replace('/', '_'), messages = Array.Empty<object>() });
         }));
@@ -506,13 +516,19 @@ public static class WebApi
     static IEnumerable<string> Purchases(ServerState s, Account? account)
         => account?.Orders.Where(x => x.Status != "CANCELLED").SelectMany(x => x.Entries.Select(e => e.Sku).Distinct()) ?? [];
 
-    static string CardMessage(string code) => code switch
+    /// <summary>The card rule's message in the call's language.</summary>
+    static string CardMessage(string code, string lang) => (code, lang) switch
     {
-        "WAPIECRD004" => "The account already has a card",
-        "WAPIECRD006" => "The postal code doesn't match the card's",
-        "WAPIECRD008" => "Invalid card number",
-        "WAPIECRD011" => "An address is needed to link this card",
-        "WAPIECRD012" => "The card is linked to another account",
+        ("WAPIECRD004", "fr") => "Le compte a déjà une carte",
+        ("WAPIECRD004", _) => "The account already has a card",
+        ("WAPIECRD006", "fr") => "Le code postal ne correspond pas à celui de la carte",
+        ("WAPIECRD006", _) => "The postal code doesn't match the card's",
+        ("WAPIECRD008", "fr") => "Numéro de carte invalide",
+        ("WAPIECRD008", _) => "Invalid card number",
+        ("WAPIECRD011", "fr") => "Une adresse est requise pour associer cette carte",
+        ("WAPIECRD011", _) => "An address is needed to link this card",
+        ("WAPIECRD012", "fr") => "La carte est associée à un autre compte",
+        ("WAPIECRD012", _) => "The card is linked to another account",
         _ => code
     };
 }

@@ -128,7 +128,10 @@ public static class WebPages
                     : Html($"{title} - {finder.Name}", "<ol>" + string.Concat(s.Seed.Aisles.Select(a => $"<li>{E(a.Name[lang])}</li>")) + "</ol>");
             case "airMiles":
                 var card = c.Account == null ? null : s.CardsOf(c.Account).FirstOrDefault(x => x.Seed.Program == 2);
+                if (card != null && post)
+                    card.AirMilesSignIn = DateTime.Now;
                 return Html(title, card == null ? "<p>No AirMiles card on this account.</p>"
+                    : !s.HasAirMilesSession(card) ? "<form method=\"post\"><button>Sign in to AIR MILES</button></form>"
                     : $"<p>{E(card.Seed.Number)}: {card.Seed.CashBalance} cash, {card.Seed.DreamBalance} dream</p>");
             case "legal":
                 return Html(title, "");

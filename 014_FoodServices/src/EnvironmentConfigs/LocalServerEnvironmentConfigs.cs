@@ -6,7 +6,8 @@ namespace Food.Services.EnvironmentConfigs
     /// <summary>
     /// Points a brand's environment at this machine. When the FOOD_SERVER_URL setting holds an
     /// address (with its trailing slash), the data, web view, biometric, maintenance and image
-    /// addresses are taken from it; every other value is the wrapped environment's.
+    /// addresses are taken from it, and the sign-in's profile pages (manage, delete) are under its
+    /// profile/ folder; every other value is the wrapped environment's.
     /// </summary>
     public class LocalServerEnvironmentConfigs : IEnvironmentConfigsService
     {
@@ -47,8 +48,8 @@ namespace Food.Services.EnvironmentConfigs
         public bool EnableCrashlytics => _environment.EnableCrashlytics;
         public string ClientiOSApiKey => _environment.ClientiOSApiKey;
         public string ClientAndroidApiKey => _environment.ClientAndroidApiKey;
-        public Uri ManageMyAccountUrl => _environment.ManageMyAccountUrl;
-        public Uri DeleteMyAccountUrl => _environment.DeleteMyAccountUrl;
+        public Uri ManageMyAccountUrl => new(_server + "profile/" + _environment.ManageMyAccountUrl.PathAndQuery.TrimStart('/'));
+        public Uri DeleteMyAccountUrl => new(_server + "profile/" + _environment.DeleteMyAccountUrl.PathAndQuery.TrimStart('/'));
         public Uri MoreDortevikCouponsUrl => _environment.MoreDortevikCouponsUrl;
         public Uri StorePickUpUri => _environment.StorePickUpUri;
         public Uri AirMilesHowRedeemUri => _environment.AirMilesHowRedeemUri;

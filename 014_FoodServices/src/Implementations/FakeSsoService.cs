@@ -1,4 +1,6 @@
 using System;
+using System.Security.Cryptography;
+using System.Text;
 using System.Threading.Tasks;
 using Food.Definitions.Enums;
 using Newtonsoft.Json;
@@ -24,7 +26,8 @@ namespace Food.Services.Implementations
         }
 
         /// <summary>
-        /// Each call replaces the stored user with a new one carrying a fresh random user id.
+        /// Each call replaces the stored user with a new one; its user id is the account's, the same at each
+        /// sign-in, as a sign-in token's subject is.
         /// </summary>
         public Task<UserContext> SignInAsync(AuthenticationType authenticationType)
         {
@@ -33,10 +36,12 @@ namespace Food.Services.Implementations
                 AccessToken = FakeAccessToken,
                 FirstName = "FakeFirstName",
                 LastName = "FakeLastName",
-                UserId = Guid.NewGuid(),
+                UserId = UserIdOf("fake@test.com"),
                 Email = "fake@test.com"
             });
         }
+
+        private static Guid UserIdOf(string email) => new(MD5.HashData(Encoding.UTF8.GetBytes(email)));
 
         public Task SignOutAsync()
         {
@@ -46,15 +51,14 @@ namespace Food.Services.Implementations
         }
 
         /// <summary>
-        /// Always signs in a fixed test user with a new id and marks it logged on, replacing any
-        /// current user.
+        /// Always signs in a fixed test user and marks it logged on, replacing any current user.
         /// </summary>
         public Task<UserContext> GetBiometricTokenSilentAsync()
         {
             _connectedUser = new UserContext
             {
                 IsLoggedOn = true,
-                UserId = Guid.NewGuid(),
+                UserId = UserIdOf("tester1@mail.example"),
                 Email = "tester1@mail.example",
                 Name = "Alex Sample",
                 FirstName = "Alex",

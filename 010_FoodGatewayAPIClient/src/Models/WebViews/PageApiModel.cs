@@ -33,6 +33,8 @@ public class PageApiModel
         "NEWSLETTERS_CONSENTS_SUBSCRIPTION" => WebViewEnum.NewslettersConsentsSubscription,
         "MODIFY_ADDRESS" => WebViewEnum.ModifyAddress,
         "AIR_MILES_LOGIN" => WebViewEnum.AirMilesLogin,
+        "ACCOUNT_SETTINGS" => WebViewEnum.AccountSettings,
+        "CARD_CONSENT" => WebViewEnum.CardConsent,
         _ => null
     };
 

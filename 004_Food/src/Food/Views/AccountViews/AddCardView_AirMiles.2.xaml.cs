@@ -55,6 +55,14 @@ public partial class AddCardView_AirMiles : CustomContentView
     private void InitializeComponent()
     {
         Binding NotLocked() => new Binding("IsLockInUse", converter: StaticConverters.Falsy);
+        // The server's answer to the card number or to the link, shown on the step the user is sent back to.
+        Label ValidationErrorLabel()
+        {
+            var label = new Label { Style = StaticStyle.LabelAsValidationMessageError };
+            label.SetBinding(VisibilityTransition.IsVisibleProperty, new Binding("Vm.ValidationErrorMessage", converter: StaticConverters.Truthy));
+            label.SetBinding(Label.TextProperty, new Binding("Vm.ValidationErrorMessage"));
+            return label;
+        }
         Label LegalLabel(Style style, string text) => new Label
         {
             Margin = new Thickness(8, 0, 0, 0),
@@ -194,6 +202,7 @@ public partial class AddCardView_AirMiles : CustomContentView
                             Text = AccountTextResource.AddCard_AirMiles_OrTypeCard,
                         },
                         CardNumberEntry,
+                        ValidationErrorLabel(),
                         new Grid
                         {
                             Margin = new Thickness(0, 16, 0, 8),
@@ -311,12 +320,7 @@ public partial class AddCardView_AirMiles : CustomContentView
         termsTap.Tapped += SubscribeToNewsletter_Clicked;
         termsLabel.GestureRecognizers.Add(termsTap);
 
-        var validationErrorLabel = new Label
-        {
-            Style = StaticStyle.LabelAsValidationMessageError,
-        };
-        validationErrorLabel.SetBinding(VisibilityTransition.IsVisibleProperty, new Binding("Vm.ValidationErrorMessage", converter: StaticConverters.Truthy));
-        validationErrorLabel.SetBinding(Label.TextProperty, new Binding("Vm.ValidationErrorMessage"));
+        var validationErrorLabel = ValidationErrorLabel();
 
         ConfirmButton = new CustomButton
         {

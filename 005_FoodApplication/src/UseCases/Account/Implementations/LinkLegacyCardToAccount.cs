@@ -54,8 +54,8 @@ public class LinkLegacyCardToAccount : ILinkLegacyCardToAccount
             // Notify data has changed
             await _events.CacheDataInvalidated();
 
-            // Client is now connected via Legacy
-            _userCache.User.AuthenticationStatus = AuthenticationStatus.Connected;
+            // Client is now connected via Legacy: a member, through the linked card
+            _userCache.User.AuthenticationStatus = AuthenticationStatus.Member;
             // Passes null because the legacy link call returns no membership, so details must be
             // loaded from elsewhere.
             await _userCache.LoadMembershipDetailsAsync(null);

@@ -1,6 +1,7 @@
 using Food.Application.Caches;
 using Food.Application.Services;
 using Food.Definitions.Enums;
+using Food.Definitions.Models.Account;
 using JalbeRa.Services;
 
 namespace Food.Application.UseCases.Account.Implementations;
@@ -15,9 +16,9 @@ public class RefreshAirMilesBalance : IRefreshAirMilesBalance
     {
         await Task.Run(async () =>
         {
-            // Only members have a balance to fetch; guests, a missing user or any other status
-            // skip the request entirely.
-            if (_userCache.User?.AuthenticationStatus is not AuthenticationStatus.Member)
+            // Only members (any member status) have a balance to fetch; guests, a missing user or
+            // any other status skip the request entirely.
+            if (!(_userCache.User?.AuthenticationStatus).IsMember())
                 return;
 
             // Failures go to the shared exception handler, so this method does not throw on a

@@ -11,11 +11,13 @@ public static class CardView
 
     public static CustomContentView ForLoyalty()
     {
-        // Only the MyClub program gets CardView_SansDortevik; any other program, or no signed-in user,
-        // falls back to CardView_Dortevik.
+        // The MyClub program gets CardView_SansDortevik and the partner programs their own card
+        // views; any other program, or no signed-in user, falls back to CardView_Dortevik.
         return _userCache.User?.StoreLoyalty switch
         {
             LoyaltyProgramEnum.MyClub => new CardView_SansDortevik(),
+            LoyaltyProgramEnum.AirMiles => new CardView_AirMiles(),
+            LoyaltyProgramEnum.ThunderBucks => new CardView_ThunderBucks(),
             _ => new CardView_Dortevik()
         };
     }
