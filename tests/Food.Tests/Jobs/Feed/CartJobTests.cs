@@ -5,7 +5,7 @@ using Xunit;
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// Jobs M11 (add to the cart, change a quantity, remove) and M13 (the cart and the checkout pages, the cart count), from
+/// Jobs M11 (asked to sign in when anonymous, then add to the cart, change a quantity, remove) and M13 (the cart and the checkout pages, the cart count), from
 /// the feed's carousel and header, against the stand-in's cart.
 /// </summary>
 public class CartJobTests
@@ -17,10 +17,17 @@ public class CartJobTests
     private static int Quantity(HostSession app, string sku) => app.Account().Cart.Entries.SingleOrDefault(x => x.Sku == sku)?.Qty ?? 0;
 
     [Fact]
-    public async Task SignedIn_TheCountAndTheServersCartFollowEachAddChangeAndRemoval()
+    public async Task AddingAsksToSignIn_ThenTheCountAndTheServersCartFollowEachAddChangeAndRemoval()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var feed = await Feed.OpenAsync(app);
+        var feed = await Feed.OpenAsync(app, signIn: false);
+        var logIn = Feed.Fr(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn");
+
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", logIn);
+        Assert.All(app.Server.Sessions.Values, x => Assert.Empty(app.Server.CartOf(x).Entries));
+        app.Send($"tap {logIn}");
+        feed = await Feed.LoadedAsync(app, signedIn: true, shown: Count(0));
 
         app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(1));
@@ -38,18 +45,6 @@ public class CartJobTests
         app.Send($"tap {Feed.Action(feed, "<IconDelete>", after: app.Name(Bananas))}");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3));
         Assert.Equal([Cheddar], app.Account().Cart.Entries.Select(x => x.Sku));
-    }
-
-    [Fact]
-    public async Task Anonymous_AddingAsksToSignIn()
-    {
-        await using var app = await HostSession.StartAsync("Valrolia");
-        var feed = await Feed.OpenAsync(app, signIn: false);
-
-        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>")}");
-
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Feed.Fr(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn"));
-        Assert.All(app.Server.Sessions.Values, x => Assert.Empty(app.Server.CartOf(x).Entries));
     }
 
     [Fact]

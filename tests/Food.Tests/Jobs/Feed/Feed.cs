@@ -40,12 +40,21 @@ internal static class Feed
         var seeOffers = Fr(OffersTextResource.ResourceManager, "OnboardingPage_Dortevik_SeeMyOffers");
         await app.WaitForPageAsync("== Food.Pages.Onboarding", seeOffers);
         app.Send($"tap {seeOffers}");
-        // The sections above the carousel (the header's aisles, the signed-in user's delivery notification) load on their
-        // own: the feed's actions keep their numbers once they are in.
-        string[] loaded = carousel ? [.. app.Server.Seed.Aisles.Select(x => x.Name.Fr), .. app.Server.Seed.Products.Where(x => x.Flyer).Select(x => x.Name.Fr)] : [];
-        if (carousel && signIn)
+        return await LoadedAsync(app, signIn, carousel, shown);
+    }
+
+    /// <summary>The feed once its sections are in (the header's aisles, the signed-in user's delivery notification, the
+    /// carousel's tiles: each flyer product of the stand-in, its name over its price), showing <paramref name="shown"/>:
+    /// the feed's actions keep their numbers from then on.</summary>
+    public static Task<string> LoadedAsync(HostSession app, bool signedIn, bool carousel = true, params string[] shown)
+    {
+        string[] loaded = carousel
+            ? [.. app.Server.Seed.Aisles.Select(x => x.Name.Fr), .. app.Server.Seed.Products.Where(x => x.Flyer)
+                .Select(x => $"   {x.Name.Fr}\n   {app.Server.PriceOf(x).ToString(CultureInfo.InvariantCulture)}\n")]
+            : [];
+        if (carousel && signedIn)
             loaded = [.. loaded, Fr(OffersTextResource.ResourceManager, "DeliveryServiceNotification_ModifyMyService")];
-        return await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. loaded, .. shown]);
+        return app.WaitForPageAsync("== Food.Pages.MasterPage", [.. loaded, .. shown]);
     }
 
     /// <summary>The number of the first action on <paramref name="page"/> whose line holds <paramref name="text"/>, after

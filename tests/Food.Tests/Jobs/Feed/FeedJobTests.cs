@@ -1,4 +1,3 @@
-using System.Globalization;
 using Food.Resources;
 using Food.Tests.Start;
 using Xunit;
@@ -12,23 +11,14 @@ namespace Food.Tests.Jobs.Feed;
 public class FeedJobTests
 {
     [Fact]
-    public async Task TheFeed_ShowsTheStoreAndThePersonalizedFlyerOfTheStandIn()
+    public async Task TheFeed_ShowsTheStoreAndTheStandInsAds_AndShopOnlineOpensTheWebsiteInTheBrowser()
     {
-        await using var app = await HostSession.StartAsync("Valrolia");
-        var feed = await Feed.OpenAsync(app);
-
-        Assert.Contains(app.Server.Store(Feed.Store)!.Name, feed);
-        // A carousel tile: the product's name over its price.
-        foreach (var product in app.Server.Seed.Products)
-            Assert.Equal(product.Flyer, feed.Contains($"   {product.Name.Fr}\n   {app.Server.PriceOf(product).ToString(CultureInfo.InvariantCulture)}\n"));
-    }
-
-    [Fact]
-    public async Task WhereTheAppSellsNothingOnline_ShopOnlineOpensTheWebsiteInTheBrowser()
-    {
+        // BranoZo sells nothing in the app: its feed has the shop-online banner where Valrolia's has the flyer carousel
+        // (each Valrolia job below opens the feed once the stand-in's flyer products are in it).
         await using var app = await HostSession.StartAsync("BranoZo");
         var shopOnline = Feed.Fr(OffersTextResource.ResourceManager, "StorePickUp_Button");
-        var feed = await Feed.OpenAsync(app, carousel: false, shown: shopOnline);
+        string[] ads = [.. app.Server.Seed.Ads.Where(x => x.Section == "home_top").Select(x => $"/images/ads/{x.Id}.png")];
+        var feed = await Feed.OpenAsync(app, carousel: false, shown: [shopOnline, app.Server.Store(Feed.Store)!.Name, .. ads]);
 
         Assert.DoesNotContain("<IconCartPlus>", feed);
         app.Send($"tap {shopOnline}");
