@@ -20,22 +20,23 @@ public class CartJobTests
     public async Task AddingAsksToSignIn_ThenTheCountAndTheServersCartFollowEachAddChangeAndRemoval()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
+        // Cheddar is in the account's cart from before: the feed learns that, not its entry, so its tile offers to add
+        // and the server adds to that entry.
+        app.Server.Add(app.Account().Cart, Cheddar, 1, false, null, null);
         var feed = await Feed.OpenAsync(app, signIn: false);
         var logIn = Feed.Fr(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn");
 
         app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", logIn);
-        Assert.All(app.Server.Sessions.Values, x => Assert.Empty(app.Server.CartOf(x).Entries));
+        Assert.All(app.Server.Sessions.Values.Where(x => x.Account is null), x => Assert.Empty(app.Server.CartOf(x).Entries));
         app.Send($"tap {logIn}");
-        feed = await Feed.LoadedAsync(app, signedIn: true, shown: Count(0));
+        feed = await Feed.LoadedAsync(app, signedIn: true, shown: Count(1));
 
         app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
-        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(1));
-        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Cheddar))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(2));
         Assert.Equal((1, 1), (Quantity(app, Bananas), Quantity(app, Cheddar)));
 
-        app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Cheddar))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3));
         app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(4));
