@@ -11,7 +11,7 @@ namespace Food.Converters;
 public class CouponNotUsedConverter : IValueConverter
 {
     public object Convert(object? value, Type targetType, object? parameter, CultureInfo culture)
-        => value is not CouponStatusEnum.Used;
+        => value is not CouponStatusEnum.Burned;
 
     public object? ConvertBack(object? value, Type targetType, object? parameter, CultureInfo culture) => null;
 }
@@ -23,7 +23,7 @@ public class CouponNotUsedConverter : IValueConverter
 public class CouponButtonInputTransparentConverter : IMultiValueConverter
 {
     public object Convert(object[] values, Type targetType, object? parameter, CultureInfo culture)
-        => !FalsyConverter.IsFalsy(values.ElementAtOrDefault(0), culture) || values.ElementAtOrDefault(1) is CouponStatusEnum.Used;
+        => !FalsyConverter.IsFalsy(values.ElementAtOrDefault(0), culture) || values.ElementAtOrDefault(1) is CouponStatusEnum.Burned;
 
     public object[]? ConvertBack(object? value, Type[] targetTypes, object? parameter, CultureInfo culture) => null;
 }

@@ -168,7 +168,7 @@ public partial class ScanProductBarCodeView : CustomContentView
             await UseLockAsync(async () =>
             {
                 // Close all sheets
-                foreach (var openSheet in InnerNavigation.ModalStack.OfType<ProductScanResultDrawer>())
+                foreach (var openSheet in InnerNavigation.ModalStack.OfType<ProductScanResultDrawer>().ToList())
                 {
                     await openSheet.CloseAsync();
                 }
