@@ -19,14 +19,14 @@ public partial class Store_ProductFinder : CustomContentView
     });
     #endregion
 
-    #region public override Task IfAppearing()
+    #region protected override Task OnCustomAppearing()
     /// <summary>
     /// Nothing needs to start or stop when this view appears or disappears.
     /// </summary>
-    public override Task IfAppearing() => Task.CompletedTask;
+    protected override Task OnCustomAppearing() => Task.CompletedTask;
     #endregion
 
-    #region public override Task IfDisappearing()
-    public override Task IfDisappearing() => Task.CompletedTask;
+    #region protected override Task OnCustomDisappearing()
+    protected override Task OnCustomDisappearing() => Task.CompletedTask;
     #endregion
 }
