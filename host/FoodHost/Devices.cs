@@ -179,7 +179,10 @@ public sealed class Devices(string appName, string version, string dataFolder, A
     void IBrightnessService.SetMaxBrightness() => report("screen: brightness at its maximum");
     void IBrightnessService.RestoreBrightness() => report("screen: brightness restored");
     Task<(Thickness statusBar, Thickness navigationBar)> ISystemBarsService.SetupStatusBarAsync(bool isOverlay, Color backgroundColor, StatusBarTextStyleEnum foregroundColor, Color navigationBarColor)
-        => Task.FromResult((Thickness.Zero, Thickness.Zero));
+    {
+        report($"screen: status bar {backgroundColor?.ToArgbHex()} {foregroundColor}{(isOverlay ? " over the page" : "")}, navigation bar {navigationBarColor?.ToArgbHex()}");
+        return Task.FromResult((Thickness.Zero, Thickness.Zero));
+    }
     Task<bool> ISystemBarsService.TryMakeStatusBarTransparentOverlayAsync(Color backgroundColor, StatusBarTextStyleEnum foregroundColor, Color navigationBarColor) => Task.FromResult(true);
     Task<bool> ISystemBarsService.TryMakeStatusBarOpaqueAsync(Color backgroundColor, StatusBarTextStyleEnum foregroundColor, Color navigationBarColor) => Task.FromResult(true);
     Task ISystemBarsService.Android_KeepOnlyOneNavigationBar() => Task.CompletedTask;

@@ -2,19 +2,15 @@ namespace JalbeRa.Definitions.Exceptions;
 
 /// <summary>
 /// The message is always "Network unavailable". RequestRetry is false unless the thrower passes
-/// true.
+/// true; a retry it requests is offered to the user as the other retryable failures are.
 /// </summary>
-public class NetworkUnavailableException : Exception
+public class NetworkUnavailableException : RetryableException
 {
-    public bool RequestRetry { get; }
-
-    public NetworkUnavailableException(bool requestRetry = false) : base("Network unavailable")
+    public NetworkUnavailableException(bool requestRetry = false) : base(null, "Network unavailable", requestRetry)
     {
-        RequestRetry = requestRetry;
     }
 
-    public NetworkUnavailableException(Exception inner, bool requestRetry = false) : base("Network unavailable", inner)
+    public NetworkUnavailableException(Exception inner, bool requestRetry = false) : base(inner, "Network unavailable", requestRetry)
     {
-        RequestRetry = requestRetry;
     }
 }

@@ -1,0 +1,150 @@
+using System.Text.RegularExpressions;
+using Food.Resources;
+using Food.Tests.Jobs.Feed;
+using Food.Tests.Start;
+using Xunit;
+
+namespace Food.Tests.Jobs.Debug;
+
+/// <summary>
+/// Jobs M42, M43 and M45-M50, each head started as the README says: the debug menu from MaintenancePage's settings
+/// button (the stand-in in maintenance), its pages driven as a user does; app links and the network on the feed.
+/// </summary>
+public class DebugJobTests
+{
+    private static async Task<string> OpenDebugMenuAsync(HostSession app)
+    {
+        await app.WaitForPageAsync("== Food.Pages.MaintenancePage", GenericTextResource.MaintenancePage_Title);
+        app.Send("tap <IconSettings>");
+        return await app.WaitForPageAsync("== Food.Pages.DebugPages.DebugPage", "button: Features");
+    }
+
+    private static async Task<string> OpenAsync(HostSession app, string button, string page)
+    {
+        app.Send($"tap {button}");
+        return await app.WaitForPageAsync($"== Food.Pages.DebugPages.{page}");
+    }
+
+    [Theory]
+    [InlineData("Valrolia")]
+    [InlineData("BranoZo")]
+    public async Task M45_MaintenancePagesSettings_OpenTheDebugMenuAndItsPages(string head)
+    {
+        await using var app = await HostSession.StartAsync(head, maintenance: true);
+        var menu = await OpenDebugMenuAsync(app);
+
+        foreach (var (button, page) in new[] { ("Debug flags", "FeatureTogglePages.FeatureTogglePage"), ("Simulations", "EnvironmentPages.SimulationPage"),
+            ("Simulations Http", "EnvironmentPages.SimulationHttpPage"), ("Design System", "DesignSystemPages.DesignSystemPage"), ("Features", "FeaturePages.FeaturesPage") })
+        {
+            Assert.Contains($"button: {button}", menu);
+            await OpenAsync(app, button, page);
+            app.Send("tap 1");
+            await app.WaitForPageAsync("== Food.Pages.DebugPages.DebugPage");
+        }
+    }
+
+    [Fact]
+    public async Task M46_ATurnedOffToggle_IsSaved_AndTheNextStartShowsNoAds()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
+        await OpenDebugMenuAsync(app);
+        var toggles = await OpenAsync(app, "Debug flags", "FeatureTogglePages.FeatureTogglePage");
+        Assert.Contains("Enable Ads\n   [2] switch: on", toggles);
+
+        app.Send("tap 2");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.FeatureTogglePages.FeatureTogglePage", "[2] switch: off");
+        app.Send("tap Confirmer");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage");
+        app.Server.Maintenance = false;
+        app.Restart();
+
+        var feed = await Feed.Feed.OpenAsync(app, signIn: false);
+        Assert.DoesNotContain("/images/ads/", feed);
+    }
+
+    [Fact]
+    public async Task M47_TheSimulatedApi_ChosenOnAnotherEnvironment_RestartsTheAppOnIt()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo", maintenance: true);
+        await OpenDebugMenuAsync(app);
+        await OpenAsync(app, "Simulations", "EnvironmentPages.SimulationPage");
+        app.Send("type 2 PPR1");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.EnvironmentPages.SimulationPage", "[3] entry:");
+        app.Send("type 3 9.0");
+        app.Send("tap 7");
+        var page = await app.WaitForPageAsync("== Food.Pages.DebugPages.EnvironmentPages.SimulationPage", "[7] switch: on", "[12] button:");
+
+        app.Send("tap 12");
+
+        // The stand-in is still in maintenance: the greeting shows because the simulated API answers now.
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        Assert.True(app.Server.Maintenance);
+    }
+
+    [Fact]
+    public async Task M50_FeaturePages_ReportACrash_AndOfferTheNetworkRetryDialog()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
+        await OpenDebugMenuAsync(app);
+        await OpenAsync(app, "Features", "FeaturePages.FeaturesPage");
+        await OpenAsync(app, "Crashlytics", "FeaturePages.CrashlyticsPage");
+        app.Send("type 2 the tester's crash");
+        app.Send("tap Submit");
+        Assert.Contains("CrashlyticsPageException: the tester's crash", await app.WaitForReportAsync("crash report:"));
+
+        app.Send("tap 1");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.FeaturePages.FeaturesPage");
+        await OpenAsync(app, "Network errors", "FeaturePages.NetworkErrorsPage");
+        app.Send("tap 2");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.FeaturePages.NetworkErrorsPage", GenericTextResource.Error_Generic_Message, "[4] button:");
+
+        app.Send("tap 1");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.FeaturePages.FeaturesPage");
+        await OpenAsync(app, "StatusBar Page", "FeaturePages.StatusBarPage");
+        app.Send("tap 2");
+        Assert.Contains("status bar #FF0000 LightContent", await app.WaitForReportAsync("screen: status bar"));
+    }
+
+    [Fact]
+    public async Task M49_EachGalleryPage_Opens()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo", maintenance: true);
+        await OpenDebugMenuAsync(app);
+        var gallery = await OpenAsync(app, "Design System", "DesignSystemPages.DesignSystemPage");
+        var pages = Regex.Matches(gallery, @"\[(\d+)\] button: (.+)").Select(x => x.Groups[1].Value).ToList();
+        Assert.True(pages.Count > 20);
+
+        foreach (var n in pages)
+        {
+            app.Send($"tap {n}");
+            var page = await app.WaitForPageAsync("== Food.Pages.DebugPages.DesignSystemPages.");
+            Assert.DoesNotContain("DesignSystemPage ", page.Split('\n')[0]);
+            app.Send("tap 1");
+            await app.WaitForPageAsync("== Food.Pages.DebugPages.DesignSystemPages.DesignSystemPage");
+        }
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report") || x.StartsWith("-- error"));
+    }
+
+    [Fact]
+    public async Task M42_AnAppLink_OpensItsTab_OnTheRunningApp()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        await Feed.Feed.OpenAsync(app, signIn: false, carousel: false);
+
+        app.Send("link https://www.branozo.example/en/my-account/account-overview");
+
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "image: icon_account_selected");
+    }
+
+    [Fact]
+    public async Task M43_OfflineShowsTheBanner_AndBackOnlineTheRestoredOne()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.Feed.OpenAsync(app, signIn: false);
+
+        app.Send("network off");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(GenericTextResource.ResourceManager, "Error_Network_Title"));
+        app.Send("network on");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(GenericTextResource.ResourceManager, "ConnectivityRetreived_Title"));
+    }
+}
