@@ -82,6 +82,26 @@ public class DebugJobTests
     }
 
     [Fact]
+    public async Task M48_TheChosenCall_IsAnsweredWithTheChosenError_AndTheFeedShowsIt()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
+        await OpenDebugMenuAsync(app);
+        await OpenAsync(app, "Simulations Http", "EnvironmentPages.SimulationHttpPage");
+        app.Send("type 2 500");
+        app.Send("type 3 GetPersonalizedFlyersAsync");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.EnvironmentPages.SimulationHttpPage", "picker: 500", "picker: GetPersonalizedFlyersAsync");
+        app.Send("tap 5");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.EnvironmentPages.SimulationHttpPage", "La configuration des erreurs est prête.");
+
+        // Out of maintenance the feed asks for the flyer: the simulated 500, not the stand-in, answers it.
+        app.Server.Maintenance = false;
+        app.Send("tap 1");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.DebugPage");
+        app.Send("tap 1");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", GenericTextResource.Error_Generic_Message);
+    }
+
+    [Fact]
     public async Task M50_FeaturePages_ReportACrash_AndOfferTheNetworkRetryDialog()
     {
         await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
