@@ -19,10 +19,10 @@ public class CouponTests
 
     private static ICouponCache Cache => App.Get<ICouponCache>();
 
-    private static CouponModel Coupon(string id, CouponStatusEnum status)
+    internal static CouponModel Coupon(string id, CouponStatusEnum status)
         => new(id, null, null, null, id, null, null, null, null, null, null, false, status, false, default, false, false);
 
-    private static GetCouponsResponseModel Coupons(int clipped, params CouponModel[] active)
+    internal static GetCouponsResponseModel Coupons(int clipped, params CouponModel[] active)
         => new(clipped, active.Length + 1, 12.5, 40, active.ToList(), [Coupon("used", CouponStatusEnum.Burned)]);
 
     [Fact]

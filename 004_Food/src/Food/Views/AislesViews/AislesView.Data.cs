@@ -10,7 +10,7 @@ namespace Food.Views.AislesViews;
 
 /// <summary>
 /// The aisles tab: the store's aisles (the first ones as its popular aisles) and their tree, which the deep links
-/// to an aisle use; an aisle opens its sub-aisles.
+/// to an aisle use; an aisle opens its sub-aisles (without online grocery the app has no tree: an aisle opens nothing).
 /// </summary>
 public partial class AislesView
 {
@@ -108,7 +108,7 @@ public partial class AislesView
     private Task OpenAisleAsync(string aisleId) =>
         HandleExceptionAsync(() => UseLockAsync(async () =>
         {
-            if (_aisleTree.FirstOrDefault(x => x.Id == aisleId) is { } aisle)
+            if (_aisleTree?.FirstOrDefault(x => x.Id == aisleId) is { } aisle)
                 await InnerNavigation.PushAsync(new AisleView(aisle, StaticResource.GetAisleBackground(aisleId)), true);
         }));
 }
