@@ -86,12 +86,12 @@ public class AislesJobTests
         await SearchJobTests.OpenFeedAsync(app);
         app.Send($"tap {Feed.Feed.Fr(GenericTextResource.ResourceManager, "Menu_Aisles")}");
         var roots = app.Server.Seed.Aisles;
-        var aisles = await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. roots.Select(x => "button: " + x.Name.Fr)]);
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. roots.Select(x => "button: " + x.Name.Fr)]);
 
         var dairy = roots[1];
-        app.Send($"tap {Feed.Feed.Action(aisles, "button: " + dairy.Name.Fr)}");
-        var sub = await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. dairy.Children!.Select(x => "button: " + x.Name.Fr)]);
-        app.Send($"tap {Feed.Feed.Action(sub, "button: " + dairy.Children![1].Name.Fr)}");
+        app.Send($"tap {dairy.Name.Fr}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. dairy.Children!.Select(x => "button: " + x.Name.Fr)]);
+        app.Send($"tap {dairy.Children![1].Name.Fr}");
 
         var leaf = await app.WaitForPageAsync("== Food.Pages.MasterPage", "web view: ", $"/allees/{dairy.Children[1].Slug} 200: ");
         Assert.Contains("link: " + app.Name("20000008"), leaf);
