@@ -129,7 +129,8 @@ public sealed class Devices(string appName, string version, string dataFolder, A
     Task<bool> ILauncher.OpenAsync(Uri uri) => Opened($"launcher: opens {uri}");
     Task<bool> ILauncher.OpenAsync(OpenFileRequest request) => Opened($"launcher: opens the file {request.File?.FullPath}");
     Task<bool> ILauncher.TryOpenAsync(Uri uri) => Opened($"launcher: opens {uri}");
-    Task IShare.RequestAsync(ShareTextRequest request) => Opened($"share: {request.Title} {request.Text} {request.Uri}");
+    // The text's line breaks print as \n: a report is one line.
+    Task IShare.RequestAsync(ShareTextRequest request) => Opened($"share: {request.Title} {request.Text?.ReplaceLineEndings("\\n")} {request.Uri}");
     Task IShare.RequestAsync(ShareFileRequest request) => Opened($"share: the file {request.File?.FullPath}");
     Task IShare.RequestAsync(ShareMultipleFilesRequest request) => Opened($"share: {request.Files?.Count} files");
     bool IPhoneDialer.IsSupported => true;
