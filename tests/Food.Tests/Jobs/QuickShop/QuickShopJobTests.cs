@@ -62,7 +62,7 @@ public class QuickShopJobTests
         await app.WaitForPageAsync("== Food.Pages.MasterPage", app.Name(Carrots), app.Name(Bananas), app.Name(Milk));
 
         app.Send($"tap {Text(QuickShopTextResource.ResourceManager, "Connected_Tab_MyFavourites")}");
-        var dairy = app.Server.Seed.Aisles.Single(x => x.Id == "dairy-eggs").Name.Fr;
+        var dairy = app.Server.Seed.Aisles.Single(x => x.Slug == "dairy-eggs").Name.Fr;
         var favourites = await app.WaitForPageAsync("== Food.Pages.MasterPage", $"tap: {dairy} |", app.Name(Bananas));
         Assert.Contains(app.Name(Milk), Feed.Around(favourites, $"tap: {dairy} |"));
 
