@@ -81,6 +81,11 @@ public sealed class HostSession : IAsyncDisposable
     public Task<string> WaitForPageAsync(string pageLine, params string[] texts) =>
         WaitAsync(line => _shown.StartsWith(pageLine) && texts.All(_shown.Contains), $"{pageLine} with {string.Join(", ", texts)}");
 
+    /// <summary>Waits for the first device request or alert line, or page starting with <paramref name="pageLine"/>,
+    /// printed from now on that <paramref name="match"/> accepts, and returns it (a page whole).</summary>
+    public Task<string> WaitForEitherAsync(string pageLine, Func<string, bool> match) =>
+        WaitAsync(line => line.StartsWith("-- ") ? match(line) : _shown.StartsWith(pageLine) && match(_shown), $"{pageLine} or a report as asked");
+
     /// <summary>Waits for a device request or alert printed from now on that holds <paramref name="text"/>.</summary>
     public Task<string> WaitForReportAsync(string text) =>
         WaitAsync(line => line.StartsWith("-- ") && line.Contains(text), text);

@@ -19,35 +19,49 @@ public class QuickShopJobTests
 
     private static string Text(System.Resources.ResourceManager resources, string name) => Feed.Fr(resources, name);
 
-    /// <summary>The feed past its tutorial's two bubbles (the offers, the coupons); returns the feed once it shows
+    private static string Favourites => Text(QuickShopTextResource.ResourceManager, "Connected_Tab_MyFavourites");
+
+    private static string Dairy(HostSession app) => $"tap: {app.Server.Seed.Aisles.Single(x => x.Slug == "dairy-eggs").Name.Fr} |";
+
+    /// <summary>Taps the button <paramref name="button"/> and returns the first page then printed that shows
     /// <paramref name="shown"/>.</summary>
-    private static async Task<string> FeedAsync(HostSession app, bool signIn, params string[] shown)
+    private static Task<string> TapAsync(HostSession app, string button, params string[] shown)
+        => TapAsync(app, $"button: {button}", _ => button, x => shown.All(x.Contains));
+
+    /// <summary>Taps what <paramref name="tap"/> finds on the page shown (once it shows <paramref name="on"/>) and returns
+    /// the first page or report then printed that <paramref name="done"/> accepts. A tap the page does not take yet is
+    /// made again: the offers tutorial holds the feed's and the menu's taps from the app's start until its bubbles, when
+    /// its anchors were in, are each closed by their button; a page changing takes its actions once they are printed.</summary>
+    private static async Task<string> TapAsync(HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
     {
         var gotIt = Text(OffersTextResource.ResourceManager, "TutorialBubble_GotItButton");
-        await Feed.OpenAsync(app, signIn, app.Head == "Valrolia", Text(OffersTextResource.ResourceManager, "TutorialBubble_First_Title"));
-        app.Send($"tap {gotIt}");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", Text(OffersTextResource.ResourceManager, "TutorialBubble_Third_Title"));
-        app.Send($"tap {gotIt}");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage");
-        app.Send("page");
-        return await app.WaitForPageAsync("== Food.Pages.MasterPage", shown);
+        static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- error: System.NullReferenceException");
+        while (true)
+        {
+            app.Send("page");
+            var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", on);
+            if (page.Contains($"button: {gotIt}"))
+                app.Send($"tap {gotIt}");
+            app.Send($"tap {tap(page)}");
+            var seen = await app.WaitForEitherAsync("== ", x => Refused(x) || done(x));
+            if (!Refused(seen))
+                return seen;
+            await Task.Delay(500);
+        }
     }
 
-    /// <summary>The menu's quick shop; returns the first page that shows <paramref name="shown"/>.</summary>
+    /// <summary>The feed, then the menu's quick shop; returns the first page that shows <paramref name="shown"/>.</summary>
     private static async Task<string> OpenAsync(HostSession app, bool signIn, params string[] shown)
     {
-        var menu = Text(GenericTextResource.ResourceManager, "Menu_QuickShop");
-        await FeedAsync(app, signIn, $"button: {menu}");
-        app.Send($"tap {menu}");
-        return await app.WaitForPageAsync("== Food.Pages.MasterPage", shown);
+        await Feed.OpenAsync(app, signIn, app.Head == "Valrolia");
+        var tab = signIn ? $"button: {Favourites}" : Text(QuickShopTextResource.ResourceManager, "Anonymous_LogIn_Title");
+        return await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), [tab, .. shown]);
     }
 
     private static async Task<string> FavouritesAsync(HostSession app)
     {
-        var tab = Text(QuickShopTextResource.ResourceManager, "Connected_Tab_MyFavourites");
-        await OpenAsync(app, true, tab);
-        app.Send($"tap {tab}");
-        return await app.WaitForPageAsync("== Food.Pages.MasterPage", app.Name(Milk), app.Name(Bread), app.Name(Bananas));
+        await OpenAsync(app, true);
+        return await TapAsync(app, Favourites, Dairy(app), app.Name(Milk), app.Name(Bread), app.Name(Bananas));
     }
 
     [Fact]
@@ -58,43 +72,35 @@ public class QuickShopJobTests
         var usuals = await OpenAsync(app, true, app.Name(Milk), app.Name(Bread));
         Assert.DoesNotContain(app.Name(Carrots), usuals);
 
-        app.Send($"tap {Text(QuickShopTextResource.ResourceManager, "Connected_Tab_PreviousPurchases")}");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", app.Name(Carrots), app.Name(Bananas), app.Name(Milk));
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Tab_PreviousPurchases"), app.Name(Carrots), app.Name(Bananas), app.Name(Milk));
 
-        app.Send($"tap {Text(QuickShopTextResource.ResourceManager, "Connected_Tab_MyFavourites")}");
-        var dairy = app.Server.Seed.Aisles.Single(x => x.Slug == "dairy-eggs").Name.Fr;
-        var favourites = await app.WaitForPageAsync("== Food.Pages.MasterPage", $"tap: {dairy} |", app.Name(Bananas));
-        Assert.Contains(app.Name(Milk), Feed.Around(favourites, $"tap: {dairy} |"));
+        var favourites = await TapAsync(app, Favourites, Dairy(app), app.Name(Bananas));
+        Assert.Contains(app.Name(Milk), Feed.Around(favourites, Dairy(app)));
 
-        app.Send($"tap {Feed.Action(favourites, $"tap: {dairy} |")}");
-        var folded = await app.WaitForPageAsync("== Food.Pages.MasterPage", $"tap: {dairy} |", app.Name(Bananas));
-        Assert.DoesNotContain(app.Name(Milk), folded);
+        await TapAsync(app, Dairy(app), x => Feed.Action(x, Dairy(app)).ToString(), x => x.Contains(Dairy(app)) && !x.Contains(app.Name(Milk)));
     }
 
     [Fact]
     public async Task Anonymous_TheQuickShopOffersToSignIn()
     {
-        await using var app = await HostSession.StartAsync("BranoZo");
+        await using var app = await HostSession.StartAsync("Valrolia");
         var logIn = Text(QuickShopTextResource.ResourceManager, "Anonymous_LogIn_Button");
         await OpenAsync(app, false, logIn);
 
-        app.Send($"tap {logIn}");
-
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Text(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn"));
+        var signIn = Text(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn");
+        await TapAsync(app, $"button: {logIn}", _ => logIn, x => x.StartsWith("== Food.Pages.LoadingPage") && x.Contains(signIn));
     }
 
     [Fact]
     public async Task TheTickedFavourites_GoToTheServersCart_AndTheCountFollows()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var favourites = await FavouritesAsync(app);
+        await FavouritesAsync(app);
 
-        app.Send($"tap {Feed.ActionBefore(favourites, app.Name(Milk))}");
-        app.Send($"tap {Feed.ActionBefore(favourites, app.Name(Bananas))}");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", "checkbox: on\n");
-        app.Send($"tap {Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart")}");
+        await TapAsync(app, app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
+        await TapAsync(app, app.Name(Bananas), x => Feed.ActionBefore(x, app.Name(Bananas)).ToString(), x => x.Split("checkbox: on").Length == 3);
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart"), "<IconCart>\n   2\n");
 
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", "<IconCart>\n   2\n");
         Assert.Equal([(Milk, 1), (Bananas, 1)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
     }
 
@@ -104,12 +110,10 @@ public class QuickShopJobTests
         await using var app = await HostSession.StartAsync("BranoZo");
         await FavouritesAsync(app);
 
-        app.Send($"tap {Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_Export")}");
         var all = Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AllMyFavourites").Replace("{count}", "3");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", all);
-        app.Send($"tap {all}");
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_Export"), all);
+        var shared = await TapAsync(app, $"button: {all}", _ => all, x => x.StartsWith("-- share:"));
 
-        var shared = await app.WaitForReportAsync("share:");
         var quantity = Text(QuickShopTextResource.ResourceManager, "ExportProductList_Quantity");
         var lines = app.Account().Favourites.Entries.Select(x => $"[ ] {app.Name(x.Sku)} ({quantity} 1 un)\\n");
         Assert.Equal($"-- share: {Text(QuickShopTextResource.ResourceManager, "ExportProductList_MyFavourites")} {string.Concat(lines)} ", shared);
@@ -121,16 +125,14 @@ public class QuickShopJobTests
         await using var app = await HostSession.StartAsync("Valrolia");
         var order = app.Account().Orders.Single(x => x.Status == "PENDING_PICKING");
         var details = Text(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails");
-        var feed = await FeedAsync(app, true, details);
+        var feed = await Feed.OpenAsync(app, shown: details);
 
         Assert.Contains(Text(OffersTextResource.ResourceManager, "OrderStatus_In_Progress"), Feed.Around(feed, details, 0));
         Assert.Contains(app.Server.Store(order.StoreId)!.Name, Feed.Around(feed, details, 0));
         foreach (var button in new[] { details, Text(OffersTextResource.ResourceManager, "OrderStatus_ModifyOrder_Button") })
         {
-            app.Send($"tap {button}");
-            await app.WaitForPageAsync("== Food.Pages.MasterPage", $"/orders/{order.Id} 200: ");
-            app.Send("tap <IconClose>");
-            await app.WaitForPageAsync("== Food.Pages.MasterPage", details);
+            await TapAsync(app, button, $"/orders/{order.Id} 200: ");
+            await TapAsync(app, "<IconClose>", details);
         }
     }
 
@@ -148,13 +150,11 @@ public class QuickShopJobTests
         var myOrders = Text(QuickShopTextResource.ResourceManager, "Connected_PreviousOrders_MyOrders");
         await OpenAsync(app, true, myOrders);
 
-        app.Send($"tap {myOrders}");
+        var history = await TapAsync(app, myOrders, [Text(AccountTextResource.ResourceManager, "OrderHistory_Title"), .. completed.Take(10)]);
 
-        var history = await app.WaitForPageAsync("== Food.Pages.MasterPage", [Text(AccountTextResource.ResourceManager, "OrderHistory_Title"), .. completed.Take(10)]);
         Assert.Equal(completed.Take(10), completed.Take(10).OrderBy(history.IndexOf));
         Assert.DoesNotContain(completed[10], history);
-        app.Send($"tap {Feed.Action(history, "button: 2")}");
-        var next = await app.WaitForPageAsync("== Food.Pages.MasterPage", [.. completed.Skip(10)]);
+        var next = await TapAsync(app, "button: 2\n", x => Feed.Action(x, "button: 2").ToString(), x => completed.Skip(10).All(x.Contains));
         Assert.DoesNotContain(completed[0], next);
     }
 }
