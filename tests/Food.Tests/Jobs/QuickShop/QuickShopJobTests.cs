@@ -1,0 +1,160 @@
+using Food.Resources;
+using Food.Tests.Jobs.Feed;
+using Food.Tests.Start;
+using FoodApiServer;
+using Xunit;
+
+namespace Food.Tests.Jobs.QuickShop;
+
+using Feed = Food.Tests.Jobs.Feed.Feed;
+
+/// <summary>
+/// Jobs M19 (the quick shop's lists), M20 (the selected favourites to the cart), M21 (the favourites shared), M22 (the
+/// order under way) and M23 (the order history), each head started as the README says, the user going through the
+/// screens against the stand-in's account.
+/// </summary>
+public class QuickShopJobTests
+{
+    private const string Milk = "20000006", Bread = "20000009", Bananas = "20000001", Carrots = "20000004";
+
+    private static string Text(System.Resources.ResourceManager resources, string name) => Feed.Fr(resources, name);
+
+    private static string Favourites => Text(QuickShopTextResource.ResourceManager, "Connected_Tab_MyFavourites");
+
+    private static string Dairy(HostSession app) => $"tap: {app.Server.Seed.Aisles.Single(x => x.Slug == "dairy-eggs").Name.Fr} |";
+
+    /// <summary>Taps the button <paramref name="button"/> and returns the first page then printed that shows
+    /// <paramref name="shown"/>.</summary>
+    private static Task<string> TapAsync(HostSession app, string button, params string[] shown)
+        => TapAsync(app, $"button: {button}", _ => button, x => shown.All(x.Contains));
+
+    /// <summary>Taps what <paramref name="tap"/> finds on the page shown (once it shows <paramref name="on"/>) and returns
+    /// the first page or report then printed that <paramref name="done"/> accepts. A tap the page does not take yet is
+    /// made again: the offers tutorial holds the feed's and the menu's taps from the app's start until its bubbles, when
+    /// its anchors were in, are each closed by their button; a page changing takes its actions once they are printed.</summary>
+    private static async Task<string> TapAsync(HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
+    {
+        var gotIt = Text(OffersTextResource.ResourceManager, "TutorialBubble_GotItButton");
+        static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- error: System.NullReferenceException");
+        while (true)
+        {
+            app.Send("page");
+            var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", on);
+            if (page.Contains($"button: {gotIt}"))
+                app.Send($"tap {gotIt}");
+            app.Send($"tap {tap(page)}");
+            var seen = await app.WaitForEitherAsync("== ", x => Refused(x) || done(x));
+            if (!Refused(seen))
+                return seen;
+            await Task.Delay(500);
+        }
+    }
+
+    /// <summary>The feed, then the menu's quick shop; returns the first page that shows <paramref name="shown"/>.</summary>
+    private static async Task<string> OpenAsync(HostSession app, bool signIn, params string[] shown)
+    {
+        await Feed.OpenAsync(app, signIn, app.Head == "Valrolia");
+        var tab = signIn ? $"button: {Favourites}" : Text(QuickShopTextResource.ResourceManager, "Anonymous_LogIn_Title");
+        return await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), [tab, .. shown]);
+    }
+
+    private static async Task<string> FavouritesAsync(HostSession app)
+    {
+        await OpenAsync(app, true);
+        return await TapAsync(app, Favourites, Dairy(app), app.Name(Milk), app.Name(Bread), app.Name(Bananas));
+    }
+
+    [Fact]
+    public async Task TheQuickShop_ListsTheAccountsUsualsPurchasesAndFavouritesByAisle_AndAnAisleFolds()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        // Usuals: bought in two orders or more.
+        var usuals = await OpenAsync(app, true, app.Name(Milk), app.Name(Bread));
+        Assert.DoesNotContain(app.Name(Carrots), usuals);
+
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Tab_PreviousPurchases"), app.Name(Carrots), app.Name(Bananas), app.Name(Milk));
+
+        var favourites = await TapAsync(app, Favourites, Dairy(app), app.Name(Bananas));
+        Assert.Contains(app.Name(Milk), Feed.Around(favourites, Dairy(app)));
+
+        await TapAsync(app, Dairy(app), x => Feed.Action(x, Dairy(app)).ToString(), x => x.Contains(Dairy(app)) && !x.Contains(app.Name(Milk)));
+    }
+
+    [Fact]
+    public async Task Anonymous_TheQuickShopOffersToSignIn()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var logIn = Text(QuickShopTextResource.ResourceManager, "Anonymous_LogIn_Button");
+        await OpenAsync(app, false, logIn);
+
+        var signIn = Text(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn");
+        await TapAsync(app, $"button: {logIn}", _ => logIn, x => x.StartsWith("== Food.Pages.LoadingPage") && x.Contains(signIn));
+    }
+
+    [Fact]
+    public async Task TheTickedFavourites_GoToTheServersCart_AndTheCountFollows()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await FavouritesAsync(app);
+
+        await TapAsync(app, app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
+        await TapAsync(app, app.Name(Bananas), x => Feed.ActionBefore(x, app.Name(Bananas)).ToString(), x => x.Split("checkbox: on").Length == 3);
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart"), "<IconCart>\n   2\n");
+
+        Assert.Equal([(Milk, 1), (Bananas, 1)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
+    }
+
+    [Fact]
+    public async Task ExportingTheFavourites_SharesTheirListAsTheAppWritesIt()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        await FavouritesAsync(app);
+
+        var all = Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AllMyFavourites").Replace("{count}", "3");
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_Export"), all);
+        var shared = await TapAsync(app, $"button: {all}", _ => all, x => x.StartsWith("-- share:"));
+
+        var quantity = Text(QuickShopTextResource.ResourceManager, "ExportProductList_Quantity");
+        var lines = app.Account().Favourites.Entries.Select(x => $"[ ] {app.Name(x.Sku)} ({quantity} 1 un)\\n");
+        Assert.Equal($"-- share: {Text(QuickShopTextResource.ResourceManager, "ExportProductList_MyFavourites")} {string.Concat(lines)} ", shared);
+    }
+
+    [Fact]
+    public async Task TheOrderUnderWay_ShowsItsStepInTheDrawer_AndDetailsAndModifyOpenItsPage()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var order = app.Account().Orders.Single(x => x.Status == "PENDING_PICKING");
+        var details = Text(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails");
+        var feed = await Feed.OpenAsync(app, shown: details);
+
+        Assert.Contains(Text(OffersTextResource.ResourceManager, "OrderStatus_In_Progress"), Feed.Around(feed, details, 0));
+        Assert.Contains(app.Server.Store(order.StoreId)!.Name, Feed.Around(feed, details, 0));
+        foreach (var button in new[] { details, Text(OffersTextResource.ResourceManager, "OrderStatus_ModifyOrder_Button") })
+        {
+            await TapAsync(app, button, $"/orders/{order.Id} 200: ");
+            await TapAsync(app, "<IconClose>", details);
+        }
+    }
+
+    [Fact]
+    public async Task TheHistory_ListsTheCompletedOrdersNewestFirst_TenAPage()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        var account = app.Account();
+        // Eleven more delivered orders, older than the seed's, each of its own total.
+        for (var i = 1; i <= 11; i++)
+            account.Orders.Add(new Order { Id = $"9{i:00}", Date = app.Server.Today.AddDays(-50 - i), Status = "DELIVERED", Type = "SALES",
+                Service = "PICKUP", StoreId = Feed.Store, Entries = [new FoodApiServer.Entry { Sku = Bananas, Qty = i }] });
+        var completed = account.Orders.Where(x => x.Status is "DELIVERED" or "CANCELLED").OrderByDescending(x => x.Date)
+            .Select(x => $"- {ServerState.Money(ApiShapes.Total(app.Server, x.Entries), "fr")}\n").ToList();
+        var myOrders = Text(QuickShopTextResource.ResourceManager, "Connected_PreviousOrders_MyOrders");
+        await OpenAsync(app, true, myOrders);
+
+        var history = await TapAsync(app, myOrders, [Text(AccountTextResource.ResourceManager, "OrderHistory_Title"), .. completed.Take(10)]);
+
+        Assert.Equal(completed.Take(10), completed.Take(10).OrderBy(history.IndexOf));
+        Assert.DoesNotContain(completed[10], history);
+        var next = await TapAsync(app, "button: 2\n", x => Feed.Action(x, "button: 2").ToString(), x => completed.Skip(10).All(x.Contains));
+        Assert.DoesNotContain(completed[0], next);
+    }
+}
