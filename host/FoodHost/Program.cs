@@ -335,7 +335,9 @@ sealed class Host
 
     static void Tap(Element element)
     {
-        if (element is VisualElement { IsEnabled: false } or VisualElement { InputTransparent: true })
+        if (element is null)
+            Say("the page shows no such action now");
+        else if (element is VisualElement { IsEnabled: false } or VisualElement { InputTransparent: true })
             Say("it does not take the tap now");
         else if (element is NavigationPage navigation)
             navigation.SendBackButtonPressed();

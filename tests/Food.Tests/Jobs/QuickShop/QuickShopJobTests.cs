@@ -35,7 +35,7 @@ public class QuickShopJobTests
     private static async Task<string> TapAsync(HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
     {
         var gotIt = Text(OffersTextResource.ResourceManager, "TutorialBubble_GotItButton");
-        static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- error: System.NullReferenceException");
+        static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- the page shows no such action");
         while (true)
         {
             app.Send("page");
