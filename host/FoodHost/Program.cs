@@ -301,7 +301,7 @@ sealed class Host
         switch (words.FirstOrDefault()?.ToLowerInvariant())
         {
             case null or "page": _shown = null; Show(); break;
-            case "tap" when Target() is { } target: Tap(target); break;
+            case "tap": Tap(Target()); break;
             case "back": if (!((IWindow)_window).BackButtonClicked()) Say("screen: the app goes to the background"); break;
             case "type" when Target() is InputView input: input.Text = words.Length == 3 ? words[2] : ""; break;
             case "type" when Target() is Picker picker && words.Length == 3: picker.SelectedIndex = picker.Items.IndexOf(picker.Items.FirstOrDefault(i => Clean(i) == words[2])); break;
