@@ -32,7 +32,7 @@ return 0;
 
 sealed class Host
 {
-    const string Help = "commands: page | tap N|text | back | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
+    const string Help = "commands: page | tap N|text | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
                         + " | scan code | link url | permission grant|deny | network on|off | rotate 0|90|180|270 | quit";
     static readonly MethodInfo SendTapped = typeof(TapGestureRecognizer).GetMethod("SendTapped", BindingFlags.NonPublic | BindingFlags.Instance);
 
@@ -302,7 +302,6 @@ sealed class Host
         {
             case null or "page": _shown = null; Show(); break;
             case "tap": Tap(Target()); break;
-            case "back": if (!((IWindow)_window).BackButtonClicked()) Say("screen: the app goes to the background"); break;
             case "type" when Target() is InputView input: input.Text = words.Length == 3 ? words[2] : ""; break;
             case "type" when Target() is Picker picker && words.Length == 3: picker.SelectedIndex = picker.Items.IndexOf(picker.Items.FirstOrDefault(i => Clean(i) == words[2])); break;
             case "send" when Target() is Entry entry: ((IEntryController)entry).SendCompleted(); break;
