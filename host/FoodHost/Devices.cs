@@ -129,7 +129,8 @@ public sealed class Devices(string appName, string version, string dataFolder, A
     Task<bool> ILauncher.OpenAsync(Uri uri) => Opened($"launcher: opens {uri}");
     Task<bool> ILauncher.OpenAsync(OpenFileRequest request) => Opened($"launcher: opens the file {request.File?.FullPath}");
     Task<bool> ILauncher.TryOpenAsync(Uri uri) => Opened($"launcher: opens {uri}");
-    Task IShare.RequestAsync(ShareTextRequest request) => Opened($"share: {request.Title} {request.Text} {request.Uri}");
+    // The text's line breaks print as \n: a report is one line.
+    Task IShare.RequestAsync(ShareTextRequest request) => Opened($"share: {request.Title} {request.Text?.ReplaceLineEndings("\\n")} {request.Uri}");
     Task IShare.RequestAsync(ShareFileRequest request) => Opened($"share: the file {request.File?.FullPath}");
     Task IShare.RequestAsync(ShareMultipleFilesRequest request) => Opened($"share: {request.Files?.Count} files");
     bool IPhoneDialer.IsSupported => true;
@@ -179,7 +180,10 @@ public sealed class Devices(string appName, string version, string dataFolder, A
     void IBrightnessService.SetMaxBrightness() => report("screen: brightness at its maximum");
     void IBrightnessService.RestoreBrightness() => report("screen: brightness restored");
     Task<(Thickness statusBar, Thickness navigationBar)> ISystemBarsService.SetupStatusBarAsync(bool isOverlay, Color backgroundColor, StatusBarTextStyleEnum foregroundColor, Color navigationBarColor)
-        => Task.FromResult((Thickness.Zero, Thickness.Zero));
+    {
+        report($"screen: status bar {backgroundColor?.ToArgbHex()} {foregroundColor}{(isOverlay ? " over the page" : "")}, navigation bar {navigationBarColor?.ToArgbHex()}");
+        return Task.FromResult((Thickness.Zero, Thickness.Zero));
+    }
     Task<bool> ISystemBarsService.TryMakeStatusBarTransparentOverlayAsync(Color backgroundColor, StatusBarTextStyleEnum foregroundColor, Color navigationBarColor) => Task.FromResult(true);
     Task<bool> ISystemBarsService.TryMakeStatusBarOpaqueAsync(Color backgroundColor, StatusBarTextStyleEnum foregroundColor, Color navigationBarColor) => Task.FromResult(true);
     Task ISystemBarsService.Android_KeepOnlyOneNavigationBar() => Task.CompletedTask;

@@ -51,11 +51,12 @@ namespace Food.Services.Implementations
         }
 
         /// <summary>
-        /// Always signs in a fixed test user and marks it logged on, replacing any current user.
+        /// The signed-in user's token, as the silent sign-in gives it; with nobody signed in, a fixed
+        /// test user with its own id, marked logged on.
         /// </summary>
         public Task<UserContext> GetBiometricTokenSilentAsync()
         {
-            _connectedUser = new UserContext
+            _connectedUser ??= new UserContext
             {
                 IsLoggedOn = true,
                 UserId = UserIdOf("tester1@mail.example"),

@@ -5,7 +5,7 @@ using Xunit;
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// Jobs M11 (add to the cart, change a quantity, remove) and M13 (the cart and the checkout pages, the cart count), from
+/// Jobs M11 (asked to sign in when anonymous, then add to the cart, change a quantity, remove) and M13 (the cart and the checkout pages, the cart count), from
 /// the feed's carousel and header, against the stand-in's cart.
 /// </summary>
 public class CartJobTests
@@ -17,18 +17,26 @@ public class CartJobTests
     private static int Quantity(HostSession app, string sku) => app.Account().Cart.Entries.SingleOrDefault(x => x.Sku == sku)?.Qty ?? 0;
 
     [Fact]
-    public async Task SignedIn_TheCountAndTheServersCartFollowEachAddChangeAndRemoval()
+    public async Task AddingAsksToSignIn_ThenTheCountAndTheServersCartFollowEachAddChangeAndRemoval()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var feed = await Feed.OpenAsync(app);
+        // Cheddar is in the account's cart from before: the feed learns that, not its entry, so its tile offers to add
+        // and the server adds to that entry.
+        app.Server.Add(app.Account().Cart, Cheddar, 1, false, null, null);
+        var feed = await Feed.OpenAsync(app, signIn: false);
+        var logIn = Feed.Fr(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn");
 
         app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
-        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(1));
-        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Cheddar))}");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", logIn);
+        Assert.All(app.Server.Sessions.Values.Where(x => x.Account is null), x => Assert.Empty(app.Server.CartOf(x).Entries));
+        app.Send($"tap {logIn}");
+        feed = await Feed.LoadedAsync(app, signedIn: true, shown: Count(1));
+
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Bananas))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(2));
         Assert.Equal((1, 1), (Quantity(app, Bananas), Quantity(app, Cheddar)));
 
-        app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Cheddar))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3));
         app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
         feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(4));
@@ -38,18 +46,6 @@ public class CartJobTests
         app.Send($"tap {Feed.Action(feed, "<IconDelete>", after: app.Name(Bananas))}");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3));
         Assert.Equal([Cheddar], app.Account().Cart.Entries.Select(x => x.Sku));
-    }
-
-    [Fact]
-    public async Task Anonymous_AddingAsksToSignIn()
-    {
-        await using var app = await HostSession.StartAsync("Valrolia");
-        var feed = await Feed.OpenAsync(app, signIn: false);
-
-        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>")}");
-
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Feed.Fr(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn"));
-        Assert.All(app.Server.Sessions.Values, x => Assert.Empty(app.Server.CartOf(x).Entries));
     }
 
     [Fact]
