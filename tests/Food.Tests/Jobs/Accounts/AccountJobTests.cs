@@ -1,6 +1,6 @@
 using Food.Tests.Start;
 using Xunit;
-using static Food.Tests.Jobs.Accounts.AccountTab;
+using static Food.Tests.Jobs.Accounts.Accounts;
 
 namespace Food.Tests.Jobs.Accounts;
 
@@ -14,21 +14,18 @@ public class AccountJobTests
     public async Task AMember_ReportsTheLastCardStolen_AndIsThenInvitedToJoin()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var dashboard = await OpenAsync(app, true, A("Settings_ManageMyDortevikCard"));
+        await OpenAccountAsync(app, true, Account("Settings_ManageMyDortevikCard"));
         var card = app.Server.CardsOf(Feed.Feed.Account(app)).Single();
 
-        var manage = await app.TapAsync(dashboard, A("Settings_ManageMyDortevikCard"), "== Food.Pages.MasterPage", card.Seed.Number);
+        await app.TapAsync(Account("Settings_ManageMyDortevikCard"), "== Food.Pages.MasterPage", card.Seed.Number);
         // The card's second button (after the one that shows it) opens the lost-or-stolen drawer; its box confirms
         // the primary card.
-        manage = await app.SettledAsync(manage);
-        app.Send($"tap {Feed.Feed.Action(manage, $"button: {card.Seed.Number}") + 1}");
-        var drawer = await app.WaitForPageAsync("== Food.Pages.MasterPage", A("ManageMyCard_Dortevik_DeactivateCard"));
-        drawer = await app.SettledAsync(drawer);
-        app.Send($"tap {Feed.Feed.Action(drawer, A("ManageMyCard_Dortevik_DeactivateCard")) - 1}");
-        await Task.Delay(500);
-        var notMember = await app.TapAsync(drawer, A("ManageMyCard_Dortevik_DeactivateCard"), "== Food.Pages.MasterPage", A("LoyaltyDashboard_ThunderBucks_AlreadyHaveCard"));
+        var deactivate = Account("ManageMyCard_Dortevik_DeactivateCard");
+        await app.TapAsync(card.Seed.Number, x => (Feed.Feed.Action(x, $"button: {card.Seed.Number}") + 1).ToString(), x => x.Contains(deactivate));
+        await app.TapAsync(deactivate, x => (Feed.Feed.Action(x, deactivate) - 1).ToString(), x => x.Contains("button: ✓"));
+        var notMember = await app.TapAsync(deactivate, "== Food.Pages.MasterPage", Account("LoyaltyDashboard_ThunderBucks_AlreadyHaveCard"));
 
         Assert.Equal("STOLEN", card.Status);
-        Assert.DoesNotContain(A("Settings_ManageMyDortevikCard"), notMember);
+        Assert.DoesNotContain(Account("Settings_ManageMyDortevikCard"), notMember);
     }
 }

@@ -14,6 +14,46 @@ internal static class Accounts
 
     public static string Offers(string name) => Fr(OffersTextResource.ResourceManager, name);
 
+    public static string Generic(string name) => Fr(GenericTextResource.ResourceManager, name);
+
+    /// <summary>Taps the first action whose line holds <paramref name="text"/> and returns the next page starting with
+    /// <paramref name="pageLine"/> that shows <paramref name="shown"/>.</summary>
+    public static Task<string> TapAsync(this HostSession app, string text, string pageLine, params string[] shown)
+        => app.TapAsync(text, x => Feed.Feed.Action(x, text).ToString(), x => x.StartsWith(pageLine) && shown.All(x.Contains));
+
+    /// <summary>Taps what <paramref name="tap"/> finds on the page shown once it holds <paramref name="on"/>, and returns
+    /// the first page or report then printed that <paramref name="done"/> accepts. The page is read again before the
+    /// tap (its actions are numbered again as views come and go); a tutorial bubble over it is closed first, and a tap
+    /// the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
+    public static async Task<string> TapAsync(this HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
+    {
+        static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- the page shows no such action");
+        while (true)
+        {
+            await Task.Delay(500);
+            app.Send("page");
+            var page = await app.WaitForPageAsync("== ", on);
+            if (page.Contains($"button: {Offers("TutorialBubble_GotItButton")}"))
+            {
+                app.Send($"tap {Offers("TutorialBubble_GotItButton")}");
+                continue;
+            }
+            app.Send($"tap {tap(page)}");
+            var seen = await app.WaitForEitherAsync("== ", x => Refused(x) || done(x));
+            if (!Refused(seen))
+                return seen;
+        }
+    }
+
+    /// <summary>From the offers of the first visit (signed in or not), past the tutorial, to the account tab's
+    /// dashboard showing <paramref name="shown"/>.</summary>
+    public static async Task<string> OpenAccountAsync(HostSession app, bool signIn = true, params string[] shown)
+    {
+        await Feed.Feed.OpenAsync(app, signIn, false, Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        return await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", shown);
+    }
+
     /// <summary>On StoreSelectionPage: the store's row, then Select in its details.</summary>
     public static async Task ChooseStoreAsync(HostSession app, long storeId)
     {

@@ -1,6 +1,6 @@
 using Food.Tests.Start;
 using Xunit;
-using static Food.Tests.Jobs.Accounts.AccountTab;
+using static Food.Tests.Jobs.Accounts.Accounts;
 
 namespace Food.Tests.Jobs.Accounts;
 
@@ -14,10 +14,10 @@ public class ProfileJobTests
     public async Task ContactInfo_OpensTheSignInsProfilePageOnThisMachine()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var dashboard = await OpenAsync(app, true, A("Settings_ProfileAndPreferences"));
-        var profile = await app.TapAsync(dashboard, A("Settings_ProfileAndPreferences"), "== Food.Pages.MasterPage", A("ProfileAndPreferences_ContactInfo"));
+        await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
+        await OpenProfileAsync(app);
 
-        var page = await app.TapAsync(profile, $"button: {A("ProfileAndPreferences_ContactInfo")}", "== Food.Pages.MasterPage", "web view: ");
+        var page = await app.TapAsync($"button: {Account("ProfileAndPreferences_ContactInfo")}", "== Food.Pages.MasterPage", "web view: ");
 
         Assert.Contains("/profile/fr?", page);
         Assert.Contains(Feed.Feed.Account(app).Email, page);
@@ -27,19 +27,18 @@ public class ProfileJobTests
     public async Task TheReceiptsBox_SetsTheConsentAtTheServer_AndShowsTheSavedState()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
-        var dashboard = await OpenAsync(app, true, A("Settings_ProfileAndPreferences"));
-        var profile = await app.TapAsync(dashboard, A("Settings_ProfileAndPreferences"), "== Food.Pages.MasterPage", A("ProfileAndPreferences_Ereceipts"));
-        var receipts = await app.TapAsync(profile, $"button: {A("ProfileAndPreferences_Ereceipts")}", "== Food.Pages.MasterPage", A("Ereceipt_SavePreferences"));
+        await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
+        await OpenProfileAsync(app);
+        var ereceipts = $"button: {Account("ProfileAndPreferences_Ereceipts")}";
+        var receipts = await app.TapAsync(ereceipts, "== Food.Pages.MasterPage", Account("Ereceipt_SavePreferences"));
         Assert.Contains("[1] button: ✓", receipts);
 
         // The box's tap area is the action after its check mark.
-        await app.SettledAsync(receipts);
-        app.Send("tap 2");
-        receipts = await app.WaitForPageAsync("== Food.Pages.MasterPage", "[1] button: \n");
-        profile = await app.TapAsync(receipts, A("Ereceipt_SavePreferences"), "== Food.Pages.MasterPage", A("ProfileAndPreferences_Ereceipts"));
+        await app.TapAsync("[1] button: ✓", _ => "2", x => x.Contains("[1] button: \n"));
+        await app.TapAsync(Account("Ereceipt_SavePreferences"), "== Food.Pages.MasterPage", ereceipts);
         Assert.False(Feed.Feed.Account(app).Ereceipt);
 
-        receipts = await app.TapAsync(profile, $"button: {A("ProfileAndPreferences_Ereceipts")}", "== Food.Pages.MasterPage", A("Ereceipt_SavePreferences"));
+        receipts = await app.TapAsync(ereceipts, "== Food.Pages.MasterPage", Account("Ereceipt_SavePreferences"));
         Assert.Contains("[1] button: \n", receipts);
     }
 
@@ -47,10 +46,10 @@ public class ProfileJobTests
     public async Task NeedHelp_OpensTheHelpPageInTheBrowser()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var dashboard = await OpenAsync(app, true, G("NeedHelp"));
+        await OpenAccountAsync(app, true, Generic("NeedHelp"));
 
-        app.Send($"tap {Feed.Feed.Action(dashboard, $"button: {G("NeedHelp")}")}");
+        var opened = await app.TapAsync($"button: {Generic("NeedHelp")}", x => Feed.Feed.Action(x, $"button: {Generic("NeedHelp")}").ToString(), x => x.StartsWith("-- browser:"));
 
-        Assert.Contains("browser: opens https://www.grocer.example/", await app.WaitForReportAsync("browser:"));
+        Assert.Contains("browser: opens https://www.grocer.example/", opened);
     }
 }

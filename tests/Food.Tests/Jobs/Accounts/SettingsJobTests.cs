@@ -1,6 +1,6 @@
 using Food.Tests.Start;
 using Xunit;
-using static Food.Tests.Jobs.Accounts.AccountTab;
+using static Food.Tests.Jobs.Accounts.Accounts;
 
 namespace Food.Tests.Jobs.Accounts;
 
@@ -13,12 +13,10 @@ public class SettingsJobTests
     public async Task English_ChangesTheTextsAndTheServerCalls_AndStaysAfterARestart()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var dashboard = await OpenAsync(app, true, A("Settings_AccountSettings"));
-        var settings = await app.TapAsync(dashboard, A("Settings_AccountSettings"), "== Food.Pages.MasterPage", "radio: off English");
+        await OpenAccountAsync(app, true, Account("Settings_AccountSettings"));
+        await app.TapAsync(Account("Settings_AccountSettings"), "== Food.Pages.MasterPage", "radio: off English");
 
-        settings = await app.SettledAsync(settings);
-        app.Send($"tap {Feed.Feed.Action(settings, "radio: off English")}");
-        await app.WaitForReportAsync("alert:");
+        await app.TapAsync("radio: off English", x => Feed.Feed.Action(x, "radio: off English").ToString(), x => x.StartsWith("-- alert:"));
         app.Send("ok");
         // The aisles' names come from the server, asked for in English now.
         var aisle = app.Server.Seed.Aisles[0].Name.En;
@@ -32,13 +30,13 @@ public class SettingsJobTests
     public async Task EachLegalPage_OpensItsPage()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var dashboard = await OpenAsync(app, true, A("Settings_Legal"));
-        var legal = await app.TapAsync(dashboard, A("Settings_Legal"), "== Food.Pages.MasterPage", A("LegalMentions_TermsOfUse"));
+        await OpenAccountAsync(app, true, Account("Settings_Legal"));
+        await app.TapAsync(Account("Settings_Legal"), "== Food.Pages.MasterPage", Account("LegalMentions_TermsOfUse"));
 
         foreach (var (name, path) in new[] { ("LegalMentions_TermsOfUse", "conditions-d-utilisation"), ("LegalMentions_Cookies", "temoins") })
         {
-            var page = await app.TapAsync(legal, $"button: {A(name)}", "== Food.Pages.MasterPage", $"/{path} 200: ");
-            legal = await app.TapAsync(page, "<IconClose>", "== Food.Pages.MasterPage", A("LegalMentions_TermsOfUse"));
+            await app.TapAsync($"button: {Account(name)}", "== Food.Pages.MasterPage", $"/{path} 200: ");
+            await app.TapAsync("<IconClose>", "== Food.Pages.MasterPage", Account("LegalMentions_TermsOfUse"));
         }
     }
 }
