@@ -1,0 +1,62 @@
+using Food.Resources;
+using Food.Tests.Start;
+using Xunit;
+using static Food.Tests.Jobs.Accounts.Accounts;
+
+namespace Food.Tests.Jobs.Accounts;
+
+/// <summary>
+/// Jobs M28 (link an AirMiles card), M32 (its balance on the card view) and M30 (unlink it) on the head that offers
+/// AirMiles (BranoZo's environment turns AirMiles off), at a store of the AirMiles program, signed in with the seeded
+/// account once its own card is released at the stand-in.
+/// </summary>
+public class CardLinkJobTests
+{
+    const string Page = "== Food.Pages.Account.AddCardPage";
+
+    [Fact]
+    public async Task AnAirMilesCard_IsLinkedAfterThePostalCodeIsMended_ShowsItsBalance_AndIsUnlinked()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var account = Feed.Feed.Account(app);
+        app.Server.CardsOf(account).Single().Owner = null;
+        var airMiles = app.Server.Cards.Single(x => x.Seed.Number == "80011112222");
+
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        var store = app.Server.Store(7201)!.Name;
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
+        await app.TapAsync(store, "== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
+        await app.TapAsync($"button: {Account("StoreDetails_SelectButton")}", "== Food.Pages.Onboarding.JoinProgramPage", Account("JoinProgram_AirMiles_LinkCard_Button"));
+        var step1 = await app.TapAsync(Account("JoinProgram_AirMiles_LinkCard_Button"), Page, Account("AddCard_CardNumber"));
+
+        app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} 8001 111 2222");
+        await app.WaitForPageAsync(Page, "8001 111 2222");
+        // The stand-in fills the profile step with the card holder's address; a wrong postal code is refused.
+        var step2 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_MyPostalCode"), "H2X 1A2");
+        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_MyPostalCode")})")} H2X 1A3");
+        await app.WaitForPageAsync(Page, "H2X 1A3");
+        step2 = await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), Page, "Le code postal ne correspond pas à celui de la carte");
+
+        // The address entry looks the address up at the address stand-in; the suggestion chosen fills the fields.
+        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_AirMiles_Profile_Address")})")} 102 rue Pr");
+        await app.WaitForPageAsync(Page, "Montréal, QC H2X 1A2");
+        await app.TapAsync("button: 102 rue Principale", Page, "102 rue Principale (", "H2X 1A2 (");
+        await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), "== Food.Pages.Onboarding");
+        Assert.Equal(account, airMiles.Owner);
+
+        app.Send("tap 1");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", Account("Settings_ManageMyCard"));
+        // 475 cash miles at 95 miles for 10 $. The card picture is the dashboard's first action.
+        await app.TapAsync(Account("Settings_ManageMyCard"), _ => "1", x => x.Contains("barcode: CODE_128 80011112222") && x.Contains(Account("CardView_AirMiles_Balance")) && x.Contains("50 $"));
+
+        await app.TapAsync(Account("Settings_ManageMyCard"), "== Food.Pages.MasterPage", Account("ManageMyCard_AirMiles_RemoveCard"));
+        await app.TapAsync(Account("ManageMyCard_AirMiles_RemoveCard"), x => Feed.Feed.Action(x, Account("ManageMyCard_AirMiles_RemoveCard")).ToString(), x => x.StartsWith("-- alert:"));
+        app.Send("ok");
+        for (var i = 0; i < 50 && airMiles.Owner != null; i++)
+            await Task.Delay(100);
+        Assert.Null(airMiles.Owner);
+    }
+}
