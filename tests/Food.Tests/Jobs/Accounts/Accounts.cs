@@ -1,3 +1,4 @@
+using System.Text.RegularExpressions;
 using Food.Resources;
 using Food.Tests.Start;
 
@@ -16,23 +17,29 @@ internal static class Accounts
 
     public static string Generic(string name) => Fr(GenericTextResource.ResourceManager, name);
 
-    /// <summary>Taps the first action whose line holds <paramref name="text"/> and returns the next page starting with
-    /// <paramref name="pageLine"/> that shows <paramref name="shown"/>.</summary>
+    /// <summary>Taps the first action whose line holds <paramref name="text"/> (by its whole text, which the host finds
+    /// on the page as it is then) and returns the next page starting with <paramref name="pageLine"/> that shows
+    /// <paramref name="shown"/>.</summary>
     public static Task<string> TapAsync(this HostSession app, string text, string pageLine, params string[] shown)
-        => app.TapAsync(text, x => Feed.Feed.Action(x, text).ToString(), x => x.StartsWith(pageLine) && shown.All(x.Contains));
+        => app.TapAsync(text, x => Regex.Match(x, @"\[\d+\] (.*" + Regex.Escape(text) + ".*)").Groups[1].Value, x => x.StartsWith(pageLine) && shown.All(x.Contains));
 
     /// <summary>Taps what <paramref name="tap"/> finds on the page shown once it holds <paramref name="on"/>, and returns
     /// the first page or report then printed that <paramref name="done"/> accepts. The page is read again before the
-    /// tap (its actions are numbered again as views come and go); a tutorial bubble over it is closed first, and a tap
-    /// the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
+    /// tap, until two readings agree (its actions are numbered again as views come and go); a tutorial bubble over it
+    /// is closed first, and a tap the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
     public static async Task<string> TapAsync(this HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
     {
         static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- the page shows no such action");
         while (true)
         {
             await Task.Delay(500);
-            app.Send("page");
-            var page = await app.WaitForPageAsync("== ", on);
+            var page = "";
+            for (var last = (string?)null; page != last;)
+            {
+                last = page;
+                app.Send("page");
+                page = await app.WaitForPageAsync("== ", on);
+            }
             if (page.Contains($"button: {Offers("TutorialBubble_GotItButton")}"))
             {
                 app.Send($"tap {Offers("TutorialBubble_GotItButton")}");
