@@ -3,6 +3,7 @@ using Food.Application.Services;
 using Food.Application.Services.Implementations;
 using Food.Application.UseCases.Account;
 using Food.Application.UseCases.Stores;
+using Food.Application.ViewModels.Account.ManageCard;
 using Food.Application.ViewModels.Stores;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
@@ -10,6 +11,7 @@ using Food.Definitions.Models.Account;
 using Food.Definitions.Models.Cart;
 using Food.Definitions.Models.Orders;
 using Food.Definitions.Models.Stores;
+using Food.Resources;
 using Food.Services;
 using Food.Services.EnvironmentConfigs;
 using Food.Services.Implementations;
@@ -19,8 +21,8 @@ using Xunit;
 namespace Food.Tests.Application;
 
 /// <summary>
-/// The account jobs' use cases (M6 preferred store, M24 delivery notifications, M30 unlink a card,
-/// M32 AirMiles balance) and the services 005 registers for the jobs that resolve them.
+/// The account jobs' use cases (M6 preferred store, M24 delivery notifications, M28/M29 card numbers, M30 unlink a
+/// card, M32 AirMiles balance) and the services 005 registers for the jobs that resolve them.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class AccountTests : IDisposable
@@ -135,5 +137,26 @@ public class AccountTests : IDisposable
 
         Assert.Equal("Pickup at Main?", pickup.FirstLine);
         Assert.Null(pickup.SecondLine);
+    }
+
+    [Fact]
+    public async Task ACardNumber_IsCheckedAgainstItsProgramsFormat_AndSentWithoutItsSpaces()
+    {
+        var dortevik = new AddCardViewModel_Dortevik { CardNumber = "606171 10000 000000002 9" };
+        Assert.True(await dortevik.CardNumberValidation.ValidateAsync());
+        Assert.Equal("606171100000000000029", dortevik.CleanedCardNumber);
+        dortevik.CardNumber = "60617110000000000002";
+        Assert.False(await dortevik.CardNumberValidation.ValidateAsync());
+        Assert.Equal(AccountTextResource.AddCardView_InvalidCardFormat, dortevik.CardNumberMessage);
+
+        // An AirMiles number has 11 or 12 digits: the entry's mask follows the length typed.
+        var airMiles = new AddCardViewModel_AirMiles { CardNumber = "8001 1112 2222" };
+        Assert.Equal("XXXX XXXX XXXX", airMiles.CardNumberEntryMask);
+        airMiles.CardNumber = "8001 111 2222";
+        Assert.Equal("XXXX XXX XXXXX", airMiles.CardNumberEntryMask);
+        Assert.True(await airMiles.CardNumberValidation.ValidateAsync());
+        Assert.Equal("80011112222", airMiles.CleanedCardNumber);
+        airMiles.CardNumber = "8001 11";
+        Assert.False(await airMiles.CardNumberValidation.ValidateAsync());
     }
 }

@@ -1,3 +1,5 @@
+using System.Text;
+using System.Text.RegularExpressions;
 using Food.Tests.Start;
 using Xunit;
 using static Food.Tests.Jobs.Accounts.Accounts;
@@ -5,8 +7,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M25 (the account dashboards, chosen by the account's loyalty state at the stand-in) and M31 (a lost or stolen
-/// card), the user going through the screens from the head's start.
+/// Jobs M25 (the account dashboards, chosen by the account's loyalty state at the stand-in), M26 (the loyalty card),
+/// M27 (add to wallet) and M31 (a lost or stolen card), the user going through the screens from the head's start.
 /// </summary>
 public class AccountJobTests
 {
@@ -27,5 +29,46 @@ public class AccountJobTests
 
         Assert.Equal("STOLEN", card.Status);
         Assert.DoesNotContain(Account("Settings_ManageMyDortevikCard"), notMember);
+    }
+
+    /// <summary>From the head's start to the card view of the account's card, from the cards the account tab manages.</summary>
+    static async Task<(string Card, string Page)> OpenCardAsync(HostSession app, string shown)
+    {
+        await OpenAccountAsync(app, true, Account("Settings_ManageMyDortevikCard"));
+        var card = app.Server.CardsOf(Feed.Feed.Account(app)).Single().Seed.Number;
+        await app.TapAsync(Account("Settings_ManageMyDortevikCard"), "== Food.Pages.MasterPage", card);
+        return (card, await app.TapAsync($"button: {card}", "== Food.Pages.MasterPage", shown));
+    }
+
+    [Fact]
+    public async Task TheCardView_ShowsTheCardsBarcodeAtFullBrightness_AndTurningTheDeviceShowsItFullScreen()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        // A device report may have been read while the test waited for a page.
+        Task ReportedAsync(string text) => app.Reported.Any(x => x.Contains(text)) ? Task.CompletedTask : app.WaitForReportAsync(text);
+        var (card, page) = await OpenCardAsync(app, "barcode: CODE_128 ");
+
+        Assert.Contains($"barcode: CODE_128 {card}", page);
+        await ReportedAsync("screen: brightness at its maximum");
+        await app.TapAsync("<IconLongArrowLeft>", "== Food.Pages.MasterPage", Account("Settings_ManageMyDortevikCard"));
+        await ReportedAsync("screen: brightness restored");
+        app.Send("rotate 180");
+        Assert.Contains($"barcode: CODE_128 {card}", await app.WaitForPageAsync("== Food.Pages.FullScreenCardPage"));
+        app.Send("rotate 0");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Account("Settings_ManageMyDortevikCard"));
+    }
+
+    [Fact]
+    public async Task TheCardsWalletButton_OpensTheServersGooglePassOfTheCard()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        const string wallet = "image: android_addwallet_fr.svg";
+        var (card, _) = await OpenCardAsync(app, wallet);
+
+        // The wallet button shows its image only; its action is the one before it.
+        var opened = await app.TapAsync(wallet, x => Feed.Feed.ActionBefore(x, wallet).ToString(), x => x.StartsWith("-- browser:"));
+
+        var pass = Regex.Match(opened, "https://pay.google.com/gp/v/save/([^?]+)").Groups[1].Value.Replace('-', '+').Replace('_', '/');
+        Assert.Contains(card, Encoding.UTF8.GetString(Convert.FromBase64String(pass.PadRight((pass.Length + 3) / 4 * 4, '='))));
     }
 }

@@ -7,8 +7,8 @@ namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
 /// Jobs M28 (link an AirMiles card), M32 (its balance on the card view) and M30 (unlink it) on the head that offers
-/// AirMiles (BranoZo's environment turns AirMiles off), at a store of the AirMiles program, signed in with the seeded
-/// account once its own card is released at the stand-in.
+/// AirMiles (BranoZo's environment turns AirMiles off), at a store of the AirMiles program, and M29 (link a Dortevik
+/// card), signed in with the seeded account once its own card is released at the stand-in.
 /// </summary>
 public class CardLinkJobTests
 {
@@ -58,5 +58,34 @@ public class CardLinkJobTests
         for (var i = 0; i < 50 && airMiles.Owner != null; i++)
             await Task.Delay(100);
         Assert.Null(airMiles.Owner);
+    }
+
+    [Fact]
+    public async Task ADortevikCard_IsLinkedThroughItsThreeSteps_AndTheEnrolmentIsConfirmed()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        var account = Feed.Feed.Account(app);
+        app.Server.CardsOf(account).Single().Owner = null;
+        var dortevik = app.Server.Cards.Single(x => x.Seed.Number == "606171100000000000029");
+
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        var store = app.Server.Store(Feed.Feed.Store)!.Name;
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
+        await app.TapAsync(store, "== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
+        await app.TapAsync($"button: {Account("StoreDetails_SelectButton")}", "== Food.Pages.Onboarding.JoinProgramPage", Account("JoinProgram_Dortevik_LinkCard_Button"));
+        var step1 = await app.TapAsync(Account("JoinProgram_Dortevik_LinkCard_Button"), Page, Account("AddCard_CardNumber"));
+        app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} {dortevik.Seed.Number}");
+        await app.WaitForPageAsync(Page, dortevik.Seed.Number);
+        var step2 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_MyPostalCode"));
+        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_MyPostalCode")})")} H2J 2B2");
+        await app.WaitForPageAsync(Page, "H2J 2B2");
+        var step3 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_Dortevik_JoinTheProgram"));
+        app.Send($"type {Feed.Feed.Action(step3, $"({Account("AddCard_Dortevik_Profile_MobilePhone")})")} 514 555 0199");
+        await app.WaitForPageAsync(Page, "514 555 0199");
+
+        await app.TapAsync(Account("AddCard_Dortevik_JoinTheProgram"), "== Food.Views.AccountViews.ConfirmationCardLinkPage_Dortevik", Account("ConfirmationCardLinkPage_EnrollmentCompleteDortevik"));
+
+        Assert.Equal(account, dortevik.Owner);
     }
 }
