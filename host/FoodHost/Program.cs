@@ -74,6 +74,15 @@ sealed class Host
             HostPageHandler.Attach((Element)app, _context);
             _window = (Window)app.CreateWindow(new ActivationState(_context));
             HostPageHandler.Attach(_window, _context);
+            // A phone lays out what is added to the screen before its next frame, as the host does then, not only
+            // when it next reads the screen.
+            var laying = false;
+            _window.DescendantAdded += (_, _) =>
+            {
+                if (!laying)
+                    _main.Dispatch(() => { laying = false; if (ShownPage() is { } page) LayOut(page); });
+                laying = true;
+            };
             Show();
         });
         using var screen = new Timer(_ => _main.Dispatch(Show), null, 300, 300);
@@ -132,15 +141,30 @@ sealed class Host
             Console.Write(_shown = text);
     }
 
-    void Describe(Element element, List<string> lines, List<(Element, string)> actions)
+    /// <summary>The screen's layout pass: an element shown gets its size (the one it asks for, else a nominal one).</summary>
+    static void Size(Element element)
     {
-        if (element is VisualElement { IsVisible: false })
-            return;
-        // The screen's layout pass: an element shown gets its size (the one it asks for, else a nominal one).
 #pragma warning disable CS0618
         if (element is VisualElement { Width: < 0 } shown)
             shown.Layout(new Rect(0, 0, shown.WidthRequest > 0 ? shown.WidthRequest : 360, shown.HeightRequest > 0 ? shown.HeightRequest : 40));
 #pragma warning restore CS0618
+    }
+
+    /// <summary>The layout pass alone, over the elements shown.</summary>
+    void LayOut(Element element)
+    {
+        if (element is VisualElement { IsVisible: false })
+            return;
+        Size(element);
+        foreach (var child in Children(element))
+            LayOut(child);
+    }
+
+    void Describe(Element element, List<string> lines, List<(Element, string)> actions)
+    {
+        if (element is VisualElement { IsVisible: false })
+            return;
+        Size(element);
         void Act(string text) { actions.Add((element, text)); lines.Add($"[{actions.Count}] {text}"); }
         var tappable = element is View view && view.GestureRecognizers.OfType<TapGestureRecognizer>().Any()
                        || element.Parent is SelectableItemsView { SelectionMode: not SelectionMode.None };
