@@ -14,6 +14,19 @@ public class CardLinkJobTests
 {
     const string Page = "== Food.Pages.Account.AddCardPage";
 
+    /// <summary>Signed in, the store chosen, its program's invitation to join taken by <paramref name="link"/>: the
+    /// card-number step.</summary>
+    static async Task<string> LinkCardStepAsync(HostSession app, long storeId, string link)
+    {
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        var store = app.Server.Store(storeId)!.Name;
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
+        await app.TapAsync(store, "== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
+        await app.TapAsync($"button: {Account("StoreDetails_SelectButton")}", "== Food.Pages.Onboarding.JoinProgramPage", link);
+        return await app.TapAsync(link, Page, Account("AddCard_CardNumber"));
+    }
+
     [Fact]
     public async Task AnAirMilesCard_IsLinkedAfterThePostalCodeIsMended_ShowsItsBalance_AndIsUnlinked()
     {
@@ -22,13 +35,7 @@ public class CardLinkJobTests
         app.Server.CardsOf(account).Single().Owner = null;
         var airMiles = app.Server.Cards.Single(x => x.Seed.Number == "80011112222");
 
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
-        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
-        var store = app.Server.Store(7201)!.Name;
-        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
-        await app.TapAsync(store, "== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
-        await app.TapAsync($"button: {Account("StoreDetails_SelectButton")}", "== Food.Pages.Onboarding.JoinProgramPage", Account("JoinProgram_AirMiles_LinkCard_Button"));
-        var step1 = await app.TapAsync(Account("JoinProgram_AirMiles_LinkCard_Button"), Page, Account("AddCard_CardNumber"));
+        var step1 = await LinkCardStepAsync(app, 7201, Account("JoinProgram_AirMiles_LinkCard_Button"));
 
         app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} 8001 111 2222");
         await app.WaitForPageAsync(Page, "8001 111 2222");
@@ -68,13 +75,7 @@ public class CardLinkJobTests
         app.Server.CardsOf(account).Single().Owner = null;
         var dortevik = app.Server.Cards.Single(x => x.Seed.Number == "606171100000000000029");
 
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
-        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
-        var store = app.Server.Store(Feed.Feed.Store)!.Name;
-        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
-        await app.TapAsync(store, "== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
-        await app.TapAsync($"button: {Account("StoreDetails_SelectButton")}", "== Food.Pages.Onboarding.JoinProgramPage", Account("JoinProgram_Dortevik_LinkCard_Button"));
-        var step1 = await app.TapAsync(Account("JoinProgram_Dortevik_LinkCard_Button"), Page, Account("AddCard_CardNumber"));
+        var step1 = await LinkCardStepAsync(app, Feed.Feed.Store, Account("JoinProgram_Dortevik_LinkCard_Button"));
         app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} {dortevik.Seed.Number}");
         await app.WaitForPageAsync(Page, dortevik.Seed.Number);
         var step2 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_MyPostalCode"));
