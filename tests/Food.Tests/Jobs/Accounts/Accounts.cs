@@ -5,7 +5,8 @@ using Food.Tests.Start;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// The steps the account jobs share, as the user takes them on the screens the host prints (the app speaks French).
+/// The steps the account jobs share, as the user takes them on the screens the host prints (the app speaks French);
+/// the quick-shop jobs tap through its TapAsync too.
 /// </summary>
 internal static class Accounts
 {

@@ -1,4 +1,5 @@
 using Food.Resources;
+using Food.Tests.Jobs.Accounts;
 using Food.Tests.Jobs.Feed;
 using Food.Tests.Start;
 using FoodApiServer;
@@ -26,29 +27,7 @@ public class QuickShopJobTests
     /// <summary>Taps the button <paramref name="button"/> and returns the first page then printed that shows
     /// <paramref name="shown"/>.</summary>
     private static Task<string> TapAsync(HostSession app, string button, params string[] shown)
-        => TapAsync(app, $"button: {button}", _ => button, x => shown.All(x.Contains));
-
-    /// <summary>Taps what <paramref name="tap"/> finds on the page shown (once it shows <paramref name="on"/>) and returns
-    /// the first page or report then printed that <paramref name="done"/> accepts. A tap the page does not take yet is
-    /// made again: the offers tutorial holds the feed's and the menu's taps from the app's start until its bubbles, when
-    /// its anchors were in, are each closed by their button; a page changing takes its actions once they are printed.</summary>
-    private static async Task<string> TapAsync(HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
-    {
-        var gotIt = Text(OffersTextResource.ResourceManager, "TutorialBubble_GotItButton");
-        static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- the page shows no such action");
-        while (true)
-        {
-            app.Send("page");
-            var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", on);
-            if (page.Contains($"button: {gotIt}"))
-                app.Send($"tap {gotIt}");
-            app.Send($"tap {tap(page)}");
-            var seen = await app.WaitForEitherAsync("== ", x => Refused(x) || done(x));
-            if (!Refused(seen))
-                return seen;
-            await Task.Delay(500);
-        }
-    }
+        => app.TapAsync($"button: {button}", _ => button, x => shown.All(x.Contains));
 
     /// <summary>The feed, then the menu's quick shop; returns the first page that shows <paramref name="shown"/>.</summary>
     private static async Task<string> OpenAsync(HostSession app, bool signIn, params string[] shown)
@@ -77,7 +56,7 @@ public class QuickShopJobTests
         var favourites = await TapAsync(app, Favourites, Dairy(app), app.Name(Bananas));
         Assert.Contains(app.Name(Milk), Feed.Around(favourites, Dairy(app)));
 
-        await TapAsync(app, Dairy(app), x => Feed.Action(x, Dairy(app)).ToString(), x => x.Contains(Dairy(app)) && !x.Contains(app.Name(Milk)));
+        await app.TapAsync(Dairy(app), x => Feed.Action(x, Dairy(app)).ToString(), x => x.Contains(Dairy(app)) && !x.Contains(app.Name(Milk)));
     }
 
     [Fact]
@@ -88,7 +67,7 @@ public class QuickShopJobTests
         await OpenAsync(app, false, logIn);
 
         var signIn = Text(OffersTextResource.ResourceManager, "LoadingPage_SignInPage_LogIn");
-        await TapAsync(app, $"button: {logIn}", _ => logIn, x => x.StartsWith("== Food.Pages.LoadingPage") && x.Contains(signIn));
+        await app.TapAsync($"button: {logIn}", _ => logIn, x => x.StartsWith("== Food.Pages.LoadingPage") && x.Contains(signIn));
     }
 
     [Fact]
@@ -97,8 +76,8 @@ public class QuickShopJobTests
         await using var app = await HostSession.StartAsync("Valrolia");
         await FavouritesAsync(app);
 
-        await TapAsync(app, app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
-        await TapAsync(app, app.Name(Bananas), x => Feed.ActionBefore(x, app.Name(Bananas)).ToString(), x => x.Split("checkbox: on").Length == 3);
+        await app.TapAsync(app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
+        await app.TapAsync(app.Name(Bananas), x => Feed.ActionBefore(x, app.Name(Bananas)).ToString(), x => x.Split("checkbox: on").Length == 3);
         await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart"), "<IconCart>\n   2\n");
 
         Assert.Equal([(Milk, 1), (Bananas, 1)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
@@ -112,7 +91,7 @@ public class QuickShopJobTests
 
         var all = Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AllMyFavourites").Replace("{count}", "3");
         await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_Export"), all);
-        var shared = await TapAsync(app, $"button: {all}", _ => all, x => x.StartsWith("-- share:"));
+        var shared = await app.TapAsync($"button: {all}", _ => all, x => x.StartsWith("-- share:"));
 
         var quantity = Text(QuickShopTextResource.ResourceManager, "ExportProductList_Quantity");
         var lines = app.Account().Favourites.Entries.Select(x => $"[ ] {app.Name(x.Sku)} ({quantity} 1 un)\\n");
@@ -154,7 +133,7 @@ public class QuickShopJobTests
 
         Assert.Equal(completed.Take(10), completed.Take(10).OrderBy(history.IndexOf));
         Assert.DoesNotContain(completed[10], history);
-        var next = await TapAsync(app, "button: 2\n", x => Feed.Action(x, "button: 2").ToString(), x => completed.Skip(10).All(x.Contains));
+        var next = await app.TapAsync("button: 2\n", x => Feed.Action(x, "button: 2").ToString(), x => completed.Skip(10).All(x.Contains));
         Assert.DoesNotContain(completed[0], next);
     }
 }
