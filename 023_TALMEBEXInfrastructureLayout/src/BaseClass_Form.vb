@@ -116,9 +116,19 @@ Public Class BaseClass_Form
     ''' <summary>
     ''' Gives a binding source its DataMember again, with no data source until the view binds one. Mono's
     ''' BindingSource drops a DataMember that the designer sets together with a type as DataSource (it looks the
-    ''' member up on System.Type itself); the views call this after InitializeComponent.
+    ''' member up on System.Type itself); the views call this after InitializeComponent. When the source is given a
+    ''' new list, .NET's CurrencyManager moves its position into that list before it reports the change of metadata to
+    ''' the binding sources chained to it; Mono's reports it first, and a chained source then reads the current item
+    ''' past the new list's end. The position is moved in here first, ahead of the chained sources, which join later;
+    ''' the bound controls, which would read that item too, show the new list's item on the reset that follows.
     ''' </summary>
     Protected Shared Sub KeepDataMember(ByVal source As BindingSource, ByVal dataMember As String)
+        AddHandler source.CurrencyManager.MetaDataChanged, Sub(s, e)
+                                                               If source.Position < source.Count Then Return
+                                                               source.SuspendBinding()
+                                                               source.CurrencyManager.Refresh()
+                                                               source.ResumeBinding()
+                                                           End Sub
         source.DataSource = Nothing
         source.DataMember = dataMember
     End Sub

@@ -79,4 +79,15 @@ Public Class FoodSubcategoryJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EBTCategoryMovesOnWhileTheLastSubcategoryOfALongerListIsShown()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeSubcategoryDetails")
+            Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
+            ShellDriver.ClickNavigator(view, ">")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Assert.Equal("Cheese, Block", view.Controls.Find("txtSubcategory", True).Single().Text)
+        End Using
+    End Sub
+
 End Class

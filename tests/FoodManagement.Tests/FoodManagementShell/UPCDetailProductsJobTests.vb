@@ -59,4 +59,17 @@ Public Class UPCDetailProductsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub IncludeSwitchesFromTheLastOfAllUPCsToTheShorterInactiveList()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ' The Mild Cheddar shown stays current: the second of all the Cheese UPCs.
+            ShellDriver.Click(view, "rdoIncludeAll")
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            Assert.Equal("Dairy Best Colby Jack, 16 oz", view.Controls.Find("txtDescription", True).Single().Text)
+        End Using
+    End Sub
+
 End Class
