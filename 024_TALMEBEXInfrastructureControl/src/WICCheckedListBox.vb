@@ -19,6 +19,23 @@ Public Class WICCheckedListBox
 
     Public Property [ReadOnly] As Boolean
 
+    Public Sub New()
+        AddHandler DataBindings.CollectionChanging, AddressOf OnDataBindingsChanging
+    End Sub
+
+    ''' <summary>
+    ''' Mono's DataBindings.Clear and Remove take a binding out of the list but leave it hooked to the control, where it
+    ''' still writes the selected choice into its source each time the list is left (.NET lets it go): a binding taken
+    ''' out here neither writes nor reads any more.
+    ''' </summary>
+    Private Sub OnDataBindingsChanging(ByVal sender As Object, ByVal e As CollectionChangeEventArgs)
+        If e.Action = CollectionChangeAction.Add Then Return
+        For Each binding As Binding In If(e.Action = CollectionChangeAction.Remove, {DirectCast(e.Element, Binding)}, DataBindings.Cast(Of Binding)().ToArray())
+            binding.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            binding.ControlUpdateMode = ControlUpdateMode.Never
+        Next
+    End Sub
+
     Public Sub SetBindingSource(Of TItem)(ByVal items As IList(Of TItem))
         SetBindingSource(Of TItem, Object)(items, Nothing)
     End Sub

@@ -72,4 +72,26 @@ Public Class UPCDetailProductsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub APLTypeSelectedAndCheckedIsSavedBesideTheOnesChecked()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ShellDriver.ClickNavigator(view, "Edit")
+            ' As the user clicks it: Medical APL is selected, another field is clicked, and back in the list the
+            ' selected Medical APL is checked.
+            Dim apl As CheckedListBox = DirectCast(view.Controls.Find("cblAPLType", True).Single(), CheckedListBox)
+            apl.Focus()
+            apl.SelectedIndex = 1
+            view.SelectNextControl(apl, True, True, True, True)
+            Application.DoEvents()
+            apl.Focus()
+            apl.SetItemChecked(1, True)
+            Application.DoEvents()
+            driver.Save()
+            Dim gallon = driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ProdContainerList(0).DetailProductList.Single(Function(d) d.UPC = "011110220011")
+            Assert.Equal({"0001", "0002"}, gallon.DetailProductAPLTypeList.Select(Function(t) t.APLTypeCd).OrderBy(Function(c) c))
+        End Using
+    End Sub
+
 End Class
