@@ -59,4 +59,39 @@ Public Class UPCDetailProductsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub IncludeSwitchesFromTheLastOfAllUPCsToTheShorterInactiveList()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ' The Mild Cheddar shown stays current: the second of all the Cheese UPCs.
+            ShellDriver.Click(view, "rdoIncludeAll")
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            Assert.Equal("Dairy Best Colby Jack, 16 oz", view.Controls.Find("txtDescription", True).Single().Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub APLTypeSelectedAndCheckedIsSavedBesideTheOnesChecked()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ShellDriver.ClickNavigator(view, "Edit")
+            ' As the user clicks it: Medical APL is selected, another field is clicked, and back in the list the
+            ' selected Medical APL is checked.
+            Dim apl As CheckedListBox = DirectCast(view.Controls.Find("cblAPLType", True).Single(), CheckedListBox)
+            apl.Focus()
+            apl.SelectedIndex = 1
+            view.SelectNextControl(apl, True, True, True, True)
+            Application.DoEvents()
+            apl.Focus()
+            apl.SetItemChecked(1, True)
+            Application.DoEvents()
+            driver.Save()
+            Dim gallon = driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ProdContainerList(0).DetailProductList.Single(Function(d) d.UPC = "011110220011")
+            Assert.Equal({"0001", "0002"}, gallon.DetailProductAPLTypeList.Select(Function(t) t.APLTypeCd).OrderBy(Function(c) c))
+        End Using
+    End Sub
+
 End Class
