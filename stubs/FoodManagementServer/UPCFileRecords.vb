@@ -30,8 +30,9 @@ Friend Module UPCFileRecords
         Return If(fill = " "c, value.PadRight(width), value.PadLeft(width, fill))
     End Function
 
+    ' Formatted as the module's own record strings are (a half rounds away from zero: 452.5 is 0000453).
     Private Function Number(ByVal value As Decimal?, ByVal format As String) As String
-        Return If(value.HasValue, Math.Round(value.Value).ToString(format), New String(" "c, format.Length))
+        Return If(value.HasValue, value.Value.ToString(format), New String(" "c, format.Length))
     End Function
 
     Private Function Day(ByVal value As Date?) As String

@@ -31,6 +31,8 @@ Public Class FullUPCFileJobTests
                          lines.Where(Function(l) l.StartsWith("D4")).Select(Function(l) l.Substring(8, 17)))
             Assert.Equal({"D4", "DP", "DP", "DP", "DP"}, lines.Take(5).Select(Function(l) l.Substring(0, 2)))
             Assert.Equal("DP00000200000011110220011" & "20240101" & "01" & "0000474" & "001", lines(1))
+            ' 4.15 + 0.25 x 1.5 = 4.525: a half cent rounds up, as the module formats it.
+            Assert.Equal("DP00000300000011110220011" & "20240101" & "02" & "0000453" & "002", lines(2))
             Assert.Equal(16, lines.Length)
             Assert.Equal("16 records written", trace.ProcessRtnDesc)
             Assert.Equal({"File Finished"}, status)
