@@ -34,4 +34,20 @@ Public Class ContainerDetailsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ContainerIsSavedAfterTheSubcategoriesAndContainersScreenWasLeft()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeSubcategoryDetails")
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            ' Cheese: the milk container the screen left showed is unchanged, so the save drops it from its list.
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.Type(view, "txtUnitsPerContainer", "2")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Assert.Equal(2D, driver.Server.GetFoods().FoodCategoryList(1).ProductList(0).ProdContainerList(0).UnitsPerContainerNr)
+        End Using
+    End Sub
+
 End Class

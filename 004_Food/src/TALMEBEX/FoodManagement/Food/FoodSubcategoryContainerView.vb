@@ -357,6 +357,11 @@ Namespace TALMEBEX.FoodManagement.Food
     End Sub
 
     Private Sub IFoodSubcategoryView_PrepareToClose() Implements IFoodSubcategoryView.PrepareToClose
+        ' The containers' source too, as the other views drop theirs (Mono's BindingSource.Dispose leaves it hooked).
+        If Not Me.bsProductContainer Is Nothing Then
+            Me.bsProductContainer.RaiseListChangedEvents = False
+            Me.bsProductContainer = Nothing
+        End If
         If Not Me.bsProduct Is Nothing Then
             ' List change events are turned off before the binding sources are dropped, so no
             ' handler runs against a closing view.
