@@ -27,14 +27,14 @@ Public Class ShellForm
         _foodNode = _tree.Nodes.Add("nodeFood", "Food")
         _foodNode.Nodes.Add("nodeUPCQuickSearch", "UPC Quick Search")
         _foodNode.Nodes.Add("nodeCategory", "Food Categories")
-        _foodNode.Nodes.Add("nodeSubcategory", "Food Subcategories")
-        _foodNode.Nodes.Add("nodeSubcategoryDetails", "Subcategories and Containers")
+        ' The module opens the subcategories of the delivery method in force only.
+        If DeliveryMethod = "FI" Then _foodNode.Nodes.Add("nodeSubcategory", "Food Subcategories")
+        If DeliveryMethod = "EBT" Then _foodNode.Nodes.Add("nodeSubcategoryDetails", "Subcategories and Containers")
         _foodNode.Nodes.Add("nodeContainerDetails", "Container Details")
         _foodNode.Nodes.Add("nodeProductDetails", "UPC Detail Products")
         _foodNode.Nodes.Add("nodePeerGroupPricing", "Container Peer Group Pricing")
         _foodNode.Nodes.Add("nodeSubcategoryPGPricing", "Subcategory Peer Group Pricing")
         _foodNode.Nodes.Add("nodeEBTPeerGroupPricing", "UPC Peer Group Pricing")
-        _tree.Nodes.Add("nodeDetails", "Manufacturers")
         _tree.ExpandAll()
         Dim tools As New ToolStrip()
         tools.Items.Add(_save)
@@ -50,6 +50,12 @@ Public Class ShellForm
     Public ReadOnly Property RootWorkItem As WorkItem
         Get
             Return _rootWorkItem
+        End Get
+    End Property
+
+    Private ReadOnly Property DeliveryMethod As String
+        Get
+            Return _rootWorkItem.Services.Get(Of TALMEBEX.SystemParameterController.Interface.Services.ISystemParameterService)(True).GetSystemParameter("System.FoodBenefitDeliveryMethod").CharacterValue
         End Get
     End Property
 
@@ -78,6 +84,14 @@ Public Class ShellForm
 
     <EventSubscription("Select Treenode By Name", ThreadOption.UserInterface)> _
     Public Sub OnSelectTreenodeByName(ByVal sender As Object, ByVal e As EventArgs(Of String))
+        ' "nodeDetails" belongs to the module that owns manufacturers; the shell stands in for it and names the
+        ' manufacturer the views asked for (State "ManufacturerID").
+        If e.Data = "nodeDetails" Then
+            Dim id As Object = _rootWorkItem.State("ManufacturerID")
+            Dim asked = _rootWorkItem.Services.Get(Of TALMEBEX.FoodManagementProxyService.IFoodManagementProxyService)(True).GetFoods().ManufacturerList.FirstOrDefault(Function(m) id IsNot Nothing AndAlso m.ID = CType(id, Guid))
+            _status.Text = "Manufacturer asked for: " & If(asked Is Nothing, "none", asked.Name)
+            Return
+        End If
         Dim found As TreeNode() = _tree.Nodes.Find(e.Data, True)
         If found.Length > 0 AndAlso found(0) IsNot _tree.SelectedNode Then
             _tree.SelectedNode = found(0)

@@ -11,8 +11,8 @@ Public Class FoodSubcategoryJobTests
     Public Sub FISubcategoriesAreEditedAddedAndLeadToTheirManufacturer()
         Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
             Using driver As New ShellDriver()
-                driver.SelectNode("nodeSubcategoryDetails")
-                Assert.Empty(driver.Find(Of Panel)("pnlWorkspace").Controls)
+                ' The tree offers the subcategories of the delivery method in force only.
+                Assert.Empty(driver.Find(Of TreeView)("tvNavigation").Nodes.Find("nodeSubcategoryDetails", True))
                 driver.SelectNode("nodeSubcategory")
                 Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
                 Assert.Equal({"001 Milk, Whole", "002 Milk, Low Fat"}, ShellDriver.NavigatorItems(view))
@@ -38,8 +38,8 @@ Public Class FoodSubcategoryJobTests
                 ShellDriver.ClickNavigator(view, "<")
                 ShellDriver.ClickNavigator(view, "Edit")
                 ShellDriver.ClickLink(view, "llblManufacturer")
-                Assert.Equal("nodeDetails", driver.SelectedNode)
                 ' Outside formula categories a subcategory has no manufacturer of its own: none is handed on.
+                Assert.Equal("Manufacturer asked for: none", driver.Status)
                 Assert.Null(driver.Shell.RootWorkItem.State("ManufacturerID"))
             End Using
         End Using
@@ -48,8 +48,7 @@ Public Class FoodSubcategoryJobTests
     <Fact>
     Public Sub EBTSubcategoryIsAddedWithItsContainerAndPricesAndAnUnsavedOneDeleted()
         Using driver As New ShellDriver()
-            driver.SelectNode("nodeSubcategory")
-            Assert.Empty(driver.Find(Of Panel)("pnlWorkspace").Controls)
+            Assert.Empty(driver.Find(Of TreeView)("tvNavigation").Nodes.Find("nodeSubcategory", True))
             driver.SelectNode("nodeSubcategoryDetails")
             Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
 

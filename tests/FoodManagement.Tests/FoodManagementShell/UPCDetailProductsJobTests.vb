@@ -54,8 +54,8 @@ Public Class UPCDetailProductsJobTests
 
             ShellDriver.ClickNavigator(view, "Edit")
             ShellDriver.ClickLink(view, "llblInfoManufacturer")
-            Assert.Equal("nodeDetails", driver.SelectedNode)
             Assert.Equal(cheddar.Man_ID, driver.Shell.RootWorkItem.State("ManufacturerID"))
+            Assert.Equal("Manufacturer asked for: Dairy Best Farms", driver.Status)
         End Using
     End Sub
 
