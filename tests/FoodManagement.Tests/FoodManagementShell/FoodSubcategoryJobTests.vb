@@ -15,7 +15,7 @@ Public Class FoodSubcategoryJobTests
                 Assert.Empty(driver.Find(Of TreeView)("tvNavigation").Nodes.Find("nodeSubcategoryDetails", True))
                 driver.SelectNode("nodeSubcategory")
                 Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
-                Assert.Equal({"001 Milk, Whole", "002 Milk, Low Fat"}, ShellDriver.NavigatorItems(view))
+                Assert.Equal({"000 Milk, Whole", "002 Milk, Low Fat"}, ShellDriver.NavigatorItems(view))
 
                 ShellDriver.ClickNavigator(view, "Edit")
                 ShellDriver.Type(view, "txtSubcategory", "Milk, Whole Vitamin D")
@@ -51,30 +51,46 @@ Public Class FoodSubcategoryJobTests
             Assert.Empty(driver.Find(Of TreeView)("tvNavigation").Nodes.Find("nodeSubcategory", True))
             driver.SelectNode("nodeSubcategoryDetails")
             Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
+            ' The last category: the unchanged ones before it leave the lists the screen shows as it saves.
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
 
             ShellDriver.ClickNavigator(view, "Add")
             driver.Answer("Yes")
             ShellDriver.ClickNavigator(view, "Delete")
             Assert.Equal("Delete this Subcategory?", driver.MessageBoxes.Single())
-            Assert.Equal({"001 Milk, Whole", "002 Milk, Low Fat"}, ShellDriver.NavigatorItems(view))
+            Assert.Equal({"000 Cereal, Hot"}, ShellDriver.NavigatorItems(view))
 
-            ' Outside formula categories an EBT subcategory has the number 0.
+            ' Outside formula categories an EBT subcategory other than 000 stands only beside the category's 000.
             ShellDriver.ClickNavigator(view, "Add")
-            ShellDriver.Type(view, "txtSubcategoryNumber", "0")
-            ShellDriver.Type(view, "txtSubcategory", "Milk, Skim")
-            ShellDriver.Type(view, "txtReceiptName", "SKIM MILK")
+            ShellDriver.Type(view, "txtSubcategoryNumber", "1")
+            ShellDriver.Type(view, "txtSubcategory", "Cereal, Cold")
+            ShellDriver.Type(view, "txtReceiptName", "COLD CEREAL")
             ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
-            ShellDriver.Pick(view, "cboRulesUOM", "Gallons")
-            ShellDriver.Type(view, "txtUnitsPerContainer", "1")
-            ShellDriver.Pick(view, "cboUnitOfMeasure", "Gallons")
+            ShellDriver.Pick(view, "cboRulesUOM", "Ounces")
+            ShellDriver.Type(view, "txtUnitsPerContainer", "18")
+            ShellDriver.Pick(view, "cboUnitOfMeasure", "Ounces")
             ShellDriver.Pick(view, "cboIssuanceLevel", "Whole")
             driver.Save()
             Assert.Equal({"Delete this Subcategory?"}, driver.MessageBoxes)
-            Dim skim = driver.Server.GetFoods().FoodCategoryList(0).ProductList.Single(Function(p) p.Name = "Milk, Skim")
-            Dim container = skim.ProdContainerList.Single()
-            Assert.Equal(1D, container.UnitsPerContainerNr)
+            Assert.Equal({"000 Cereal, Hot", "001 Cereal, Cold"}, ShellDriver.NavigatorItems(view))
             Dim foods = driver.Server.GetFoods()
+            Dim container = foods.FoodCategoryList(2).ProductList.Single(Function(p) p.Name = "Cereal, Cold").ProdContainerList.Single()
+            Assert.Equal(18D, container.UnitsPerContainerNr)
             Assert.Equal(foods.PeerGroupList.Select(Function(g) g.ID).OrderBy(Function(id) id), container.ContainerPeerGroupList.Select(Function(p) p.PG_ID).OrderBy(Function(id) id))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SeededEBTSubcategoryIsEdited()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeSubcategoryDetails")
+            Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.Type(view, "txtReceiptName", "WHOLE MILK D")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Assert.Equal("WHOLE MILK D", driver.Server.GetFoods().FoodCategoryList(0).ProductList(0).ShortName)
         End Using
     End Sub
 
