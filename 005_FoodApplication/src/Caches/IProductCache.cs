@@ -3,7 +3,7 @@ using Food.Definitions.Models.Products;
 
 namespace Food.Application.Caches;
 
-public partial interface IProductCache
+public interface IProductCache
 {
     /// <summary>
     /// Null means nothing is cached for this exact pair, including a null variant id.

@@ -2,6 +2,10 @@ using Food.Definitions.Models.Tutorials;
 
 namespace Food.Application.Caches;
 
-public partial interface ITutorialCache
+public interface ITutorialCache
 {
+    /// <summary>
+    /// Tutorial content for the offers screens, held for the session.
+    /// </summary>
+    List<OffersTutorialModel> Tutorials { get; set; }
 }

@@ -3,7 +3,7 @@ using Food.Definitions.Models.Tutorials;
 
 namespace Food.Application.Caches;
 
-public partial interface ITutorialCache
+public interface ITutorialCache
 {
     /// <summary>
     /// Null until tutorials have been set.

@@ -11,7 +11,7 @@ namespace Food.Application.Caches;
 /// <summary>
 /// Live User data may be null while persisted values such as AccessToken are still present.
 /// </summary>
-public partial interface IUserCache
+public interface IUserCache
 {
     UserViewModel? User { get; }
 

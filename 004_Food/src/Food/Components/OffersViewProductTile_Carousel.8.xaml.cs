@@ -1,3 +1,4 @@
+using Food.Gateway;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
 using Microsoft.Maui.Layouts;
@@ -7,4 +8,12 @@ namespace Food.Components;
 
 public partial class OffersViewProductTile_Carousel : ContentView
 {
+    /// <summary>
+    /// Code-behind only; layout and bindings come from the paired XAML file.
+    /// </summary>
+    public OffersViewProductTile_Carousel()
+    {
+        // Must run first so XAML-declared children exist before any access.
+        InitializeComponent();
+    }
 }
