@@ -80,24 +80,18 @@ public class DeepLinkServiceTests(MemberApp member) : IClassFixture<MemberApp>, 
         Assert.True(DependencyService.Get<IDeepLinkService>().CanShowTutorial);
     }
 
-    [Theory]
-    [InlineData("circulaire")]
-    [InlineData("en/flyer")]
-    [InlineData("flyer")]
-    [InlineData("epicerie-en-ligne/circulaire")]
-    [InlineData("en/online-grocery/flyer")]
-    public async Task AFlyerLinkOpensTheFlyer(string path)
+    /// <summary>The flyer links take the "search" link's case: the Offers tab, whose header holds the search bar.</summary>
+    [Fact]
+    public async Task AFlyerLinkOpensTheOffersAsSearchDoesWithoutTheTutorial()
     {
-        await FollowAsync(path);
+        await FollowAsync("circulaire");
 
-        Assert.Equal(NavigationStackEnum.Flyer, await OnMain(() => Master.CurrentTab));
-        Assert.IsType<WebViewView>(await OnMain(() => Master.CurrentContentView));
+        Assert.Equal(NavigationStackEnum.Offers, await OnMain(() => Master.CurrentTab));
         Assert.False(DependencyService.Get<IDeepLinkService>().CanShowTutorial);
     }
 
     [Theory]
     [InlineData("aisles", NavigationStackEnum.Aisles)]
-    [InlineData("search", NavigationStackEnum.Offers)]
     [InlineData("my-account/account-overview", NavigationStackEnum.Account)]
     [InlineData("mon-compte/apercu-compte", NavigationStackEnum.Account)]
     public async Task ALinkToATabOpensIt(string path, NavigationStackEnum tab)

@@ -74,14 +74,11 @@ namespace Food.Services.Implementations
                         CanShowTutorial = true;
                         await App.MasterPage.SwitchToTabAsync(NavigationStackEnum.Home);
                         break;
-                    // The flyer links open the flyer's tab; "search" the offers, whose header holds the search bar.
                     case "circulaire":
                     case "en/flyer":
                     case "flyer":
                     case "epicerie-en-ligne/circulaire":
                     case "en/online-grocery/flyer":
-                        await App.MasterPage.SwitchToTabAsync(NavigationStackEnum.Flyer);
-                        break;
                     case "search":
                         await App.MasterPage.SwitchToTabAsync(NavigationStackEnum.Offers);
                         break;
