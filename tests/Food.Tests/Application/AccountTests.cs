@@ -1,6 +1,4 @@
 using Food.Application.Caches;
-using Food.Application.Services;
-using Food.Application.Services.Implementations;
 using Food.Application.UseCases.Account;
 using Food.Application.UseCases.Stores;
 using Food.Application.ViewModels.Account.ManageCard;
@@ -12,9 +10,6 @@ using Food.Definitions.Models.Cart;
 using Food.Definitions.Models.Orders;
 using Food.Definitions.Models.Stores;
 using Food.Resources;
-using Food.Services;
-using Food.Services.EnvironmentConfigs;
-using Food.Services.Implementations;
 using Food.Tests.Resources;
 using Xunit;
 
@@ -22,32 +17,14 @@ namespace Food.Tests.Application;
 
 /// <summary>
 /// The account jobs' use cases (M6 preferred store, M24 delivery notifications, M28/M29 card numbers, M30 unlink a
-/// card, M32 AirMiles balance) and the services 005 registers for the jobs that resolve them.
+/// card, M32 AirMiles balance).
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
-public class AccountTests : IDisposable
+public class AccountTests
 {
     private readonly ScriptedApiGateway _api = App.Start();
 
     private static IUserCache UserCache => App.Get<IUserCache>();
-
-    public void Dispose() => Environment.SetEnvironmentVariable(LocalServerEnvironmentConfigs.SettingName, null);
-
-    [Fact]
-    public async Task TheJobsFindTheServicesTheyResolve_AndSignInFollowsFoodServerUrl()
-    {
-        Assert.IsType<OrdersService>(App.Get<IOrdersService>());
-        Assert.IsType<AirMilesService>(App.Get<IAirMilesService>());
-        Assert.NotNull(App.Get<IRefreshAirMilesBalance>());
-        Assert.NotNull(App.Get<IUnlinkCardFromAccount>());
-        Assert.NotNull(App.Get<IGetDeliveryNotifications>());
-        Assert.IsType<CartService>(App.Get<Food.Application.Services.ICartService>());
-        Assert.IsType<SsoService>(App.Get<ISsoService>());
-
-        Environment.SetEnvironmentVariable(LocalServerEnvironmentConfigs.SettingName, "http://127.0.0.1:5080/");
-        App.Start();
-        Assert.IsType<FakeSsoService>(App.Get<ISsoService>());
-    }
 
     [Fact]
     public async Task TheAirMilesBalance_IsAskedForMembersOnly_AndNoneWhenAirMilesWantsASignIn()

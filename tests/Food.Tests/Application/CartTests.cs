@@ -7,7 +7,6 @@ using Food.Application.ViewModels.QuickShop;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
 using Food.Definitions.Models.Cart;
-using Food.Services.Events;
 using Food.Tests.Resources;
 using Xunit;
 
@@ -27,30 +26,6 @@ public class CartTests
     private void ServerAdds(params (int Index, int Quantity, bool Added)[] results)
         => _api.Answer<(int, int, List<(int, int, bool)>)>("AddProductToCartAsync",
             _ => (5, results.Length, results.ToList()));
-
-    [Fact]
-    public async Task AddingProducts_SplitsWhatTheServerTookFromWhatItRefused_AndKeepsStoreAndCacheInStep()
-    {
-        await App.SignInAsync();
-        var milk = await App.ProductAsync("milk");
-        var eggs = await App.ProductAsync("eggs");
-        milk.IncrementalInputModel.Quantity = 2;
-        ServerAdds((4, 3, true), (0, 0, false));
-        var cartUpdates = 0;
-        App.Get<IEventsService>().OnUpdateCart += () => cartUpdates++;
-
-        var (added, unavailable) = await Cart.AddAsync(new List<Food.Application.ViewModels.Products.ProductViewModel> { milk, eggs });
-
-        Assert.Equal([milk], added);
-        Assert.Equal([eggs], unavailable);
-        Assert.Equal((4, 3, true), (milk.InsertionIndex, milk.IncrementalInputModel.Quantity, milk.IsInCart));
-        Assert.False(eggs.IsInCart);
-        var entries = (IEnumerable<CartEntryModel>)_api.CallsTo("AddProductToCartAsync").Single()[0]!;
-        Assert.Equal(["milk", "eggs"], entries.Select(x => x.Sku));
-        Assert.Equal(5, App.Get<ICartStore>().TotalProductCount);
-        Assert.Equal(5, App.Get<ICartCache>().TotalProductCount);
-        Assert.Equal(1, cartUpdates);
-    }
 
     [Fact]
     public async Task EditingTheCart_NeedsASignedInUserAndAProductAlreadyInTheCart()

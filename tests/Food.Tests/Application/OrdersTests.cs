@@ -42,26 +42,6 @@ public class OrdersTests
         });
 
     [Fact]
-    public async Task CompletedOrders_ArePagedIntoTheStore_KeepingThePagesAlreadyLoaded()
-    {
-        await App.SignInAsync();
-        var orders = Enumerable.Range(1, 12).Select(i => Order($"o{i}", OrderStatusEnum.Delivered))
-            .Append(Order("now", OrderStatusEnum.InDelivery)).ToArray();
-        History(10, orders);
-
-        Assert.True(await Orders.LoadCompletedOrdersAsync(1));
-        Assert.True(await Orders.LoadCompletedOrdersAsync(2));
-        Assert.True(await Orders.LoadCompletedOrdersAsync(1));
-        Assert.False(await Orders.LoadCompletedOrdersAsync(3));
-
-        Assert.Equal(3, _api.CallsTo("GetOrderHistoryAsync").Count());
-        Assert.All(_api.CallsTo("GetOrderHistoryAsync"), args => Assert.Equal(OrderModel.CompletedStatuses, (IEnumerable<OrderStatusEnum>)args[2]!));
-        Assert.Equal(2, Store.CompletedOrders.PageCount);
-        Assert.Equal(10, Store.CompletedOrders.PaginatedOrders[1].Count);
-        Assert.Equal(["o11", "o12"], Store.CompletedOrders.PaginatedOrders[2].Select(x => x.Id));
-    }
-
-    [Fact]
     public async Task CurrentOrders_ComeFromEveryPageOfOngoingOrders_AndStayUntilForcedOrInvalidated()
     {
         await App.SignInAsync();

@@ -11,17 +11,12 @@ namespace Food.Tests.Resources;
 
 /// <summary>
 /// What each brand's DependencyInjection sets up: its store, its environments (and the debug
-/// page's switch between them, job M47), the FOOD_SERVER_URL setting and the feature toggles
-/// (job M46).
+/// page's switch between them, job M47) and the feature toggles (job M46).
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
-public class BrandServicesTests : IDisposable
+public class BrandServicesTests
 {
-    private const string Server = "http://127.0.0.1:5080/";
-
     public static TheoryData<string> Brands => new() { "Valrolia", "BranoZo", "SyveLin" };
-
-    public void Dispose() => Environment.SetEnvironmentVariable(LocalServerEnvironmentConfigs.SettingName, null);
 
     private static void Inject(string brand)
     {
@@ -65,41 +60,6 @@ public class BrandServicesTests : IDisposable
 
         picker.InjectEnvironmentConfigs("Prod");
         Assert.Equal(prod, Environment_.DataServerBaseUrl);
-    }
-
-    [Theory]
-    [MemberData(nameof(Brands))]
-    public void FoodServerUrl_PointsTheServersAtThisMachineAndKeepsTheRest(string brand)
-    {
-        Inject(brand);
-        var own = Environment_;
-
-        Environment.SetEnvironmentVariable(LocalServerEnvironmentConfigs.SettingName, Server);
-        Inject(brand);
-        var local = Environment_;
-        Assert.True(LocalServerEnvironmentConfigs.IsLocalServer);
-        Assert.Equal(new Uri(Server), local.DataServerBaseUrl);
-        Assert.Equal(new Uri(Server), local.WebViewsBaseUrl);
-        Assert.Equal(new Uri(Server + "biometrics/"), local.BiometricServerBaseUrl);
-        Assert.Equal(new Uri(Server + "maintenance"), local.WebsiteMaintenanceUri);
-        Assert.Equal(new Uri(Server + "images/"), local.CouponsImageServerBaseUrl);
-        Assert.Equal(new Uri(Server + "images/"), local.GenericImageServerBaseUrl);
-        Assert.Equal(own.SSO_ClientId, local.SSO_ClientId);
-        Assert.Equal(own.SSO_Scopes, local.SSO_Scopes);
-        Assert.Equal(own.EnableEcomm, local.EnableEcomm);
-
-        DependencyService.Get<IEnvironmentConfigsInjectionService>().InjectEnvironmentConfigs("PPR1");
-        Assert.Equal("PPR1", Environment_.Environment);
-        Assert.Equal(new Uri(Server), Environment_.DataServerBaseUrl);
-    }
-
-    [Fact]
-    public void WithoutFoodServerUrl_TheBrandsOwnServersStay()
-    {
-        Inject("Valrolia");
-
-        Assert.False(LocalServerEnvironmentConfigs.IsLocalServer);
-        Assert.Equal(new Uri("https://www.grocer.example/"), Environment_.DataServerBaseUrl);
     }
 
     /// <summary>

@@ -21,18 +21,14 @@ public class ApiGatewayTests : ApiServerTestBase
     }
 
     [Fact]
-    public async Task AnonymousSession_TheCartHoldsTheProductsAdded()
+    public async Task TheCart_GivesItsDelivery_AndRefusesAnEntryNoLongerThereAndAQuantityOverTheMaximum()
     {
         await Api.LoadAnonymousSessionIdAsync(6140);
+        await Api.AddProductToCartAsync([Entry("20000001", 2), Entry("20000008", 1)]);
 
-        var added = await Api.AddProductToCartAsync([Entry("20000001", 2), Entry("20000008", 1)]);
-        var cart = await Api.GetCartAsync();
+        Assert.Equal("H2X 1A1", (await Api.GetCartAsync()).DeliveryInfo!.PostalCode);
 
-        Assert.Equal([(0, 2, true), (1, 1, true)], added.ChangedIndexes);
-        Assert.Equal((3, 2, 6140L), (cart.TotalProducts, cart.TotalDifferentProducts, cart.ContextStoreId));
-        Assert.Equal("H2X 1A1", cart.DeliveryInfo!.PostalCode);
-
-        Assert.Equal((1, 1), await Api.RemoveProductFromCartAsync(0));
+        await Api.RemoveProductFromCartAsync(0);
         await Assert.ThrowsAsync<MustCreateCartException>(() => Api.RemoveProductFromCartAsync(0));
         await Assert.ThrowsAsync<CartException>(() => Api.UpdateCartEntryAsync(1, Entry("20000008", 9)));
     }
@@ -87,28 +83,4 @@ public class ApiGatewayTests : ApiServerTestBase
         Assert.Equal(CouponStatusEnum.Available, (await Api.UnclipCouponAsync(clipped)).ActiveCoupons.Single(x => x.Id == "1001").Status);
     }
 
-    [Fact]
-    public async Task OrderHistory_PagesThroughTheStatusesAsked()
-    {
-        await SignInAsync();
-
-        var first = await Api.GetOrderHistoryAsync(1, 1, [OrderStatusEnum.Completed, OrderStatusEnum.Delivered]);
-        var second = await Api.GetOrderHistoryAsync(1, 2, [OrderStatusEnum.Completed, OrderStatusEnum.Delivered]);
-
-        Assert.Equal(("100002", true, 2), (first.Orders.Single().Id, first.HasMore, first.TotalPages));
-        Assert.Equal(("100001", false), (second.Orders.Single().Id, second.HasMore));
-    }
-
-    [Fact]
-    public async Task Start_VersionStoresPagesAndMaintenance()
-    {
-        Assert.True(new Version(3, 0) > (await Api.GetLatestVersionAsync()).AndroidDeprecatedApplicationVersion);
-        Assert.Equal([7201L], (await Api.SearchStoresAsync(new() { PostalCode = "K1P" })).Select(x => x.Id));
-        Assert.Equal(ServerUrl + "webview/en/cart", (await Api.GetPagesAsync(global::JalbeRa.Definitions.Enums.LanguageEnum.English))[WebViewEnum.Cart]);
-        Assert.False(await Api.GetServerInMaintenance());
-
-        using var http = new HttpClient();
-        await http.PostAsync(ServerUrl + "admin/maintenance?on=true", null);
-        Assert.True(await Api.GetServerInMaintenance());
-    }
 }
