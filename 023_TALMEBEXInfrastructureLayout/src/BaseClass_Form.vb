@@ -119,12 +119,13 @@ Public Class BaseClass_Form
     ''' member up on System.Type itself); the views call this after InitializeComponent. When the source is given a
     ''' new list, .NET's CurrencyManager moves its position into that list before it reports the change of metadata to
     ''' the binding sources chained to it; Mono's reports it first, and a chained source then reads the current item
-    ''' past the new list's end. The position is moved in here first, ahead of the chained sources, which join later;
-    ''' the bound controls, which would read that item too, show the new list's item on the reset that follows.
+    ''' past the new list's end, or at -1 where an empty list left the position and the new list has items. The
+    ''' position is moved in here first, ahead of the chained sources, which join later; the bound controls, which
+    ''' would read that item too, show the new list's item on the reset that follows.
     ''' </summary>
     Protected Shared Sub KeepDataMember(ByVal source As BindingSource, ByVal dataMember As String)
         AddHandler source.CurrencyManager.MetaDataChanged, Sub(s, e)
-                                                               If source.Position < source.Count Then Return
+                                                               If source.Position < source.Count AndAlso (source.Position >= 0 OrElse source.Count = 0) Then Return
                                                                source.SuspendBinding()
                                                                source.CurrencyManager.Refresh()
                                                                source.ResumeBinding()

@@ -73,6 +73,19 @@ Public Class UPCDetailProductsJobTests
     End Sub
 
     <Fact>
+    Public Sub IncludeSwitchesFromAnEmptyInactiveListBackToTheActiveUPCs()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ' Milk has no inactive UPC.
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            Assert.Empty(ShellDriver.NavigatorItems(view))
+            ShellDriver.Click(view, "rdoIncludeActiveOnly")
+            Assert.Equal("Dairy Best Whole Milk, Gallon", view.Controls.Find("txtDescription", True).Single().Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub APLTypeSelectedAndCheckedIsSavedBesideTheOnesChecked()
         Using driver As New ShellDriver()
             driver.SelectNode("nodeProductDetails")
