@@ -1,8 +1,10 @@
 using System.Runtime.CompilerServices;
+using Food.Application.Caches;
 using Food.Application.Services.Models;
 using Food.Application.Stores.Orders;
 using Food.Application.ViewModels.Orders;
 using Food.Definitions.Gateways;
+using Food.Definitions.Models.Account;
 using Food.Definitions.Models.Orders;
 using Food.Services.Events;
 using JalbeRa.Helpers;
@@ -23,6 +25,7 @@ public class OrdersService : IOrdersService
     private static INetworkService _network => DependencyService.Get<INetworkService>();
     private static IEventsService _events => DependencyService.Get<IEventsService>();
     private static IWriteableOrderStore _orderStore => DependencyService.Get<IWriteableOrderStore>();
+    private static IUserCache _userCache => DependencyService.Get<IUserCache>();
 
     private readonly AsyncLock _mutex = new();
 
@@ -58,7 +61,8 @@ public class OrdersService : IOrdersService
     {
         using var _ = await _mutex.LockAsync();
 
-        if (!forceReload && _orderStore.CurrentOrders != null)
+        // A visitor has no account and so no orders: nothing is asked, the store keeps none.
+        if ((!forceReload && _orderStore.CurrentOrders != null) || !(_userCache.User?.AuthenticationStatus).IsConnected())
         {
             return;
         }
