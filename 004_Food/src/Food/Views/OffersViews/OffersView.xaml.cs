@@ -15,6 +15,7 @@ using Food.Extensions;
 using Food.Services.EnvironmentConfigs;
 using Food.Services.Events;
 using Food.Definitions.Enums;
+using Food.Definitions.Models.Account;
 using Food.Resources;
 using Food.Services;
 using Food.Components.Notifications;
@@ -71,14 +72,15 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
         // A null status, or any other value, removes neither incentive.
         switch (_userCache.User?.AuthenticationStatus)
         {
-            case AuthenticationStatus.Member:
+            case var member when member.IsMember():
+                _ = OffersViewVerticalStackLayout.Children.Remove(IncentiveAnonymous);
                 _ = OffersViewVerticalStackLayout.Children.Remove(IncentiveNotMember);
                 // With the removal at 153, the drawer stays only in the Valrolia app for users who
                 // are not AuthMember.
                 _ = OffersViewContentGrid.Children.Remove(OrderProgressDrawer);
                 
                 break;
-            case AuthenticationStatus.NotMember:
+            case var notMember when notMember.IsConnected():
                 _ = OffersViewVerticalStackLayout.Children.Remove(IncentiveAnonymous);
                 break;
             case AuthenticationStatus.Anonymous:
@@ -160,7 +162,7 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
             // This mirrors the removals at 138 and 153, so only a drawer still in the grid is
             // refreshed.
             if (OrderProgressDrawer != null && _appContext!.IsValroliaApp)
-                if (_userCache!.User?.AuthenticationStatus != AuthenticationStatus.Member)
+                if (!(_userCache!.User?.AuthenticationStatus).IsMember())
                 {
                     tasks.Add(OrderProgressDrawer.OnRefreshRequested());
                 }

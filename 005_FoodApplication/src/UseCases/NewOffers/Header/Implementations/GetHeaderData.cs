@@ -35,10 +35,10 @@ namespace Food.Application.UseCases.NewOffers.Header.Implementations
 				var auth = _userCache.User?.AuthenticationStatus ?? AuthenticationStatus.Anonymous;
 				offersViewHeaderViewModel.IsAnonymous = auth == AuthenticationStatus.Anonymous;
 				offersViewHeaderViewModel.WasMember = _userCache.User?.WasMember ?? false;
-				// A former member with NotMember status gets neither IsNotMember nor IsMember set,
+				// A former member signed in without membership gets neither IsNotMember nor IsMember set,
 				// only WasMember.
-				offersViewHeaderViewModel.IsNotMember = auth == AuthenticationStatus.NotMember && !offersViewHeaderViewModel.WasMember;
-				offersViewHeaderViewModel.IsMember = auth == AuthenticationStatus.Member;
+				offersViewHeaderViewModel.IsNotMember = auth.IsConnected() && !auth.IsMember() && !offersViewHeaderViewModel.WasMember;
+				offersViewHeaderViewModel.IsMember = auth.IsMember();
                 offersViewHeaderViewModel.Greeting = offersViewHeaderViewModel.FormatGreeting(_userCache.User?.FirstName ?? string.Empty);
                 // The font size is picked from the cash worth of the points, not from the point
                 // count; a missing worth is treated as zero.
