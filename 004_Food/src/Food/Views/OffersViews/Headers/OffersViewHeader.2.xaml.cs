@@ -220,10 +220,11 @@ namespace Food.Views.OffersViews.Headers
 
         /// <summary>
         /// A member sees the card; a signed-in user who is not one is invited to join; a visitor signs in first.
+        /// The aisle buttons hold the header's lock (their IsLockInUse is the header's) while they raise Clicked.
         /// </summary>
         private async void MyCardAisleButton_Clicked(Food.Views.OffersViews.AisleButton button)
         {
-            await HandleExceptionAsync(() => UseLockAsync(async () =>
+            await HandleExceptionAsync(async () =>
             {
                 if (_userCache.User?.IsMember == true)
                     await InnerNavigation.PushAsync(Food.Components.Account.Card.CardView.ForLoyalty(), true);
@@ -231,24 +232,24 @@ namespace Food.Views.OffersViews.Headers
                     await Navigation.PushAsync(JoinProgramPage.ForCurrentLoyalty());
                 else
                     await Navigation.PushAsync(new LoadingPage(true));
-            }));
+            });
         }
 
         private async void MyCoupondAisleButton_Clicked(Food.Views.OffersViews.AisleButton button)
         {
-            await HandleExceptionAsync(() => UseLockAsync(async () =>
+            await HandleExceptionAsync(async () =>
             {
                 if (_userCache.User?.IsMember == true)
                     await InnerNavigation.PushAsync(new AllCouponsView());
                 else
                     await InnerNavigation.PushModalAsync(new MyCouponsBottomDrawer());
-            }));
+            });
         }
 
         private async void MyRewardAisleButton_Clicked(Food.Views.OffersViews.AisleButton button) =>
-            await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.SwitchToTabAsync(NavigationStackEnum.Account_Loyalty)));
+            await HandleExceptionAsync(() => InnerNavigation.SwitchToTabAsync(NavigationStackEnum.Account_Loyalty));
 
         private async void ProductFinderAisleButton_Clicked(Food.Views.OffersViews.AisleButton button) =>
-            await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.PushAsync(_webViewService.GetProductFinderWebView(), true)));
+            await HandleExceptionAsync(() => InnerNavigation.PushAsync(_webViewService.GetProductFinderWebView(), true));
     }
 }
