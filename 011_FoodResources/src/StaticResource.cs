@@ -1686,9 +1686,10 @@ namespace Food.Resources
         public static string Tag_FilledCoupon => _tagService.Tag_FilledCoupon;
 
         /// <summary>
-        /// The filled coupon tag, as the offers header's coupon button (an image label) names it.
+        /// The glyph the offers header's coupon button (a label of the icon font) draws: the font has no filled
+        /// coupon tag of its own, so it reuses the offers tag, as Glyph_IconCalendar reuses a glyph.
         /// </summary>
-        public static string Glyph_IconTagCouponFilled => _tagService.Tag_FilledCoupon;
+        public static string Glyph_IconTagCouponFilled => Glyph_IconOffers;
 
         /// <summary>
         /// Gets the tag_ wine_ fruity and light_ fr.
