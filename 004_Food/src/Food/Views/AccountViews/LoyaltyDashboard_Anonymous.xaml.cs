@@ -63,6 +63,8 @@ public partial class LoyaltyDashboard_Anonymous : CustomContentView
 		NavigationBarVisibility = _env.EnableEcomm ? NavigationBarVisibilityEnum.Always : NavigationBarVisibilityEnum.Hidden;
 
 		InitializeComponent();
+        // A debug build shows the debug menu's item, as MaintenancePage shows its button.
+        DebugShelfItem.IsVisible = MasterPage.ShowDebugButton;
         this.TrackViewLoadingTime();
 		// The XAML binds to this view's own members (x:DataType is this class), so the view is its
 		// own binding source.
