@@ -1,5 +1,6 @@
 using System.Text.RegularExpressions;
 using Food.Resources;
+using Food.Tests.Jobs.Accounts;
 using Food.Tests.Jobs.Feed;
 using Food.Tests.Start;
 using Xunit;
@@ -8,7 +9,7 @@ namespace Food.Tests.Jobs.Debug;
 
 /// <summary>
 /// Jobs M42, M43 and M45-M50, each head started as the README says: the debug menu from MaintenancePage's settings
-/// button (the stand-in in maintenance), its pages driven as a user does; app links and the network on the feed.
+/// button (the stand-in in maintenance) or the visitor's account tab, its pages driven as a user does; app links and the network on the feed.
 /// </summary>
 public class DebugJobTests
 {
@@ -41,6 +42,23 @@ public class DebugJobTests
             app.Send("tap 1");
             await app.WaitForPageAsync("== Food.Pages.DebugPages.DebugPage");
         }
+    }
+
+    [Fact]
+    public async Task M45_TheVisitorsAccountTab_OpensTheDebugMenu_AndItsConfirmKeepsTheSession()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Accounts.Accounts.OpenAccountAsync(app, signIn: false, "Debug");
+
+        await app.TapAsync("Debug", "== Food.Pages.DebugPages.DebugPage", "button: Features");
+        await OpenAsync(app, Feed.Feed.Fr(GenericTextResource.ResourceManager, "DebugView_FeaturesToggle"), "FeatureTogglePages.FeatureTogglePage");
+        app.Send("tap Confirmer");
+
+        await Feed.Feed.LoadedAsync(app, signedIn: false);
+        await Task.Delay(TimeSpan.FromSeconds(5));
+        app.Send("page");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage");
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- alert") || x.StartsWith("-- crash report"));
     }
 
     [Fact]

@@ -1,11 +1,12 @@
 using Food.Resources;
+using Food.Tests.Jobs.Accounts;
 using Food.Tests.Start;
 using Xunit;
 
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// Jobs M8 (the offers feed), M9 (a product's varieties) and M10 (a product's page), each head started as the README
+/// Jobs M8 (the offers feed and its header's aisles), M22 (no order drawer for a visitor), M9 (a product's varieties) and M10 (a product's page), each head started as the README
 /// says, the user going through the screens.
 /// </summary>
 public class FeedJobTests
@@ -18,12 +19,41 @@ public class FeedJobTests
         await using var app = await HostSession.StartAsync("BranoZo");
         var shopOnline = Feed.Fr(OffersTextResource.ResourceManager, "StorePickUp_Button");
         string[] ads = [.. app.Server.Seed.Ads.Where(x => x.Section == "home_top").Select(x => $"/images/ads/{x.Id}.png")];
-        var feed = await Feed.OpenAsync(app, carousel: false, shown: [shopOnline, app.Server.Store(Feed.Store)!.Name, .. ads]);
+        // The seeded member (1 500 points) is greeted, shown the points and invited to nothing.
+        var greeting = Feed.Fr(OffersTextResource.ResourceManager, "Greeting_FirstName").Replace("{firstName}", app.Account().FirstName);
+        var feed = await Feed.OpenAsync(app, carousel: false, shown: [shopOnline, app.Server.Store(Feed.Store)!.Name, .. ads, greeting, "   1 500\n"]);
 
         Assert.DoesNotContain("<IconCartPlus>", feed);
+        Assert.DoesNotContain(Feed.Fr(OffersTextResource.ResourceManager, "Incentives_Join_Dortevik"), feed);
+        Assert.DoesNotContain(Feed.Fr(OffersTextResource.ResourceManager, "Incentives_Anonymous_Login"), feed);
         app.Send($"tap {shopOnline}");
 
         Assert.Contains("browser: opens https://www.branozo.example/", await app.WaitForReportAsync("browser:"));
+    }
+
+    [Fact]
+    public async Task AVisitor_StaysOnTheFeed_WithNoOrderDrawer_AndNoOrderAskedForOfTheServer()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.OpenAsync(app, signIn: false);
+
+        // The order drawer loads as the feed appears; a visitor's orders would be refused by the server (401).
+        await Task.Delay(TimeSpan.FromSeconds(6));
+        app.Send("page");
+        var feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", app.Name("20000001"));
+        Assert.DoesNotContain(Feed.Fr(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails"), feed);
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- alert") || x.StartsWith("-- crash report"));
+    }
+
+    [Fact]
+    public async Task TheHeadersCouponsAisle_OpensTheMembersCoupons()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        await Feed.OpenAsync(app, carousel: false, shown: Feed.Fr(OffersTextResource.ResourceManager, "TutorialBubble_First_Title"));
+
+        // The coupons' aisle draws the icon font's offers tag over its name.
+        var coupons = await app.TapAsync("button: <IconOffers>", "== Food.Pages.MasterPage", Feed.Fr(OffersTextResource.ResourceManager, "AllCoupons_AvailableCoupons"));
+        Assert.DoesNotContain("tag_coupon_filled", coupons);
     }
 
     [Fact]
