@@ -6,6 +6,7 @@ using Food.Application.Services;
 using Food.Application.UseCases.Stores;
 using Food.Application.ViewModels.Stores;
 using Food.Definitions.Enums;
+using Food.Definitions.Exceptions;
 using Food.Resources;
 using JalbeRa.Controls;
 using JalbeRa.Definitions;
@@ -221,7 +222,21 @@ namespace Food.Components.Stores
 
                     // Saved before either event is raised, so handlers see the new preferred
                     // store.
-                    await _savePreferredStore.ExecuteAsync(Store);
+                    try
+                    {
+                        await _savePreferredStore.ExecuteAsync(Store);
+                    }
+                    catch (StoreLoyaltyDoesNotMatchAccountLoyaltyException e)
+                    {
+                        // The server keeps a member to the stores of the card's program: the user is told why, on the
+                        // store's details, and chooses another store.
+                        await UseMainThreadAsync(async () =>
+                        {
+                            await Task.WhenAll(SelectButton.FadeTo(1, 150), SelectActivityIndicator.FadeTo(0, 150));
+                            await DisplayAlert(string.Empty, e.Message, GenericTextResource.Ok);
+                        });
+                        return;
+                    }
 
                     if (IsFromProfile)
                     {
