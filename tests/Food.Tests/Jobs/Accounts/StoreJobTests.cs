@@ -7,7 +7,7 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M6 (find and choose a store, its details, directions and call) and M7 (the invitation to join the store's
+/// Jobs M6 (find and choose a store, its details, directions and call; a store of another program refused) and M7 (the invitation to join the store's
 /// program and the onboarding), each head started as the README says, the user going through the screens.
 /// </summary>
 public class StoreJobTests
@@ -20,6 +20,12 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
         var list = await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store.Name);
+        // A store of another program than the member's card is refused by the server: the user is told so and stays.
+        app.Send($"tap {Feed.Feed.Action(list, app.Server.Store(7202)!.Name)}");
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_Services"));
+        app.Send($"tap {Account("StoreDetails_SelectButton")}");
+        Assert.Contains("The store's loyalty program is not the account's", await app.WaitForReportAsync("alert:"));
+        app.Send("ok");
         var entry = Feed.Feed.Action(list, "entry:");
         app.Send($"type {entry} {store.PostalCode[..3]}");
         app.Send($"send {entry}");
