@@ -104,7 +104,16 @@ public class QuickShopJobTests
         await using var app = await HostSession.StartAsync("Valrolia");
         var order = app.Account().Orders.Single(x => x.Status == "PENDING_PICKING");
         var details = Text(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails");
-        var feed = await Feed.OpenAsync(app, shown: details);
+        // The feed's order drawer is for a signed-in user who is not a member (a member's feed has none): the account's
+        // card is released, and its invitation to join answered "not now".
+        app.Server.CardsOf(app.Account()).Single().Owner = null;
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        await Accounts.Accounts.ChooseStoreAsync(app, Feed.Store);
+        var seeOffers = Text(OffersTextResource.ResourceManager, "OnboardingPage_Dortevik_SeeMyOffers");
+        await app.TapAsync(Text(AccountTextResource.ResourceManager, "JoinProgram_Dortevik_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
+        app.Send($"tap {seeOffers}");
+        var feed = await Feed.LoadedAsync(app, true, shown: details);
 
         Assert.Contains(Text(OffersTextResource.ResourceManager, "OrderStatus_In_Progress"), Feed.Around(feed, details, 0));
         Assert.Contains(app.Server.Store(order.StoreId)!.Name, Feed.Around(feed, details, 0));
