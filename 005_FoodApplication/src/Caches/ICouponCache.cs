@@ -5,7 +5,7 @@ using Food.Definitions.Models.Coupons;
 namespace Food.Application.Caches;
 
 /// <summary>
-/// AvailableCouponCount is computed from clipped coupons in the list, not taken from the server
+/// AvailableCouponCount is computed from the coupons in the list still to clip, not taken from the server
 /// counts.
 /// </summary>
 public partial interface ICouponCache

@@ -13,9 +13,10 @@ public enum CouponStatusEnum
     Burned,
     CLIPPABLE_PERMANENT,
     Active,
-    Unclipped,
     Used,
     CAN_CARD,
     IN_CARD,
     IN_WALLET,
+    /// <summary>A coupon not on the card, as LargeCoupon reads it: the status the API calls Available.</summary>
+    Unclipped = Available,
 }

@@ -136,13 +136,13 @@ public class CouponCache : BaseViewModel, ICouponCache
 
     /// <summary>
     /// AvailableCouponCount is worked out from the cached list, not from the arguments: with three
-    /// cached coupons, two of them clipped, it is 2 whatever couponsCount says.
+    /// cached coupons, two of them still to clip, it is 2 whatever couponsCount says.
     /// </summary>
     public void UpdateAvailableCouponCount(int couponsCount, int clippedCouponsCount)
     {
         CouponsCount = couponsCount;
         ClippedCouponCount = clippedCouponsCount;
-        AvailableCouponCount = Coupons?.Count(x => x.Status == CouponStatusEnum.Clipped) ?? 0;
+        AvailableCouponCount = Coupons?.Count(x => x.Status == CouponStatusEnum.Available) ?? 0;
         // Fires the coupon-changed event on every call, even when no count changed.
         _events.CouponChanged();
     }

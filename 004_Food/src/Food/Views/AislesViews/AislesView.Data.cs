@@ -57,7 +57,8 @@ public partial class AislesView
     protected override async Task OnCustomAppearing()
     {
         TotalProductCount = _cartCache.TotalProductCount.ToString();
-        if (!_firstTimeForInstance)
+        // Loaded once: a load that failed (offline) is tried again the next time the tab appears.
+        if (RootAisles is not null)
             return;
 
         await UseLoadingAsync(async () =>

@@ -156,8 +156,11 @@ public partial class OffersViewCouponsView : CustomContentView
 
     private async Task ClipAllCoupons()
     {
+        // Tracked before the clip runs, so it is recorded even if the clip fails.
+        _trackingService.TrackCouponClipAll(GetType());
         await _clipAllCoupons.ExecuteAsync();
         SetClipAllCouponButton();
+        OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
     }
 
     private void LoadMoreCouponsButton_Clicked(object sender, System.EventArgs e)

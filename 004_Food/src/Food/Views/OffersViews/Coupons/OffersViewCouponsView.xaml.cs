@@ -20,7 +20,6 @@ public partial class OffersViewCouponsView : CustomContentView
                 _trackingService.TrackCouponClipAll(GetType());
                 await _clipAllCoupons.ExecuteAsync();
                 SetClipAllCouponButton();
-                OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
             }
         });
     }
