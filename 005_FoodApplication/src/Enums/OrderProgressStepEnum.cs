@@ -10,5 +10,6 @@ public enum OrderProgressStepEnum
     Scheduled = 1,
     InProgress = 2,
     Ready = 3,
-    Delivered = 4
+    InDelivery = 4,
+    Delivered = 5
 }

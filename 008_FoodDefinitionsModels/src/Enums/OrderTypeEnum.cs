@@ -7,10 +7,11 @@ public enum OrderTypeEnum
 {
     Unknown,
     None,
-    Order,
     Sales,
     Refund,
     Pickup,
     TakeAway,
     DeliveryCharge,
+    /// <summary>A sale, as OrderViewModel's status labels read it: the type the API calls SALES.</summary>
+    Order = Sales,
 }

@@ -209,7 +209,7 @@ public class OrderViewModel : BaseViewModel
         {
             OrderProgressStepEnum.Scheduled => OffersTextResource.OrderStatus_Scheduled,
             OrderProgressStepEnum.InProgress => OffersTextResource.OrderStatus_In_Progress,
-            OrderProgressStepEnum.Ready => OffersTextResource.OrderStatus_Ready,
+            OrderProgressStepEnum.Ready or OrderProgressStepEnum.InDelivery => OffersTextResource.OrderStatus_Ready,
             OrderProgressStepEnum.Delivered => OffersTextResource.OrderStatus_Delivered,
             _ => null
         };
@@ -217,7 +217,8 @@ public class OrderViewModel : BaseViewModel
     /// <summary>
     /// Payment failures and merchant rejections still count as in progress, and cancelled orders
     /// are placed on the last step next to completed ones. The order history's statuses take the
-    /// step of their place in an order's course: placed, picked and paid, on its way, delivered.
+    /// step of their place in an order's course: placed, picked and paid, ready, in delivery,
+    /// delivered.
     /// </summary>
     private OrderProgressStepEnum GetProgressStep(OrderStatusEnum status)
     {
@@ -230,8 +231,9 @@ public class OrderViewModel : BaseViewModel
                 or OrderStatusEnum.StagedPendingPaymentCorrection or OrderStatusEnum.Paid => OrderProgressStepEnum
                     .InProgress,
             OrderStatusEnum.READY_FOR_PICKUP or OrderStatusEnum.DISPATCHED or OrderStatusEnum.READY_TO_DISPATCH
-                or OrderStatusEnum.StagedPendingDelivery or OrderStatusEnum.InDelivery
+                or OrderStatusEnum.StagedPendingDelivery
                 or OrderStatusEnum.PendingRedelivery => OrderProgressStepEnum.Ready,
+            OrderStatusEnum.InDelivery => OrderProgressStepEnum.InDelivery,
             OrderStatusEnum.Completed or OrderStatusEnum.Cancelled or OrderStatusEnum.Delivered => OrderProgressStepEnum.Delivered,
             _ => OrderProgressStepEnum.Unknown
         };

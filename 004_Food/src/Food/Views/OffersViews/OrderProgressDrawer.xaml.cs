@@ -147,8 +147,8 @@ public partial class OrderProgressDrawer : CustomContentView
         {
             await UseLockAsync(async () =>
             {
-                // This assumes an order is loaded. The XAML hides this button once the order can no
-                // longer be modified and disables it while the lock is held.
+                // This assumes an order is loaded. The XAML hides this button while the order is
+                // in delivery and disables it while the lock is held.
                 await InnerNavigation.PushAsync(await _webviews.GetOrderDetailWebViewAsync(OrderProgressDrawerViewModel.Order!.Id), false);
             });
         }

@@ -30,18 +30,19 @@ public partial class QuickShopView_Connected
 
     /// <summary>
     /// The tabs a user has: the usuals only for a member (the XAML also asks for the Valrolia app), previous
-    /// purchases for all (the XAML also asks for online grocery). The first tab is CurrentTabInit's.
+    /// purchases where the app sells online or where the quick shop starts on them (BranoZo), so that the tab it
+    /// starts on can be chosen again. The first tab is CurrentTabInit's.
     /// </summary>
     public QuickShopView_Connected()
     {
         ShowUsualsTab = _userCache.User?.AuthenticationStatus.IsMember() is true;
-        ShowPreviousPurchasesTab = true;
 
         InitializeComponent();
         this.TrackViewLoadingTime();
+        var first = CurrentTabInit();
+        ShowPreviousPurchasesTab = _env.EnableEcomm || first == PreviousPurchasesTab;
         BindingContext = this;
 
-        var first = CurrentTabInit();
         foreach (var tab in new[] { UsualsTab, PreviousPurchasesTab, FavouritesTab })
             tab.IsActive = tab == first;
         CurrentTab = first;

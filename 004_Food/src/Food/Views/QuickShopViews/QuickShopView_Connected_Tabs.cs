@@ -161,7 +161,7 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Collapsib
     {
         var addToCart = new CustomButton { Style = StaticStyle.MediumPrimaryButtonLight, Text = QuickShopTextResource.Connected_Favourites_AddToCart };
         addToCart.SetBinding(IsEnabledProperty, new Binding($"{nameof(Vm)}.{nameof(Vm.HasSelectedFavourites)}", source: this));
-        addToCart.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(() => _addAllSelectedProductsToCart.ExecuteAsync(Vm)));
+        addToCart.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(AddSelectedToCartAsync));
         var export = new CustomButton { Style = StaticStyle.MediumSecondaryButtonLight, Text = QuickShopTextResource.Connected_Favourites_Export };
         export.Clicked += async (_, _) => await HandleExceptionAsync(() => UseLockAsync(() => InnerNavigation.PushModalAsync(new QuickShop_ExportFavouritesDrawer(Vm))));
 
@@ -171,6 +171,17 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Collapsib
     }
 
     public QuickShopFavouritesViewModel Vm { get; } = new() { IsGroupedFavourites = true };
+
+    /// <summary>
+    /// The server's refusals untick their boxes; the quick shop then says that some products could not be added.
+    /// </summary>
+    private async Task AddSelectedToCartAsync()
+    {
+        var selected = Vm.SelectedFavouritesCount;
+        await _addAllSelectedProductsToCart.ExecuteAsync(Vm);
+        if (Vm.SelectedFavouritesCount < selected && Ancestors.OfType<QuickShopView_Connected>().FirstOrDefault() is { } quickShop)
+            await quickShop.AddErrorAsync(new AddToCartMultipleErrorsDismissableNotification());
+    }
 
     protected override async Task<IReadOnlyList<CollapsibleAisleGroupViewModel>> GetItemsAsync(bool refresh)
     {
