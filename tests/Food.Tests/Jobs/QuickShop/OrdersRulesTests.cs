@@ -63,7 +63,7 @@ public class OrdersRulesTests
     [InlineData(OrderStatusEnum.Open, DeliveryServiceTypeEnum.HomeDelivery, OrderProgressStepEnum.Scheduled, 1, true)]
     [InlineData(OrderStatusEnum.PendingPicking, DeliveryServiceTypeEnum.Pickup, OrderProgressStepEnum.InProgress, 2, false)]
     [InlineData(OrderStatusEnum.StagedPendingDelivery, DeliveryServiceTypeEnum.Pickup, OrderProgressStepEnum.Ready, 3, false)]
-    [InlineData(OrderStatusEnum.InDelivery, DeliveryServiceTypeEnum.HomeDelivery, OrderProgressStepEnum.Ready, 3, true)]
+    [InlineData(OrderStatusEnum.InDelivery, DeliveryServiceTypeEnum.HomeDelivery, OrderProgressStepEnum.InDelivery, 3, true)]
     [InlineData(OrderStatusEnum.Delivered, DeliveryServiceTypeEnum.HomeDelivery, OrderProgressStepEnum.Delivered, 3, true)]
     public void AnOrdersStep_FollowsItsStatusInTheHistory_AndAPickupShowsItsStore(OrderStatusEnum status,
         DeliveryServiceTypeEnum service, OrderProgressStepEnum step, int stepsDone, bool delivered)

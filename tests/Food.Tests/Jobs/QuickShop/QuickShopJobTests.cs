@@ -84,6 +84,25 @@ public class QuickShopJobTests
     }
 
     [Fact]
+    public async Task AFavouriteTheServerRefuses_IsUnticked_AndTheQuickShopSaysSomeCouldNotBeAdded()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        // The bananas are in the cart up to their maximum: the server refuses one more.
+        var max = app.Server.Products[Bananas].MaxQuantity;
+        app.Server.Add(app.Account().Cart, Bananas, max, false, null, null);
+        await FavouritesAsync(app);
+
+        await app.TapAsync(app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
+        await app.TapAsync(app.Name(Bananas), x => Feed.ActionBefore(x, app.Name(Bananas)).ToString(), x => x.Split("checkbox: on").Length == 3);
+        var added = await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart"),
+            Text(AislesTextResource.ResourceManager, "AddToCart_MultipleErrors_DismissableNotification"));
+
+        Assert.Contains($"[{Feed.ActionBefore(added, app.Name(Bananas))}] checkbox: off", added);
+        Assert.Contains($"[{Feed.ActionBefore(added, app.Name(Milk))}] checkbox: on", added);
+        Assert.Equal([(Bananas, max), (Milk, 1)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
+    }
+
+    [Fact]
     public async Task ExportingTheFavourites_SharesTheirListAsTheAppWritesIt()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
@@ -113,6 +132,26 @@ public class QuickShopJobTests
             await TapAsync(app, button, $"/orders/{order.Id} 200: ");
             await TapAsync(app, "<IconClose>", details);
         }
+    }
+
+    [Fact]
+    public async Task AnOrderInDelivery_OffersNoChange_AndTheHistoryShowsTheCancelledOrderAsCancelled()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var order = app.Account().Orders.Single(x => x.Status == "PENDING_PICKING");
+        (order.Status, order.Service) = ("IN_DELIVERY", "HOME_DELIVERY");
+        var details = Text(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails");
+        var myOrders = Text(QuickShopTextResource.ResourceManager, "Connected_PreviousOrders_MyOrders");
+        var previous = Text(QuickShopTextResource.ResourceManager, "Connected_Tab_PreviousPurchases");
+
+        var feed = await Feed.OpenAsync(app, shown: details);
+        Assert.DoesNotContain(Text(OffersTextResource.ResourceManager, "OrderStatus_ModifyOrder_Button"), Feed.Around(feed, details, 0));
+
+        await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), $"button: {previous}");
+        await TapAsync(app, previous, myOrders);
+        var cancelled = app.Account().Orders.Single(x => x.Status == "CANCELLED");
+        await TapAsync(app, myOrders, $"{Text(AccountTextResource.ResourceManager, "OrderStatus_Cancelled")}\n   {app.Server.Store(cancelled.StoreId)!.Name} - "
+            + ServerState.Money(ApiShapes.Total(app.Server, cancelled.Entries), "fr"));
     }
 
     [Fact]
