@@ -117,14 +117,10 @@ public class QuickShopJobTests
         Assert.Equal($"-- share: {Text(QuickShopTextResource.ResourceManager, "ExportProductList_MyFavourites")} {string.Concat(lines)} ", shared);
     }
 
-    [Fact]
-    public async Task TheOrderUnderWay_ShowsItsStepInTheDrawer_AndDetailsAndModifyOpenItsPage()
+    // The feed's order drawer is for a signed-in user who is not a member (a member's feed has none): the account's
+    // card is released, and its invitation to join answered "not now".
+    private static async Task<string> NonMembersFeedAsync(HostSession app, string details)
     {
-        await using var app = await HostSession.StartAsync("Valrolia");
-        var order = app.Account().Orders.Single(x => x.Status == "PENDING_PICKING");
-        var details = Text(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails");
-        // The feed's order drawer is for a signed-in user who is not a member (a member's feed has none): the account's
-        // card is released, and its invitation to join answered "not now".
         app.Server.CardsOf(app.Account()).Single().Owner = null;
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
@@ -132,7 +128,16 @@ public class QuickShopJobTests
         var seeOffers = Text(OffersTextResource.ResourceManager, "OnboardingPage_Dortevik_SeeMyOffers");
         await app.TapAsync(Text(AccountTextResource.ResourceManager, "JoinProgram_Dortevik_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
         app.Send($"tap {seeOffers}");
-        var feed = await Feed.LoadedAsync(app, true, shown: details);
+        return await Feed.LoadedAsync(app, true, shown: details);
+    }
+
+    [Fact]
+    public async Task TheOrderUnderWay_ShowsItsStepInTheDrawer_AndDetailsAndModifyOpenItsPage()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var order = app.Account().Orders.Single(x => x.Status == "PENDING_PICKING");
+        var details = Text(OffersTextResource.ResourceManager, "OrderStatus_OrderDetails");
+        var feed = await NonMembersFeedAsync(app, details);
 
         Assert.Contains(Text(OffersTextResource.ResourceManager, "OrderStatus_In_Progress"), Feed.Around(feed, details, 0));
         Assert.Contains(app.Server.Store(order.StoreId)!.Name, Feed.Around(feed, details, 0));
@@ -153,7 +158,7 @@ public class QuickShopJobTests
         var myOrders = Text(QuickShopTextResource.ResourceManager, "Connected_PreviousOrders_MyOrders");
         var previous = Text(QuickShopTextResource.ResourceManager, "Connected_Tab_PreviousPurchases");
 
-        var feed = await Feed.OpenAsync(app, shown: details);
+        var feed = await NonMembersFeedAsync(app, details);
         Assert.DoesNotContain(Text(OffersTextResource.ResourceManager, "OrderStatus_ModifyOrder_Button"), Feed.Around(feed, details, 0));
 
         await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), $"button: {previous}");
