@@ -113,8 +113,6 @@ public class WebViewServiceTests
         var view = await new WebViewService().GetAirMilesLoginWebViewAsync();
 
         Assert.Equal(new Uri("https://shop.test/en/airmiles/login"), view!.Uri);
-        Assert.True(view.HasNavigationBar);
-        Assert.True(view.HasBackButton);
     }
 
     #endregion
@@ -134,13 +132,11 @@ public class WebViewServiceTests
     }
 
     [Fact]
-    public async Task ASearchPutsTheKeywordInTheAddressAndLeavesTheTitleToTheSearchBar()
+    public async Task ASearchPutsTheKeywordInTheAddress()
     {
         var view = await new WebViewService().GetProductSearchWebViewAsync("pain blanc");
 
         Assert.Equal("https://shop.test/en/search?q=pain%20blanc", view!.Uri.OriginalString);
-        Assert.True(view.HasSearchBar);
-        Assert.Equal(string.Empty, view.Title);
     }
 
     [Fact]
@@ -166,13 +162,11 @@ public class WebViewServiceTests
     }
 
     [Fact]
-    public void AnAdOpensItsOwnAddressWithACloseButton()
+    public void AnAdOpensItsOwnAddress()
     {
         var ad = new WebViewService().GetAdsWebView(new Uri("https://ads.test/promo"));
 
         Assert.Equal(new Uri("https://ads.test/promo"), ad.Uri);
-        Assert.True(ad.HasCloseButton);
-        Assert.False(ad.HasBottomMenu);
     }
 
     #endregion

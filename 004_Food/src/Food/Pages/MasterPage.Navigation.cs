@@ -9,6 +9,7 @@ using Food.Views.AccountViews;
 using Food.Views.AislesViews;
 using Food.Views.OffersViews;
 using Food.Views.QuickShopViews;
+using Food.Views.WebViews;
 using JalbeRa.Controls;
 using JalbeRa.Interfaces;
 
@@ -416,7 +417,10 @@ public partial class MasterPage
             var target = _navigationManager.NavigationViews[ToStackEnum(tabEnum)];
             await EnsureRootAsync(target);
             if (thenPopToRoot)
+            {
                 await RemoveFromStackAsync(target, target.Stack.Skip(1).ToArray());
+                (target.Stack.FirstOrDefault() as WebViewView)?.DisplayFlyers();
+            }
             SetCurrentNavigationStack(target.NavigationType, false);
         });
 
@@ -523,7 +527,8 @@ public partial class MasterPage
     private void AccountTab_AccountButtonClicked(object sender, NavigationStackEnum e) => OnTabClicked(e);
 
     /// <summary>
-    /// A tap on another tab opens it where it was left; a tap on the current tab goes back to its root.
+    /// A tap on another tab opens it where it was left; a tap on the current tab goes back to its root (the flyer to
+    /// its first page, the flyers).
     /// </summary>
     private async void OnTabClicked(NavigationStackEnum tab)
     {

@@ -24,14 +24,20 @@ public enum WebViewClosureReasonEnum
 }
 
 /// <summary>
-/// A page of the grocer's web site shown inside the app, pushed on a tab of MasterPage or shown by WebViewPage.
-/// Its flags set the chrome around it (navigation bar, bottom menu, back and close buttons, search bar, title).
-/// The site's own pages talk back through messages: a "closeWebView" message raises Closing (or, with nobody
-/// listening, leaves the tab).
+/// A page of the grocer's web site shown inside the app, pushed on a tab of MasterPage or shown by WebViewPage, with
+/// the chrome its MasterPageOptions give it (navigation bar, back button and bottom menu unless its opener turns them
+/// off). Its flags are the flyer options its callers name. The site's own pages talk back through messages, posted to
+/// the web view's injected object: a "closeWebView" message raises Closing and, unless a listener handled it, leaves
+/// the view.
 /// </summary>
 public class WebViewView : CustomContentView
 {
     private const string CloseWebViewEvent = "closeWebView";
+
+    /// <summary>
+    /// The name under which the site's pages reach the app (window.jsBridge.postMessage(message)).
+    /// </summary>
+    public const string InjectedObjectName = "jsBridge";
 
     private static IFirebaseTrackingService _trackingService => DependencyService.Get<IFirebaseTrackingService>();
     private static IAppConfigsService _appConfigs => DependencyService.Get<IAppConfigsService>();
@@ -40,7 +46,7 @@ public class WebViewView : CustomContentView
     private static Food.Services.Events.IEventsService _events => DependencyService.Get<Food.Services.Events.IEventsService>();
 
     private readonly WebViewTrackingLinkModel? _trackingData;
-    private readonly bool _isAppPage;
+    private readonly bool _showProgressBarOnNavigationRequested;
     private readonly bool _enableCustomDeepLinks;
     private readonly AdvancedCustomWebView _webView;
     private bool _ready;
@@ -52,74 +58,73 @@ public class WebViewView : CustomContentView
     /// </summary>
     public event Handler? WebViewReady;
 
-    /// <param name="hasNavigationBar">Shows the app's navigation bar above the page.</param>
-    /// <param name="hasBottomMenu">Keeps the bottom menu under the page.</param>
-    /// <param name="hasBackButton">Shows the back button in the navigation bar.</param>
-    /// <param name="hasSearchBar">Puts the product search bar in the navigation bar.</param>
-    /// <param name="title">The title, or the search term when <paramref name="titleIsSearchTerm"/>.</param>
-    /// <param name="hasCloseButton">Shows a close button in the navigation bar.</param>
-    /// <param name="isAppPage">A page of the grocer's own site: its messages (close) are followed.</param>
-    /// <param name="titleIsSearchTerm">The title is the term searched, shown by the search bar rather than as a
-    /// title.</param>
+    /// <param name="isTrackingSpecificFlyerPage">A flyer page tracked as a page of its own.</param>
+    /// <param name="canDisplayFlyersOnClick">A click on its tab displays the flyers again (its first page).</param>
+    /// <param name="isFlyerPage">A flyer page.</param>
+    /// <param name="showProgressBarOnNavigationRequested">The progress bar shows again for each page the site
+    /// navigates to, not only for the first one.</param>
+    /// <param name="swipeTutorialText">The text of a flyer's swipe tutorial (no part of this build shows one).</param>
+    /// <param name="enableProgressBar">A progress bar shows while the page loads.</param>
+    /// <param name="swipeTutorialHidesAfterSeenOnce">The swipe tutorial shows once only.</param>
+    /// <param name="isSpecificLinkPage">A page opened on a specific link (an aisle's, a search's, a product's).</param>
     /// <param name="enableCustomDeepLinks">Links to the app's own deep-link host open in the app.</param>
-    public WebViewView(Uri uri, WebViewTrackingLinkModel? trackingData, bool hasNavigationBar, bool hasBottomMenu,
-        bool hasBackButton, bool hasSearchBar, string title, bool hasCloseButton, bool isAppPage,
-        bool titleIsSearchTerm, bool enableCustomDeepLinks)
+    public WebViewView(Uri uri, WebViewTrackingLinkModel? trackingData, bool isTrackingSpecificFlyerPage,
+        bool canDisplayFlyersOnClick, bool isFlyerPage, bool showProgressBarOnNavigationRequested,
+        string swipeTutorialText, bool enableProgressBar, bool swipeTutorialHidesAfterSeenOnce,
+        bool isSpecificLinkPage, bool enableCustomDeepLinks)
     {
         Uri = uri;
         _trackingData = trackingData;
-        _isAppPage = isAppPage;
+        CanDisplayFlyersOnClick = canDisplayFlyersOnClick;
+        IsFlyerPage = isFlyerPage;
+        _showProgressBarOnNavigationRequested = showProgressBarOnNavigationRequested;
         _enableCustomDeepLinks = enableCustomDeepLinks;
-        HasNavigationBar = hasNavigationBar;
-        HasBottomMenu = hasBottomMenu;
-        HasBackButton = hasBackButton;
-        HasSearchBar = hasSearchBar;
-        HasCloseButton = hasCloseButton;
-        Title = titleIsSearchTerm ? string.Empty : title;
-
-        this.SetNavigationBarVisibility(hasNavigationBar ? Definitions.Enums.NavigationBarVisibilityEnum.Visible : Definitions.Enums.NavigationBarVisibilityEnum.Hidden);
-        this.SetHasBottomMenu(hasBottomMenu);
-        this.SetHasBackButton(hasBackButton);
-        if (hasSearchBar)
-            this.SetTitleView(new Food.Views.OffersViews.SearchBar());
-        if (hasCloseButton)
-            this.SetToolbarItemsView(CreateCloseButton());
 
         // The site knows the app's session by the cookies the API set (JSESSIONID): the web view sends them too.
-        _webView = new AdvancedCustomWebView { Source = new UrlWebViewSource { Url = uri.AbsoluteUri }, Cookies = new System.Net.CookieContainer() };
+        _webView = new AdvancedCustomWebView { Source = new UrlWebViewSource { Url = uri.AbsoluteUri }, Cookies = new System.Net.CookieContainer(), InjectedObjectName = InjectedObjectName };
         foreach (var cookie in DependencyService.Get<Food.Definitions.Gateways.IApiGateway>().Cookies)
             _webView.Cookies.Add(cookie);
         _webView.Navigating += WebView_Navigating;
         _webView.Navigated += WebView_Navigated;
         _webView.MessageReceived += WebView_MessageReceived;
 
-        var loading = new ActivityIndicator { HorizontalOptions = LayoutOptions.Center, VerticalOptions = LayoutOptions.Center };
-        loading.SetBinding(ActivityIndicator.IsRunningProperty, new Binding(nameof(IsLoading), source: this));
-        loading.SetBinding(IsVisibleProperty, new Binding(nameof(IsLoading), source: this));
+        var content = new Grid { Children = { _webView } };
+        if (enableProgressBar || showProgressBarOnNavigationRequested)
+        {
+            var loading = new ActivityIndicator { HorizontalOptions = LayoutOptions.Center, VerticalOptions = LayoutOptions.Center };
+            loading.SetBinding(ActivityIndicator.IsRunningProperty, new Binding(nameof(IsLoading), source: this));
+            loading.SetBinding(IsVisibleProperty, new Binding(nameof(IsLoading), source: this));
+            content.Children.Add(loading);
+        }
 
-        Content = new Grid { Children = { _webView, loading } };
+        Content = content;
     }
 
     /// <summary>
-    /// The same page with its header in the given colours, the title drawn in <paramref name="headerTextColor"/>.
+    /// The same page with its header in the given colours and <paramref name="title"/> drawn in
+    /// <paramref name="headerTextColor"/>.
     /// </summary>
     public WebViewView(Uri uri, WebViewTrackingLinkModel? trackingData, Color headerBackgroundColor, Color headerTextColor,
-        bool hasNavigationBar, bool hasBottomMenu, bool hasBackButton, bool hasSearchBar, string title,
-        bool hasCloseButton, bool isAppPage, bool titleIsSearchTerm, bool enableCustomDeepLinks)
-        : this(uri, trackingData, hasNavigationBar, hasBottomMenu, hasBackButton, hasSearchBar, title, hasCloseButton,
-            isAppPage, titleIsSearchTerm, enableCustomDeepLinks)
+        bool isTrackingSpecificFlyerPage, bool canDisplayFlyersOnClick, bool isFlyerPage,
+        bool showProgressBarOnNavigationRequested, string title, bool enableProgressBar,
+        bool swipeTutorialHidesAfterSeenOnce, bool isSpecificLinkPage, bool enableCustomDeepLinks)
+        : this(uri, trackingData, isTrackingSpecificFlyerPage, canDisplayFlyersOnClick, isFlyerPage,
+            showProgressBarOnNavigationRequested, string.Empty, enableProgressBar, swipeTutorialHidesAfterSeenOnce,
+            isSpecificLinkPage, enableCustomDeepLinks)
     {
+        Title = title;
         this.SetHeaderBackgroundColor(headerBackgroundColor);
-        if (!hasSearchBar)
-            this.SetTitleView(new Label { Text = Title, TextColor = headerTextColor, Style = StaticStyle.NavigationPageTitle });
+        this.SetTitleView(new Label { Text = title, TextColor = headerTextColor, Style = StaticStyle.NavigationPageTitle });
     }
 
     public Uri Uri { get; }
-    public bool HasNavigationBar { get; }
-    public bool HasBottomMenu { get; }
-    public bool HasBackButton { get; }
-    public bool HasSearchBar { get; }
-    public bool HasCloseButton { get; }
+    public bool CanDisplayFlyersOnClick { get; }
+    public bool IsFlyerPage { get; }
+    public bool HasNavigationBar => this.GetNavigationBarVisibility() != Definitions.Enums.NavigationBarVisibilityEnum.Hidden;
+    public bool HasBottomMenu => this.GetHasBottomMenu();
+    public bool HasBackButton => this.GetHasBackButton();
+    public bool HasSearchBar => this.GetTitleView() is Food.Views.OffersViews.SearchBar;
+    public bool HasCloseButton => this.GetToolbarItemsView() is not null;
 
     /// <summary>
     /// True once a page failed to load or the site closed the view on an error.
@@ -151,19 +156,13 @@ public class WebViewView : CustomContentView
 
     private void Reload() => _webView.Reload();
 
-    private View CreateCloseButton()
+    /// <summary>
+    /// A flyer page that displays the flyers on a click (of its tab) goes back to its first page, the flyers.
+    /// </summary>
+    public void DisplayFlyers()
     {
-        var button = new CustomButton
-        {
-            FontFamily = StaticResource.FontCustomIcons,
-            FontSize = 16,
-            Style = StaticStyle.ToolbarIconButton,
-            Text = StaticResource.Glyph_IconClose,
-            VerticalOptions = LayoutOptions.Center,
-        };
-        button.Clicked += async (_, _) => await HandleExceptionAsync(async () =>
-            await UseLockAsync(async () => await InnerNavigation.PopAsync()));
-        return button;
+        if (CanDisplayFlyersOnClick)
+            _webView.Source = new UrlWebViewSource { Url = Uri.AbsoluteUri };
     }
 
     private void WebView_Navigating(object? sender, WebNavigatingEventArgs e)
@@ -179,7 +178,7 @@ public class WebViewView : CustomContentView
                 return;
             }
 
-            IsLoading = true;
+            IsLoading = !_ready || _showProgressBarOnNavigationRequested;
         });
     }
 
@@ -211,7 +210,7 @@ public class WebViewView : CustomContentView
     {
         HandleException(() =>
         {
-            if (!_isAppPage || JsonConvert.DeserializeObject<EventModel>(message) is not { } evt
+            if (JsonConvert.DeserializeObject<EventModel>(message) is not { } evt
                 || !string.Equals(evt.Event, CloseWebViewEvent, StringComparison.OrdinalIgnoreCase))
                 return;
 
@@ -225,11 +224,10 @@ public class WebViewView : CustomContentView
             };
             HasError = reason is WebViewClosureReasonEnum.Error;
 
-            // Whoever opened the view decides what closing means; with nobody listening it just leaves its tab.
-            if (Closing is null)
-                _ = InnerNavigation?.PopAsync();
-            else
-                Closing.InvokeCancellable(new CancellableEvent<WebViewClosureReasonEnum>(reason));
+            // A listener that takes the closing in hand marks it handled; otherwise the view leaves its tab (a listener
+            // that left it already leaves nothing to remove).
+            if (!Closing.InvokeCancellable(new CancellableEvent<WebViewClosureReasonEnum>(reason)))
+                _ = InnerNavigation?.RemoveAsync(this);
         });
     }
 }

@@ -79,11 +79,11 @@ public partial class FlyerTestPage : CustomContentPage
 	}
 
 	/// <summary>
-	/// Every retailer's flyer is shown the same way; only the URL differs. new Uri throws
+	/// Every retailer gets the same flyer-tracking settings; only the URL differs. new Uri throws
 	/// on a malformed URL, inside the HandleExceptionAsync wrapper.
 	/// </summary>
 	private WebViewView GenerateWebView(string url)
 	{
-		return new WebViewView(new Uri(url), null, hasNavigationBar: true, hasBottomMenu: true, hasBackButton: true, hasSearchBar: false, title: "", hasCloseButton: false, isAppPage: false, titleIsSearchTerm: false, enableCustomDeepLinks: true);
+		return new WebViewView(new Uri(url), null, isTrackingSpecificFlyerPage: true, canDisplayFlyersOnClick: true, isFlyerPage: true, showProgressBarOnNavigationRequested: false, swipeTutorialText: "", enableProgressBar: true, swipeTutorialHidesAfterSeenOnce: false, isSpecificLinkPage: false, enableCustomDeepLinks: true);
 	}
 }
