@@ -133,3 +133,27 @@ public sealed class HostPageHandler() : ViewHandler<IView, object>(new PropertyM
         element.Handler = handler;
     }
 }
+
+/// <summary>The platform's scroll views: each scrolls where the app asks (to a position or to an element) and then tells
+/// the view it is done, which completes the app's ScrollToAsync.</summary>
+public static class HostScrollViews
+{
+    public static void Attach(Window window) => window.DescendantAdded += (_, e) =>
+    {
+        if (e.Element is not ScrollView scroll)
+            return;
+        scroll.ScrollToRequested -= Scroll;
+        scroll.ScrollToRequested += Scroll;
+    };
+
+    static void Scroll(object sender, ScrollToRequestedEventArgs e)
+    {
+        var scroll = (ScrollView)sender;
+        var to = e.Mode == ScrollToMode.Element ? scroll.GetScrollPositionForElement((VisualElement)e.Element, e.Position) : new Point(e.ScrollX, e.ScrollY);
+        scroll.Dispatcher.Dispatch(() =>
+        {
+            ((IScrollViewController)scroll).SetScrolledPosition(to.X, to.Y);
+            ((IScrollView)scroll).ScrollFinished();
+        });
+    }
+}

@@ -11,6 +11,7 @@ using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
 using FoodHost;
+using JalbeRa.Controls;
 using JalbeRa.Controls.Popups.Services.Implementations;
 using JalbeRa.Definitions.Enums;
 using Microsoft.Maui.Controls.Internals;
@@ -74,6 +75,7 @@ sealed class Host
             HostPageHandler.Attach((Element)app, _context);
             _window = (Window)app.CreateWindow(new ActivationState(_context));
             HostPageHandler.Attach(_window, _context);
+            HostScrollViews.Attach(_window);
             // A phone lays out what is added to the screen before its next frame, as the host does then, not only
             // when it next reads the screen.
             var laying = false;
@@ -215,7 +217,8 @@ sealed class Host
             return url + " (not loaded: the app took it)";
         var request = new HttpRequestMessage(post ? HttpMethod.Post : HttpMethod.Get, url);
         var cookies = web.Cookies ??= new CookieContainer();
-        request.Headers.Add("Cookie", cookies.GetCookieHeader(request.RequestUri!));
+        if (cookies.GetCookieHeader(request.RequestUri!) is { Length: > 0 } cookie)
+            request.Headers.Add("Cookie", cookie);
         WebClient.SendAsync(request).ContinueWith(async answer =>
         {
             var html = answer.IsCompletedSuccessfully ? Regex.Match(await answer.Result.Content.ReadAsStringAsync(), "<body.*", RegexOptions.Singleline).Value : "";
@@ -246,6 +249,15 @@ sealed class Host
                         _webPages.Remove(web);
                         web.Source = new UrlWebViewSource { Url = to };
                     };
+                    return button;
+                })).Concat(Regex.Matches(html, "<button[^>]*onclick=\"([\\w$]+)\\.postMessage\\('([^']*)'\\)\"[^>]*>(.*?)</button>", RegexOptions.Singleline)
+                    .Where(post => post.Groups[1].Value == (web as AdvancedCustomWebView)?.InjectedObjectName).Select(post =>
+                {
+                    // The page's call to the object the app injected under its name: Android's bridge hands the
+                    // message to the web view on the main thread.
+                    var message = WebUtility.HtmlDecode(post.Groups[2].Value);
+                    var button = new Button { Text = Clean(post.Groups[3].Value, true) };
+                    button.Clicked += (_, _) => ((AdvancedCustomWebView)web).ReceiveMessage(message);
                     return button;
                 })).ToList());
                 ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
@@ -318,8 +330,10 @@ sealed class Host
     void Command(string line)
     {
         var words = line.Trim().Split(' ', 3, StringSplitOptions.RemoveEmptyEntries);
+        // A tap's number is an action's index only when it is the whole argument (`tap 57 Metcalfe Street` taps that text).
         Element Target() => words.Length < 2 ? null
-            : int.TryParse(words[1], out var n) ? (n >= 1 && n <= _actions.Count ? _actions[n - 1].Element : null)
+            : int.TryParse(words[1], out var n) && (words.Length == 2 || !words[0].Equals("tap", StringComparison.OrdinalIgnoreCase))
+                ? (n >= 1 && n <= _actions.Count ? _actions[n - 1].Element : null)
             : _actions.OrderBy(a => !a.Text.EndsWith(": " + string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase))
                 .FirstOrDefault(a => a.Text.EndsWith(string.Join(" ", words.Skip(1)), StringComparison.OrdinalIgnoreCase)).Element;
         switch (words.FirstOrDefault()?.ToLowerInvariant())

@@ -1,5 +1,6 @@
 // Stand-in for the grocery website as the app's web views open it: plain HTML pages computed from the state (the cart
-// page lists the session's cart, the checkout places the order, ...), found by the paths of the seed's pages. Also the
+// page lists the session's cart, the checkout places the order, ...), found by the paths of the seed's pages; the cart,
+// checkout, time slot and account pages offer the site's way out (a close control posting closeWebView). Also the
 // pictures the answers point at (images/...: a PNG drawn from the name), the maintenance address (503 while the switch
 // is on) and the switch itself (POST admin/maintenance?on=true|false).
 using System.IO.Compression;
@@ -55,6 +56,11 @@ public static class WebPages
               + $"<p>Store: {E(s.Store(a.StoreId)?.Name)}</p><p>E-receipts: {(a.Ereceipt ? "yes" : "no")}; substitutions: {(a.Substitution ? "yes" : "no")}</p>"
               + "<ul>" + string.Concat(s.CardsOf(a).Select(x => $"<li>Card {E(x.Seed.Number)} ({E(x.Seed.Type)})</li>")) + "</ul>";
 
+    /// <summary>The site's way out of a page the app shows: a control that posts the closeWebView event with its status
+    /// to the object the app injects (jsBridge).</summary>
+    static string Close(Ctx c, string status)
+        => $"<p><button onclick=\"jsBridge.postMessage('{E($"{{\"event\":\"closeWebView\",\"status\":\"{status}\"}}")}')\">{(c.Lang == "fr" ? "Fermer" : "Close")}</button></p>";
+
     static IResult Render(ServerState s, HttpContext http, PageSeed page, string lang, Dictionary<string, string> v)
     {
         var session = s.SessionOf(http.Request);
@@ -65,8 +71,8 @@ public static class WebPages
         switch (page.Kind)
         {
             case "cart":
-                return Html(title, cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries)
-                    + (cart.Entries.Count == 0 ? "" : $"<p><a href=\"{E(c.Abs(s.PagePath("checkout", lang)))}\">{E(s.Seed.Pages.First(x => x.Kind == "checkout").Title[lang])}</a></p>"));
+                return Html(title, (cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries)
+                    + (cart.Entries.Count == 0 ? "" : $"<p><a href=\"{E(c.Abs(s.PagePath("checkout", lang)))}\">{E(s.Seed.Pages.First(x => x.Kind == "checkout").Title[lang])}</a></p>")) + Close(c, "cancel"));
             case "checkout" when post && c.Account != null && cart!.Entries.Count > 0:
                 var order = new Order
                 {
@@ -75,11 +81,11 @@ public static class WebPages
                 };
                 c.Account.Orders.Add(order);
                 cart.Entries.Clear();
-                return Html(title, $"<p>Order <a href=\"{E(c.Abs(s.PagePath("order", lang, ("orderId", order.Id))))}\">{E(order.Id)}</a> placed.</p>");
+                return Html(title, $"<p>Order <a href=\"{E(c.Abs(s.PagePath("order", lang, ("orderId", order.Id))))}\">{E(order.Id)}</a> placed.</p>" + Close(c, "success"));
             case "checkout":
                 return Html(title, cart == null ? "<p>No session.</p>"
                     : $"<p>Pickup: {E(s.Store(session!.StoreId)?.Name)}</p>{Entries(s, c, cart.Entries)}"
-                      + (c.Account == null ? "<p>Sign in to place the order.</p>" : "<form method=\"post\"><button>Place the order</button></form>"));
+                      + (c.Account == null ? "<p>Sign in to place the order.</p>" : "<form method=\"post\"><button>Place the order</button></form>") + Close(c, "cancel"));
             case "flyer":
                 // The flyer of the session's store.
                 var flyerStore = s.Store(session?.StoreId);
@@ -106,7 +112,7 @@ public static class WebPages
                     : basket != null ? Html(basket.Name[lang], Products(s, c, basket.Skus.Where(s.Products.ContainsKey).Select(x => s.Products[x])))
                     : Html(title, $"<p>No aisle {E(v["aisle"])}.</p>", 404);
             case "account":
-                return Html(title, Account(s, c.Account));
+                return Html(title, Account(s, c.Account) + Close(c, "cancel"));
             case "timeslots":
                 var store = s.Store(session?.StoreId);
                 // Booking a day's first hour (POST ?slot=...) puts that pickup slot on the cart.
@@ -115,7 +121,8 @@ public static class WebPages
                 return Html(title, store == null ? "<p>No store chosen.</p>" : $"<p>{E(store.Name)}</p>"
                     + (cart?.Slot is { } booked ? $"<p>Booked: {booked:yyyy-MM-dd HH:mm}</p>" : "") + "<ul>" + string.Concat(ApiShapes.Days(s, store, 3)
                     .Where(d => d.OpenDay).Select(d => $"<li>{E(d.Date[..10])}: {E(d.HourFrom)} - {E(d.HourTo)}"
-                        + (cart == null ? "" : $"<form method=\"post\" action=\"?slot={E(d.Date[..10])}T{E(d.HourFrom)}\"><button>Book</button></form>") + "</li>")) + "</ul>");
+                        + (cart == null ? "" : $"<form method=\"post\" action=\"?slot={E(d.Date[..10])}T{E(d.HourFrom)}\"><button>Book</button></form>") + "</li>")) + "</ul>"
+                    + Close(c, cart?.Slot is null ? "cancel" : "success"));
             case "terms":
                 var account = s.Accounts.FirstOrDefault(x => $"{x.Id}" == v["account"]);
                 if (account != null && post)

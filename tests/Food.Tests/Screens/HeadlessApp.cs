@@ -99,6 +99,7 @@ public sealed class HeadlessApp : IAsyncDisposable
         ((Microsoft.Maui.Controls.Application)application).Handler = applicationHandler;
         Window = (Window)application.CreateWindow(new ActivationState(_context));
         HostPageHandler.Attach(Window, _context);
+        HostScrollViews.Attach(Window);
         AttachPages();
     }
 

@@ -68,6 +68,30 @@ public class CardLinkJobTests
     }
 
     [Fact]
+    public async Task AnAirMilesCard_WithThePostalCodeEmptied_SaysItIsRequired_AndTheAddressSuggestionMendsIt()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var account = Feed.Feed.Account(app);
+        app.Server.CardsOf(account).Single().Owner = null;
+        var step1 = await LinkCardStepAsync(app, 7201, Account("JoinProgram_AirMiles_LinkCard_Button"));
+        app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} 8001 111 2222");
+        await app.WaitForPageAsync(Page, "8001 111 2222");
+        var step2 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_MyPostalCode"), "H2X 1A2");
+        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_MyPostalCode")})")}");
+        await app.WaitForPageAsync(Page, $"entry:  ({Account("AddCard_MyPostalCode")})");
+
+        step2 = await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), Page, Account("AddCard_Dortevik_Profile_PostalCode_Required"));
+
+        // The view still answers: the address suggestion, tapped by its text, fills the postal code, and the card links.
+        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_AirMiles_Profile_Address")})")} 102 rue Pr");
+        await app.WaitForPageAsync(Page, "Montréal, QC H2X 1A2");
+        app.Send("tap 102 rue Principale");
+        await app.WaitForPageAsync(Page, "102 rue Principale (", "H2X 1A2 (");
+        await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), "== Food.Pages.Onboarding");
+        Assert.Equal(account, app.Server.Cards.Single(x => x.Seed.Number == "80011112222").Owner);
+    }
+
+    [Fact]
     public async Task ADortevikCard_IsLinkedThroughItsThreeSteps_AndTheEnrolmentIsConfirmed()
     {
         await using var app = await HostSession.StartAsync("BranoZo");

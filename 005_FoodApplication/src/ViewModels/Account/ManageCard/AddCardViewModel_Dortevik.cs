@@ -337,7 +337,7 @@ public class AddCardViewModel_Dortevik : BaseViewModel, IValidatable
     /// SelectedProvince is raised here as well so the picker refreshes together with the postal
     /// code feedback.
     /// </summary>
-    private void OnPostalCodeChanged()
+    protected void OnPostalCodeChanged()
     {
         RaisePropertyChanged(x => x.SelectedProvince);
         RaisePropertyChanged(x => x.PostalCodeMessage);
