@@ -8,7 +8,8 @@ namespace Food.Tests.Jobs.Browse;
 /// <summary>
 /// The web views a user opens from the head's start and leaves again: M13's cart and checkout, M24's service and time
 /// slot page and M33's newsletters (each closed by the site's own control, which posts closeWebView to the app), M16's
-/// aisle products (the back arrow) and M17's flyer (its tab shows the flyers again after a product was followed).
+/// aisle products (the back arrow) and M17's flyer (its tab shows the flyers again after a product was followed); and
+/// M50's cart page opened from the debug menu before the app has a session (the web view gets no cookies).
 /// </summary>
 public class WebViewJobTests
 {
@@ -102,5 +103,18 @@ public class WebViewJobTests
         var flyers = await app.TapAsync("button: " + flyer, Shown, "/fr/flyer 200: ");
 
         Assert.Contains("link: Bananes", flyers);
+    }
+
+    [Fact]
+    public async Task TheFeaturePagesCart_OpenedWithoutASession_LoadsTheSitesPage()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
+        await app.WaitForPageAsync("== Food.Pages.MaintenancePage", "<IconSettings>");
+        await app.TapAsync("button: <IconSettings>", "== Food.Pages.DebugPages.DebugPage", "button: Features");
+        await app.TapAsync("button: Features", "== ", "button: Cart");
+
+        var cart = await app.TapAsync("button: Cart", "== Food.Pages.WebViewPage", "/cart 200: ");
+
+        Assert.Contains("No session.", cart);
     }
 }
