@@ -76,7 +76,6 @@ public class WebViewView : CustomContentView
         Uri = uri;
         _trackingData = trackingData;
         CanDisplayFlyersOnClick = canDisplayFlyersOnClick;
-        IsFlyerPage = isFlyerPage;
         _showProgressBarOnNavigationRequested = showProgressBarOnNavigationRequested;
         _enableCustomDeepLinks = enableCustomDeepLinks;
 
@@ -119,7 +118,6 @@ public class WebViewView : CustomContentView
 
     public Uri Uri { get; }
     public bool CanDisplayFlyersOnClick { get; }
-    public bool IsFlyerPage { get; }
     public bool HasNavigationBar => this.GetNavigationBarVisibility() != Definitions.Enums.NavigationBarVisibilityEnum.Hidden;
     public bool HasBottomMenu => this.GetHasBottomMenu();
     public bool HasBackButton => this.GetHasBackButton();
