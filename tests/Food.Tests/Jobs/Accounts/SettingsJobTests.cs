@@ -36,7 +36,7 @@ public class SettingsJobTests
         foreach (var (name, path) in new[] { ("LegalMentions_TermsOfUse", "conditions-d-utilisation"), ("LegalMentions_Cookies", "temoins") })
         {
             await app.TapAsync($"button: {Account(name)}", "== Food.Pages.MasterPage", $"/{path} 200: ");
-            await app.TapAsync("<IconClose>", "== Food.Pages.MasterPage", Account("LegalMentions_TermsOfUse"));
+            await app.TapAsync("<IconLongArrowLeft>", "== Food.Pages.MasterPage", Account("LegalMentions_TermsOfUse"));
         }
     }
 }

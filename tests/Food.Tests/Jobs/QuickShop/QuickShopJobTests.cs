@@ -111,7 +111,7 @@ public class QuickShopJobTests
         foreach (var button in new[] { details, Text(OffersTextResource.ResourceManager, "OrderStatus_ModifyOrder_Button") })
         {
             await TapAsync(app, button, $"/orders/{order.Id} 200: ");
-            await TapAsync(app, "<IconClose>", details);
+            await TapAsync(app, "<IconLongArrowLeft>", details);
         }
     }
 
