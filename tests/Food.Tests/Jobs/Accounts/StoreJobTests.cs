@@ -57,7 +57,8 @@ public class StoreJobTests
             app.Server.Accounts.Remove(app.Account());
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_SignUp);
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_SignUp}");
-        await ChooseStoreAsync(app, Feed.Feed.Store);
+        // A store that sells nothing online: the new account has no cart, and works in the store chosen.
+        await ChooseStoreAsync(app, 6141);
 
         var getCard = Account("JoinProgram_Dortevik_GetCard_Button");
         await app.WaitForPageAsync("== Food.Pages.Onboarding.JoinProgramPage", getCard);
@@ -72,7 +73,9 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
         app.Send($"tap {seeOffers}");
 
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
-        Assert.Equal(Feed.Feed.Store, app.Account().StoreId);
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"),
+            app.Server.Seed.Aisles[0].Name.Fr);
+        Assert.Equal(6141, app.Account().StoreId);
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
     }
 }

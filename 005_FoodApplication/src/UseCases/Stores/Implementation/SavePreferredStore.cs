@@ -26,8 +26,8 @@ public class SavePreferredStore : ISavePreferredStore
             await _api.SetPreferredStoreAsync(store.Id);
 
         // The user's current context store is passed alongside the new preferred store and its
-        // loyalty program.
-        await _userCache.SavePreferredStoreAndStoreLoyalty(_userCache.User.ContextStore, storeDetails, store.LoyaltyProgram);
+        // loyalty program; a user with no context store yet (a new account) works in the store chosen.
+        await _userCache.SavePreferredStoreAndStoreLoyalty(_userCache.User.ContextStore ?? storeDetails, storeDetails, store.LoyaltyProgram);
 
         // The product finder is reloaded only for this app context and an authenticated user; a
         // null user skips it.
