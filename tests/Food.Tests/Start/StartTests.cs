@@ -23,11 +23,19 @@ public class StartTests
     }
 
     [Fact]
-    public async Task ServerMaintenanceOpensTheMaintenancePage()
+    public async Task ServerMaintenanceOpensTheMaintenancePage_AndItsEndTheNormalStart()
     {
         await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
         var page = await app.WaitForPageAsync("== Food.Pages.MaintenancePage", GenericTextResource.MaintenancePage_Subtitle);
 
         Assert.Contains(GenericTextResource.MaintenancePage_Title, page);
+
+        // Maintenance ends; the page checks again as it appears (back from the debug menu).
+        app.Server.Maintenance = false;
+        app.Send("tap <IconSettings>");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.DebugPage", "button: Features");
+        app.Send("tap 1");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", $"button: {OffersTextResource.LoadingPage_SignInPage_Skip}");
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- alert") || x.StartsWith("-- crash report"));
     }
 }

@@ -31,7 +31,8 @@ public partial class MaintenancePage : JalbeRa.Controls.CustomContentPage
     protected override async Task OnCustomAppearing()
     {
         // Skips the check on the first appearance of this instance; later appearances re-query the
-        // server and leave for the main page only when maintenance has ended.
+        // server and, once maintenance has ended, start the app again from its loading page (its
+        // checks and the session).
         if (!_firstTimeForInstance)
         {
             await HandleExceptionAsync(async () =>
@@ -40,7 +41,7 @@ public partial class MaintenancePage : JalbeRa.Controls.CustomContentPage
 
                 if (!isInMaintenance)
                 {
-                    await App.NavigateToPageAsync<MasterPage>();
+                    await App.NavigateToPageAsync<LoadingPage>();
                 }
             });
         }
