@@ -189,6 +189,7 @@ public static class DependencyInjection
         DependencyService.Register<ISearchActiveStores, Application.UseCases.Stores.Implementation.SearchActiveStores>();
         DependencyService.Register<ILoadStores, Application.UseCases.Stores.Implementation.LoadStores>();
         DependencyService.Register<ISavePreferredStore, Application.UseCases.Stores.Implementation.SavePreferredStore>();
+        DependencyService.Register<IVerifyLoyaltyChanged, Application.UseCases.Stores.Implementation.VerifyLoyaltyChanged>();
         DependencyService.Register<IGetDeliveryNotifications, Application.UseCases.Stores.Implementation.GetDeliveryNotifications>();
         // Sign-in and sign-up are qualified because the Authentication namespaces also hold an
         // AuthenticationService-related service type.

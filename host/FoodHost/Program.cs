@@ -33,7 +33,7 @@ return 0;
 sealed class Host
 {
     const string Help = "commands: page | tap N|text | type N text | send N | ok | cancel | finger ok|fail|cancel|lockout"
-                        + " | scan code | link url | permission grant|deny | network on|off | rotate 0|90|180|270 | quit";
+                        + " | scan code | link url | permission grant|deny | network on|off | rotate 0|90|180|270 | resume | quit";
     static readonly MethodInfo SendTapped = typeof(TapGestureRecognizer).GetMethod("SendTapped", BindingFlags.NonPublic | BindingFlags.Instance);
 
     readonly HostDispatcher _main = new();
@@ -352,6 +352,8 @@ sealed class Host
             case "permission" when words.Length == 2: _devices.SetPermission(words[1] == "grant"); break;
             case "network" when words.Length == 2: _devices.SetNetwork(words[1] == "on"); break;
             case "rotate" when words.Length == 2 && Enum.TryParse<DeviceRotation>("Rotation" + words[1], out var rotation): _devices.Rotate(rotation); break;
+            // The app put away and brought back, as Android stops and restarts the activity.
+            case "resume": ((IWindow)_window).Stopped(); ((IWindow)_window).Resumed(); break;
             case "quit": Environment.Exit(0); break;
             default: Say(Help); break;
         }

@@ -4,6 +4,7 @@ using Food.Application.Caches;
 using Food.Application.Services;
 using Food.Application.UseCases.Account;
 using Food.Application.UseCases.Biometric;
+using Food.Application.UseCases.Stores;
 using Food.Caches;
 using Food.Definitions.Gateways;
 using Food.Pages;
@@ -38,6 +39,7 @@ namespace Food
         private static IAuthenticationService _auth => DependencyService.Get<IAuthenticationService>();
         private static IReportingErrorService _reportingErrorService => DependencyService.Get<IReportingErrorService>();
         private static IVerifyBiometrySettingsChanged _verifyBiometrySettingsChanged => DependencyService.Get<IVerifyBiometrySettingsChanged>();
+        private static IVerifyLoyaltyChanged _verifyLoyaltyChanged => DependencyService.Get<IVerifyLoyaltyChanged>();
         private static IDeepLinkCache _deepLinkCache => DependencyService.Get<IDeepLinkCache>();
         private static ICheckServerMaintenance _checkServerMaintenance => DependencyService.Get<ICheckServerMaintenance>();
         private static ITranslateService _translateService => DependencyService.Get<ITranslateService>();
@@ -111,6 +113,9 @@ namespace Food
                 // Runs after Resume is raised, on every resume, on top of the once-only check on
                 // first page appearance.
                 await _verifyBiometrySettingsChanged.ExecuteAsync(CancellationToken.None);
+                // A store whose program changed while the app was away raises LoyaltyChanged, which
+                // starts the app again from LoadingPage (OnLoyaltyChanged).
+                await _verifyLoyaltyChanged.ExecuteAsync(CancellationToken.None);
 
                 // Only on iOS is the current page's appearing logic rerun on resume, whether it is
                 // the top of a NavigationPage root or the root itself.
