@@ -35,9 +35,16 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", service.Name.Fr,
             app.Server.Seed.ServiceCategories.Single(x => x.Id == service.Category).Name.Fr);
         app.Send($"tap {Account("StoreDetails_GetDirectionsButton")}");
-        Assert.Contains($"map: {store.Name}", await app.WaitForReportAsync("map:"));
+        Assert.Contains($"map: {store.Name} at {store.CivicAddress} {store.Street} {store.City}", await app.WaitForReportAsync("map:"));
         app.Send($"tap {Account("StoreDetails_CallMyStoreButton")}");
         Assert.EndsWith($"dials {string.Concat(store.Phone.Where(char.IsDigit))}", await app.WaitForReportAsync("phone:"));
+
+        // The details' button that goes back to the list reads as the list's purpose, and the store is chosen again.
+        var chooseAgain = Account("StoreSelectionPage_Title");
+        app.Send($"tap {chooseAgain}");
+        list = await app.WaitForPageAsync($"== Food.Pages.Stores.StoreSelectionPage {chooseAgain}", $"tap: {store.Name}");
+        app.Send($"tap {Feed.Feed.Action(list, store.Name)}");
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
 
         app.Send($"tap {Account("StoreDetails_SelectButton")}");
         var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");

@@ -279,11 +279,11 @@ namespace Food.Components.Stores
                         Name = Store.Name
                     };
 
-                    // The placemark carries both the civic address and the coordinates for the map
-                    // app.
+                    // The placemark carries both the street address (civic number and street) and the
+                    // coordinates for the map app.
                     var placemark = new Placemark
                     {
-                        Thoroughfare = Store.CivicAddress,
+                        Thoroughfare = Store.FormattedStreetAddress,
                         Locality = Store.City,
                         AdminArea = Store.Province == ProvinceEnum.Quebec ? "QC" : "ON",
                         CountryName = "Canada",
