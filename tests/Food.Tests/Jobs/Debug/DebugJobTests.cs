@@ -98,7 +98,8 @@ public class DebugJobTests
         app.Send("tap 1");
         await app.WaitForPageAsync("== Food.Pages.DebugPages.DebugPage");
         app.Send("tap 1");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", GenericTextResource.Error_Generic_Message);
+        // The app starts again from its greeting; the visitor's feed shows the error.
+        await Feed.Feed.OpenAsync(app, signIn: false, carousel: false, Feed.Feed.Fr(GenericTextResource.ResourceManager, "Error_Generic_Message"));
     }
 
     [Fact]
