@@ -41,9 +41,16 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", service.Name.Fr,
             app.Server.Seed.ServiceCategories.Single(x => x.Id == service.Category).Name.Fr);
         app.Send($"tap {Account("StoreDetails_GetDirectionsButton")}");
-        Assert.Contains($"map: {store.Name}", await app.WaitForReportAsync("map:"));
+        Assert.Contains($"map: {store.Name} at {store.CivicAddress} {store.Street} {store.City}", await app.WaitForReportAsync("map:"));
         app.Send($"tap {Account("StoreDetails_CallMyStoreButton")}");
         Assert.EndsWith($"dials {string.Concat(store.Phone.Where(char.IsDigit))}", await app.WaitForReportAsync("phone:"));
+
+        // The details' button that goes back to the list reads as the list's purpose, and the store is chosen again.
+        var chooseAgain = Account("StoreSelectionPage_Title");
+        app.Send($"tap {chooseAgain}");
+        list = await app.WaitForPageAsync($"== Food.Pages.Stores.StoreSelectionPage {chooseAgain}", $"tap: {store.Name}");
+        app.Send($"tap {Feed.Feed.Action(list, store.Name)}");
+        await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
 
         app.Send($"tap {Account("StoreDetails_SelectButton")}");
         var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");
@@ -63,7 +70,8 @@ public class StoreJobTests
             app.Server.Accounts.Remove(app.Account());
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_SignUp);
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_SignUp}");
-        await ChooseStoreAsync(app, Feed.Feed.Store);
+        // A store that sells nothing online: the new account has no cart, and works in the store chosen.
+        await ChooseStoreAsync(app, 6141);
 
         var getCard = Account("JoinProgram_Dortevik_GetCard_Button");
         await app.WaitForPageAsync("== Food.Pages.Onboarding.JoinProgramPage", getCard);
@@ -78,7 +86,9 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
         app.Send($"tap {seeOffers}");
 
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
-        Assert.Equal(Feed.Feed.Store, app.Account().StoreId);
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"),
+            app.Server.Seed.Aisles[0].Name.Fr);
+        Assert.Equal(6141, app.Account().StoreId);
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
     }
 }
