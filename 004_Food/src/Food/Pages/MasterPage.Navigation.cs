@@ -199,13 +199,16 @@ public partial class MasterPage
         _userCache.IsUserLoggedIn ? new QuickShopView_Connected() : new QuickShopView_Anonymous();
 
     /// <summary>
-    /// Visitors without an account get the anonymous dashboard; members their card dashboard; the others the
-    /// dashboard that invites them to join.
+    /// Visitors without an account get the anonymous dashboard; members their program's card dashboard; the others
+    /// the dashboard that invites them to join their program.
     /// </summary>
     private static CustomContentView CreateAccountRoot()
     {
         if (!_userCache.IsUserLoggedIn)
             return new LoyaltyDashboard_Anonymous();
+
+        if (_userCache.User?.StoreLoyalty == LoyaltyProgramEnum.Dortevik)
+            return new LoyaltyDashboard_Dortevik(_userCache.User.IsMember);
 
         return _userCache.User?.IsMember == true
             ? new LoyaltyDashboard_ThunderBucks()

@@ -12,11 +12,12 @@ namespace Food.Tests.Jobs.Accounts;
 /// </summary>
 public class AccountJobTests
 {
+    /// <summary>The account's program (Dortevik) picks both dashboards: its points and cards, then its invitation.</summary>
     [Fact]
     public async Task AMember_ReportsTheLastCardStolen_AndIsThenInvitedToJoin()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        await OpenAccountAsync(app, true, Account("Settings_ManageMyDortevikCard"));
+        var member = await OpenAccountAsync(app, true, Account("Settings_ManageMyDortevikCard"));
         var card = app.Server.CardsOf(Feed.Feed.Account(app)).Single();
 
         await app.TapAsync(Account("Settings_ManageMyDortevikCard"), "== Food.Pages.MasterPage", card.Seed.Number);
@@ -25,10 +26,12 @@ public class AccountJobTests
         var deactivate = Account("ManageMyCard_Dortevik_DeactivateCard");
         await app.TapAsync(card.Seed.Number, x => (Feed.Feed.Action(x, $"button: {card.Seed.Number}") + 1).ToString(), x => x.Contains(deactivate));
         await app.TapAsync(deactivate, x => (Feed.Feed.Action(x, deactivate) - 1).ToString(), x => x.Contains("button: ✓"));
-        var notMember = await app.TapAsync(deactivate, "== Food.Pages.MasterPage", Account("LoyaltyDashboard_ThunderBucks_AlreadyHaveCard"));
+        var notMember = await app.TapAsync(deactivate, "== Food.Pages.MasterPage", Account("AccountOverview_ExistingCardLinkIt"));
 
         Assert.Equal("STOLEN", card.Status);
         Assert.DoesNotContain(Account("Settings_ManageMyDortevikCard"), notMember);
+        Assert.Contains(Account("AccountOverview_JoinDortevikProgram"), notMember);
+        Assert.DoesNotContain("ThunderBucks", member + notMember);
     }
 
     /// <summary>From the head's start to the card view of the account's card, from the cards the account tab manages.</summary>
