@@ -292,7 +292,7 @@ public static class WebApi
         api.MapGet("products/search/variants/{sku}", (HttpContext http, string lang, string sku, string? genericId) => Web(s, http, lang, false, c =>
         {
             var variant = string.IsNullOrEmpty(genericId) ? s.Products.GetValueOrDefault(sku)?.Variant : genericId;
-            return Results.Json(s.Seed.Products.Where(x => variant != null && x.Variant == variant).Select(x => ApiShapes.Product(s, c, x)));
+            return Results.Json(s.Seed.Products.Where(x => variant != null && x.Variant == variant && x.Sku != sku).Select(x => ApiShapes.Product(s, c, x)));
         }));
 
         // A barcode no product has: an empty answer.

@@ -32,14 +32,15 @@ public class FeedJobTests
         await using var app = await HostSession.StartAsync("Valrolia");
         var feed = await Feed.OpenAsync(app);
         var varieties = Feed.Fr(AislesTextResource.ResourceManager, "ProductTile_OtherVarieties");
-        var apples = app.Server.Seed.Products.Where(x => x.Variant == "APPLES").Select(x => x.Name.Fr).ToArray();
+        // The feed's apples (the flyer's) have one other variety.
+        var other = app.Server.Seed.Products.Single(x => x.Variant == "APPLES" && !x.Flyer).Name.Fr;
 
         Assert.Single(feed.Split('\n'), x => x.EndsWith(varieties));
         app.Send($"tap {Feed.Action(feed, varieties)}");
 
-        var title = Feed.Fr(AislesTextResource.ResourceManager, "ProductTile_OtherVarieties_Plural").Replace("{count}", $"{apples.Length}");
+        var title = Feed.Fr(AislesTextResource.ResourceManager, "ProductTile_OtherVarieties_Singular");
         var drawer = Feed.Around(await app.WaitForPageAsync("== Food.Pages.MasterPage", title), title, 20);
-        Assert.All(apples, x => Assert.Contains(x, drawer));
+        Assert.Contains(other, drawer);
     }
 
     [Fact]
