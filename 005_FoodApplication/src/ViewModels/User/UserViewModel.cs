@@ -27,6 +27,7 @@ public class UserViewModel : BaseViewModel
     private CanadianDollarsViewModel _dortevikPointsTotalWorth = 0m;
     private bool _useElectronicReceipt;
     private uint _airMilesAvailableDollarAmount;
+    private bool _hasAirMilesBalance;
     private string? _productFinderWebviewUrl;
 
     public UserViewModel()
@@ -218,10 +219,19 @@ public class UserViewModel : BaseViewModel
     }
 
     /// <summary>
-    /// A null balance (AirMiles sign-in needed) shows as no dollars.
+    /// False until the balance is known: a null balance (AirMiles sign-in needed) leaves it unknown.
     /// </summary>
+    public bool HasAirMilesBalance
+    {
+        get => _hasAirMilesBalance;
+        private set => Set(ref _hasAirMilesBalance, value, nameof(HasAirMilesBalance));
+    }
+
     public void UpdateAirMilesBalance(AirMilesBalanceModel? balance)
-        => AirMiles_AvailableDollarAmount = balance?.AvailableDollarAmount ?? 0;
+    {
+        HasAirMilesBalance = balance != null;
+        AirMiles_AvailableDollarAmount = balance?.AvailableDollarAmount ?? 0;
+    }
 
     private void Set<T>(ref T field, T value, params string[] propertyNames)
     {
