@@ -12,6 +12,7 @@ using Food.Definitions.Models.Biometric;
 using Food.Definitions.Models.Cards;
 using Food.Definitions.Models.Cart;
 using Food.Definitions.Models.Coupons;
+using Food.Definitions.Models.DebugPage;
 using Food.Definitions.Models.Favourites;
 using Food.Definitions.Models.Orders;
 using Food.Definitions.Models.Products;
@@ -135,6 +136,11 @@ public class FakeApiGateway : IApiGateway, IDisposable
     public bool StoreHasProductFinder { get; }
     
     public (bool, string) TestsUI { get; }
+    public AuthenticationStatus? SimulatedStatus { get; }
+    public ApiConfigStore? ContextStore { get; }
+
+    /// <summary>The account's status: the simulated one when the debug page chose it, else the current user's.</summary>
+    private AuthenticationStatus Status => SimulatedStatus ?? _appGatewayUserContext.FakeAccountUserDetails.Item1.AuthenticationStatus;
 
     public FakeApiGateway() : this(false)
     {
@@ -145,13 +151,16 @@ public class FakeApiGateway : IApiGateway, IDisposable
     /// gateway. The constructor subscribes to sign-out so that the static cookie jar is dropped
     /// whenever the user signs out.
     /// </summary>
-    public FakeApiGateway(bool isEmptyUser, bool airMilesSessionExpired = false, bool userWasMember = false, bool storeHasProductFinder = false, (bool, string) testsUI = default)
+    public FakeApiGateway(bool isEmptyUser, bool airMilesSessionExpired = false, bool userWasMember = false, bool storeHasProductFinder = false, (bool, string) testsUI = default,
+        AuthenticationStatus? simulatedStatus = null, ApiConfigStore? contextStore = null)
     {
         IsEmptyUser = isEmptyUser;
         AirMilesSessionExpired = airMilesSessionExpired;
         UserWasMember = userWasMember;
         StoreHasProductFinder = storeHasProductFinder;
         TestsUI = testsUI;
+        SimulatedStatus = simulatedStatus;
+        ContextStore = contextStore;
         ((IJalbeRaEventsService)_events).OnUserSignedOut += ClearSessionAsync;
     }
 
@@ -165,7 +174,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
     }
 
     public Task<LatestVersionModel> GetLatestVersionAsync(CancellationToken cancellationToken = default)
-        => Task.FromResult(new LatestVersionModel(new Version("3.0"), new Version("3.0")));
+        => Task.FromResult(new LatestVersionModel(new Version("0.9"), new Version("0.9")));
 
     public Task<bool> LoadAuthenticatedSessionIdAsync()
     {
@@ -191,11 +200,15 @@ public class FakeApiGateway : IApiGateway, IDisposable
 
     #region Account
 
+    /// <summary>
+    /// The current user, with the simulated status and context store when the debug page chose them.
+    /// </summary>
     public virtual Task<(AccountUserDetailsModel, long?, LoyaltyProgramEnum)> GetAccountUserDetailsAsync(CancellationToken cancellationToken = default)
-        => Task.FromResult((_appGatewayUserContext.FakeAccountUserDetails.Item1,
-                _appGatewayUserContext.FakeAccountUserDetails.Item2?.Id,
-                _appGatewayUserContext.FakeAccountUserDetails.StoreLoyalty
-            ));
+    {
+        var (user, store, _, _, loyalty) = _appGatewayUserContext.FakeAccountUserDetails;
+        user.AuthenticationStatus = Status;
+        return Task.FromResult((user, ContextStore?.Id ?? store?.Id, ContextStore?.Loyalty ?? loyalty));
+    }
 
     public Task DeleteAccountAsync(CancellationToken cancellationToken = default) => Task.CompletedTask;
 
@@ -205,7 +218,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
         
         // Points are zeroed for an empty user or any non-authenticated status. A former member is
         // the exception and keeps random points even while unauthenticated.
-        var hasNoPoints = (IsEmptyUser || _appGatewayUserContext.FakeAccountUserDetails.Item1.AuthenticationStatus != AuthenticationStatus.Authenticated) && !UserWasMember;
+        var hasNoPoints = (IsEmptyUser || Status != AuthenticationStatus.Authenticated) && !UserWasMember;
         var points = (uint)_random.Next(10, 5000);
         decimal pointsWorth = _random.Next(1, 400);
         decimal totalWorth = _random.Next(1, 500);
@@ -257,10 +270,11 @@ public class FakeApiGateway : IApiGateway, IDisposable
 
         // The yielded cards depend on the authentication status read at enumeration time. The
         // method is enumerated twice, once for the Any check and once for the model, so each
-        // enumeration produces new CardModel instances.
-        static IEnumerable<CardModel> GetCards()
+        // enumeration produces new CardModel instances. The status is the simulated one when the debug
+        // page chose it.
+        IEnumerable<CardModel> GetCards()
         {
-            switch (_appGatewayUserContext.FakeAccountUserDetails.Item1.AuthenticationStatus)
+            switch (Status)
             {
                 case AuthenticationStatus.Authenticated:
                     yield return
@@ -1056,9 +1070,9 @@ public class FakeApiGateway : IApiGateway, IDisposable
               "wednesdayFrom": "07:00", "wednesdayTo": "23:00", "thursdayFrom": "07:00", "thursdayTo": "23:00", "fridayFrom": "07:00", "fridayTo": "23:00",
               "saturdayFrom": "07:00", "saturdayTo": "23:00", "sundayFrom": "07:00", "sundayTo": "23:00" },
             "storeServices": [ { "storeServiceOfferedId": 3, "storeId": 6141, "valroliaServiceId": "BAKERY" } ] },
-          { "storeId": 6142, "bannerId": 2, "name": "Marché Exemple Ottawa", "civicAddress": "75", "street": "rue Bank", "city": "Ottawa",
+          { "storeId": 390, "bannerId": 2, "name": "Marché Exemple Ottawa", "civicAddress": "75", "street": "rue Bank", "city": "Ottawa",
             "province": "ON", "postalCode": "K1P 5N2", "storePhone": "613 555-0100", "latitude": 45.4215, "longitude": -75.6972, "active": true,
-            "loyaltyProgram": 1, "valroliaStoreId": 415,
+            "loyaltyProgram": 4, "valroliaStoreId": 415,
             "weeklySchedule": { "scheduleId": "S3", "mondayFrom": "08:00", "mondayTo": "21:00", "tuesdayFrom": "08:00", "tuesdayTo": "21:00",
               "wednesdayFrom": "08:00", "wednesdayTo": "21:00", "thursdayFrom": "08:00", "thursdayTo": "21:00", "fridayFrom": "08:00", "fridayTo": "21:00",
               "saturdayFrom": "08:00", "saturdayTo": "21:00", "sundayFrom": "10:00", "sundayTo": "18:00" } }

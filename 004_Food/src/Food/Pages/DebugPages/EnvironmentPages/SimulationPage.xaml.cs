@@ -232,8 +232,9 @@ public partial class SimulationPage : JalbeRa.Controls.CustomContentPage
 
     /// <summary>
     /// Applies the choice: the environment, the gateway (the server's, or the fake one with or without account data,
-    /// wrapped slow or flaky), the app version outside production and, for a simulated first use, the local data
-    /// wiped. The app then starts again from its first page, signed out, on the new setup.
+    /// the simulated connection status and, when asked, the Ontario context store, wrapped slow or flaky), the app
+    /// version outside production and, for a simulated first use, the local data wiped. The app then starts again
+    /// from its first page, signed out, on the new setup.
     /// </summary>
     private async void ConfirmButton_Clicked(object sender, EventArgs e)
     {
@@ -241,7 +242,8 @@ public partial class SimulationPage : JalbeRa.Controls.CustomContentPage
         {
             _envInjection.InjectEnvironmentConfigs(SelectedEnvironment);
             DependencyService.RegisterSingleton(Wrap<IApiGateway>(UseMock
-                ? new FakeApiGateway(!UseFakeAccountData, userWasMember: WasMember, storeHasProductFinder: StoreHasProductFinder, testsUI: (IsTestUI, SelectedTestUIScenario?.Value))
+                ? new FakeApiGateway(!UseFakeAccountData, userWasMember: WasMember, storeHasProductFinder: StoreHasProductFinder, testsUI: (IsTestUI, SelectedTestUIScenario?.Value),
+                    simulatedStatus: SelectedStatus?.Value, contextStore: IsOntarioStore ? Stores[1] : null)
                 : new ApiGateway()));
             DependencyService.RegisterSingleton<IAppVersionService>(SelectedEnvironment != "Prod" && !string.IsNullOrWhiteSpace(Version)
                 ? new FakeAppVersionService(Version)
