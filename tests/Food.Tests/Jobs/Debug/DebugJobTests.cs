@@ -45,6 +45,19 @@ public class DebugJobTests
     }
 
     [Fact]
+    public async Task M45_TheLargeCouponsFeature_BeforeAnyUserIsCached_ShowsTheCoupons()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo", maintenance: true);
+        await OpenDebugMenuAsync(app);
+        await OpenAsync(app, "Features", "FeaturePages.FeaturesPage");
+
+        // No coupon of the stand-in is a product of Quebec or Canada: no tile reads the icon, which needs a cached user.
+        app.Send("tap Large coupons (343px)");
+        await app.WaitForPageAsync("== Food.Pages.DebugPages.FeaturePages.LargeCouponsPage", "/images/coupons/1001.png");
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
+    }
+
+    [Fact]
     public async Task M45_TheVisitorsAccountTab_OpensTheDebugMenu_AndItsConfirmKeepsTheSession()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
