@@ -78,6 +78,7 @@ Public Class BaseClass_Form
             For Each binding As Binding In control.DataBindings
                 If TypeOf binding.DataSource Is BindingSource AndAlso sources.Add(DirectCast(binding.DataSource, BindingSource)) Then
                     WatchCurrentItem(DirectCast(binding.DataSource, BindingSource))
+                    ReportFirstItem(DirectCast(binding.DataSource, BindingSource))
                 End If
             Next
             For Each child As Control In control.Controls
@@ -111,6 +112,25 @@ Public Class BaseClass_Form
                                            End If
                                        End Sub
         watch()
+    End Sub
+
+    ''' <summary>
+    ''' When an item comes into an empty list, .NET's CurrencyManager moves from -1 onto it and reports its current
+    ''' item changed: the views validate a new item on that report, and the binding sources chained to the source take
+    ''' the new item's lists. Mono's moves without reporting it, so the first subcategory of an empty category went
+    ''' unvalidated and its container's fields were written nowhere. The report is given here, where it is missing.
+    ''' </summary>
+    Private Shared Sub ReportFirstItem(ByVal source As BindingSource)
+        Dim lastPosition As Integer = source.Position
+        Dim reportedAt As Integer = -2
+        AddHandler source.CurrentChanged, Sub(s, e) reportedAt = source.Position
+        AddHandler source.PositionChanged, Sub(s, e)
+                                               If lastPosition < 0 AndAlso source.Position >= 0 AndAlso reportedAt <> source.Position Then
+                                                   source.CurrencyManager.Refresh()
+                                               End If
+                                               lastPosition = source.Position
+                                               reportedAt = -2
+                                           End Sub
     End Sub
 
     ''' <summary>

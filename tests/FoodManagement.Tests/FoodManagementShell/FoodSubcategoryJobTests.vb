@@ -105,4 +105,67 @@ Public Class FoodSubcategoryJobTests
         End Using
     End Sub
 
+    ''' <summary>Adds and saves the category 07 Juice, which has no subcategories, in the Food Categories view.</summary>
+    Private Shared Sub AddJuiceCategory(ByVal driver As ShellDriver)
+        driver.SelectNode("nodeCategory")
+        Dim view As FoodCategoryView = driver.View(Of FoodCategoryView)()
+        ShellDriver.ClickNavigator(view, "Add")
+        ShellDriver.Type(view, "CategoryNumber", "7")
+        ShellDriver.Type(view, "txtCategoryName", "Juice")
+        ShellDriver.Type(view, "txtShortName", "JUICE")
+        ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
+        driver.Save()
+    End Sub
+
+    ' The first subcategory of a category with none (FI, then EBT with its container) is validated as it is filled
+    ' in, as the others are (the name left empty is reported), and is saved with all that was entered.
+    <Fact>
+    Public Sub FirstSubcategoryOfAnEmptyCategoryIsValidatedAndSavedWhole()
+        Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
+            Using driver As New ShellDriver()
+                AddJuiceCategory(driver)
+                driver.SelectNode("nodeSubcategory")
+                Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
+                For i As Integer = 1 To 3
+                    ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+                Next
+                ShellDriver.ClickNavigator(view, "Add")
+                ShellDriver.Type(view, "txtSubcategoryNumber", "0")
+                ShellDriver.Type(view, "txtReceiptName", "JUICE")
+                ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
+                ShellDriver.Pick(view, "cboRulesUOM", "Fluid Ounces")
+                Assert.Contains("Subcategory Name is required.", driver.Messages)
+                ShellDriver.Type(view, "txtSubcategory", "Juice, Orange")
+                driver.Save()
+                Assert.Empty(driver.MessageBoxes)
+                Dim juice = driver.Server.GetFoods().FoodCategoryList.Single(Function(c) c.Name = "Juice").ProductList.Single()
+                Assert.Equal({"Juice, Orange", "FLOZ"}, {juice.Name, juice.UOMCd})
+            End Using
+        End Using
+        Using driver As New ShellDriver()
+            AddJuiceCategory(driver)
+            driver.SelectNode("nodeSubcategoryDetails")
+            Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
+            For i As Integer = 1 To 3
+                ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Next
+            ShellDriver.ClickNavigator(view, "Add")
+            ShellDriver.Type(view, "txtSubcategoryNumber", "0")
+            ShellDriver.Type(view, "txtReceiptName", "JUICE 64OZ")
+            ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
+            ShellDriver.Pick(view, "cboRulesUOM", "Fluid Ounces")
+            ShellDriver.Type(view, "txtUnitsPerContainer", "64")
+            ShellDriver.Pick(view, "cboUnitOfMeasure", "Fluid Ounces")
+            ShellDriver.Pick(view, "cboIssuanceLevel", "Whole")
+            Assert.Contains("Subcategory Name is required.", driver.Messages)
+            ShellDriver.Type(view, "txtSubcategory", "Juice, 64 oz")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Dim juice = driver.Server.GetFoods().FoodCategoryList.Single(Function(c) c.Name = "Juice").ProductList.Single()
+            Dim container = juice.ProdContainerList.Single()
+            Assert.Equal({"Juice, 64 oz", "FLOZ", "FLOZ"}, {juice.Name, juice.UOMCd, container.ContainerSizeCd})
+            Assert.Equal(64D, container.UnitsPerContainerNr)
+        End Using
+    End Sub
+
 End Class
