@@ -30,6 +30,7 @@ Public Class WICDateTimePicker
     Private _format As String = "MM/dd/yyyy"
     Private _readOnly As Boolean
     Private _showing As Boolean
+    Private _droppedDown As Boolean
 
     Public Event DateOnlyChanged As EventHandler
 
@@ -88,6 +89,7 @@ Public Class WICDateTimePicker
                 Else
                     _empty = False
                     MyBase.CustomFormat = _format
+                    Me.Invalidate()
                     Me.Value = shown
                 End If
             Finally
@@ -117,14 +119,17 @@ Public Class WICDateTimePicker
         End Get
     End Property
 
+    ' Mono's picker does not redraw for a new CustomFormat: a box emptied, or filled with its hidden value, is redrawn.
     Private Sub ShowEmpty()
         _empty = True
         MyBase.CustomFormat = " "
+        Me.Invalidate()
     End Sub
 
     Private Sub TakeUserDate()
         _empty = False
         MyBase.CustomFormat = _format
+        Me.Invalidate()
         _date = If(UseTime, Me.Value, Me.Value.Date)
         RaiseEvent DateOnlyChanged(Me, EventArgs.Empty)
         WriteOffsetDate()
@@ -142,10 +147,21 @@ Public Class WICDateTimePicker
         If Not _showing Then TakeUserDate()
     End Sub
 
-    ' Picking the date the empty box already stood on raises no ValueChanged.
+    ' Picking the date the empty box already stood on (its Today where that is the hidden value) raises no ValueChanged.
     Protected Overrides Sub OnCloseUp(ByVal eventargs As EventArgs)
+        _droppedDown = False
         MyBase.OnCloseUp(eventargs)
         If _empty AndAlso Not _readOnly Then TakeUserDate()
+    End Sub
+
+    ' Mono's picker raises no CloseUp: its calendar takes the focus as it drops down and gives it back as it closes.
+    Private Sub OnDroppedDown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.DropDown
+        _droppedDown = True
+    End Sub
+
+    Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
+        MyBase.OnGotFocus(e)
+        If _droppedDown Then OnCloseUp(EventArgs.Empty)
     End Sub
 
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)

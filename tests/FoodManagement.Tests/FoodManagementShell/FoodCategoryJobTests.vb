@@ -43,4 +43,26 @@ Public Class FoodCategoryJobTests
         End Using
     End Sub
 
+    ' A new category's empty Effective Date takes the calendar's Today where the date it hides (the one shown last,
+    ' here the category saved before it) is today already.
+    <Fact>
+    Public Sub EmptyEffectiveDateTakesTodayItHidAlready()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeCategory")
+            Dim view As FoodCategoryView = driver.View(Of FoodCategoryView)()
+            For Each category In {New With {.Nr = "7", .Name = "Juice"}, New With {.Nr = "8", .Name = "Eggs"}}
+                ShellDriver.ClickNavigator(view, "Add")
+                ShellDriver.Type(view, "CategoryNumber", category.Nr)
+                ShellDriver.Type(view, "txtCategoryName", category.Name)
+                ShellDriver.Type(view, "txtShortName", category.Name.ToUpper())
+                ShellDriver.ChooseToday(view, "dtmEffectiveDate")
+                Assert.Equal(Today.ToString("MM/dd/yyyy"), view.Controls.Find("dtmEffectiveDate", True).Single().Text)
+                Assert.DoesNotContain("Effective Date is required.", driver.Messages)
+                driver.Save()
+            Next
+            Assert.Empty(driver.MessageBoxes)
+            Assert.Equal(Today, driver.Server.GetFoods().FoodCategoryList.Single(Function(c) c.Name = "Eggs").EffectiveDt.LocalDateTime)
+        End Using
+    End Sub
+
 End Class

@@ -122,6 +122,17 @@ Friend Class ShellDriver
         Edit(view, name, Sub(field) DirectCast(field, DateTimePicker).Value = value)
     End Sub
 
+    ''' <summary>Opens the named date picker's calendar and chooses its Today, as the user does (Mono's picker and calendar).</summary>
+    Public Shared Sub ChooseToday(ByVal view As Control, ByVal name As String)
+        Edit(view, name, Sub(field)
+                             Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                             GetType(DateTimePicker).GetMethod("DropDownButtonClicked", flags).Invoke(field, Nothing)
+                             Application.DoEvents()
+                             Dim calendar As Object = GetType(DateTimePicker).GetField("month_calendar", flags).GetValue(field)
+                             GetType(MonthCalendar).GetMethod("TodayMenuItemClickHandler", flags).Invoke(calendar, {Nothing, EventArgs.Empty})
+                         End Sub)
+    End Sub
+
     ''' <summary>Edits a cell of the grid as the user does: the cell becomes current, is edited and left.</summary>
     Public Shared Sub EditCell(ByVal grid As DataGridView, ByVal row As Integer, ByVal column As String, ByVal value As Object)
         grid.Focus()
