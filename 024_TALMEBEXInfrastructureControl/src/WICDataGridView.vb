@@ -60,6 +60,17 @@ Public Class WICDataGridView
         End If
     End Sub
 
+    ''' <summary>
+    ''' Escape cancels the cell's edit. .NET's grid keeps the focus the editing control had; Mono's takes the control
+    ''' away with the focus, and no cell could be typed into again (a click does not focus the grid): it is given back.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
+        Dim hadFocus As Boolean = (keyData And Keys.KeyCode) = Keys.Escape AndAlso Me.ContainsFocus
+        Dim processed As Boolean = MyBase.ProcessDialogKey(keyData)
+        If hadFocus AndAlso Not Me.ContainsFocus Then Me.Focus()
+        Return processed
+    End Function
+
     Protected Overrides Sub OnDataSourceChanged(ByVal e As EventArgs)
         _rowEditing = -1
         MyBase.OnDataSourceChanged(e)

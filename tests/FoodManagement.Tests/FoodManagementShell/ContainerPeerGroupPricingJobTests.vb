@@ -43,4 +43,20 @@ Public Class ContainerPeerGroupPricingJobTests
         End Using
     End Sub
 
+    ' Escape right after the rows are added for all peer groups leaves the date cell they open in; the focus stays in
+    ' the grid, so the prices the user types next go into the new rows.
+    <Fact>
+    Public Sub EscapeAfterAddingRowsForAllPeerGroupsLeavesTheGridToTypeIn()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodePeerGroupPricing")
+            Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+            Assert.True(grid.IsCurrentCellInEditMode)
+            ShellDriver.PressKey(view, Keys.Escape)
+            Assert.False(grid.IsCurrentCellInEditMode)
+            Assert.True(grid.ContainsFocus)
+        End Using
+    End Sub
+
 End Class

@@ -148,6 +148,13 @@ Friend Class ShellDriver
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Presses a dialog key (Escape) in the control of the view that has the focus, as the keyboard does.</summary>
+    Public Shared Sub PressKey(ByVal view As Control, ByVal key As Keys)
+        Dim focused As Control = Descendants(Of Control)(view).Single(Function(c) c.Focused)
+        GetType(Control).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(focused, {key})
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Clicks the named button or radio button of the view.</summary>
     Public Shared Sub Click(ByVal view As Control, ByVal name As String)
         Dim control As Control = view.Controls.Find(name, True).Single()
