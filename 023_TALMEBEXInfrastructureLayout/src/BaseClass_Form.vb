@@ -121,15 +121,37 @@ Public Class BaseClass_Form
     ''' the binding sources chained to it; Mono's reports it first, and a chained source then reads the current item
     ''' past the new list's end, or at -1 where an empty list left the position and the new list has items. The
     ''' position is moved in here first, ahead of the chained sources, which join later; the bound controls, which
-    ''' would read that item too, show the new list's item on the reset that follows.
+    ''' would read that item too, show the new list's item on the reset that follows. Where the parent has no
+    ''' current item (an empty list), .NET gives the source an empty list of the member list's items; Mono's gives
+    ''' it a list of the member's own type, on which a source chained further finds no member (ArgumentException
+    ''' 'dataMember', or its DataMember dropped and the parent's items read as its own): that list is replaced.
     ''' </summary>
     Protected Shared Sub KeepDataMember(ByVal source As BindingSource, ByVal dataMember As String)
         AddHandler source.CurrencyManager.MetaDataChanged, Sub(s, e)
+                                                               If source.Count = 0 AndAlso source.DataSource IsNot Nothing AndAlso source.DataMember <> "" Then
+                                                                   Dim member As PropertyDescriptor = ListBindingHelper.GetListItemProperties(source.DataSource).Find(source.DataMember, True)
+                                                                   Dim items As Reflection.PropertyInfo = If(member Is Nothing, Nothing, member.PropertyType.GetProperty("Item", {GetType(Integer)}))
+                                                                   Dim setList As Reflection.MethodInfo = GetType(BindingSource).GetMethod("SetList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(IList)}, Nothing)
+                                                                   If items IsNot Nothing AndAlso setList IsNot Nothing AndAlso ListBindingHelper.GetListItemType(source.List) IsNot items.PropertyType Then
+                                                                       setList.Invoke(source, {Activator.CreateInstance(GetType(BindingList(Of )).MakeGenericType(items.PropertyType))})
+                                                                       Return
+                                                                   End If
+                                                               End If
                                                                If source.Position < source.Count AndAlso (source.Position >= 0 OrElse source.Count = 0) Then Return
                                                                source.SuspendBinding()
                                                                source.CurrencyManager.Refresh()
                                                                source.ResumeBinding()
                                                            End Sub
+        ' .NET raises CurrentChanged whenever the current item changes, to none too when the list is emptied; Mono's
+        ' CurrencyManager then raises only PositionChanged (it leaves out CurrentChanged at position -1).
+        Dim shown As Object = Nothing
+        Dim current As Func(Of Object) = Function() If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, source.Current)
+        AddHandler source.CurrentChanged, Sub(s, e) shown = current()
+        AddHandler source.PositionChanged, Sub(s, e)
+                                               If current() IsNot shown Then
+                                                   GetType(BindingSource).GetMethod("OnCurrentChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(source, {EventArgs.Empty})
+                                               End If
+                                           End Sub
         source.DataSource = Nothing
         source.DataMember = dataMember
     End Sub

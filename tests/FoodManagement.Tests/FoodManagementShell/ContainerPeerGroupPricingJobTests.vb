@@ -43,4 +43,36 @@ Public Class ContainerPeerGroupPricingJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ACategoryWithoutSubcategoryHasNoContainerToPrice()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodePeerGroupPricing")
+            Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Assert.Equal(0, driver.Find(Of DataGridView)("grdPeerGroupPricing").RowCount)
+            Assert.False(view.Controls.Find("btnAddRowsForAllPeerGroups", True).Single().Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavedPricesStayShownOnTheirContainer()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodePeerGroupPricing")
+            Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+            For row As Integer = 0 To 3
+                ShellDriver.EditCell(grid, row, "txtPrice", (5.19D + row / 10D).ToString())
+            Next
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Assert.Equal("Cheese", DirectCast(view, IContainerPeerGroupView).CurrentBoundCategory.Name)
+            Assert.Equal("000 Cheese, Block", ShellDriver.ToolText(view, "cboSubcategoryNavigator"))
+            Assert.Equal({"5.19000", "5.29000", "5.39000", "5.49000"}, grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("txtPrice").FormattedValue)).OrderBy(Function(p) p))
+        End Using
+    End Sub
+
 End Class

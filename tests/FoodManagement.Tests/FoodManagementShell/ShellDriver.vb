@@ -158,6 +158,23 @@ Friend Class ShellDriver
         Application.DoEvents()
     End Sub
 
+    ''' <summary>The text a tool strip item of the view shows (the subcategory navigator's list, for one).</summary>
+    Public Shared Function ToolText(ByVal view As Control, ByVal name As String) As String
+        Return Descendants(Of ToolStrip)(view).SelectMany(Function(t) t.Items.Find(name, False)).Single().Text
+    End Function
+
+    ''' <summary>Adds the category 07 Juice in Food Categories and saves it: a category with no subcategory yet.</summary>
+    Public Sub AddJuiceCategory()
+        SelectNode("nodeCategory")
+        Dim categories As TALMEBEX.FoodManagement.Food.FoodCategoryView = View(Of TALMEBEX.FoodManagement.Food.FoodCategoryView)()
+        ClickNavigator(categories, "Add")
+        Type(categories, "CategoryNumber", "7")
+        Type(categories, "txtCategoryName", "Juice")
+        Type(categories, "txtShortName", "JUICE")
+        PickDate(categories, "dtmEffectiveDate", Today.AddDays(1))
+        Save()
+    End Sub
+
     ''' <summary>Selects the navigation node of that name, as a click on it does.</summary>
     Public Sub SelectNode(ByVal name As String)
         Dim tree As TreeView = Find(Of TreeView)("tvNavigation")

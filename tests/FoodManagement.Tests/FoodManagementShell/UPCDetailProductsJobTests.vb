@@ -86,6 +86,42 @@ Public Class UPCDetailProductsJobTests
     End Sub
 
     <Fact>
+    Public Sub ACategoryWithoutSubcategoryIsShownAndLeftForItsNeighbour()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            Assert.Equal("Juice", DirectCast(view, IUPCDetailProductsView).CurrentBoundCategory.Name)
+            Assert.Empty(ShellDriver.NavigatorItems(view))
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.Equal({"Harvest Quick Oats, 18 oz 036000201017"}, ShellDriver.NavigatorItems(view))
+            ' Cereal has no inactive UPC: an empty container list, left for Juice and back.
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            ShellDriver.Click(view, "rdoIncludeAll")
+            Assert.Equal("036000201017", DirectCast(view, IUPCDetailProductsView).CurrentBoundItem.UPC)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UPCOfTheLastCategoryIsSavedAndStaysShownBesideTheOtherCategories()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.Type(view, "txtDescription", "Harvest Quick Oats, 18 oz canister")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Assert.Equal("Harvest Quick Oats, 18 oz canister", driver.Server.GetFoods().FoodCategoryList(2).ProductList(0).ProdContainerList(0).DetailProductList.Single().Description)
+            Assert.Equal({"Harvest Quick Oats, 18 oz canister 036000201017"}, ShellDriver.NavigatorItems(view))
+            Assert.Equal({"01 Milk", "02 Cheese", "05 Cereal"}, ShellDriver.NavigatorItems(view, "bngPrimary"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub APLTypeSelectedAndCheckedIsSavedBesideTheOnesChecked()
         Using driver As New ShellDriver()
             driver.SelectNode("nodeProductDetails")

@@ -43,4 +43,41 @@ Public Class UPCPeerGroupPricingJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ACategoryWithoutSubcategoryIsShownAndLeftForItsNeighbour()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeEBTPeerGroupPricing")
+            Dim view As UPCPeerGroupPricingView = driver.View(Of UPCPeerGroupPricingView)()
+            Assert.Null(DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem)
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.Equal("036000201017", DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem.UPC)
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Assert.Null(DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UPCOfTheLastCategoryIsPricedSavedAndStaysShown()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeEBTPeerGroupPricing")
+            Dim view As UPCPeerGroupPricingView = driver.View(Of UPCPeerGroupPricingView)()
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+            For row As Integer = 0 To 3
+                ShellDriver.EditCell(grid, row, "txtPrice", (3.69D + row / 10D).ToString())
+            Next
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Dim oats = driver.Server.GetFoods().FoodCategoryList(2).ProductList(0).ProdContainerList(0).DetailProductList.Single()
+            Dim saved = driver.Server.GetDetailProduct(oats.ID).DetailProductReadOnlyList.Single().DetailProductPeerGroupReadOnlyList
+            Assert.Equal({3.69D, 3.79D, 3.89D, 3.99D}, saved.Where(Function(p) p.EffectiveDt.Date = Today).Select(Function(p) p.PriceAmt).OrderBy(Function(p) p))
+            ' The screen stays on the UPC saved.
+            Assert.Equal("036000201017", DirectCast(view, IUPCPeerGroupPricingView).CurrentBoundItem.UPC)
+            Assert.Equal("000 Cereal, Hot", ShellDriver.ToolText(view, "cboSubcategoryNavigator"))
+        End Using
+    End Sub
+
 End Class

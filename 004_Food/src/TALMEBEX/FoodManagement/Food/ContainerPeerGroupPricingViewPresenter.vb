@@ -314,6 +314,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             _foodDatasetEntity.HasDetailProductOrDPPeerGroupChanged(EBTDeliveryType)
 
                             'Demarcate the data to be saved
+                            StopReportingChanges(_foodDatasetEntity)
                             _foodDatasetEntity.RemoveUnchanged()
 
                             ' Prepare the view

@@ -489,12 +489,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             'Check if the food software update is needed before removing the "Unchanged" objects from the object tree.
                             _foodDatasetEntity.HasDetailProductOrDPPeerGroupChanged(EBTDeliveryType)
 
-                            ' Mono: the lists the view shows report no removal here (Mono's CurrencyManager makes the
-                            ' removed index current, and a subcategory position then passes its new category's list);
-                            ' the view is bound to the saved data below.
-                            _foodDatasetEntity.cFoodCategoryList.RaiseListChangedEvents = False
-                            If currentCat IsNot Nothing Then currentCat.cProductList.RaiseListChangedEvents = False
-                            If currentItem IsNot Nothing Then currentItem.cProdContainerList.RaiseListChangedEvents = False
+                            StopReportingChanges(_foodDatasetEntity)
                             _foodDatasetEntity.RemoveUnchanged()
 
                             filteredTable = RegisterTranslators()

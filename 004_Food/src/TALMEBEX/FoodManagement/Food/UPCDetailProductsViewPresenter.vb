@@ -620,6 +620,7 @@ Namespace TALMEBEX.FoodManagement.Food
                         Me.DisplayStatus("Saving Food Changes...")
                         If _foodDatasetEntity.CheckIfSaveNeeded Then
                             _foodDatasetEntity.HasDetailProductOrDPPeerGroupChanged(EBTDeliveryType)
+                            StopReportingChanges(_foodDatasetEntity)
                             _foodDatasetEntity.RemoveUnchanged()
                             ' now translate the entities so we can save them on the server
                             Dim translators As List(Of IEntityTranslator) = RegisterTranslators()

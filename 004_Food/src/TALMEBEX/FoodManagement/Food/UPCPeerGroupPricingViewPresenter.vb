@@ -480,6 +480,7 @@ Public WriteOnly Property CodeService() As ICodeService
                     ' only what remains.
                     _foodDatasetEntity.HasDetailProductOrDPPeerGroupChanged(Me.EBTDeliveryType)
 
+                    StopReportingChanges(_foodDatasetEntity)
                     _foodDatasetEntity.RemoveUnchanged()
 
                     'Register translators
