@@ -92,9 +92,14 @@ Friend Class ShellDriver
         Return combo.Items.Cast(Of Object)().Select(Function(item) combo.GetItemText(item)).ToArray()
     End Function
 
+    ''' <summary>The button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
+    Public Shared Function NavigatorButton(ByVal view As Control, ByVal buttonText As String, Optional ByVal name As String = "baseNavigatorUserControl") As ToolStripButton
+        Return Navigator(view, name).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText)
+    End Function
+
     ''' <summary>Presses the button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
     Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal name As String = "baseNavigatorUserControl")
-        Navigator(view, name).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+        NavigatorButton(view, buttonText, name).PerformClick()
         Application.DoEvents()
     End Sub
 

@@ -93,6 +93,8 @@ Public Class UPCDetailProductsJobTests
             Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
             Assert.Equal("Juice", DirectCast(view, IUPCDetailProductsView).CurrentBoundCategory.Name)
             Assert.Empty(ShellDriver.NavigatorItems(view))
+            ' No container to add a UPC to.
+            Assert.False(ShellDriver.NavigatorButton(view, "Add").Enabled)
             ShellDriver.ClickNavigator(view, "<", "bngPrimary")
             Assert.Equal({"Harvest Quick Oats, 18 oz 036000201017"}, ShellDriver.NavigatorItems(view))
             ' Cereal has no inactive UPC: an empty container list, left for Juice and back.

@@ -308,6 +308,8 @@ Partial Public Class UPCDetailProductsView
 
         ' SET UP STANDARD SECURITY
         MyBase.SetSecurity()
+        ' With no container (a category with no subcategory) there is nothing to add a UPC to, as FormatView has it.
+        If CurrentBoundContainer Is Nothing Then Me.baseNavigatorUserControl.NavigatorAddIsEnabled = False
 
     End Sub
 
