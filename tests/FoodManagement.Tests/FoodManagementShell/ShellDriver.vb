@@ -92,9 +92,14 @@ Friend Class ShellDriver
         Return combo.Items.Cast(Of Object)().Select(Function(item) combo.GetItemText(item)).ToArray()
     End Function
 
+    ''' <summary>The button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
+    Public Shared Function NavigatorButton(ByVal view As Control, ByVal buttonText As String, Optional ByVal name As String = "baseNavigatorUserControl") As ToolStripButton
+        Return Navigator(view, name).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText)
+    End Function
+
     ''' <summary>Presses the button of that text on a record navigator of the view (Add, Edit, Delete, &lt;, &gt;).</summary>
     Public Shared Sub ClickNavigator(ByVal view As Control, ByVal buttonText As String, Optional ByVal name As String = "baseNavigatorUserControl")
-        Navigator(view, name).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = buttonText).PerformClick()
+        NavigatorButton(view, buttonText, name).PerformClick()
         Application.DoEvents()
     End Sub
 
@@ -174,6 +179,23 @@ Friend Class ShellDriver
         Dim link As LinkLabel = DirectCast(view.Controls.Find(name, True).Single(), LinkLabel)
         GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>The text a tool strip item of the view shows (the subcategory navigator's list, for one).</summary>
+    Public Shared Function ToolText(ByVal view As Control, ByVal name As String) As String
+        Return Descendants(Of ToolStrip)(view).SelectMany(Function(t) t.Items.Find(name, False)).Single().Text
+    End Function
+
+    ''' <summary>Adds the category 07 Juice in Food Categories and saves it: a category with no subcategory yet.</summary>
+    Public Sub AddJuiceCategory()
+        SelectNode("nodeCategory")
+        Dim categories As TALMEBEX.FoodManagement.Food.FoodCategoryView = View(Of TALMEBEX.FoodManagement.Food.FoodCategoryView)()
+        ClickNavigator(categories, "Add")
+        Type(categories, "CategoryNumber", "7")
+        Type(categories, "txtCategoryName", "Juice")
+        Type(categories, "txtShortName", "JUICE")
+        PickDate(categories, "dtmEffectiveDate", Today.AddDays(1))
+        Save()
     End Sub
 
     ''' <summary>Selects the navigation node of that name, as a click on it does.</summary>
