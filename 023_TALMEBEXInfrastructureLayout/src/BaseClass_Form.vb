@@ -123,7 +123,7 @@ Public Class BaseClass_Form
     Private Shared Sub ReportFirstItem(ByVal source As BindingSource)
         Dim lastPosition As Integer = source.Position
         Dim reportedAt As Integer = -2
-        AddHandler source.CurrentChanged, Sub(s, e) reportedAt = source.Position
+        AddHandler source.CurrencyManager.CurrentChanged, Sub(s, e) reportedAt = source.Position
         AddHandler source.PositionChanged, Sub(s, e)
                                                If lastPosition < 0 AndAlso source.Position >= 0 AndAlso reportedAt <> source.Position Then
                                                    source.CurrencyManager.Refresh()
