@@ -140,7 +140,7 @@ public static class WebApi
                     return Fail(http, 400, "WAPIEACC003", $"Unknown store {body?.StoreId}");
                 // A member shops in the stores of the program of the card: without an active card any store will do.
                 if (c.Account?.LoyaltyProgram is 1 or 2 or 3 && store.LoyaltyProgram != c.Account.LoyaltyProgram && s.CardsOf(c.Account).Any())
-                    return Fail(http, 403, "WAPIEACC004", "The store's loyalty program is not the account's");
+                    return Fail(http, 403, "WAPIEACC004", c.Lang == "fr" ? "Le programme de fidélité du magasin n'est pas celui du compte" : "The store's loyalty program is not the account's");
                 if (c.Account != null)
                     c.Account.StoreId = store.Id;
                 c.Session!.StoreId = store.Id;

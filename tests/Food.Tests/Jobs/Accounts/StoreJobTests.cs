@@ -20,12 +20,17 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
         var list = await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store.Name);
-        // A store of another program than the member's card is refused by the server: the user is told so and stays.
+        // A store of another program than the member's card is refused by the server, chosen or saved as the user's
+        // store: the user is told so, in the app's language, and stays.
         app.Send($"tap {Feed.Feed.Action(list, app.Server.Store(7202)!.Name)}");
         await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_Services"));
-        app.Send($"tap {Account("StoreDetails_SelectButton")}");
-        Assert.Contains("The store's loyalty program is not the account's", await app.WaitForReportAsync("alert:"));
-        app.Send("ok");
+        foreach (var button in new[] { "StoreDetails_SelectButton", "StoreDetails_SaveAsFavStore" })
+        {
+            app.Send($"tap {Account(button)}");
+            Assert.Contains("Le programme de fidélité du magasin n'est pas celui du compte", await app.WaitForReportAsync("alert:"));
+            app.Send("ok");
+        }
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
         var entry = Feed.Feed.Action(list, "entry:");
         app.Send($"type {entry} {store.PostalCode[..3]}");
         app.Send($"send {entry}");

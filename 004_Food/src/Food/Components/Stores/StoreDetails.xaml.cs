@@ -262,7 +262,20 @@ namespace Food.Components.Stores
 
                     // Recorded before the save, so the event is tracked even if the save throws.
                     _trackingService.TrackStoreSaveAsFavourite(typeof(StoreDetails));
-                    await _savePreferredStore.ExecuteAsync(Store);
+                    try
+                    {
+                        await _savePreferredStore.ExecuteAsync(Store);
+                    }
+                    catch (StoreLoyaltyDoesNotMatchAccountLoyaltyException e)
+                    {
+                        // As for the Select button: the user is told why, on the store's details.
+                        await UseMainThreadAsync(async () =>
+                        {
+                            IsSaving = SaveAsFavActivityIndicator.IsRunning = SaveAsFavActivityIndicator.IsVisible = false;
+                            await DisplayAlert(string.Empty, e.Message, GenericTextResource.Ok);
+                        });
+                        return;
+                    }
 
                     // On this path the panel is left, and IsSaving and the indicator are not
                     // reset.
