@@ -43,6 +43,19 @@ public class SearchJobTests
 
         await app.WaitForPageAsync("== Food.Pages.MasterPage", "/" + app.Server.PagePath("search", "fr", ("keyword", "cheddar fort")) + " 200: ");
     }
+
+    [Fact]
+    public async Task AnAisleUnderShopByAisle_OpensItsProductsPage()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.Feed.OpenAsync(app);
+        app.Send("tap <IconSearch>");
+        var dairy = app.Server.Seed.Aisles[1];
+        var search = await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_ShopByAisle"), dairy.Name.Fr);
+
+        app.Send($"tap {Feed.Feed.ActionBefore(search, dairy.Name.Fr)}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", $"/allees/{dairy.Slug} 200: ");
+    }
 }
 
 public class ScanJobTests
