@@ -37,7 +37,7 @@ public partial class OffersViewCouponsView : CustomContentView
 
     private async Task CouponClipped(OffersViewLargeCoupon largeCoupon)
     {
-        await UseLockAsync(async () =>
+        await HandleExceptionAsync(() => UseLockAsync(async () =>
 		{
             // Any other status changes nothing here, but the button and counts below are still
             // refreshed.
@@ -62,6 +62,6 @@ public partial class OffersViewCouponsView : CustomContentView
             SetClipAllCouponButton();
             OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.ClippedOffersCountText));
             OffersViewCouponsViewModel.RaisePropertyChanged(nameof(OffersViewCouponsViewModel.AvailableCouponsText));
-        });
+        }));
     }
 }
