@@ -180,13 +180,30 @@ public class QuickShopJobTests
         var completed = account.Orders.Where(x => x.Status is "DELIVERED" or "CANCELLED").OrderByDescending(x => x.Date)
             .Select(x => $"- {ServerState.Money(ApiShapes.Total(app.Server, x.Entries), "fr")}\n").ToList();
         var myOrders = Text(QuickShopTextResource.ResourceManager, "Connected_PreviousOrders_MyOrders");
+        var title = Text(AccountTextResource.ResourceManager, "OrderHistory_Title");
         await OpenAsync(app, true, myOrders);
 
-        var history = await TapAsync(app, myOrders, [Text(AccountTextResource.ResourceManager, "OrderHistory_Title"), .. completed.Take(10)]);
+        var history = await TapAsync(app, myOrders, [title, .. completed.Take(10)]);
 
         Assert.Equal(completed.Take(10), completed.Take(10).OrderBy(history.IndexOf));
         Assert.DoesNotContain(completed[10], history);
+        // The arrows lead to pages there are: none before the first, none past the last, also once back from an order.
+        Assert.False(await TakesTapAsync(app, "<IconArrowLeft>", title));
         var next = await app.TapAsync("button: 2\n", x => Feed.Action(x, "button: 2").ToString(), x => completed.Skip(10).All(x.Contains));
         Assert.DoesNotContain(completed[0], next);
+        Assert.False(await TakesTapAsync(app, "<IconArrowRight>", title));
+        var completedOrders = Text(AccountTextResource.ResourceManager, "OrdersHistory_CompletedOrders");
+        await app.TapAsync(completed[10], x => Feed.Action(x, "button: ", completedOrders).ToString(), x => x.Contains("/orders/9") && x.Contains(" 200: "));
+        await TapAsync(app, "<IconLongArrowLeft>", title, completed[0]);
+        Assert.False(await TakesTapAsync(app, "<IconArrowLeft>", title));
+    }
+
+    /// <summary>Taps <paramref name="arrow"/> and tells whether it took the tap: the host says it did not before it
+    /// prints the page (showing <paramref name="shown"/>) again.</summary>
+    private static async Task<bool> TakesTapAsync(HostSession app, string arrow, string shown)
+    {
+        app.Send($"tap {arrow}");
+        app.Send("page");
+        return !(await app.WaitForEitherAsync("== ", x => x.StartsWith("-- it does not take") || x.Contains(shown))).StartsWith("-- ");
     }
 }

@@ -16,9 +16,11 @@ public class OrdersCompleteHistory : CustomContentView
     public static readonly BindableProperty VmProperty = BindableProperty.Create(
         nameof(Vm), typeof(OrdersCompleteHistoryViewModel), typeof(OrdersCompleteHistory), null);
 
+    private readonly Pagination _pagination;
+
     public OrdersCompleteHistory()
     {
-        var pagination = new Pagination { HorizontalOptions = LayoutOptions.Center };
+        var pagination = _pagination = new Pagination { HorizontalOptions = LayoutOptions.Center };
         pagination.SetBinding(Pagination.VisiblePageNumbersProperty, "Vm.VisiblePageNumbers");
         pagination.SetBinding(Pagination.CurrentPageProperty, "Vm.CurrentPage");
         pagination.SetBinding(Pagination.NextButtonIsEnabledProperty, "Vm.CanGoNext");
@@ -62,7 +64,12 @@ public class OrdersCompleteHistory : CustomContentView
         UseLoadingAsync(async () =>
         {
             var vm = await _initializeOrdersCompleteHistory.ExecuteAsync(_cancellationToken);
-            await UseMainThreadAsync(() => Vm = vm);
+            // The pagination styles its page buttons and arrows only when asked, as its host must after a change.
+            await UseMainThreadAsync(() =>
+            {
+                Vm = vm;
+                _pagination.UpdatePaginationStyles();
+            });
         });
 
     /// <summary>
