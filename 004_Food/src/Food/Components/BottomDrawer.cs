@@ -14,7 +14,7 @@ namespace Food.Components;
 public class BottomDrawer : CustomContentView
 {
     public static readonly BindableProperty InnerContentProperty = BindableProperty.Create(
-        nameof(InnerContent), typeof(View), typeof(BottomDrawer));
+        nameof(InnerContent), typeof(View), typeof(BottomDrawer), propertyChanged: (drawer, _, _) => ((BottomDrawer)drawer).WireCloseButton());
 
     public static readonly BindableProperty BackgroundShadeColorProperty = BindableProperty.Create(
         nameof(BackgroundShadeColor), typeof(Color), typeof(BottomDrawer), StaticResource.BackgroundShadeColor);
@@ -86,6 +86,18 @@ public class BottomDrawer : CustomContentView
     {
         get => (bool)GetValue(IsHandleVisibleProperty);
         set => SetValue(IsHandleVisibleProperty, value);
+    }
+
+    /// <summary>
+    /// A drawer's CloseButton its XAML leaves blank is the drawer's own: it shows the close icon and closes the drawer.
+    /// </summary>
+    private void WireCloseButton()
+    {
+        if (this.FindByName<CustomButton>("CloseButton") is not { Text: null or "" } close)
+            return;
+        close.FontFamily = StaticResource.FontCustomIcons;
+        close.Text = StaticResource.Glyph_IconClose;
+        close.Clicked += async (_, _) => await HandleExceptionAsync(CloseAsync);
     }
 
     /// <summary>
