@@ -50,7 +50,7 @@ internal static class Feed
     {
         string[] loaded = carousel
             ? [.. app.Server.Seed.Aisles.Select(x => x.Name.Fr), .. app.Server.Seed.Products.Where(x => x.Flyer)
-                .Select(x => $"   {x.Name.Fr}\n   {app.Server.PriceOf(x).ToString(CultureInfo.InvariantCulture)}\n")]
+                .Select(x => $"   {x.Name.Fr}\n   {ServerState.Money(app.Server.PriceOf(x), "fr")}\n")]
             : [];
         if (carousel && signedIn)
             loaded = [.. loaded, Fr(OffersTextResource.ResourceManager, "DeliveryServiceNotification_ModifyMyService")];
