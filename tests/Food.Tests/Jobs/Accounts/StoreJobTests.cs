@@ -26,8 +26,8 @@ public class StoreJobTests
         await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_Services"));
         foreach (var button in new[] { "StoreDetails_SelectButton", "StoreDetails_SaveAsFavStore" })
         {
-            app.Send($"tap {Account(button)}");
-            Assert.Contains("Le programme de fidélité du magasin n'est pas celui du compte", await app.WaitForReportAsync("alert:"));
+            var alert = await app.TapAsync(Account(button), _ => Account(button), x => x.StartsWith("-- alert:"));
+            Assert.Contains("Le programme de fidélité du magasin n'est pas celui du compte", alert);
             app.Send("ok");
         }
         Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
