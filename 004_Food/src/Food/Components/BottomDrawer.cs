@@ -93,7 +93,7 @@ public class BottomDrawer : CustomContentView
     /// </summary>
     private void WireCloseButton()
     {
-        if (this.FindByName<CustomButton>("CloseButton") is not { Text: null or "" } close)
+        if (Microsoft.Maui.Controls.Internals.NameScope.GetNameScope(this)?.FindByName("CloseButton") is not CustomButton { Text: null or "" } close)
             return;
         close.FontFamily = StaticResource.FontCustomIcons;
         close.Text = StaticResource.Glyph_IconClose;

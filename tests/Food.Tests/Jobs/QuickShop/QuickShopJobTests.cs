@@ -188,22 +188,21 @@ public class QuickShopJobTests
         Assert.Equal(completed.Take(10), completed.Take(10).OrderBy(history.IndexOf));
         Assert.DoesNotContain(completed[10], history);
         // The arrows lead to pages there are: none before the first, none past the last, also once back from an order.
-        Assert.False(await TakesTapAsync(app, "<IconArrowLeft>", title));
+        Assert.False(await TakesTapAsync(app, "<IconArrowLeft>", title, completed[0]));
         var next = await app.TapAsync("button: 2\n", x => Feed.Action(x, "button: 2").ToString(), x => completed.Skip(10).All(x.Contains));
         Assert.DoesNotContain(completed[0], next);
-        Assert.False(await TakesTapAsync(app, "<IconArrowRight>", title));
+        Assert.False(await TakesTapAsync(app, "<IconArrowRight>", title, completed[10]));
         var completedOrders = Text(AccountTextResource.ResourceManager, "OrdersHistory_CompletedOrders");
         await app.TapAsync(completed[10], x => Feed.Action(x, "button: ", completedOrders).ToString(), x => x.Contains("/orders/9") && x.Contains(" 200: "));
         await TapAsync(app, "<IconLongArrowLeft>", title, completed[0]);
-        Assert.False(await TakesTapAsync(app, "<IconArrowLeft>", title));
+        Assert.False(await TakesTapAsync(app, "<IconArrowLeft>", title, completed[0]));
     }
 
-    /// <summary>Taps <paramref name="arrow"/> and tells whether it took the tap: the host says it did not before it
-    /// prints the page (showing <paramref name="shown"/>) again.</summary>
-    private static async Task<bool> TakesTapAsync(HostSession app, string arrow, string shown)
+    /// <summary>Taps the history's <paramref name="arrow"/> and tells whether it took the tap: the host says it did not,
+    /// or the history (down to its <paramref name="title"/>) shows another page, without <paramref name="order"/>.</summary>
+    private static async Task<bool> TakesTapAsync(HostSession app, string arrow, string title, string order)
     {
         app.Send($"tap {arrow}");
-        app.Send("page");
-        return !(await app.WaitForEitherAsync("== ", x => x.StartsWith("-- it does not take") || x.Contains(shown))).StartsWith("-- ");
+        return !(await app.WaitForEitherAsync("== ", x => x.StartsWith("-- it does not take") || x.Contains(title) && !x.Contains(order))).StartsWith("-- ");
     }
 }
