@@ -138,6 +138,8 @@ public static class DependencyInjection
         DependencyService.Register<IUpdateAccountUserDetails, UpdateAccountUserDetails>();
         DependencyService.Register<IInitializeLoyaltyDashboardIxviNia, InitializeLoyaltyDashboardIxviNia>();
         DependencyService.Register<IInitializeLoyaltyDashboardNotMemberIxviNia, InitializeLoyaltyDashboardNotMemberIxviNia>();
+        DependencyService.Register<IInitializeLoyaltyDashboardAirMiles, InitializeLoyaltyDashboardAirMiles>();
+        DependencyService.Register<IInitializeLoyaltyDashboardNotMemberAirMiles, InitializeLoyaltyDashboardNotMemberAirMiles>();
         DependencyService.Register<ICheckServerMaintenance, CheckServerMaintenance>();
         // Product use cases mix the UseCases.Products namespace and its Implementations
         // sub-namespace. Each line points at the exact type.

@@ -73,6 +73,7 @@ public sealed class MemberApp : IAsyncLifetime
         [typeof(JoinProgramView_AirMiles)] = _ => new JoinProgramView_AirMiles(new TaskCompletionSource<bool>()),
         [typeof(JoinProgramView_Dortevik)] = _ => new JoinProgramView_Dortevik(new TaskCompletionSource<bool>(), true),
         [typeof(JoinProgramView_ThunderBucks)] = _ => new JoinProgramView_ThunderBucks(new TaskCompletionSource<bool>()),
+        [typeof(LoyaltyDashboard)] = _ => new LoyaltyDashboard(true),
         [typeof(LoyaltyDashboard_Dortevik)] = _ => new LoyaltyDashboard_Dortevik(false),
         [typeof(QuickShop_ExportFavouritesDrawer)] = _ => new QuickShop_ExportFavouritesDrawer(new QuickShopFavouritesViewModel()),
         [typeof(WebViewView)] = _ => DependencyService.Get<IWebViewService>().GetNeedHelpWebView(),

@@ -32,6 +32,7 @@ public partial class MasterPage
         nameof(HeaderStrokeColor), typeof(Color), typeof(MasterPage), StaticResource.StrokeColor);
 
     private NavigationManager _navigationManager;
+    private LoyaltyProgramEnum? _accountRootLoyalty;
 
     // The elements InitializeComponent builds.
     private Grid ViewContainer, OffersGrid, FlyerGrid, AislesGrid, QuickShopGrid, AccountGrid, Header, BottomMenu, Menu;
@@ -189,6 +190,9 @@ public partial class MasterPage
 
         Modals.CollectionChanged += (_, _) => HasModals = Modals.Count > 0;
 
+        if (_userCache is INotifyPropertyChanged userCache)
+            userCache.PropertyChanged += OnUserCacheChanged;
+
         BottomMenu.InputTransparent = _userCache?.IsTutorialActive ?? false;
 
         // The offers root is made at once (its factory completes synchronously), so the page opens on it.
@@ -201,19 +205,46 @@ public partial class MasterPage
 
     /// <summary>
     /// Visitors without an account get the anonymous dashboard; members their program's card dashboard; the others
-    /// the dashboard that invites them to join their program.
+    /// the dashboard that invites them to join their program. A SansDortevik account (the store's own card) has no
+    /// program to show: its dashboard is the account's shelf alone. The program it is made for is kept, so the tab
+    /// follows a change of it (OnUserCacheChanged).
     /// </summary>
-    private static CustomContentView CreateAccountRoot()
+    private CustomContentView CreateAccountRoot()
     {
+        _accountRootLoyalty = _userCache.User?.StoreLoyalty;
         if (!_userCache.IsUserLoggedIn)
             return new LoyaltyDashboard_Anonymous();
 
-        if (_userCache.User?.StoreLoyalty == LoyaltyProgramEnum.Dortevik)
-            return new LoyaltyDashboard_Dortevik(_userCache.User.IsMember);
+        var isMember = _userCache.User?.IsMember == true;
+        return _accountRootLoyalty switch
+        {
+            LoyaltyProgramEnum.Dortevik => new LoyaltyDashboard_Dortevik(isMember),
+            LoyaltyProgramEnum.AirMiles => isMember ? new LoyaltyDashboard_AirMiles() : new LoyaltyDashboard_NotMember_AirMiles(),
+            LoyaltyProgramEnum.SansDortevik => new LoyaltyDashboard(isMember),
+            _ => isMember ? new LoyaltyDashboard_ThunderBucks() : new LoyaltyDashboard_NotMember_ThunderBucks(),
+        };
+    }
 
-        return _userCache.User?.IsMember == true
-            ? new LoyaltyDashboard_ThunderBucks()
-            : new LoyaltyDashboard_NotMember_ThunderBucks();
+    /// <summary>
+    /// When the user cache reports another program (a store of another program chosen), the account tab's dashboard,
+    /// once made, is made again for it; the views pushed over it stay.
+    /// </summary>
+    private void OnUserCacheChanged(object sender, PropertyChangedEventArgs e)
+    {
+        var stack = _navigationManager.NavigationViews[NavigationStackEnum.Account];
+        if (e.PropertyName != nameof(IUserCache.LoyaltyProgram) || stack.Stack.Count == 0 || _userCache.User?.StoreLoyalty == _accountRootLoyalty)
+            return;
+
+        _ = UseMainThreadAsync(() =>
+        {
+            var old = stack.Stack[0];
+            var root = CreateAccountRoot();
+            root.IsVisible = old.IsVisible;
+            stack.Stack[0] = root;
+            if (CurrentContentView == old)
+                CurrentContentView = root;
+            return Task.CompletedTask;
+        });
     }
 
     /// <summary>
