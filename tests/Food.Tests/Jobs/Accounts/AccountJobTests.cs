@@ -1,5 +1,6 @@
 using System.Text;
 using System.Text.RegularExpressions;
+using Food.Resources;
 using Food.Tests.Start;
 using Xunit;
 using static Food.Tests.Jobs.Accounts.Accounts;
@@ -32,6 +33,65 @@ public class AccountJobTests
         Assert.DoesNotContain(Account("Settings_ManageMyDortevikCard"), notMember);
         Assert.Contains(Account("AccountOverview_JoinDortevikProgram"), notMember);
         Assert.DoesNotContain("ThunderBucks", member + notMember);
+    }
+
+    /// <summary>An AirMiles account's tab is its program's: with no card, the invitation to collect AIR MILES; once its
+    /// card is linked at the stand-in and the app started again, its cash rewards and its card's picture, which opens
+    /// the AirMiles card. Neither shows ThunderBucks.</summary>
+    [Fact]
+    public async Task AnAirMilesAccount_IsInvitedToCollectAirMiles_AndWithItsCard_SeesItsCashRewardsAndCard()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var account = Feed.Feed.Account(app);
+        app.Server.CardsOf(account).Single().Owner = null;
+        (account.LoyaltyProgram, account.StoreId) = (2, 7201);
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        await ChooseStoreAsync(app, 7201);
+        var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");
+        await app.TapAsync(Account("JoinProgram_AirMiles_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
+        app.Send($"tap {seeOffers}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        var invitation = string.Concat(new[] { 1, 2, 3 }.Select(x => Account($"LoyaltyDashboard_AirMiles_JoinProgram_Part{x}")));
+        var notMember = await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", invitation, Account("LoyaltyDashboard_AirMiles_AlreadyHaveCard"));
+
+        app.Server.Cards.Single(x => x.Seed.Number == "80087654321").Owner = account;
+        app.Restart();
+        await app.WaitForPageAsync("== Food.Pages.MasterPage");
+        var member = await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", Account("LoyaltyDashboard_AirMiles_AirMilesCashRewards"));
+        var card = await app.TapAsync(Account("LoyaltyDashboard_AirMiles_AirMilesCashRewards"), x => Feed.Feed.Action(x, "button:").ToString(), x => x.Contains("barcode: CODE_128 80087654321"));
+
+        Assert.Contains(Account("CardView_AirMiles_Title"), card);
+        Assert.DoesNotContain(invitation, member);
+        Assert.DoesNotContain("ThunderBucks", notMember + member);
+    }
+
+    /// <summary>The tab follows the user's program: a Dortevik account with no card that chooses a store of the AirMiles
+    /// program from the tab's store item is then invited to collect AIR MILES, no longer to join Dortevik.</summary>
+    [Fact]
+    public async Task ANonMember_WhoChoosesAStoreOfAnotherProgram_IsInvitedToThatProgram()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        app.Server.CardsOf(Feed.Feed.Account(app)).Single().Owner = null;
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        await ChooseStoreAsync(app, Feed.Feed.Store);
+        var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");
+        await app.TapAsync(Account("JoinProgram_Dortevik_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
+        app.Send($"tap {seeOffers}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        var store = app.Server.Store(Feed.Feed.Store)!.Name;
+        var dortevik = await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", Account("AccountOverview_JoinDortevikProgram"), store);
+
+        app.Send($"tap {Feed.Feed.Action(dortevik, store)}");
+        await ChooseStoreAsync(app, 7201);
+        var invitation = string.Concat(new[] { 1, 2, 3 }.Select(x => Account($"LoyaltyDashboard_AirMiles_JoinProgram_Part{x}")));
+        var tab = await app.WaitForPageAsync("== Food.Pages.MasterPage", app.Server.Store(7201)!.Name);
+
+        Assert.Contains(invitation, tab);
+        Assert.DoesNotContain(Account("AccountOverview_JoinDortevikProgram"), tab);
     }
 
     /// <summary>From the head's start to the card view of the account's card, from the cards the account tab manages.</summary>
