@@ -17,6 +17,9 @@ namespace Food.Views.AccountViews;
 /// </summary>
 public class LoyaltyDashboard : CustomContentView
 {
+    private View _previousOrders;
+    private Func<CancellationToken, Task<object>> _initializePreviousOrders;
+
     public LoyaltyDashboard(bool isMember)
     {
         this.SetValue(MasterPageOptions.NavigationBarVisibilityProperty, NavigationBarVisibilityEnum.Hidden);
@@ -39,9 +42,6 @@ public class LoyaltyDashboard : CustomContentView
 
         Content = new Grid { new CustomScrollView { Content = content }, new NotificationContainer() };
     }
-
-    private View _previousOrders;
-    private Func<CancellationToken, Task<object>> _initializePreviousOrders;
 
     /// <summary>The program's part of the dashboard, above the account's shelf.</summary>
     protected VerticalStackLayout ProgramContent { get; } = new() { Spacing = 16 };
