@@ -200,7 +200,8 @@ sealed class Host
 
     /// <summary>What a web view shows. The platform's web view loads its address once, with the cookies the app handed
     /// it (WebView.Cookies: the app's session) and those the site sets, and tells the view it navigated. Each link of
-    /// the page is an action that loads the page it leads to, each button of a form one that sends the form.</summary>
+    /// the page is an action that loads the page it leads to, each button of a form one that sends the form; the messages
+    /// its scripts post to the app's injected object reach the app once the page has loaded.</summary>
     string WebPage(WebView web)
     {
         var url = (web.Source as UrlWebViewSource)?.Url;
@@ -225,7 +226,7 @@ sealed class Host
             foreach (var set in answer.IsCompletedSuccessfully && answer.Result.Headers.TryGetValues("Set-Cookie", out var sets) ? sets : [])
                 cookies.SetCookies(request.RequestUri!, set);
             var (text, result) = answer.IsCompletedSuccessfully
-                ? ($"{(int)answer.Result.StatusCode}: {Clean(html, true)}",
+                ? ($"{(int)answer.Result.StatusCode}: {Clean(Regex.Replace(html, "<script>.*?</script>", ""), true)}",
                     answer.Result.IsSuccessStatusCode ? WebNavigationResult.Success : WebNavigationResult.Failure)
                 : (answer.Exception!.GetBaseException().Message, WebNavigationResult.Failure);
             _main.Dispatch(() =>
@@ -261,6 +262,10 @@ sealed class Host
                     return button;
                 })).ToList());
                 ((IWebViewController)web).SendNavigated(new WebNavigatedEventArgs(WebNavigationEvent.NewPage, web.Source, url, result));
+                // What the page's scripts post to the injected object as it loads (the site's report of what was done).
+                foreach (Match post in Regex.Matches(html, "<script>([\\w$]+)\\.postMessage\\('([^']*)'\\)</script>"))
+                    if (post.Groups[1].Value == (web as AdvancedCustomWebView)?.InjectedObjectName)
+                        ((AdvancedCustomWebView)web).ReceiveMessage(post.Groups[2].Value);
             });
         });
         return url + " (loading)";

@@ -1,12 +1,17 @@
 // Stand-in for the grocery website as the app's web views open it: plain HTML pages computed from the state (the cart
 // page lists the session's cart, the checkout places the order, ...), found by the paths of the seed's pages; the cart,
-// checkout, time slot and account pages offer the site's way out (a close control posting closeWebView). Also the
+// checkout, time slot and account pages offer the site's way out (a close control posting closeWebView), and the pages
+// report to the app what was done on them as the site does (a script posting the event to jsBridge as the page loads:
+// the cart's changes, the order placed, a product added or made a favourite, the AirMiles sign-in's balances, and the
+// site's tracking of the item, checkout and purchase pages). Also the
 // pictures the answers point at (images/...: a PNG drawn from the name), the maintenance address (503 while the switch
 // is on) and the switch itself (POST admin/maintenance?on=true|false).
+using System.Globalization;
 using System.IO.Compression;
 using System.Net;
 using System.Security.Cryptography;
 using System.Text;
+using System.Text.Json;
 
 namespace FoodApiServer;
 
@@ -61,6 +66,20 @@ public static class WebPages
     static string Close(Ctx c, string status)
         => $"<p><button onclick=\"jsBridge.postMessage('{E($"{{\"event\":\"closeWebView\",\"status\":\"{status}\"}}")}')\">{(c.Lang == "fr" ? "Fermer" : "Close")}</button></p>";
 
+    /// <summary>What the page reports to the app as it loads: a script posting the event to the object the app injects.
+    /// </summary>
+    static string Post(object message) => $"<script>jsBridge.postMessage('{JsonSerializer.Serialize(message)}')</script>";
+
+    /// <summary>A control that sends the form to the page itself with the given query (a change made on the page).</summary>
+    static string Form(string query, string text) => $"<form method=\"post\" action=\"?{E(query)}\"><button>{E(text)}</button></form>";
+
+    /// <summary>The cart's entries as the site's tracking lists them.</summary>
+    static Dictionary<string, object?> Ecommerce(ServerState s, IEnumerable<Entry> entries) => new()
+    {
+        ["currency"] = "CAD", ["value"] = ApiShapes.Total(s, entries.ToList()),
+        ["items"] = entries.Select(e => new { item_id = e.Sku, item_name = s.Products[e.Sku].Name.En, price = s.PriceOf(s.Products[e.Sku]).ToString(CultureInfo.InvariantCulture), quantity = e.Qty })
+    };
+
     static IResult Render(ServerState s, HttpContext http, PageSeed page, string lang, Dictionary<string, string> v)
     {
         var session = s.SessionOf(http.Request);
@@ -71,7 +90,19 @@ public static class WebPages
         switch (page.Kind)
         {
             case "cart":
+                // A quantity changed (POST ?entry=N&qty=Q, none left takes the entry out): the page reports the entry.
+                var changed = post && int.TryParse(http.Request.Query["entry"], out var number) ? cart?.Entries.FirstOrDefault(x => x.Number == number) : null;
+                var qty = int.TryParse(http.Request.Query["qty"], out var asked) ? asked : 0;
+                if (changed != null && qty <= 0)
+                    cart!.Entries.Remove(changed);
+                else if (changed != null)
+                    s.Update(changed, qty, changed.Substitution, null, null);
+                var left = changed != null && cart!.Entries.Contains(changed);
                 return Html(title, (cart == null ? "<p>No session.</p>" : Entries(s, c, cart.Entries)
+                    + string.Concat(cart.Entries.Select(x => Form($"entry={x.Number}&qty={x.Qty + 1}", $"+ {s.Products[x.Sku].Name[lang]}")
+                        + Form($"entry={x.Number}&qty={x.Qty - 1}", $"- {s.Products[x.Sku].Name[lang]}")
+                        + Form($"entry={x.Number}&qty=0", $"{(lang == "fr" ? "Retirer" : "Remove")} {s.Products[x.Sku].Name[lang]}")))
+                    + (changed == null ? "" : Post(new { @event = "updateCartItem", id = changed.Sku, entryNumber = left ? changed.Number : (int?)null, inCart = left, quantity = left ? changed.Qty : 0 }))
                     + (cart.Entries.Count == 0 ? "" : $"<p><a href=\"{E(c.Abs(s.PagePath("checkout", lang)))}\">{E(s.Seed.Pages.First(x => x.Kind == "checkout").Title[lang])}</a></p>")) + Close(c, "cancel"));
             case "checkout" when post && c.Account != null && cart!.Entries.Count > 0:
                 var order = new Order
@@ -81,21 +112,38 @@ public static class WebPages
                 };
                 c.Account.Orders.Add(order);
                 cart.Entries.Clear();
-                return Html(title, $"<p>Order <a href=\"{E(c.Abs(s.PagePath("order", lang, ("orderId", order.Id))))}\">{E(order.Id)}</a> placed.</p>" + Close(c, "success"));
+                var purchase = Ecommerce(s, order.Entries);
+                (purchase["transaction_id"], purchase["affiliation"], purchase["delivery_method"], purchase["delivery_store"]) = (order.Id, "web", "pickup", s.Store(order.StoreId)?.Name);
+                return Html(title, $"<p>Order <a href=\"{E(c.Abs(s.PagePath("order", lang, ("orderId", order.Id))))}\">{E(order.Id)}</a> placed.</p>" + Close(c, "success")
+                    + Post(new { @event = "ga4_purchase", ecommerce = purchase }));
             case "checkout":
                 return Html(title, cart == null ? "<p>No session.</p>"
                     : $"<p>Pickup: {E(s.Store(session!.StoreId)?.Name)}</p>{Entries(s, c, cart.Entries)}"
-                      + (c.Account == null ? "<p>Sign in to place the order.</p>" : "<form method=\"post\"><button>Place the order</button></form>") + Close(c, "cancel"));
+                      + (c.Account == null ? "<p>Sign in to place the order.</p>" : "<form method=\"post\"><button>Place the order</button></form>") + Close(c, "cancel")
+                      + (cart.Entries.Count == 0 ? "" : Post(new { @event = "ga4_begin_checkout", ecommerce = Ecommerce(s, cart.Entries) })));
             case "flyer":
                 // The flyer of the session's store.
                 var flyerStore = s.Store(session?.StoreId);
                 return flyerStore == null ? Html(title, "<p>No store chosen.</p>")
                     : Html($"{title} - {flyerStore.Name}", Products(s, c, s.Seed.Products.Where(x => x.Flyer)));
             case "product":
-                return s.Products.TryGetValue(v["sku"], out var p)
-                    ? Html(p.Name[lang], $"<img src=\"{E(c.Abs($"images/products/{p.Sku}.png"))}\"><p>{E(p.Brand)} - {E(p.Format)}</p>"
-                        + $"<p>{E(ServerState.Money(s.PriceOf(p), lang))}</p><p>{E(p.Promo?[lang])}</p><p>{E(s.RootAisleOf(p).Name[lang])}</p>")
-                    : Html(title, $"<p>No product {E(v["sku"])}.</p>", 404);
+                if (!s.Products.TryGetValue(v["sku"], out var p))
+                    return Html(title, $"<p>No product {E(v["sku"])}.</p>", 404);
+                // Added to the cart (POST ?add) or made a favourite or not (POST ?favourite) by the signed-in shopper: the
+                // page reports the entry, or the favourite; otherwise the site tracks the item's page.
+                var favourites = c.Account?.Favourites;
+                var added = post && cart != null && c.Account != null && http.Request.Query.ContainsKey("add") ? s.Add(cart, p.Sku, 1, false, null, null).Entry : null;
+                var toggled = post && favourites != null && http.Request.Query.ContainsKey("favourite")
+                    && (favourites.Entries.RemoveAll(x => x.Sku == p.Sku) > 0 || s.Add(favourites, p.Sku, 1, false, null, null).Entry != null);
+                var favourite = favourites?.Entries.Any(x => x.Sku == p.Sku) == true;
+                var item = new { item_id = p.Sku, item_name = p.Name.En, price = s.PriceOf(p).ToString(CultureInfo.InvariantCulture), item_list_name = s.RootAisleOf(p).Name.En };
+                return Html(p.Name[lang], $"<img src=\"{E(c.Abs($"images/products/{p.Sku}.png"))}\"><p>{E(p.Brand)} - {E(p.Format)}</p>"
+                    + $"<p>{E(ServerState.Money(s.PriceOf(p), lang))}</p><p>{E(p.Promo?[lang])}</p><p>{E(s.RootAisleOf(p).Name[lang])}</p>"
+                    + (c.Account == null ? "" : Form("add", lang == "fr" ? "Ajouter au panier" : "Add to cart")
+                        + Form("favourite", favourite ? (lang == "fr" ? "Retirer des favoris" : "Remove from favourites") : lang == "fr" ? "Ajouter aux favoris" : "Add to favourites"))
+                    + (added != null ? Post(new { @event = "updateCartItem", id = p.Sku, entryNumber = added.Number, inCart = true, quantity = added.Qty })
+                        : toggled ? Post(new { @event = "favouriteItem", id = p.Sku, inFavourites = favourite, quantity = 1 })
+                        : Post(new { @event = "ga4_view_item", ecommerce = new { items = new[] { item } } })));
             case "search":
                 return Html($"{title}: {v["keyword"]}", Products(s, c, s.Search(v["keyword"], lang)));
             case "order":
@@ -137,9 +185,11 @@ public static class WebPages
                 var card = c.Account == null ? null : s.CardsOf(c.Account).FirstOrDefault(x => x.Seed.Program == 2);
                 if (card != null && post)
                     card.AirMilesSignIn = DateTime.Now;
+                // Once the partner's sign-in succeeded, the page reports the balances it shows (95 cash miles are 10 $).
                 return Html(title, card == null ? "<p>No AirMiles card on this account.</p>"
                     : !s.HasAirMilesSession(card) ? "<form method=\"post\"><button>Sign in to AIR MILES</button></form>"
-                    : $"<p>{E(card.Seed.Number)}: {card.Seed.CashBalance} cash, {card.Seed.DreamBalance} dream</p>");
+                    : $"<p>{E(card.Seed.Number)}: {card.Seed.CashBalance} cash, {card.Seed.DreamBalance} dream</p>" + (!post ? ""
+                        : Post(new { @event = "airMilesWidgetConnected", cashBalance = card.Seed.CashBalance, dreamBalance = card.Seed.DreamBalance, availableDollarAmount = card.Seed.CashBalance / 95 * 10 })));
             case "legal":
                 return Html(title, "");
             default:

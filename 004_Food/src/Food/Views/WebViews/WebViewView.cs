@@ -28,11 +28,19 @@ public enum WebViewClosureReasonEnum
 /// the chrome its MasterPageOptions give it (navigation bar, back button and bottom menu unless its opener turns them
 /// off). Its flags are the flyer options its callers name. The site's own pages talk back through messages, posted to
 /// the web view's injected object: a "closeWebView" message raises Closing and, unless a listener handled it, leaves
-/// the view.
+/// the view; the others tell the app what the user did on the page (cart, favourites, AirMiles sign-in) and what the
+/// site tracks.
 /// </summary>
 public class WebViewView : CustomContentView
 {
     private const string CloseWebViewEvent = "closeWebView";
+    private const string UpdateCartItemEvent = "updateCartItem";
+    private const string FavouriteItemEvent = "favouriteItem";
+    private const string AirMilesWidgetConnectedEvent = "airMilesWidgetConnected";
+    private const string ViewItemEvent = "ga4_view_item";
+    private const string BeginCheckoutEvent = "ga4_begin_checkout";
+    private const string PurchaseEvent = "ga4_purchase";
+    private const string TrackingEventPrefix = "ga4_";
 
     /// <summary>
     /// The name under which the site's pages reach the app (window.jsBridge.postMessage(message)).
@@ -40,6 +48,11 @@ public class WebViewView : CustomContentView
     public const string InjectedObjectName = "jsBridge";
 
     private static IFirebaseTrackingService _trackingService => DependencyService.Get<IFirebaseTrackingService>();
+    private static IPerformanceTrackingService _performanceTracking => DependencyService.Get<IPerformanceTrackingService>();
+    private static ICartService _cartService => DependencyService.Get<ICartService>();
+    private static IOffersViewCartService _offersViewCartService => DependencyService.Get<IOffersViewCartService>();
+    private static Food.Application.Caches.IFavouriteService _favouriteService => DependencyService.Get<Food.Application.Caches.IFavouriteService>();
+    private static Food.Application.Caches.IUserCache _userCache => DependencyService.Get<Food.Application.Caches.IUserCache>();
     private static IAppConfigsService _appConfigs => DependencyService.Get<IAppConfigsService>();
     private static IDeepLinkCache _deepLinkCache => DependencyService.Get<IDeepLinkCache>();
     private static IDeepLinkService _deepLinkService => DependencyService.Get<IDeepLinkService>();
@@ -201,31 +214,60 @@ public class WebViewView : CustomContentView
     }
 
     /// <summary>
-    /// A message from the page is a JSON event; "closeWebView" closes the view with the status the page gives
-    /// ("success", "cancel", or an error).
+    /// A message from the page is a JSON event, handed by its name to what it is for: "closeWebView" closes the view with
+    /// the status the page gives ("success", "cancel", or an error); "updateCartItem" (a quantity changed, an entry added
+    /// or removed) sets the product's count and entry and reloads the cart's total, and an order placed ("ga4_purchase")
+    /// leaves the cart empty; "favouriteItem" sets the product's favourite state; "airMilesWidgetConnected" gives the
+    /// user the AirMiles balance the partner's sign-in showed; the site's tracking events ("ga4_...") are tracked.
     /// </summary>
     private void WebView_MessageReceived(AdvancedCustomWebView source, string message)
     {
-        HandleException(() =>
+        _ = HandleExceptionAsync(async () =>
         {
-            if (JsonConvert.DeserializeObject<EventModel>(message) is not { } evt
-                || !string.Equals(evt.Event, CloseWebViewEvent, StringComparison.OrdinalIgnoreCase))
-                return;
-
-            var close = JsonConvert.DeserializeObject<CloseWebViewEventModel>(message);
-            var reason = close?.Status?.ToLowerInvariant() switch
+            switch (JsonConvert.DeserializeObject<EventModel>(message)?.Event)
             {
-                "success" => WebViewClosureReasonEnum.Completed,
-                "cancel" or "cancelled" => WebViewClosureReasonEnum.Cancelled,
-                _ when close?.HttpStatusCode is null or < 400 => WebViewClosureReasonEnum.Completed,
-                _ => WebViewClosureReasonEnum.Error,
-            };
-            HasError = reason is WebViewClosureReasonEnum.Error;
+                case CloseWebViewEvent:
+                    var close = JsonConvert.DeserializeObject<CloseWebViewEventModel>(message);
+                    var reason = close?.Status?.ToLowerInvariant() switch
+                    {
+                        "success" => WebViewClosureReasonEnum.Completed,
+                        "cancel" or "cancelled" => WebViewClosureReasonEnum.Cancelled,
+                        _ when close?.HttpStatusCode is null or < 400 => WebViewClosureReasonEnum.Completed,
+                        _ => WebViewClosureReasonEnum.Error,
+                    };
+                    HasError = reason is WebViewClosureReasonEnum.Error;
 
-            // A listener that takes the closing in hand marks it handled; otherwise the view leaves its tab (a listener
-            // that left it already leaves nothing to remove).
-            if (!Closing.InvokeCancellable(new CancellableEvent<WebViewClosureReasonEnum>(reason)))
-                _ = InnerNavigation?.RemoveAsync(this);
+                    // A listener that takes the closing in hand marks it handled; otherwise the view leaves its tab (a
+                    // listener that left it already leaves nothing to remove).
+                    if (!Closing.InvokeCancellable(new CancellableEvent<WebViewClosureReasonEnum>(reason)))
+                        _ = InnerNavigation?.RemoveAsync(this);
+                    break;
+                case UpdateCartItemEvent:
+                    var item = JsonConvert.DeserializeObject<UpdateCartItemEventModel>(message)!;
+                    _cartService.UpdateCartProductCount(item.Sku, item.Quantity ?? 0, item.InCart ? item.EntryNumber : null);
+                    await _offersViewCartService.LoadAsync(forceReload: true);
+                    break;
+                case FavouriteItemEvent:
+                    var favourite = JsonConvert.DeserializeObject<FavouriteItemEventModel>(message)!;
+                    await _favouriteService.SetIsInFavouritesAsync(favourite.Sku, favourite.InFavourites);
+                    break;
+                case AirMilesWidgetConnectedEvent:
+                    _userCache.User?.UpdateAirMilesBalance(JsonConvert.DeserializeObject<AirMilesWidgetConnectedEventModel>(message)!.ToBusiness());
+                    break;
+                case ViewItemEvent:
+                    _trackingService.TrackWebViewItemPage(JsonConvert.DeserializeObject<WebViewTrackingEventModel>(message)!);
+                    break;
+                case BeginCheckoutEvent:
+                    _performanceTracking.TrackBeginCheckoutPerformance(JsonConvert.DeserializeObject<WebViewTrackingEventModel>(message)!);
+                    break;
+                case PurchaseEvent:
+                    _trackingService.TrackWebViewContentEvent(GetType(), JsonConvert.DeserializeObject<WebViewTrackingEventModel>(message)!);
+                    _cartService.UpdateTotalProductCount(0);
+                    break;
+                case { } name when name.StartsWith(TrackingEventPrefix, StringComparison.Ordinal):
+                    _trackingService.TrackWebViewContentEvent(GetType(), JsonConvert.DeserializeObject<WebViewTrackingEventModel>(message)!);
+                    break;
+            }
         });
     }
 }
