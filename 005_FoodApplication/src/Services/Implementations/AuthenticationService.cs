@@ -39,6 +39,7 @@ namespace Food.Application.Services.Implementations
         static IReportingErrorService _reportingService => DependencyService.Get<IReportingErrorService>();
         static IOrdersService _orderService => DependencyService.Get<IOrdersService>();
         static IPerformanceTrackingService _performanceTrackingService => DependencyService.Get<IPerformanceTrackingService>();
+        static UseCases.Account.IRefreshAirMilesBalance _refreshAirMilesBalance => DependencyService.Get<UseCases.Account.IRefreshAirMilesBalance>();
 
         public async Task<AuthenticatedSessionModel> CreateAccountAsync(Type viewType)
         {
@@ -340,6 +341,8 @@ namespace Food.Application.Services.Implementations
                 // both exist; otherwise it falls back to Connected.
                 var statusResult = _userCache.User.PrimaryCard is not null && details is not null;
                 _userCache.User.AuthenticationStatus = statusResult ? details.AuthenticationStatus : Definitions.Enums.AuthenticationStatus.Connected;
+                // The AirMiles balance the card view shows, as the partner gives it while the member's sign-in to it lasts.
+                await _refreshAirMilesBalance.ExecuteAsync();
 
                 _trackingService.SetUserId();
                 _trackingService.SetUserFidelityProgramm();

@@ -113,4 +113,37 @@ public class CardLinkJobTests
 
         Assert.Equal(account, dortevik.Owner);
     }
+
+    [Fact]
+    public async Task TheAirMilesSignIn_ShowsTheBalanceOnTheCardView_AgainAfterARestart()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var account = Feed.Feed.Account(app);
+        app.Server.CardsOf(account).Single().Owner = null;
+        app.Server.Cards.Single(x => x.Seed.Number == "80012345678").Owner = account;
+        (account.LoyaltyProgram, account.StoreId) = (2, 7201);
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        await ChooseStoreAsync(app, 7201);
+        await app.TapAsync(Offers("OnboardingPage_Dortevik_SeeMyOffers"), "== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        var show = Account("CardView_AirMiles_DisplayBalance");
+        // 950 cash miles at 95 miles for 10 $. The card picture is the dashboard's first action.
+        static async Task<string> CardViewAsync(HostSession app, string shown)
+        {
+            await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", Account("Settings_ManageMyCard"));
+            return await app.TapAsync(Account("Settings_ManageMyCard"), _ => "1", x => x.Contains("barcode: CODE_128 80012345678") && x.Contains(shown));
+        }
+        await CardViewAsync(app, $"button: {show}");
+
+        await app.TapAsync($"button: {show}", "== Food.Pages.MasterPage", "/air-miles 200: ", "Sign in to AIR MILES");
+        await app.TapAsync("button: Sign in to AIR MILES", "== Food.Pages.MasterPage", "950 cash");
+        var card = await app.TapAsync("button: <IconLongArrowLeft>", "== Food.Pages.MasterPage", "barcode: CODE_128 80012345678", "100 $");
+        Assert.DoesNotContain(show, card);
+
+        app.Restart();
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", $"button: {Generic("Menu_Account")}");
+        card = await CardViewAsync(app, "100 $");
+        Assert.DoesNotContain(show, card);
+    }
 }

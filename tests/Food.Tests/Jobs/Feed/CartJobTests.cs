@@ -67,4 +67,32 @@ public class CartJobTests
         var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", $"/{checkout.Path.Fr} 200: ");
         Assert.Contains($"3 {app.Name(Cheddar)}", page);
     }
+
+    [Fact]
+    public async Task WhatTheCartAndCheckoutPagesDid_TheHeadersCountFollows_AnEntryRemoved_ThenTheOrderPlaced()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        app.Server.Add(app.Account().Cart, Bananas, 1, false, null, null);
+        app.Server.Add(app.Account().Cart, Cheddar, 2, false, null, null);
+        var feed = await Feed.OpenAsync(app, shown: Count(3));
+        const string close = "button: Fermer";
+
+        app.Send($"tap {Feed.Action(feed, "button: <IconCart>")}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "/cart 200: ", $"Retirer {app.Name(Bananas)}");
+        app.Send($"tap Retirer {app.Name(Bananas)}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "/cart", $"Retirer {app.Name(Cheddar)}", close);
+        app.Send($"tap {close}");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(2));
+
+        app.Send($"tap {Feed.Action(feed, "button: <IconCart>")}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "/cart 200: ", $"2 {app.Name(Cheddar)}");
+        app.Send($"tap link: {app.Server.Seed.Pages.Single(x => x.Kind == "checkout").Title.Fr}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "button: Place the order");
+        app.Send("tap Place the order");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "placed", close);
+        app.Send($"tap {close}");
+
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(0));
+        Assert.Empty(app.Account().Cart.Entries);
+    }
 }
