@@ -95,4 +95,24 @@ public class CartJobTests
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(0));
         Assert.Empty(app.Account().Cart.Entries);
     }
+
+    [Fact]
+    public async Task ACountChangedOnTheCartPage_StaysOnTheFeedsTile_WhoseStepperChangesThatEntry()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var feed = await Feed.OpenAsync(app, shown: Count(0));
+        app.Send($"tap {Feed.Action(feed, "<IconCartPlus>", after: app.Name(Cheddar))}");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(1));
+
+        app.Send($"tap {Feed.Action(feed, "button: <IconCart>")}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "/cart 200: ", $"+ {app.Name(Cheddar)}");
+        app.Send($"tap + {app.Name(Cheddar)}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", $"2 {app.Name(Cheddar)}", "button: Fermer");
+        app.Send("tap Fermer");
+        feed = await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(2), "2 un");
+
+        app.Send($"tap {Feed.Action(feed, "<IconPlus>", after: app.Name(Cheddar))}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Count(3), "3 un");
+        Assert.Equal(3, app.Account().Cart.Entries.Single().Qty);
+    }
 }

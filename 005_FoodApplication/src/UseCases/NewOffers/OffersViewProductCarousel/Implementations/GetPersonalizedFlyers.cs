@@ -58,8 +58,15 @@ public class GetPersonalizedFlyers : IGetPersonalizedFlyers {
                 }, cancellationToken);
 
                 if (results?.Any() == true) {
+                    // The entry and count the app knew for a product (its own adds, the cart page's reports) stay with
+                    // it while the server says it is in the cart.
+                    var known = (_cartCache.OffersViewProducts ?? []).Where(x => x.InsertionIndex != null).GroupBy(x => x.Sku).ToDictionary(x => x.Key, x => x.First());
                     foreach (var product in results) {
                         var productViewModel = new OffersViewProductCarouselViewModel.OffersViewProductViewModel(product, true);
+                        if (productViewModel.IsInCart && known.TryGetValue(product.Sku, out var inCart)) {
+                            productViewModel.InsertionIndex = inCart.InsertionIndex;
+                            productViewModel.IncrementalInputModel.Quantity = inCart.IncrementalInputModel.Quantity;
+                        }
 
                         productViewModel.IsInFavourites = (bool)await _networkService.RetryIfNeededAsync(
                             async () => await _favouriteService.GetIsInFavouritesAsync(product),
