@@ -24,6 +24,7 @@ public partial class MasterPage
 {
     private static IUserCache _userCache => DependencyService.Get<IUserCache>();
     private static IWebViewService _webViewService => DependencyService.Get<IWebViewService>();
+    private static IDeepLinkService _deepLinkService => DependencyService.Get<IDeepLinkService>();
 
     private static readonly BindableProperty HeaderBackgroundColorProperty = BindableProperty.Create(
         nameof(HeaderBackgroundColor), typeof(Color), typeof(MasterPage), StaticResource.NavigationBarBackgroundColor);
@@ -367,6 +368,12 @@ public partial class MasterPage
         else if (CustomApp is not null)
             await CustomApp.ResetStatusBarsAsync();
     }
+
+    /// <summary>
+    /// An app link kept while the app started (LoadingPage, the sign-in's pages: no main page to follow it on) is
+    /// followed once the main page shows.
+    /// </summary>
+    protected override Task OnCustomAppearing() => _deepLinkService.HandleAppLinkNavigation();
 
     /// <summary>
     /// The current tab's views reach the page's appearing through the page itself (see OnStackChanged).

@@ -189,6 +189,20 @@ public class DebugJobTests
     }
 
     [Fact]
+    public async Task M42_AnAppLink_ThatStartsTheApp_OpensItsTab_OnceTheMainPageShows()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+
+        app.Send("link https://www.branozo.example/en/my-account/account-overview");
+        app.Send("page");
+        await Feed.Feed.OpenAsync(app, signIn: false, carousel: false);
+
+        app.Send("page");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", "image: icon_account_selected");
+    }
+
+    [Fact]
     public async Task M43_OfflineShowsTheBanner_AndBackOnlineTheRestoredOne()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
