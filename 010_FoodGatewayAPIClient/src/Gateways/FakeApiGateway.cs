@@ -814,8 +814,9 @@ public class FakeApiGateway : IApiGateway, IDisposable
     {
         // Returns an empty history for an empty user, or for a user whose account has ECommerce
         // set together with the fourth flag. In every other case, the 93 generated orders are
-        // filtered and paged.
-        return IsEmptyUser || _appGatewayUserContext.FakeAccountUserDetails.Item2.ECommerce && _appGatewayUserContext.FakeAccountUserDetails.Item4
+        // filtered and paged. The account has no store until the user chooses one (sign-in asks
+        // the history first).
+        return IsEmptyUser || _appGatewayUserContext.FakeAccountUserDetails.Item2?.ECommerce == true && _appGatewayUserContext.FakeAccountUserDetails.Item4
             ? Task.FromResult<(List<OrderModel>, bool, int)>(new(new List<OrderModel>(0), false, 0))
             : Task.FromResult((
                 _orders.Where(x => includedStatuses == null || !includedStatuses.Any() || includedStatuses.Contains(x.Status))
