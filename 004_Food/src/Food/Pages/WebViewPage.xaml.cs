@@ -98,11 +98,17 @@ public partial class WebViewPage : JalbeRa.Controls.CustomContentPage
     {
         WebView = webView ?? throw new ArgumentNullException(nameof(webView));
         // Forwards the web view's closing event so page subscribers can cancel it through the same
-        // event object.
+        // event object. A page nobody listens to closes itself, as its close button does (the view
+        // has no tab to leave).
         WebView.Closing += (a) =>
         {
             // Call closing
             Closing?.Invoke(a);
+            if (Closing is null)
+            {
+                a.WasHandled = true;
+                CloseButton_Clicked(this, EventArgs.Empty);
+            }
         };
 
         #region Bindings
