@@ -134,14 +134,20 @@ public class ServerState
 
     /// <summary>
     /// The account a sign-in token stands for. A token no account holds yet is a new user: its account is made now,
-    /// with the names the token's sign-in gives (none here) and the terms accepted at sign-up.
+    /// with the email and names the token's sign-in user has (the seeded user of that token, as the sign-in service
+    /// knows it; a deleted account's user signs up again under them) and the terms accepted at sign-up.
     /// </summary>
     public Account AccountOf(string token, out bool created)
     {
         var account = Accounts.FirstOrDefault(x => x.Token == token);
         created = account == null;
+        var user = Seed.Accounts.FirstOrDefault(x => x.Token == token);
         if (account == null)
-            Accounts.Add(account = new Account { Id = NextId(), Token = token, TermsAccepted = true });
+            Accounts.Add(account = new Account
+            {
+                Id = NextId(), Token = token, Email = user?.Email ?? "", FirstName = user?.FirstName ?? "", LastName = user?.LastName ?? "",
+                TermsAccepted = true
+            });
         return account;
     }
 
