@@ -277,12 +277,13 @@ public class ServerState
     public AisleSeed RootAisleOf(ProductSeed product)
         => Seed.Aisles.FirstOrDefault(root => Flatten([root]).Any(x => x.Id == product.Aisle)) ?? Seed.Aisles[0];
 
-    /// <summary>The page of that kind and its path in the language, with the values put in.</summary>
+    /// <summary>The page of that kind and its path in the language, with the values put in (a value's "/" stays a
+    /// path separator: a template's last value takes the rest of the path, e.g. a second-level aisle's slug).</summary>
     public string PagePath(string kind, string lang, params (string Name, string Value)[] values)
     {
         var path = Seed.Pages.First(x => x.Kind == kind).Path[lang];
         foreach (var (name, value) in values)
-            path = path.Replace("{" + name + "}", Uri.EscapeDataString(value));
+            path = path.Replace("{" + name + "}", Uri.EscapeDataString(value).Replace("%2F", "/"));
         return path;
     }
 }
