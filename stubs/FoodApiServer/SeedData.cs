@@ -17,7 +17,7 @@ public record SeedData(
     AisleSeed[] Aisles,
     BasketSeed[] ThemedBaskets,
     ProductSeed[] Products,
-    Dictionary<string, int> PopularSearches,
+    Dictionary<string, Dictionary<string, int>> PopularSearches,
     CouponSeed[] Coupons,
     CardSeed[] Cards,
     AccountSeed[] Accounts,

@@ -91,7 +91,8 @@ public class ServerState
     public readonly Dictionary<string, Session> Sessions = new();
     public readonly Dictionary<string, Device> Devices = new();
     public readonly Dictionary<string, string> Challenges = new();
-    public readonly Dictionary<string, int> Searches;
+    /// <summary>Language -> searched text -> how many searches found products.</summary>
+    public readonly Dictionary<string, Dictionary<string, int>> Searches;
     public bool Maintenance;
     /// <summary>How long an AirMiles partner sign-in lasts.</summary>
     public TimeSpan AirMilesSession = TimeSpan.FromMinutes(30);
@@ -101,7 +102,7 @@ public class ServerState
     {
         Seed = seed;
         Products = seed.Products.ToDictionary(x => x.Sku);
-        Searches = new Dictionary<string, int>(seed.PopularSearches);
+        Searches = seed.PopularSearches.ToDictionary(x => x.Key, x => new Dictionary<string, int>(x.Value));
         foreach (var a in seed.Accounts)
         {
             var account = new Account

@@ -275,13 +275,13 @@ public static class WebApi
             }));
         });
 
-        // Each search that finds products counts for the popular searches.
+        // Each search that finds products counts for the popular searches of its language.
         api.MapGet("products/search/autocomplete", (HttpContext http, string lang, string? freeText) => Web(s, http, lang, false, c =>
         {
             var text = (freeText ?? "").Trim().ToLowerInvariant();
             var found = text.Length == 0 ? [] : s.Search(text, c.Lang).ToList();
             if (found.Any())
-                s.Searches[text] = s.Searches.GetValueOrDefault(text) + 1;
+                s.Searches[c.Lang][text] = s.Searches[c.Lang].GetValueOrDefault(text) + 1;
             var suggestions = found.Select(x => x.Name[c.Lang].ToLowerInvariant())
                 .Concat(ServerState.Flatten(s.Seed.Aisles).Where(x => ServerState.Matches(x.Name[c.Lang], text)).Select(x => x.Name[c.Lang].ToLowerInvariant()))
                 .Distinct().Take(5)
@@ -302,7 +302,7 @@ public static class WebApi
         api.MapGet("suggestions/search", (HttpContext http, string lang) => Web(s, http, lang, false, c => Results.Json(new
         {
             header = c.Lang == "fr" ? "Recherches populaires" : "Popular searches",
-            suggestions = s.Searches.OrderByDescending(x => x.Value).Take(5).ToDictionary(x => x.Key, x => s.PagePath("search", c.Lang, ("keyword", x.Key)))
+            suggestions = s.Searches[c.Lang].OrderByDescending(x => x.Value).Take(5).ToDictionary(x => x.Key, x => s.PagePath("search", c.Lang, ("keyword", x.Key)))
         })));
 
         // -- Cart: the signed-in account's, or the anonymous session's; only a store that sells online has one. --

@@ -37,11 +37,11 @@ public class AutocompleteRulesTests
         app.Send($"type {entry} c");
         app.Send($"type {entry} p");
         search = await app.WaitForPageAsync("== Food.Pages.MasterPage", "button: pommes gala");
-        Assert.Equal((0, 1), (app.Server.Searches.GetValueOrDefault("c"), app.Server.Searches.GetValueOrDefault("p")));
+        Assert.Equal((0, 1), (app.Server.Searches["fr"].GetValueOrDefault("c"), app.Server.Searches["fr"].GetValueOrDefault("p")));
 
         app.Send($"type {Feed.Feed.Action(search, "entry: ")}");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_PopularSearches"), "button: lait");
-        Assert.Equal(1, app.Server.Searches.GetValueOrDefault("p"));
+        Assert.Equal(1, app.Server.Searches["fr"].GetValueOrDefault("p"));
     }
 }
 
