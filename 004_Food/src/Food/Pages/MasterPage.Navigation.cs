@@ -371,9 +371,15 @@ public partial class MasterPage
 
     /// <summary>
     /// An app link kept while the app started (LoadingPage, the sign-in's pages: no main page to follow it on) is
-    /// followed once the main page shows.
+    /// followed once the main page shows. A followed link (but home) leaves the offers tutorial out
+    /// (DeepLinkService.CanShowTutorial): the feed and the bottom menu take taps at once.
     /// </summary>
-    protected override Task OnCustomAppearing() => _deepLinkService.HandleAppLinkNavigation();
+    protected override async Task OnCustomAppearing()
+    {
+        await _deepLinkService.HandleAppLinkNavigation();
+        if (!_deepLinkService.CanShowTutorial)
+            (_navigationManager.NavigationViews[NavigationStackEnum.Offers].Stack.FirstOrDefault() as OffersView)?.UnLockOffersView();
+    }
 
     /// <summary>
     /// The current tab's views reach the page's appearing through the page itself (see OnStackChanged).

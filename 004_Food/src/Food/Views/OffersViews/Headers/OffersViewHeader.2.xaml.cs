@@ -34,6 +34,7 @@ namespace Food.Views.OffersViews.Headers
         private static ITutorialService _tutorialService => DependencyService.Get<ITutorialService>();
         private static ITutorialCache _tutorialCache => DependencyService.Get<ITutorialCache>();
         private static IUserCache _userCache => DependencyService.Get<IUserCache>();
+        private static IDeepLinkService _deepLinkService => DependencyService.Get<IDeepLinkService>();
         private static ICartCache _cartCache => DependencyService.Get<ICartCache>();
         private static IWebViewService _webViewService => DependencyService.Get<IWebViewService>();
         private static Food.Application.Services.ICartService _cartService => DependencyService.Get<Food.Application.Services.ICartService>();
@@ -114,13 +115,14 @@ namespace Food.Views.OffersViews.Headers
 
         /// <summary>
         /// Shows, one after the other, the tutorial bubbles of the steps found on screen (card, cart, quick shop,
-        /// biometry), each closed by its "got it" button.
+        /// biometry), each closed by its "got it" button. An app link followed as the main page showed (but home) leaves
+        /// the tutorial out (DeepLinkService.CanShowTutorial): the link's screen is shown, not the feed.
         /// </summary>
         private async Task RunTutorialAsync()
         {
             try
             {
-                if (!_userCache.IsTutorialActive || InnerNavigation is null)
+                if (!_userCache.IsTutorialActive || !_deepLinkService.CanShowTutorial || InnerNavigation is null)
                     return;
 
                 var tutorial = await _getOffersTutorialInfo.ExecuteAsync(_tutorialCache.Tutorials ?? new List<OffersTutorialModel>());
