@@ -91,7 +91,8 @@ public class ServerState
     public readonly Dictionary<string, Session> Sessions = new();
     public readonly Dictionary<string, Device> Devices = new();
     public readonly Dictionary<string, string> Challenges = new();
-    public readonly Dictionary<string, int> Searches;
+    /// <summary>Language -> searched text -> how many searches found products.</summary>
+    public readonly Dictionary<string, Dictionary<string, int>> Searches;
     public bool Maintenance;
     /// <summary>How long an AirMiles partner sign-in lasts.</summary>
     public TimeSpan AirMilesSession = TimeSpan.FromMinutes(30);
@@ -101,7 +102,7 @@ public class ServerState
     {
         Seed = seed;
         Products = seed.Products.ToDictionary(x => x.Sku);
-        Searches = new Dictionary<string, int>(seed.PopularSearches);
+        Searches = seed.PopularSearches.ToDictionary(x => x.Key, x => new Dictionary<string, int>(x.Value));
         foreach (var a in seed.Accounts)
         {
             var account = new Account
@@ -134,14 +135,20 @@ public class ServerState
 
     /// <summary>
     /// The account a sign-in token stands for. A token no account holds yet is a new user: its account is made now,
-    /// with the names the token's sign-in gives (none here) and the terms accepted at sign-up.
+    /// with the email and names the token's sign-in user has (the seeded user of that token, as the sign-in service
+    /// knows it; a deleted account's user signs up again under them) and the terms accepted at sign-up.
     /// </summary>
     public Account AccountOf(string token, out bool created)
     {
         var account = Accounts.FirstOrDefault(x => x.Token == token);
         created = account == null;
+        var user = Seed.Accounts.FirstOrDefault(x => x.Token == token);
         if (account == null)
-            Accounts.Add(account = new Account { Id = NextId(), Token = token, TermsAccepted = true });
+            Accounts.Add(account = new Account
+            {
+                Id = NextId(), Token = token, Email = user?.Email ?? "", FirstName = user?.FirstName ?? "", LastName = user?.LastName ?? "",
+                TermsAccepted = true
+            });
         return account;
     }
 
@@ -271,12 +278,13 @@ public class ServerState
     public AisleSeed RootAisleOf(ProductSeed product)
         => Seed.Aisles.FirstOrDefault(root => Flatten([root]).Any(x => x.Id == product.Aisle)) ?? Seed.Aisles[0];
 
-    /// <summary>The page of that kind and its path in the language, with the values put in.</summary>
+    /// <summary>The page of that kind and its path in the language, with the values put in (a value's "/" stays a
+    /// path separator: a template's last value takes the rest of the path, e.g. a second-level aisle's slug).</summary>
     public string PagePath(string kind, string lang, params (string Name, string Value)[] values)
     {
         var path = Seed.Pages.First(x => x.Kind == kind).Path[lang];
         foreach (var (name, value) in values)
-            path = path.Replace("{" + name + "}", Uri.EscapeDataString(value));
+            path = path.Replace("{" + name + "}", Uri.EscapeDataString(value).Replace("%2F", "/"));
         return path;
     }
 }

@@ -24,6 +24,7 @@ public partial class MasterPage
 {
     private static IUserCache _userCache => DependencyService.Get<IUserCache>();
     private static IWebViewService _webViewService => DependencyService.Get<IWebViewService>();
+    private static IDeepLinkService _deepLinkService => DependencyService.Get<IDeepLinkService>();
 
     private static readonly BindableProperty HeaderBackgroundColorProperty = BindableProperty.Create(
         nameof(HeaderBackgroundColor), typeof(Color), typeof(MasterPage), StaticResource.NavigationBarBackgroundColor);
@@ -397,6 +398,18 @@ public partial class MasterPage
             await handler.SetupStatusBars();
         else if (CustomApp is not null)
             await CustomApp.ResetStatusBarsAsync();
+    }
+
+    /// <summary>
+    /// An app link kept while the app started (LoadingPage, the sign-in's pages: no main page to follow it on) is
+    /// followed once the main page shows. A followed link (but home) leaves the offers tutorial out
+    /// (DeepLinkService.CanShowTutorial): the feed and the bottom menu take taps at once.
+    /// </summary>
+    protected override async Task OnCustomAppearing()
+    {
+        await _deepLinkService.HandleAppLinkNavigation();
+        if (!_deepLinkService.CanShowTutorial)
+            (_navigationManager.NavigationViews[NavigationStackEnum.Offers].Stack.FirstOrDefault() as OffersView)?.UnLockOffersView();
     }
 
     /// <summary>
