@@ -105,25 +105,13 @@ Public Class FoodSubcategoryJobTests
         End Using
     End Sub
 
-    ''' <summary>Adds and saves the category 07 Juice, which has no subcategories, in the Food Categories view.</summary>
-    Private Shared Sub AddJuiceCategory(ByVal driver As ShellDriver)
-        driver.SelectNode("nodeCategory")
-        Dim view As FoodCategoryView = driver.View(Of FoodCategoryView)()
-        ShellDriver.ClickNavigator(view, "Add")
-        ShellDriver.Type(view, "CategoryNumber", "7")
-        ShellDriver.Type(view, "txtCategoryName", "Juice")
-        ShellDriver.Type(view, "txtShortName", "JUICE")
-        ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
-        driver.Save()
-    End Sub
-
     ' The first subcategory of a category with none (FI, then EBT with its container) is validated as it is filled
     ' in, as the others are (the name left empty is reported), and is saved with all that was entered.
     <Fact>
     Public Sub FirstSubcategoryOfAnEmptyCategoryIsValidatedAndSavedWhole()
         Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
             Using driver As New ShellDriver()
-                AddJuiceCategory(driver)
+                driver.AddJuiceCategory()
                 driver.SelectNode("nodeSubcategory")
                 Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
                 For i As Integer = 1 To 3
@@ -143,7 +131,7 @@ Public Class FoodSubcategoryJobTests
             End Using
         End Using
         Using driver As New ShellDriver()
-            AddJuiceCategory(driver)
+            driver.AddJuiceCategory()
             driver.SelectNode("nodeSubcategoryDetails")
             Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
             For i As Integer = 1 To 3
