@@ -33,7 +33,7 @@ namespace Food.Services.Implementations
         private static IWebViewService _webviewService => DependencyService.Get<IWebViewService>();
         private bool _wasAnonymeCouponsDeeplink = false;
 
-        public bool CanShowTutorial { get; set; }
+        public bool CanShowTutorial { get; set; } = true;
 
         public virtual async Task HandleAppLinkNavigation(IReadOnlyList<AisleTreeViewModel> aisleTree = null)
         {
