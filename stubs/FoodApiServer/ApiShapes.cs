@@ -245,6 +245,12 @@ public static class ApiShapes
         };
     }
 
+    /// <summary>An AirMiles card's balances as the partner gives them: 95 cash miles are worth 10 $.</summary>
+    public static Dictionary<string, object> AirMilesBalance(Card card) => new()
+    {
+        ["cashBalance"] = card.Seed.CashBalance, ["dreamBalance"] = card.Seed.DreamBalance, ["availableDollarAmount"] = card.Seed.CashBalance / 95 * 10
+    };
+
     public static object UserDetails(ServerState s, Account a)
     {
         var store = s.Store(a.StoreId);

@@ -228,14 +228,14 @@ public static class WebApi
             return Web(s, http, lang, true, c => { c.Account!.Ereceipt = body?.Consent == true; return Results.Ok(); });
         });
 
-        // 95 cash miles are worth 10 $. The balance is the partner's: it needs the holder's AirMiles sign-in, made when
+        // The balance is the partner's: it needs the holder's AirMiles sign-in, made when
         // the card is linked or on the AirMiles sign-in page, which lasts AirMilesSession.
         api.MapGet("cards/air-miles/balance", (HttpContext http, string lang) => Web(s, http, lang, true, c =>
             s.CardsOf(c.Account!).FirstOrDefault(x => x.Seed.Program == 2) is not { } card
                 ? Fail(http, 401, "WAPIECRD018", "Link an AirMiles card first")
                 : !s.HasAirMilesSession(card)
                     ? Fail(http, 500, "WAPIECRD010", c.Lang == "fr" ? "La session AIR MILES a expiré" : "The AIR MILES session has expired")
-                    : Results.Json(new { cashBalance = card.Seed.CashBalance, dreamBalance = card.Seed.DreamBalance, availableDollarAmount = card.Seed.CashBalance / 95 * 10 })));
+                    : Results.Json(ApiShapes.AirMilesBalance(card))));
 
         // -- Aisles --
         api.MapGet("categories/aisles", (HttpContext http, string lang, bool? firstLevelOnly) => Web(s, http, lang, false, c =>

@@ -185,11 +185,11 @@ public static class WebPages
                 var card = c.Account == null ? null : s.CardsOf(c.Account).FirstOrDefault(x => x.Seed.Program == 2);
                 if (card != null && post)
                     card.AirMilesSignIn = DateTime.Now;
-                // Once the partner's sign-in succeeded, the page reports the balances it shows (95 cash miles are 10 $).
+                // Once the partner's sign-in succeeded, the page reports the balances it shows.
                 return Html(title, card == null ? "<p>No AirMiles card on this account.</p>"
                     : !s.HasAirMilesSession(card) ? "<form method=\"post\"><button>Sign in to AIR MILES</button></form>"
                     : $"<p>{E(card.Seed.Number)}: {card.Seed.CashBalance} cash, {card.Seed.DreamBalance} dream</p>" + (!post ? ""
-                        : Post(new { @event = "airMilesWidgetConnected", cashBalance = card.Seed.CashBalance, dreamBalance = card.Seed.DreamBalance, availableDollarAmount = card.Seed.CashBalance / 95 * 10 })));
+                        : Post(new Dictionary<string, object>(ApiShapes.AirMilesBalance(card)) { ["event"] = "airMilesWidgetConnected" })));
             case "legal":
                 return Html(title, "");
             default:
