@@ -78,7 +78,7 @@ Public Class BaseClass_Form
             For Each binding As Binding In control.DataBindings
                 If TypeOf binding.DataSource Is BindingSource AndAlso sources.Add(DirectCast(binding.DataSource, BindingSource)) Then
                     WatchCurrentItem(DirectCast(binding.DataSource, BindingSource))
-                    ReportFirstItem(DirectCast(binding.DataSource, BindingSource))
+                    ReportCurrentItem(DirectCast(binding.DataSource, BindingSource))
                 End If
             Next
             For Each child As Control In control.Controls
@@ -114,22 +114,34 @@ Public Class BaseClass_Form
         watch()
     End Sub
 
+    ' The binding sources whose current item ReportCurrentItem reports, each once.
+    Private Shared ReadOnly _reportingSources As New Runtime.CompilerServices.ConditionalWeakTable(Of BindingSource, Object)
+
     ''' <summary>
-    ''' When an item comes into an empty list, .NET's CurrencyManager moves from -1 onto it and reports its current
-    ''' item changed: the views validate a new item on that report, and the binding sources chained to the source take
-    ''' the new item's lists. Mono's moves without reporting it, so the first subcategory of an empty category went
-    ''' unvalidated and its container's fields were written nowhere. The report is given here, where it is missing.
+    ''' .NET's CurrencyManager reports its current item changed whenever it changes: onto the first item that comes
+    ''' into an empty list (the views validate a new item on that report, and the binding sources chained to the source
+    ''' take the new item's lists) and to none when the list is emptied. Mono's leaves the report out where the position
+    ''' was or becomes -1 (it raises only PositionChanged, which follows its reports), so the first subcategory of an
+    ''' empty category went unvalidated and its container's fields were written nowhere, and an emptied list's view kept
+    ''' its last item. The report is given here: onto an item by refreshing the currency manager, which tells the
+    ''' chained sources and the bound controls too; to none, where a refresh tells nothing, by the binding source.
     ''' </summary>
-    Private Shared Sub ReportFirstItem(ByVal source As BindingSource)
-        Dim lastPosition As Integer = source.Position
-        Dim reportedAt As Integer = -2
-        AddHandler source.CurrencyManager.CurrentChanged, Sub(s, e) reportedAt = source.Position
+    Private Shared Sub ReportCurrentItem(ByVal source As BindingSource)
+        Dim known As Object = Nothing
+        If _reportingSources.TryGetValue(source, known) Then Return
+        _reportingSources.Add(source, Nothing)
+        Dim reported As Object = Nothing
+        Dim current As Func(Of Object) = Function() If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, source.Current)
+        AddHandler source.CurrencyManager.CurrentChanged, Sub(s, e) reported = current()
         AddHandler source.PositionChanged, Sub(s, e)
-                                               If lastPosition < 0 AndAlso source.Position >= 0 AndAlso reportedAt <> source.Position Then
+                                               Dim shown As Object = current()
+                                               If shown Is reported Then Return
+                                               If shown IsNot Nothing Then
                                                    source.CurrencyManager.Refresh()
+                                               Else
+                                                   reported = Nothing
+                                                   GetType(BindingSource).GetMethod("OnCurrentChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(source, {EventArgs.Empty})
                                                End If
-                                               lastPosition = source.Position
-                                               reportedAt = -2
                                            End Sub
     End Sub
 
@@ -162,16 +174,7 @@ Public Class BaseClass_Form
                                                                source.CurrencyManager.Refresh()
                                                                source.ResumeBinding()
                                                            End Sub
-        ' .NET raises CurrentChanged whenever the current item changes, to none too when the list is emptied; Mono's
-        ' CurrencyManager then raises only PositionChanged (it leaves out CurrentChanged at position -1).
-        Dim shown As Object = Nothing
-        Dim current As Func(Of Object) = Function() If(source.Position < 0 OrElse source.Position >= source.Count, Nothing, source.Current)
-        AddHandler source.CurrentChanged, Sub(s, e) shown = current()
-        AddHandler source.PositionChanged, Sub(s, e)
-                                               If current() IsNot shown Then
-                                                   GetType(BindingSource).GetMethod("OnCurrentChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(source, {EventArgs.Empty})
-                                               End If
-                                           End Sub
+        ReportCurrentItem(source)
         source.DataSource = Nothing
         source.DataMember = dataMember
     End Sub
