@@ -65,4 +65,16 @@ Public Class FoodCategoryJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub NavigatorListShowsTheCategoryLeftAfterAnUnsavedOneIsDeleted()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeCategory")
+            Dim view As FoodCategoryView = driver.View(Of FoodCategoryView)()
+            ShellDriver.ClickNavigator(view, "Add")
+            driver.Answer("Yes")
+            ShellDriver.ClickNavigator(view, "Delete")
+            Assert.Equal("05 Cereal", ShellDriver.Descendants(Of TALMEBEX.Infrastructure.Layout.BaseNavigator)(view).Single().cboNavigator.Text)
+        End Using
+    End Sub
+
 End Class
