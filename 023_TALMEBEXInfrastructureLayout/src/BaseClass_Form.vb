@@ -140,9 +140,27 @@ Public Class BaseClass_Form
                                                    source.CurrencyManager.Refresh()
                                                Else
                                                    reported = Nothing
+                                                   ShowNoItem(source)
                                                    GetType(BindingSource).GetMethod("OnCurrentChanged", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(source, {EventArgs.Empty})
                                                End If
                                            End Sub
+    End Sub
+
+    ''' <summary>
+    ''' Where its list has no current item, .NET's Binding sets its control's property to Nothing (the binding's
+    ''' DataSourceNullValue for a property of type Object), unless it never updates the control, and keeps quiet about
+    ''' an exception when formatting is enabled; Mono's leaves the control as it was, so a view with an emptied list
+    ''' went on showing the fields of the item it showed before. The controls bound to the source are cleared here.
+    ''' </summary>
+    Private Shared Sub ShowNoItem(ByVal source As BindingSource)
+        For Each binding As Binding In source.CurrencyManager.Bindings
+            If binding.ControlUpdateMode = ControlUpdateMode.Never Then Continue For
+            Dim prop As PropertyDescriptor = TypeDescriptor.GetProperties(binding.BindableComponent).Find(binding.PropertyName, True)
+            Try
+                prop.SetValue(binding.BindableComponent, If(prop.PropertyType Is GetType(Object), binding.DataSourceNullValue, Nothing))
+            Catch ex As Exception When binding.FormattingEnabled
+            End Try
+        Next
     End Sub
 
     ''' <summary>

@@ -107,6 +107,20 @@ Public Class UPCDetailProductsJobTests
     End Sub
 
     <Fact>
+    Public Sub ACategoryWithoutUPCShowsNoUPCFields()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            Assert.Equal("", view.Controls.Find("txtDescription", True).Single().Text)
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.Equal("Harvest Quick Oats, 18 oz", view.Controls.Find("txtDescription", True).Single().Text)
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            Assert.Equal({"", "", ""}, {"txtDescription", "txtUPCNumber", "txtBenefitDescription"}.Select(Function(name) view.Controls.Find(name, True).Single().Text))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UPCOfTheLastCategoryIsSavedAndStaysShownBesideTheOtherCategories()
         Using driver As New ShellDriver()
             driver.SelectNode("nodeProductDetails")
