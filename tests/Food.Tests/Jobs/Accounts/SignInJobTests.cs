@@ -28,6 +28,23 @@ public class SignInJobTests
     }
 
     [Fact]
+    public async Task SigningInOffline_GivesTheGreetingBack_AndSigningInOnceOnlineOpensTheOffers()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send("network off");
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+
+        // The session's request fails: the greeting and its buttons are back.
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send("network on");
+        app.Send("page");
+        await Feed.Feed.OpenAsync(app, carousel: false);
+
+        Assert.Contains(app.Server.Sessions.Values, x => x.Account == app.Account());
+    }
+
+    [Fact]
     public async Task SigningUp_MakesANewAccountAtTheChosenStore()
     {
         await using var app = await HostSession.StartAsync("BranoZo");

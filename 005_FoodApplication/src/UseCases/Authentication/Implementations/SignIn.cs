@@ -1,6 +1,7 @@
 using Food.Application.ViewModels.Authentication;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
+using Food.Definitions.Models.Account;
 using Food.Services;
 using Food.Application.Services;
 using Microsoft.Maui.Controls;
@@ -20,7 +21,19 @@ public class SignIn : ISignIn
             loadingViewModel.ShowGreeting = false;
             loadingViewModel.AfterDelay = true;
 
-            var session = await _authentication.GetAuthenticatedSessionAsync(viewType, AuthenticationType.Auth0);
+            AuthenticatedSessionModel session;
+            try
+            {
+                session = await _authentication.GetAuthenticatedSessionAsync(viewType, AuthenticationType.Auth0);
+            }
+            catch
+            {
+                // A failure that throws (no network, the retry refused) restores the greeting as a
+                // returned failure does.
+                loadingViewModel.ShowGreeting = true;
+                loadingViewModel.AfterDelay = false;
+                throw;
+            }
 
             // Checked before Authenticated, so lost biometric data throws even for an otherwise
             // valid session. The greeting is restored first because the exception skips the normal
