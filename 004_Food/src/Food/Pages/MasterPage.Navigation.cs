@@ -403,13 +403,17 @@ public partial class MasterPage
     /// <summary>
     /// An app link kept while the app started (LoadingPage, the sign-in's pages: no main page to follow it on) is
     /// followed once the main page shows. A followed link (but home) leaves the offers tutorial out
-    /// (DeepLinkService.CanShowTutorial): the feed and the bottom menu take taps at once.
+    /// (DeepLinkService.CanShowTutorial): the tutorial ends, also for a later first look at the feed, and the feed and
+    /// the bottom menu take taps at once.
     /// </summary>
     protected override async Task OnCustomAppearing()
     {
         await _deepLinkService.HandleAppLinkNavigation();
         if (!_deepLinkService.CanShowTutorial)
+        {
+            _userCache.IsTutorialActive = false;
             (_navigationManager.NavigationViews[NavigationStackEnum.Offers].Stack.FirstOrDefault() as OffersView)?.UnLockOffersView();
+        }
     }
 
     /// <summary>

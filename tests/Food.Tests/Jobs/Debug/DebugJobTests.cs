@@ -26,6 +26,20 @@ public class DebugJobTests
         return await app.WaitForPageAsync($"== Food.Pages.DebugPages.{page}");
     }
 
+    /// <summary>An app link kept on the greeting, then signing in (or skipping) to the offers: the main page shows the
+    /// link's tab, its icon <paramref name="tab"/>.</summary>
+    private static async Task FollowedAtStartAsync(HostSession app, string link, bool signIn, string tab)
+    {
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+
+        app.Send($"link {link}");
+        app.Send("page");
+        await Feed.Feed.OpenAsync(app, signIn, carousel: false);
+
+        app.Send("page");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", $"image: {tab}");
+    }
+
     [Theory]
     [InlineData("Valrolia")]
     [InlineData("BranoZo")]
@@ -192,14 +206,21 @@ public class DebugJobTests
     public async Task M42_AnAppLink_ThatStartsTheApp_OpensItsTab_OnceTheMainPageShows()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        await FollowedAtStartAsync(app, "https://www.branozo.example/en/my-account/account-overview", false, "icon_account_selected");
+    }
 
-        app.Send("link https://www.branozo.example/en/my-account/account-overview");
-        app.Send("page");
-        await Feed.Feed.OpenAsync(app, signIn: false, carousel: false);
+    [Fact]
+    public async Task M42_AnAisleLink_FollowedAtSignIn_LeavesTheOffersTutorialOut_AlsoWhenTheOffersOpenLater()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await FollowedAtStartAsync(app, "https://www.grocer.example/aisles/fruits-vegetables", true, "icon_aisles_selected");
 
-        app.Send("page");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", "image: icon_account_selected");
+        app.Send($"tap {Feed.Feed.Fr(GenericTextResource.ResourceManager, "Menu_Offers")}");
+        await Feed.Feed.LoadedAsync(app, signedIn: true);
+        app.Send($"tap {Feed.Feed.Fr(GenericTextResource.ResourceManager, "Menu_QuickShop")}");
+        var quickShop = await app.WaitForPageAsync("== Food.Pages.MasterPage", "image: icon_quick_shop_selected");
+
+        Assert.DoesNotContain(Feed.Feed.Fr(OffersTextResource.ResourceManager, "TutorialBubble_First_Content"), quickShop);
     }
 
     [Fact]
