@@ -40,7 +40,7 @@ sealed class Host
     readonly HostDispatcher _main = new();
     readonly List<(AlertArguments Alert, TaskCompletionSource<bool> Answer)> _alerts = [];
     readonly ConditionalWeakTable<ItemsView, Dictionary<object, Element>> _items = new();
-    readonly ConditionalWeakTable<WebView, Tuple<string, string>> _webPages = new();
+    readonly ConditionalWeakTable<WebView, Tuple<WebViewSource, string, string>> _webPages = new();
     readonly ConditionalWeakTable<WebView, List<Button>> _webLinks = new();
     readonly ConditionalWeakTable<WebView, string> _webPosts = new();
     static readonly HttpClient WebClient = new(new HttpClientHandler { UseCookies = false });
@@ -198,7 +198,7 @@ sealed class Host
             Act("tap: " + string.Join(" | ", inner));
     }
 
-    /// <summary>What a web view shows. The platform's web view loads its address once, with the cookies the app handed
+    /// <summary>What a web view shows. The platform's web view loads each new source, with the cookies the app handed
     /// it (WebView.Cookies: the app's session) and those the site sets, and tells the view it navigated. Each link of
     /// the page is an action that loads the page it leads to, each button of a form one that sends the form; the messages
     /// its scripts post to the app's injected object reach the app once the page has loaded.</summary>
@@ -208,10 +208,10 @@ sealed class Host
         if (url is null)
             return "(no page)";
         var post = _webPosts.TryGetValue(web, out var posted) && posted == url;
-        if (_webPages.TryGetValue(web, out var page) && page.Item1 == url && !post)
-            return page.Item2;
+        if (_webPages.TryGetValue(web, out var page) && page.Item1 == web.Source && page.Item2 == url)
+            return page.Item3;
         _webPosts.Remove(web);
-        _webPages.AddOrUpdate(web, Tuple.Create(url, url + " (loading)"));
+        _webPages.AddOrUpdate(web, Tuple.Create(web.Source, url, url + " (loading)"));
         var navigating = new WebNavigatingEventArgs(WebNavigationEvent.NewPage, web.Source, url);
         ((IWebViewController)web).SendNavigating(navigating);
         if (navigating.Cancel)
@@ -231,7 +231,7 @@ sealed class Host
                 : (answer.Exception!.GetBaseException().Message, WebNavigationResult.Failure);
             _main.Dispatch(() =>
             {
-                _webPages.AddOrUpdate(web, Tuple.Create(url, $"{url} {text}"));
+                _webPages.AddOrUpdate(web, Tuple.Create(navigating.Source, url, $"{url} {text}"));
                 _webLinks.AddOrUpdate(web, Regex.Matches(html, "<a [^>]*href=\"([^\"]*)\"[^>]*>(.*?)</a>", RegexOptions.Singleline).Select(link =>
                 {
                     var to = new Uri(new Uri(url), WebUtility.HtmlDecode(link.Groups[1].Value)).AbsoluteUri;
@@ -247,7 +247,6 @@ sealed class Host
                     {
                         if (form.Groups[1].Value.Contains("method=\"post\""))
                             _webPosts.AddOrUpdate(web, to);
-                        _webPages.Remove(web);
                         web.Source = new UrlWebViewSource { Url = to };
                     };
                     return button;

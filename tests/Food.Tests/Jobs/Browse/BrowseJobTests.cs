@@ -2,6 +2,7 @@ using Food.Resources;
 using Food.Tests.Jobs.Feed;
 using Food.Tests.Start;
 using Xunit;
+using static Food.Tests.Jobs.Accounts.Accounts;
 
 namespace Food.Tests.Jobs.Browse;
 
@@ -121,6 +122,24 @@ public class FlyerJobTests
         app.Send($"tap {Feed.Feed.Fr(GenericTextResource.ResourceManager, "Menu_Flyer")}");
 
         await app.WaitForPageAsync("== Food.Pages.MasterPage", "/webview/fr/flyer 200: ", app.Server.Store(Feed.Feed.Store)!.Name);
+    }
+
+    [Fact]
+    public async Task TheFlyerTab_TappedAgain_ShowsTheFlyerOfAStoreChosenSince()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await SearchJobTests.OpenFeedAsync(app);
+        var (flyer, shown, myStore) = ("button: " + Generic("Menu_Flyer"), "== Food.Pages.MasterPage", Account("Settings_FavoriteStore"));
+        var (store, other) = (app.Server.Store(Feed.Feed.Store)!.Name, app.Server.Store(6141)!.Name);
+        await app.TapAsync(flyer, shown, "/fr/flyer 200: ", store);
+        app.Send($"tap {Feed.Feed.Action(await app.TapAsync(Generic("Menu_Account"), shown, myStore, store), myStore)}");
+        await ChooseStoreAsync(app, 6141);
+        await app.WaitForPageAsync(shown, other);
+        await app.TapAsync(flyer, shown, "/fr/flyer 200: ");
+
+        var flyers = await app.TapAsync(flyer, shown, "/fr/flyer 200: ");
+
+        Assert.Contains(other, flyers);
     }
 }
 
