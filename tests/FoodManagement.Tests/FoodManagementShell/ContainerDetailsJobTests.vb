@@ -50,4 +50,21 @@ Public Class ContainerDetailsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AddAndEditStayOnAfterASaveOnTheLastCategory()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            ' Cereal: the save drops the unchanged categories before it from the lists the screen shows.
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.Type(view, "txtUnitsPerContainer", "3")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
+            Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+        End Using
+    End Sub
+
 End Class

@@ -386,6 +386,7 @@ Public Class ContainerDetailsViewPresenter
                     ' Unchanged rows are dropped before sending, so the local entity no longer
                     ' holds the full dataset. It must be replaced by the returned data or by a
                     ' fresh GetFoods.
+                    StopReportingChanges(_foodDatasetEntity)
                     _foodDatasetEntity.RemoveUnchanged()
 
                     '' Register translators
