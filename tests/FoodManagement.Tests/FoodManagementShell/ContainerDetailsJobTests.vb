@@ -67,4 +67,17 @@ Public Class ContainerDetailsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AddAndEditComeBackOnACategoryLeftForOneWithoutSubcategory()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            Assert.Equal("Juice", DirectCast(view, IContainerDetailsView).CurrentBoundCategory.Name)
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
+            Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+        End Using
+    End Sub
+
 End Class

@@ -815,13 +815,9 @@ Public Class ContainerDetailsView
                     'First change the format allowing binding later
                     'Set the text for the UnitOfMeasure from the current Category/Subcategory rules record (subcategory)
                     Me.lblRulesUOMValue.Text = _presenter.GetRulesUOMDescription(CurrentBoundSubcategory.UOMCd)
-                    If CurrentBoundSubcategory.cProdContainerList.Count <= 0 Then
-                        ' Changing the navigator's enabled state can raise binding events, and
-                        ' _changingFormat makes the CurrentChanged handlers skip them.
-                        _changingFormat = True
-                        Me.baseNavigatorUserControl.NavigatorEditIsEnabled = False
-                        _changingFormat = False
-                    End If
+                    ' Add by right, Edit when the subcategory has a container: both are turned on again
+                    ' where a category or subcategory without items had turned them off.
+                    Me.CheckContainerLimitForAdd()
                 Else
                     Me.lblRulesUOMValue.Text = String.Empty
                     _changingFormat = True
