@@ -107,6 +107,20 @@ Public Class UPCDetailProductsJobTests
     End Sub
 
     <Fact>
+    Public Sub AddIsOfferedOnAContainerWithoutUPCReachedFromACategoryWithoutSubcategory()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ' From Juice to Cereal, whose container has no inactive UPC.
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.Empty(ShellDriver.NavigatorItems(view))
+            Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UPCOfTheLastCategoryIsSavedAndStaysShownBesideTheOtherCategories()
         Using driver As New ShellDriver()
             driver.SelectNode("nodeProductDetails")

@@ -1535,9 +1535,10 @@ Partial Public Class UPCDetailProductsView
     Private Sub bsDetailProduct_PositionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles bsDetailProduct.PositionChanged
 
         ' Mono raises PositionChanged when InitializeComponent ends the binding source's initialisation,
-        ' before the presenter is injected, and at position -1 while a new list is set: there is no
-        ' current item to apply the rights to yet.
-        If _presenter Is Nothing OrElse Me.bsDetailProduct.Position < 0 Then Return
+        ' before the presenter is injected, and at position -1 while a new list of items is set: there is
+        ' no current item to apply the rights to yet. A list with no item (a container without UPC) takes
+        ' them, as the view opened on it does.
+        If _presenter Is Nothing OrElse (Me.bsDetailProduct.Position < 0 AndAlso Me.bsDetailProduct.Count > 0) Then Return
         Me.SetSecurity()
 
     End Sub
