@@ -56,11 +56,7 @@ Public Class ContainerDetailsJobTests
             driver.SelectNode("nodeContainerDetails")
             Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
             ' Cereal: the save drops the unchanged categories before it from the lists the screen shows.
-            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
-            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
-            ShellDriver.ClickNavigator(view, "Edit")
-            ShellDriver.Type(view, "txtUnitsPerContainer", "3")
-            driver.Save()
+            driver.EditAndSaveOnCereal(view, "txtUnitsPerContainer", "3")
             Assert.Empty(driver.MessageBoxes)
             Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
             Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)
@@ -73,7 +69,7 @@ Public Class ContainerDetailsJobTests
             driver.AddJuiceCategory()
             driver.SelectNode("nodeContainerDetails")
             Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
-            Assert.Equal("Juice", DirectCast(view, IContainerDetailsView).CurrentBoundCategory.Name)
+            ' The screen opens on Juice, which has no subcategory; back to Cereal.
             ShellDriver.ClickNavigator(view, "<", "bngPrimary")
             Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
             Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)

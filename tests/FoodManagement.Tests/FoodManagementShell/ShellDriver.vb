@@ -198,6 +198,15 @@ Friend Class ShellDriver
         Save()
     End Sub
 
+    ''' <summary>Moves the view to the last category (Cereal), edits the named field of its record and saves.</summary>
+    Public Sub EditAndSaveOnCereal(ByVal view As Control, ByVal name As String, ByVal text As String)
+        ClickNavigator(view, ">", "bngPrimary")
+        ClickNavigator(view, ">", "bngPrimary")
+        ClickNavigator(view, "Edit")
+        Type(view, name, text)
+        Save()
+    End Sub
+
     ''' <summary>Selects the navigation node of that name, as a click on it does.</summary>
     Public Sub SelectNode(ByVal name As String)
         Dim tree As TreeView = Find(Of TreeView)("tvNavigation")
