@@ -50,4 +50,30 @@ Public Class ContainerDetailsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AddAndEditStayOnAfterASaveOnTheLastCategory()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            ' Cereal: the save drops the unchanged categories before it from the lists the screen shows.
+            driver.EditAndSaveOnCereal(view, "txtUnitsPerContainer", "3")
+            Assert.Empty(driver.MessageBoxes)
+            Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
+            Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddAndEditComeBackOnACategoryLeftForOneWithoutSubcategory()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            ' The screen opens on Juice, which has no subcategory; back to Cereal.
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
+            Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+        End Using
+    End Sub
+
 End Class

@@ -121,15 +121,25 @@ Public Class UPCDetailProductsJobTests
     End Sub
 
     <Fact>
+    Public Sub AddIsOfferedOnAContainerWithoutUPCReachedFromACategoryWithoutSubcategory()
+        Using driver As New ShellDriver()
+            driver.AddJuiceCategory()
+            driver.SelectNode("nodeProductDetails")
+            Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
+            ' From Juice to Cereal, whose container has no inactive UPC.
+            ShellDriver.Click(view, "rdoIncludeInactiveOnly")
+            ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+            Assert.Empty(ShellDriver.NavigatorItems(view))
+            Assert.True(ShellDriver.NavigatorButton(view, "Add").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UPCOfTheLastCategoryIsSavedAndStaysShownBesideTheOtherCategories()
         Using driver As New ShellDriver()
             driver.SelectNode("nodeProductDetails")
             Dim view As UPCDetailProductsView = driver.View(Of UPCDetailProductsView)()
-            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
-            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
-            ShellDriver.ClickNavigator(view, "Edit")
-            ShellDriver.Type(view, "txtDescription", "Harvest Quick Oats, 18 oz canister")
-            driver.Save()
+            driver.EditAndSaveOnCereal(view, "txtDescription", "Harvest Quick Oats, 18 oz canister")
             Assert.Empty(driver.MessageBoxes)
             Assert.Equal("Harvest Quick Oats, 18 oz canister", driver.Server.GetFoods().FoodCategoryList(2).ProductList(0).ProdContainerList(0).DetailProductList.Single().Description)
             Assert.Equal({"Harvest Quick Oats, 18 oz canister 036000201017"}, ShellDriver.NavigatorItems(view))
