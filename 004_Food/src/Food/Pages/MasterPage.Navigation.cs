@@ -228,12 +228,15 @@ public partial class MasterPage
 
     /// <summary>
     /// When the user cache reports another program (a store of another program chosen), the account tab's dashboard,
-    /// once made, is made again for it; the views pushed over it stay.
+    /// once made, is made again for it; the views pushed over it stay. A visitor's dashboard is the same for every
+    /// program and stays: a visitor who makes an account or signs in from it chooses the store through its navigation,
+    /// then gets a new main page (AuthenticationHelper.HandlePostAuthAsync).
     /// </summary>
     private void OnUserCacheChanged(object sender, PropertyChangedEventArgs e)
     {
         var stack = _navigationManager.NavigationViews[NavigationStackEnum.Account];
-        if (e.PropertyName != nameof(IUserCache.LoyaltyProgram) || stack.Stack.Count == 0 || _userCache.User?.StoreLoyalty == _accountRootLoyalty)
+        if (e.PropertyName != nameof(IUserCache.LoyaltyProgram) || stack.Stack.Count == 0 || stack.Stack[0] is LoyaltyDashboard_Anonymous
+            || _userCache.User?.StoreLoyalty == _accountRootLoyalty)
             return;
 
         _ = UseMainThreadAsync(() =>

@@ -49,6 +49,27 @@ public class SignInJobTests
         Assert.Contains(app.Server.Sessions.Values, x => x.Account == account);
     }
 
+    /// <summary>A visitor makes the account from the account tab: the store list, the store, its program's invitation,
+    /// the feed, then the tab shows the dashboard of that store's program (AIR MILES), and no crash is reported.</summary>
+    [Fact]
+    public async Task SigningUp_FromTheVisitorsAccountTab_ChoosesTheStore_AndTheTabShowsItsProgram()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        lock (app.Server)
+            app.Server.Accounts.Remove(app.Account());
+        var signUp = Account("LoyaltyDashboard_Anonymous_CreateAccountButton");
+        await OpenAccountAsync(app, false, signUp);
+
+        app.Send($"tap {signUp}");
+        await ChooseStoreAsync(app, 7201);
+        await app.TapAsync(Account("JoinProgram_AirMiles_NotInterested_Button"), "== Food.Pages.MasterPage", $"button: {Generic("Menu_Account")}");
+        var invitation = string.Concat(new[] { 1, 2, 3 }.Select(x => Account($"LoyaltyDashboard_AirMiles_JoinProgram_Part{x}")));
+        await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", invitation, app.Server.Store(7201)!.Name);
+
+        Assert.Equal(7201, app.Account().StoreId);
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
+    }
+
     [Fact]
     public async Task Biometrics_TurnOffAndOnInTheProfile_AndSignInFromTheGreeting()
     {
