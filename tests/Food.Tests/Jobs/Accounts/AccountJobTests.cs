@@ -43,18 +43,8 @@ public class AccountJobTests
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         var account = Feed.Feed.Account(app);
-        app.Server.CardsOf(account).Single().Owner = null;
-        (account.LoyaltyProgram, account.StoreId) = (2, 7201);
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
-        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
-        await ChooseStoreAsync(app, 7201);
-        var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");
-        await app.TapAsync(Account("JoinProgram_AirMiles_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
-        app.Send($"tap {seeOffers}");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
-        await PastTheTutorialAsync(app);
         var invitation = string.Concat(new[] { 1, 2, 3 }.Select(x => Account($"LoyaltyDashboard_AirMiles_JoinProgram_Part{x}")));
-        var notMember = await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", invitation, Account("LoyaltyDashboard_AirMiles_AlreadyHaveCard"));
+        var notMember = await OpenNonMemberAccountAsync(app, 2, 7201, "AirMiles", invitation, Account("LoyaltyDashboard_AirMiles_AlreadyHaveCard"));
 
         app.Server.Cards.Single(x => x.Seed.Number == "80087654321").Owner = account;
         app.Restart();
@@ -73,17 +63,8 @@ public class AccountJobTests
     public async Task ANonMember_WhoChoosesAStoreOfAnotherProgram_IsInvitedToThatProgram()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        app.Server.CardsOf(Feed.Feed.Account(app)).Single().Owner = null;
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
-        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
-        await ChooseStoreAsync(app, Feed.Feed.Store);
-        var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");
-        await app.TapAsync(Account("JoinProgram_Dortevik_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
-        app.Send($"tap {seeOffers}");
-        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
-        await PastTheTutorialAsync(app);
         var store = app.Server.Store(Feed.Feed.Store)!.Name;
-        var dortevik = await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", Account("AccountOverview_JoinDortevikProgram"), store);
+        var dortevik = await OpenNonMemberAccountAsync(app, 1, Feed.Feed.Store, "Dortevik", Account("AccountOverview_JoinDortevikProgram"), store);
 
         app.Send($"tap {Feed.Feed.Action(dortevik, store)}");
         await ChooseStoreAsync(app, 7201);
@@ -92,6 +73,37 @@ public class AccountJobTests
 
         Assert.Contains(invitation, tab);
         Assert.DoesNotContain(Account("AccountOverview_JoinDortevikProgram"), tab);
+    }
+
+    /// <summary>A ThunderBucks account with no card is invited to join; its settings item reads its title over its
+    /// description, as the other dashboards' do.</summary>
+    [Fact]
+    public async Task AThunderBucksNonMember_SeesTheSettingsItemsDescription()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        var tab = await OpenNonMemberAccountAsync(app, 3, 7202, "ThunderBucks", Account("LoyaltyDashboard_ThunderBucks_AlreadyHaveCard"));
+
+        Assert.Contains($"{Account("Settings_AccountSettings")} | {Account("Settings_AccountSettings_Description")}", tab);
+    }
+
+    /// <summary>From the head's start, the seeded account without its card and of the stand-in's program
+    /// <paramref name="program"/>, signed in at <paramref name="store"/>, past the invitation to join that program
+    /// (<paramref name="name"/>'s Not interested), the onboarding and the tutorial, to the account tab showing
+    /// <paramref name="shown"/>.</summary>
+    static async Task<string> OpenNonMemberAccountAsync(HostSession app, int program, long store, string name, params string[] shown)
+    {
+        var account = Feed.Feed.Account(app);
+        app.Server.CardsOf(account).Single().Owner = null;
+        (account.LoyaltyProgram, account.StoreId) = (program, store);
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_LogIn);
+        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
+        await ChooseStoreAsync(app, store);
+        var seeOffers = Offers("OnboardingPage_Dortevik_SeeMyOffers");
+        await app.TapAsync(Account($"JoinProgram_{name}_NotInterested_Button"), "== Food.Pages.Onboarding.OnboardingPage_Dortevik", seeOffers);
+        app.Send($"tap {seeOffers}");
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Offers("TutorialBubble_First_Title"));
+        await PastTheTutorialAsync(app);
+        return await app.TapAsync(Generic("Menu_Account"), "== Food.Pages.MasterPage", shown);
     }
 
     /// <summary>From the head's start to the card view of the account's card, from the cards the account tab manages.</summary>
