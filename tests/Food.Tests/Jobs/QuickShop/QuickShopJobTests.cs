@@ -161,8 +161,8 @@ public class QuickShopJobTests
         var feed = await NonMembersFeedAsync(app, details);
         Assert.DoesNotContain(Text(OffersTextResource.ResourceManager, "OrderStatus_ModifyOrder_Button"), Feed.Around(feed, details, 0));
 
-        await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), $"button: {previous}");
-        await TapAsync(app, previous, myOrders);
+        // A non-member's quick shop starts on the previous purchases.
+        await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), $"button: {previous}", myOrders);
         var cancelled = app.Account().Orders.Single(x => x.Status == "CANCELLED");
         await TapAsync(app, myOrders, $"{Text(AccountTextResource.ResourceManager, "OrderStatus_Cancelled")}\n   {app.Server.Store(cancelled.StoreId)!.Name} - "
             + ServerState.Money(ApiShapes.Total(app.Server, cancelled.Entries), "fr"));
