@@ -12,11 +12,11 @@ namespace Food.Tests.Jobs.Browse;
 /// </summary>
 public class SearchJobTests
 {
-    /// <summary>The feed, past the offers tutorial (it holds the tabs while it shows).</summary>
-    internal static async Task<string> OpenFeedAsync(HostSession app, params string[] shown)
+    /// <summary>The feed, signed in or not, past the offers tutorial (it holds the tabs while it shows).</summary>
+    internal static async Task<string> OpenFeedAsync(HostSession app, bool signIn = true, params string[] shown)
     {
         var gotIt = Feed.Feed.Fr(OffersTextResource.ResourceManager, "TutorialBubble_GotItButton");
-        await Feed.Feed.OpenAsync(app, shown: Feed.Feed.Fr(OffersTextResource.ResourceManager, "TutorialBubble_First_Title"));
+        await Feed.Feed.OpenAsync(app, signIn, shown: Feed.Feed.Fr(OffersTextResource.ResourceManager, "TutorialBubble_First_Title"));
         app.Send($"tap {gotIt}");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(OffersTextResource.ResourceManager, "TutorialBubble_Third_Title"));
         app.Send($"tap {gotIt}");
@@ -124,11 +124,14 @@ public class FlyerJobTests
         await app.WaitForPageAsync("== Food.Pages.MasterPage", "/webview/fr/flyer 200: ", app.Server.Store(Feed.Feed.Store)!.Name);
     }
 
-    [Fact]
-    public async Task TheFlyerTab_TappedAgain_ShowsTheFlyerOfAStoreChosenSince()
+    /// <summary>Signed in or not: a visitor's store is its session's, so its flyer is the new session's.</summary>
+    [Theory]
+    [InlineData(true)]
+    [InlineData(false)]
+    public async Task TheFlyerTab_TappedAgain_ShowsTheFlyerOfAStoreChosenSince(bool signIn)
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        await SearchJobTests.OpenFeedAsync(app);
+        await SearchJobTests.OpenFeedAsync(app, signIn);
         var (flyer, shown, myStore) = ("button: " + Generic("Menu_Flyer"), "== Food.Pages.MasterPage", Account("Settings_FavoriteStore"));
         var (store, other) = (app.Server.Store(Feed.Feed.Store)!.Name, app.Server.Store(6141)!.Name);
         await app.TapAsync(flyer, shown, "/fr/flyer 200: ", store);
@@ -149,7 +152,7 @@ public class CouponsJobTests
     public async Task Coupons_ClipUnclipAndClipAll_ShowInTheDetailsAndSeeAllViews_AndSurviveARestart()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
-        var feed = await SearchJobTests.OpenFeedAsync(app, "Bananes 1 kg");
+        var feed = await SearchJobTests.OpenFeedAsync(app, shown: "Bananes 1 kg");
         var cheddar = Feed.Feed.Action(feed, "button: Cheddar fort 400 g");
         var juice = Feed.Feed.Action(feed, "button: Jus d'orange 1,75 L");
 

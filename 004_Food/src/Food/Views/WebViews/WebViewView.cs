@@ -92,10 +92,8 @@ public class WebViewView : CustomContentView
         _showProgressBarOnNavigationRequested = showProgressBarOnNavigationRequested;
         _enableCustomDeepLinks = enableCustomDeepLinks;
 
-        // The site knows the app's session by the cookies the API set (JSESSIONID): the web view sends them too.
-        _webView = new AdvancedCustomWebView { Source = new UrlWebViewSource { Url = uri.AbsoluteUri }, Cookies = new System.Net.CookieContainer(), InjectedObjectName = InjectedObjectName };
-        foreach (var cookie in DependencyService.Get<Food.Definitions.Gateways.IApiGateway>().Cookies)
-            _webView.Cookies.Add(cookie);
+        _webView = new AdvancedCustomWebView { Cookies = new System.Net.CookieContainer(), InjectedObjectName = InjectedObjectName };
+        LoadUri();
         _webView.Navigating += WebView_Navigating;
         _webView.Navigated += WebView_Navigated;
         _webView.MessageReceived += WebView_MessageReceived;
@@ -168,12 +166,24 @@ public class WebViewView : CustomContentView
     private void Reload() => _webView.Reload();
 
     /// <summary>
+    /// Loads the view's first page. The site knows the app's session by the cookies the API set (JSESSIONID): the web
+    /// view sends those the API has now, as Android's web views share the app's cookies (a visitor's change of store
+    /// opens a new session).
+    /// </summary>
+    private void LoadUri()
+    {
+        foreach (var cookie in DependencyService.Get<Food.Definitions.Gateways.IApiGateway>().Cookies)
+            _webView.Cookies.Add(cookie);
+        _webView.Source = new UrlWebViewSource { Url = Uri.AbsoluteUri };
+    }
+
+    /// <summary>
     /// A flyer page that displays the flyers on a click (of its tab) goes back to its first page, the flyers.
     /// </summary>
     public void DisplayFlyers()
     {
         if (CanDisplayFlyersOnClick)
-            _webView.Source = new UrlWebViewSource { Url = Uri.AbsoluteUri };
+            LoadUri();
     }
 
     private void WebView_Navigating(object? sender, WebNavigatingEventArgs e)

@@ -8,6 +8,8 @@ public class SavePreferredStore : ISavePreferredStore
         DependencyService.Get<IAppContext>();
     private static IApiGateway _api =>
         DependencyService.Get<IApiGateway>();
+    private static IStoresService _storesService =>
+        DependencyService.Get<IStoresService>();
 
     public async Task ExecuteAsync(StoreViewModel store)
     {
@@ -28,6 +30,11 @@ public class SavePreferredStore : ISavePreferredStore
         // The user's current context store is passed alongside the new preferred store and its
         // loyalty program; a user with no context store yet (a new account) works in the store chosen.
         await _userCache.SavePreferredStoreAndStoreLoyalty(_userCache.User.ContextStore ?? storeDetails, storeDetails, store.LoyaltyProgram);
+
+        // A visitor's (no account's) session is opened for its store: one already in a session gets a new one for the
+        // new store.
+        if (_userCache.User?.AuthenticationStatus is Food.Definitions.Enums.AuthenticationStatus.Anonymous && !_userCache.IsUserLoggedIn)
+            await _storesService.HandleStoreChange();
 
         // The product finder is reloaded only for this app context and an authenticated user; a
         // null user skips it.
