@@ -111,17 +111,7 @@ Public Class FoodSubcategoryJobTests
     Public Sub FirstSubcategoryOfAnEmptyCategoryIsValidatedAndSavedWhole()
         Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
             Using driver As New ShellDriver()
-                driver.AddJuiceCategory()
-                driver.SelectNode("nodeSubcategory")
-                Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
-                For i As Integer = 1 To 3
-                    ShellDriver.ClickNavigator(view, ">", "bngPrimary")
-                Next
-                ShellDriver.ClickNavigator(view, "Add")
-                ShellDriver.Type(view, "txtSubcategoryNumber", "0")
-                ShellDriver.Type(view, "txtReceiptName", "JUICE")
-                ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
-                ShellDriver.Pick(view, "cboRulesUOM", "Fluid Ounces")
+                Dim view As FoodSubcategoryView = AddJuiceSubcategory(Of FoodSubcategoryView)(driver, "nodeSubcategory", "JUICE")
                 Assert.Contains("Subcategory Name is required.", driver.Messages)
                 ShellDriver.Type(view, "txtSubcategory", "Juice, Orange")
                 driver.Save()
@@ -131,17 +121,7 @@ Public Class FoodSubcategoryJobTests
             End Using
         End Using
         Using driver As New ShellDriver()
-            driver.AddJuiceCategory()
-            driver.SelectNode("nodeSubcategoryDetails")
-            Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
-            For i As Integer = 1 To 3
-                ShellDriver.ClickNavigator(view, ">", "bngPrimary")
-            Next
-            ShellDriver.ClickNavigator(view, "Add")
-            ShellDriver.Type(view, "txtSubcategoryNumber", "0")
-            ShellDriver.Type(view, "txtReceiptName", "JUICE 64OZ")
-            ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
-            ShellDriver.Pick(view, "cboRulesUOM", "Fluid Ounces")
+            Dim view As FoodSubcategoryContainerView = AddJuiceSubcategory(Of FoodSubcategoryContainerView)(driver, "nodeSubcategoryDetails", "JUICE 64OZ")
             ShellDriver.Type(view, "txtUnitsPerContainer", "64")
             ShellDriver.Pick(view, "cboUnitOfMeasure", "Fluid Ounces")
             ShellDriver.Pick(view, "cboIssuanceLevel", "Whole")
@@ -155,5 +135,22 @@ Public Class FoodSubcategoryJobTests
             Assert.Equal(64D, container.UnitsPerContainerNr)
         End Using
     End Sub
+
+    ''' <summary>Adds the Juice category, opens the view of that node on it and adds its first subcategory: number 0, the
+    ''' receipt name, effective tomorrow, rules in fluid ounces; its name is left to the test.</summary>
+    Private Shared Function AddJuiceSubcategory(Of T As Control)(ByVal driver As ShellDriver, ByVal node As String, ByVal receiptName As String) As T
+        driver.AddJuiceCategory()
+        driver.SelectNode(node)
+        Dim view As T = driver.View(Of T)()
+        For i As Integer = 1 To 3
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+        Next
+        ShellDriver.ClickNavigator(view, "Add")
+        ShellDriver.Type(view, "txtSubcategoryNumber", "0")
+        ShellDriver.Type(view, "txtReceiptName", receiptName)
+        ShellDriver.PickDate(view, "dtmEffectiveDate", Today.AddDays(1))
+        ShellDriver.Pick(view, "cboRulesUOM", "Fluid Ounces")
+        Return view
+    End Function
 
 End Class
