@@ -81,6 +81,8 @@ Public Class BaseClass_Form
                     ReportCurrentItem(DirectCast(binding.DataSource, BindingSource))
                 End If
             Next
+            Dim combo As ComboBox = TryCast(control, ComboBox)
+            If combo IsNot Nothing AndAlso TypeOf combo.DataSource Is BindingSource Then SelectPositionOnReset(combo, DirectCast(combo.DataSource, BindingSource))
             For Each child As Control In control.Controls
                 controls.Push(child)
             Next
@@ -112,6 +114,19 @@ Public Class BaseClass_Form
                                            End If
                                        End Sub
         watch()
+    End Sub
+
+    ''' <summary>
+    ''' .NET's combo box reloads its items when its currency manager reports the list reset (ItemChanged -1: an item
+    ''' removed, AllowNew set, the list of another parent item, ...) and then selects the manager's position; Mono's
+    ''' selects none unless the list has one item, and the combo box (a record navigator's, a view's own subcategory
+    ''' list) went blank with the record still shown. The manager reports the list changed after that reload: the
+    ''' position is selected here.
+    ''' </summary>
+    Private Shared Sub SelectPositionOnReset(ByVal combo As ComboBox, ByVal source As BindingSource)
+        AddHandler source.CurrencyManager.ListChanged, Sub(s, e)
+                                                           If combo.DataSource Is source AndAlso combo.Items.Count > source.Position Then combo.SelectedIndex = source.Position
+                                                       End Sub
     End Sub
 
     ' The binding sources whose current item ReportCurrentItem reports, each once.

@@ -9,7 +9,6 @@ Public Class BaseNavigator
     Inherits ToolStrip
 
     Private WithEvents _bindingSource As BindingSource
-    Private WithEvents _currencyManager As CurrencyManager
     Private _enableNavigation As Boolean = True
     Private _addIsEnabled As Boolean = True
     Private _editIsEnabled As Boolean = True
@@ -76,7 +75,6 @@ Public Class BaseNavigator
         End Get
         Set(ByVal value As BindingSource)
             _bindingSource = value
-            _currencyManager = If(value Is Nothing, Nothing, value.CurrencyManager)
             _cboNavigator.ComboBox.DataSource = value
             RefreshItems()
         End Set
@@ -197,16 +195,6 @@ Public Class BaseNavigator
 
     Private Sub OnBindingSourceChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _bindingSource.PositionChanged, _bindingSource.ListChanged, _bindingSource.DataSourceChanged
         RefreshItems()
-    End Sub
-
-    ''' <summary>
-    ''' .NET's combo box reloads its items when its currency manager reports the list reset (ItemChanged -1: an item
-    ''' removed, AllowNew set, ...) and then selects the manager's position; Mono's selects none unless the list has
-    ''' one item, and the combo box went blank with the record still shown. The manager reports the list changed after
-    ''' that reload: the position is selected here.
-    ''' </summary>
-    Private Sub OnListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs) Handles _currencyManager.ListChanged
-        If _cboNavigator.ComboBox.Items.Count > _bindingSource.Position Then _cboNavigator.ComboBox.SelectedIndex = _bindingSource.Position
     End Sub
 
     Private Sub OnMovePrevious(ByVal sender As Object, ByVal e As EventArgs) Handles _movePreviousItem.Click

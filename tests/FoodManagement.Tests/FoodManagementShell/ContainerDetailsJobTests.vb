@@ -76,4 +76,18 @@ Public Class ContainerDetailsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SubcategoryListShowsTheSubcategoryAfterASave()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeContainerDetails")
+            Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+            ' Milk has two subcategories: the save reloads the list the view's subcategory navigator shows.
+            ShellDriver.ClickNavigator(view, "Edit")
+            ShellDriver.Type(view, "txtContainerDescription", "Milk, Whole 1 gal")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Assert.Equal("000 Milk, Whole", ShellDriver.ToolText(view, "cboSubcategoryNavigator"))
+        End Using
+    End Sub
+
 End Class
