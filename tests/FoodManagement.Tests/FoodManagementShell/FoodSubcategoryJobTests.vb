@@ -136,6 +136,21 @@ Public Class FoodSubcategoryJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FIEditComesBackOnACategoryLeftForOneWithoutSubcategory()
+        Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
+            Using driver As New ShellDriver()
+                driver.AddJuiceCategory()
+                driver.SelectNode("nodeSubcategory")
+                Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
+                Assert.False(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+                ShellDriver.ClickNavigator(view, "<", "bngPrimary")
+                Assert.Equal({"000 Cereal, Hot"}, ShellDriver.NavigatorItems(view))
+                Assert.True(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>Adds the Juice category, opens the view of that node on it and adds its first subcategory: number 0, the
     ''' receipt name, effective tomorrow, rules in fluid ounces; its name is left to the test.</summary>
     Private Shared Function AddJuiceSubcategory(Of T As Control)(ByVal driver As ShellDriver, ByVal node As String, ByVal receiptName As String) As T

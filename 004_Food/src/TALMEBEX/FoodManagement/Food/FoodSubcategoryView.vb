@@ -699,6 +699,8 @@ Public Class FoodSubcategoryView
                 Else
                     ' Navigation is re-enabled here, undoing any lock left by a failed validation.
                     Me.NavigatorControl.EnableNavigation = True
+                    ' Edit by right, turned on again where a category without subcategory had turned it off.
+                    Me.baseNavigatorUserControl.NavigatorEditIsEnabled = _canEdit
                     'Special to disable the Edit button if there are no records
                     If Me.CurrentBoundCategory.cProductList.Count <= 0 Then
                         _changingEnabling = True
