@@ -8,7 +8,7 @@ namespace Food.Tests.Jobs.Accounts;
 /// <summary>
 /// Jobs M28 (link an AirMiles card), M32 (its balance on the card view) and M30 (unlink it) on the head that offers
 /// AirMiles (BranoZo's environment turns AirMiles off), at a store of the AirMiles program, and M29 (link a Dortevik
-/// card), signed in with the seeded account once its own card is released at the stand-in.
+/// or a ThunderBucks card), signed in with the seeded account once its own card is released at the stand-in.
 /// </summary>
 public class CardLinkJobTests
 {
@@ -25,6 +25,18 @@ public class CardLinkJobTests
         await app.TapAsync(store, "== Food.Pages.Stores.StoreSelectionPage", Account("StoreDetails_SelectButton"));
         await app.TapAsync($"button: {Account("StoreDetails_SelectButton")}", "== Food.Pages.Onboarding.JoinProgramPage", link);
         return await app.TapAsync(link, Page, Account("AddCard_CardNumber"));
+    }
+
+    /// <summary>The card-number step of <see cref="LinkCardStepAsync"/> given <paramref name="cardNumber"/>, then the
+    /// profile step, prefilled with the card holder's <paramref name="postalCode"/>, once its postal code is emptied.</summary>
+    static async Task EmptiedPostalCodeStepAsync(HostSession app, long storeId, string link, string cardNumber, string postalCode)
+    {
+        var step1 = await LinkCardStepAsync(app, storeId, link);
+        app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} {cardNumber}");
+        await app.WaitForPageAsync(Page, cardNumber);
+        var step2 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_MyPostalCode"), postalCode);
+        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_MyPostalCode")})")}");
+        await app.WaitForPageAsync(Page, $"entry:  ({Account("AddCard_MyPostalCode")})");
     }
 
     [Fact]
@@ -73,14 +85,9 @@ public class CardLinkJobTests
         await using var app = await HostSession.StartAsync("Valrolia");
         var account = Feed.Feed.Account(app);
         app.Server.CardsOf(account).Single().Owner = null;
-        var step1 = await LinkCardStepAsync(app, 7201, Account("JoinProgram_AirMiles_LinkCard_Button"));
-        app.Send($"type {Feed.Feed.Action(step1, $"({Account("AddCard_CardNumber")})")} 8001 111 2222");
-        await app.WaitForPageAsync(Page, "8001 111 2222");
-        var step2 = await app.TapAsync($"button: {Account("Button_Continue")}", Page, Account("AddCard_MyPostalCode"), "H2X 1A2");
-        app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_MyPostalCode")})")}");
-        await app.WaitForPageAsync(Page, $"entry:  ({Account("AddCard_MyPostalCode")})");
+        await EmptiedPostalCodeStepAsync(app, 7201, Account("JoinProgram_AirMiles_LinkCard_Button"), "8001 111 2222", "H2X 1A2");
 
-        step2 = await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), Page, Account("AddCard_Dortevik_Profile_PostalCode_Required"));
+        var step2 = await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), Page, Account("AddCard_Dortevik_Profile_PostalCode_Required"));
 
         // The view still answers: the address suggestion, tapped by its text, fills the postal code, and the card links.
         app.Send($"type {Feed.Feed.Action(step2, $"({Account("AddCard_AirMiles_Profile_Address")})")} 102 rue Pr");
@@ -89,6 +96,16 @@ public class CardLinkJobTests
         await app.WaitForPageAsync(Page, "102 rue Principale (", "H2X 1A2 (");
         await app.TapAsync(Account("AddCard_AirMiles_JoinTheProgram"), "== Food.Pages.Onboarding");
         Assert.Equal(account, app.Server.Cards.Single(x => x.Seed.Number == "80011112222").Owner);
+    }
+
+    [Fact]
+    public async Task AThunderBucksCard_WithThePostalCodeEmptied_SaysItIsRequired()
+    {
+        await using var app = await HostSession.StartAsync("BranoZo");
+        app.Server.CardsOf(Feed.Feed.Account(app)).Single().Owner = null;
+        await EmptiedPostalCodeStepAsync(app, 7202, Account("JoinProgram_ThunderBucks_LinkCard_Button"), "4 00000 00001", "M5V 2T6");
+
+        await app.TapAsync(Account("AddCard_ThunderBucks_JoinTheProgram"), Page, Account("AddCard_Dortevik_Profile_PostalCode_Required"));
     }
 
     [Fact]

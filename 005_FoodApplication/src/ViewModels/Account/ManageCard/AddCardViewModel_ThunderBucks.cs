@@ -39,11 +39,14 @@ namespace Food.Application.ViewModels.Account.ManageCard
         #endregion
 
         /// <summary>
-        /// Only the postal code is validated here; the card number is validated separately.
+        /// Only the postal code is validated here, its feedback raised as the base's form check raises it; the card
+        /// number is validated separately.
         /// </summary>
         public override async Task<bool> ValidateAsync(bool checkOnly = false, bool enableAutovalidation = true)
         {
-            return await PostalCodeValidation.ValidateAsync(checkOnly, enableAutovalidation);
+            var valid = await PostalCodeValidation.ValidateAsync(checkOnly, enableAutovalidation);
+            OnPostalCodeChanged();
+            return valid;
         }
 
         #region Private Methods
