@@ -124,11 +124,12 @@ public class FlyerJobTests
         await app.WaitForPageAsync("== Food.Pages.MasterPage", "/webview/fr/flyer 200: ", app.Server.Store(Feed.Feed.Store)!.Name);
     }
 
-    /// <summary>Signed in or not: a visitor's store is its session's, so its flyer is the new session's.</summary>
+    /// <summary>Signed in or not (a visitor's store is its session's, so its flyer is the new session's): the tab's first
+    /// tap after a change of store shows the new store's flyer.</summary>
     [Theory]
     [InlineData(true)]
     [InlineData(false)]
-    public async Task TheFlyerTab_TappedAgain_ShowsTheFlyerOfAStoreChosenSince(bool signIn)
+    public async Task TheFlyerTab_ShowsTheFlyerOfAStoreChosenSince(bool signIn)
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         await SearchJobTests.OpenFeedAsync(app, signIn);
@@ -138,7 +139,6 @@ public class FlyerJobTests
         app.Send($"tap {Feed.Feed.Action(await app.TapAsync(Generic("Menu_Account"), shown, myStore, store), myStore)}");
         await ChooseStoreAsync(app, 6141);
         await app.WaitForPageAsync(shown, other);
-        await app.TapAsync(flyer, shown, "/fr/flyer 200: ");
 
         var flyers = await app.TapAsync(flyer, shown, "/fr/flyer 200: ");
 

@@ -143,7 +143,10 @@ public class WebViewView : CustomContentView
     protected override Task OnCustomAppearing()
     {
         if (_firstTimeForInstance)
+        {
             _events.OnReloadWebView += Reload;
+            _events.OnStoreChanged += () => UseMainThreadAsync(DisplayFlyers);
+        }
 
         if (_trackingData is not null)
             _trackingService.TrackWebView(GetType(), _trackingData);
@@ -178,7 +181,8 @@ public class WebViewView : CustomContentView
     }
 
     /// <summary>
-    /// A flyer page that displays the flyers on a click (of its tab) goes back to its first page, the flyers.
+    /// A flyer page that displays the flyers on a click (of its tab), or after a change of store, goes back to its
+    /// first page, the flyers (the site shows the session's store's).
     /// </summary>
     public void DisplayFlyers()
     {

@@ -10,6 +10,8 @@ public class SavePreferredStore : ISavePreferredStore
         DependencyService.Get<IApiGateway>();
     private static IStoresService _storesService =>
         DependencyService.Get<IStoresService>();
+    private static IEventsService _eventsService =>
+        DependencyService.Get<IEventsService>();
 
     public async Task ExecuteAsync(StoreViewModel store)
     {
@@ -41,5 +43,7 @@ public class SavePreferredStore : ISavePreferredStore
         if (_appContext.IsBranoZoOrSyveLin && _userCache.User?.IsAuthenticated is true)
             await _userCache.LoadProductFinderAsync();
             
+        // The views made for the store before (the feed's sections, the flyer) load the new store's.
+        await _eventsService.StoreChangedAsync();
     }
 }
