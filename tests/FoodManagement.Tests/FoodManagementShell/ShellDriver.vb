@@ -34,7 +34,7 @@ Friend Class ShellDriver
     Public Shared Function SystemParameter(ByVal name As String, ByVal value As String) As IDisposable
         Dim data As String = IO.Path.GetTempFileName()
         Dim parameter As New Text.RegularExpressions.Regex("(<Parameter name=""" & Text.RegularExpressions.Regex.Escape(name) & """ character="")[^""]*")
-        IO.File.WriteAllText(data, parameter.Replace(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ControllerData.xml")), "${1}" & value))
+        IO.File.WriteAllText(data, parameter.Replace(IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(ShellDriver).Assembly.CodeBase).LocalPath), "ControllerData.xml")), "${1}" & value))
         Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
         Return New Restore(data)
     End Function
