@@ -14,10 +14,12 @@ Public Class FoodManagementService
     Private ReadOnly _catalogue As FoodDatasetEntity
     Private ReadOnly _fileTraces As New List(Of FileTrace)
     Private ReadOnly _lock As New Object()
+    ' The folder of this assembly (its CodeBase: also right when it is shadow-copied).
+    Private Shared ReadOnly _folder As String = Path.GetDirectoryName(New Uri(GetType(FoodManagementService).Assembly.CodeBase).LocalPath)
 
     ''' <summary>Seeds the catalogue from FoodCatalogue.xml beside this assembly.</summary>
     Public Sub New()
-        Me.New(Path.Combine(Path.GetDirectoryName(New Uri(GetType(FoodManagementService).Assembly.CodeBase).LocalPath), "FoodCatalogue.xml"))
+        Me.New(Path.Combine(_folder, "FoodCatalogue.xml"))
     End Sub
 
     Public Sub New(ByVal catalogueFile As String)
@@ -82,7 +84,7 @@ Public Class FoodManagementService
 
     ''' <summary>Writes the records to a new UPC file, each detail record followed by its price records.</summary>
     Public Sub WriteUPCRecords(ByVal foods As FoodDatasetEntity) Implements IFoodManagementProxyService.WriteUPCRecords
-        Dim folder As String = Path.Combine(Path.GetDirectoryName(New Uri(GetType(FoodManagementService).Assembly.CodeBase).LocalPath), Parameter("Batch.EBT.UPCPLUFile.Output.Path").CharacterValue)
+        Dim folder As String = Path.Combine(_folder, Parameter("Batch.EBT.UPCPLUFile.Output.Path").CharacterValue)
         Directory.CreateDirectory(folder)
         Dim fileName As String = "UPCPLU_" & Date.Now.ToString("yyyyMMddHHmmssfff") & ".txt"
         Dim lines As New List(Of String)

@@ -24,7 +24,7 @@ Public Class FullUPCFileJobTests
             Submit(driver, True, status)
 
             Dim trace = driver.Server.FileTraces.Single()
-            Dim lines As String() = File.ReadAllLines(Path.Combine(Path.GetDirectoryName(New Uri(GetType(FullUPCFileJobTests).Assembly.CodeBase).LocalPath), "upcfiles", trace.FileNm))
+            Dim lines As String() = File.ReadAllLines(Path.Combine(ShellDriver.Folder, "upcfiles", trace.FileNm))
             ' The five UPCs in force, each with the price now in force for each of its peer groups
             ' (the Colby Jack ended in 2023).
             Assert.Equal({"00000011110220011", "00000011110220028", "00000070781000049", "00000041556120019", "00000036000201017"},

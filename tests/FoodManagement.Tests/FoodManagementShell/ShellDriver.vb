@@ -27,6 +27,9 @@ Friend Class ShellDriver
         Application.DoEvents()
     End Sub
 
+    ''' <summary>The folder of the tests' assembly (its CodeBase: also right when xunit shadow-copies it).</summary>
+    Friend Shared ReadOnly Folder As String = IO.Path.GetDirectoryName(New Uri(GetType(ShellDriver).Assembly.CodeBase).LocalPath)
+
     ''' <summary>
     ''' Until disposed, the controllers read a copy of ControllerData.xml in which the system parameter has that
     ''' character value (through TALMEBEX_CONTROLLER_DATA).
@@ -34,7 +37,7 @@ Friend Class ShellDriver
     Public Shared Function SystemParameter(ByVal name As String, ByVal value As String) As IDisposable
         Dim data As String = IO.Path.GetTempFileName()
         Dim parameter As New Text.RegularExpressions.Regex("(<Parameter name=""" & Text.RegularExpressions.Regex.Escape(name) & """ character="")[^""]*")
-        IO.File.WriteAllText(data, parameter.Replace(IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(ShellDriver).Assembly.CodeBase).LocalPath), "ControllerData.xml")), "${1}" & value))
+        IO.File.WriteAllText(data, parameter.Replace(IO.File.ReadAllText(IO.Path.Combine(Folder, "ControllerData.xml")), "${1}" & value))
         Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
         Return New Restore(data)
     End Function
