@@ -84,8 +84,8 @@ public class ScanJobTests
         await app.WaitForPageAsync("== Food.Pages.MasterPage", $"tap: {notFound}");
 
         app.Send("tap 1");
-        var scanner = await app.WaitForPageAsync("== Food.Pages.MasterPage", recently);
-        Assert.DoesNotContain(notFound, scanner);
+        // The scanner again, once the drawer has closed (a page printed as it closes still holds it).
+        await app.WaitForEitherAsync("== Food.Pages.MasterPage", page => page.Contains(recently) && !page.Contains(notFound));
         app.Send($"tap {recently}");
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "ProductScan_ClearAll"), app.Name("20000002"));
     }
