@@ -93,6 +93,13 @@ internal static class Accounts
         return await app.WaitForPageAsync("== Food.Pages.MasterPage", Account("ProfileAndPreferences_LogOut"));
     }
 
+    /// <summary>From the offers of the first visit, past the tutorial, signed out from the profile.</summary>
+    public static async Task SignOutAsync(HostSession app)
+    {
+        await OpenProfileAsync(app);
+        app.Send($"tap {Account("ProfileAndPreferences_LogOut")}");
+    }
+
     /// <summary>From the profile, the account's deletion confirmed by its switch.</summary>
     public static async Task DeleteAsync(HostSession app)
     {

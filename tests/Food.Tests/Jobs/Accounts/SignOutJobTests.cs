@@ -34,14 +34,29 @@ public class SignOutJobTests
     {
         await using var app = await HostSession.StartAsync("BranoZo");
         await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
-        await OpenProfileAsync(app);
-
-        app.Send($"tap {Account("ProfileAndPreferences_LogOut")}");
+        await SignOutAsync(app);
         // The greeting, with the biometric sign-in turned on at the sign-in.
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", "<IconFingerprint>");
 
         app.Restart();
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", "<IconFingerprint>");
+    }
+
+    /// <summary>The feed shown before the sign-out is no longer the app's: a visitor's store choice opens the visitor's
+    /// feed.</summary>
+    [Fact]
+    public async Task AfterASignOut_AVisitorsStoreChoice_OpensTheVisitorsFeed()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
+        await SignOutAsync(app);
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_Skip"));
+        app.Send($"tap {Offers("LoadingPage_SignInPage_Skip")}");
+        await ChooseStoreAsync(app, Feed.Feed.Store);
+
+        var aisle = app.Server.Seed.Aisles[0].Name.Fr;
+        var shown = await app.WaitForEitherAsync("== Food.Pages.MasterPage", x => x.StartsWith("-- alert") || x.Contains(aisle));
+        Assert.StartsWith("== Food.Pages.MasterPage", shown);
     }
 
     [Fact]

@@ -227,6 +227,10 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
     /// </summary>
     private async Task OnStoreChanged()
     {
+        // The feed of a main page replaced since (a sign-out, a deletion, an expiry) is out of the window: it stays as it is.
+        if (Window is null)
+            return;
+
         if (OffersViewHeader != null)
           await OffersViewHeader.OnRefreshRequested();
         

@@ -145,7 +145,7 @@ public class WebViewView : CustomContentView
         if (_firstTimeForInstance)
         {
             _events.OnReloadWebView += Reload;
-            _events.OnStoreChanged += () => UseMainThreadAsync(DisplayFlyers);
+            _events.OnStoreChanged += () => Window is null ? Task.CompletedTask : UseMainThreadAsync(DisplayFlyers);
         }
 
         if (_trackingData is not null)
