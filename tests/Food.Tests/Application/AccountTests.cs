@@ -82,6 +82,7 @@ public class AccountTests
         await App.SignInAsync();
         _api.Answer("SetPreferredStoreAsync");
         _api.Answer("GetProductFinderWebviewUrl", _ => "http://127.0.0.1/finder");
+        _api.Fail("GetCartAsync", new CartException("Cart does not exist"));
 
         await App.Get<ISavePreferredStore>().ExecuteAsync(store);
 

@@ -1,6 +1,7 @@
 using Food.Resources;
 using Food.Tests.Start;
 using Xunit;
+using static Food.Tests.Jobs.Accounts.Accounts;
 
 namespace Food.Tests.Jobs.Feed;
 
@@ -66,6 +67,24 @@ public class CartJobTests
 
         var page = await app.WaitForPageAsync("== Food.Pages.MasterPage", $"/{checkout.Path.Fr} 200: ");
         Assert.Contains($"3 {app.Name(Cheddar)}", page);
+    }
+
+    /// <summary>The header shows the count of the new store's cart at the server (none where the store sells nothing
+    /// online) once the store is changed. The feed is shown again offline: its own reloads wait for the network, and the
+    /// header shows what the change of store left it.</summary>
+    [Fact]
+    public async Task AChangeOfStore_GivesTheHeaderTheCountOfTheNewStoresCart()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        app.Server.Add(app.Account().Cart, Cheddar, 2, false, null, null);
+        await Feed.OpenAsync(app, shown: Count(2));
+        var (shown, myStore) = ("== Food.Pages.MasterPage", Account("Settings_FavoriteStore"));
+        app.Send($"tap {Feed.Action(await app.TapAsync(Generic("Menu_Account"), shown, myStore), myStore)}");
+        await ChooseStoreAsync(app, 6141);
+        await app.WaitForPageAsync(shown, app.Server.Store(6141)!.Name);
+
+        app.Send("network off");
+        await app.TapAsync(Generic("Menu_Offers"), shown, Count(0));
     }
 
     [Fact]

@@ -12,6 +12,8 @@ public class SavePreferredStore : ISavePreferredStore
         DependencyService.Get<IStoresService>();
     private static IEventsService _eventsService =>
         DependencyService.Get<IEventsService>();
+    private static Services.ICartService _cartService =>
+        DependencyService.Get<Services.ICartService>();
 
     public async Task ExecuteAsync(StoreViewModel store)
     {
@@ -43,7 +45,9 @@ public class SavePreferredStore : ISavePreferredStore
         if (_appContext.IsBranoZoOrSyveLin && _userCache.User?.IsAuthenticated is true)
             await _userCache.LoadProductFinderAsync();
             
-        // The views made for the store before (the feed's sections, the flyer) load the new store's.
+        // The server's cart is the new store's: the cart loaded for the store before is loaded again, and the views
+        // made for the store before (the feed's sections and cart count, the flyer) load the new store's.
+        await _cartService.LoadAsync(true);
         await _eventsService.StoreChangedAsync();
     }
 }
