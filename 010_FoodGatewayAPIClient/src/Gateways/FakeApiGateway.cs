@@ -1092,15 +1092,15 @@ public class FakeApiGateway : IApiGateway, IDisposable
     /// </summary>
     private static string _fakePagesJson => $$"""
         [
-          { "page": "CART", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/panier", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/cart" },
-          { "page": "CHECKOUT", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/paiement", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/checkout" },
-          { "page": "FLYER", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/circulaire", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/flyer" },
-          { "page": "ORDER_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/commandes/{orderId}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/orders/{orderId}" },
-          { "page": "PRODUCT_CATALOG", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/allees", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/aisles" },
-          { "page": "PRODUCT_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/produit/{sku}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/product/{sku}" },
-          { "page": "PRODUCT_SEARCH", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/recherche?q={keyword}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/search?q={keyword}" },
-          { "page": "PAYMENT_METHODS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/modes-de-paiement", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/payment-methods" },
-          { "page": "DELIVERY_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/mobile/fr/adresse-livraison", "urlEn": "{{_env.WebViewsBaseUrl}}webview/mobile/en/delivery-address" }
+          { "page": "CART", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/cart", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/cart" },
+          { "page": "CHECKOUT", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/checkout", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/checkout" },
+          { "page": "FLYER", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/flyer", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/flyer" },
+          { "page": "ORDER_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/orders/{orderId}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/orders/{orderId}" },
+          { "page": "PRODUCT_CATALOG", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/catalog", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/catalog" },
+          { "page": "PRODUCT_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/products/{sku}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/products/{sku}" },
+          { "page": "PRODUCT_SEARCH", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/search/{keyword}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/search/{keyword}" },
+          { "page": "PAYMENT_METHODS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/payment-methods", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/payment-methods" },
+          { "page": "DELIVERY_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/delivery-address", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/delivery-address" }
         ]
         """;
     /// <summary>

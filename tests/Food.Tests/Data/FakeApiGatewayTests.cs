@@ -47,7 +47,7 @@ public class FakeApiGatewayTests : IDisposable
         Assert.Equal(2, (await _fake.GetAllStoreServicesAsync()).Count);
         Assert.Equal(2, (await _fake.GetAllStoreServiceCategoriesAsync()).Count);
         Assert.NotEmpty(await _fake.GetStoreSpecialSchedules(6140));
-        Assert.StartsWith("http://127.0.0.1:5080/webview/mobile/en/cart", (await _fake.GetPagesAsync(LanguageEnum.English))[WebViewEnum.Cart]);
+        Assert.StartsWith("http://127.0.0.1:5080/webview/en/cart", (await _fake.GetPagesAsync(LanguageEnum.English))[WebViewEnum.Cart]);
     }
 
     [Fact]
