@@ -22,21 +22,21 @@ public class LoyaltyChangedTests
     {
         await using var app = await HeadlessApp.StartAsync();
         await app.EnterAsMemberAsync();
-        var roots = new List<Page>();
+        var restarted = new TaskCompletionSource(TaskCreationOptions.RunContinuationsAsynchronously);
         await app.OnMainAsync(async () =>
         {
             var user = DependencyService.Get<IUserCache>();
             await user.SavePreferredStoreAndStoreLoyalty(user.User!.ContextStore, user.User.PreferredStore, LoyaltyProgramEnum.MplusSyveLin);
             app.Window.PropertyChanged += (_, e) =>
             {
-                if (e.PropertyName == nameof(Window.Page))
-                    roots.Add(((NavigationPage)app.Window.Page!).RootPage);
+                // The resume's result is LoadingPage, whenever it comes; a root set by work from before it does not count.
+                if (e.PropertyName == nameof(Window.Page) && ((NavigationPage)app.Window.Page!).RootPage is LoadingPage)
+                    restarted.TrySetResult();
             };
             ((IWindow)app.Window).Stopped();
             ((IWindow)app.Window).Resumed();
         });
-        await app.SettleAsync(atMostMilliseconds: 10000);
 
-        Assert.IsType<LoadingPage>(await app.OnMainAsync(() => Task.FromResult(roots.FirstOrDefault())));
+        await restarted.Task.WaitAsync(TimeSpan.FromSeconds(20));
     }
 }

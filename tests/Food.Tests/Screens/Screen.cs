@@ -74,11 +74,11 @@ public static class Screen
     /// does: the first store of the list, the loyalty program's onboarding ("proceed").</summary>
     private static async Task<MasterPage> EnterAsync(this HeadlessApp app, string greetingButton)
     {
-        // A tap while the greeting is still busy (its lock held by its start checks) is not taken, as on a phone:
-        // the user taps again.
+        // The greeting's buttons are tapped once it is shown (its start checks done), as on a phone; a tap while the
+        // greeting is still busy (its lock held) is not taken: the user taps again.
         for (var tap = 0; ; tap++)
         {
-            var greeting = await app.WaitForAsync<LoadingPage>(page => page.Find<Button>().Any(b => b.Text == greetingButton && b.IsVisible));
+            var greeting = await app.WaitForAsync<LoadingPage>(page => page.Vm.ShowGreeting && page.Find<Button>().Any(b => b.Text == greetingButton && b.IsVisible));
             await app.OnMainAsync(() =>
             {
                 greeting.Button(greetingButton).Tap();
