@@ -407,7 +407,8 @@ public partial class MasterPage
     /// An app link kept while the app started (LoadingPage, the sign-in's pages: no main page to follow it on) is
     /// followed once the main page shows. A followed link (but home) leaves the offers tutorial out
     /// (DeepLinkService.CanShowTutorial): the tutorial ends, also for a later first look at the feed, and the feed and
-    /// the bottom menu take taps at once.
+    /// the bottom menu take taps at once, also under a page the link pushed (App.MasterPage, through which the feed
+    /// unlocks the menu, is only the page on top).
     /// </summary>
     protected override async Task OnCustomAppearing()
     {
@@ -416,6 +417,7 @@ public partial class MasterPage
         {
             _userCache.IsTutorialActive = false;
             (_navigationManager.NavigationViews[NavigationStackEnum.Offers].Stack.FirstOrDefault() as OffersView)?.UnLockOffersView();
+            UnLockOffersView();
         }
     }
 

@@ -224,6 +224,23 @@ public class DebugJobTests
     }
 
     [Fact]
+    public async Task M42_AStoreLink_FollowedAtSignIn_LeavesTheMenuTakingTaps_OnceAStoreIsChosen()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
+        app.Send("link https://www.grocer.example/trouver-une-epicerie");
+        app.Send("page");
+        await Feed.Feed.SeeOffersAsync(app, signIn: true);
+        await Accounts.Accounts.ChooseStoreAsync(app, 6141);
+        await app.WaitForPageAsync("== Food.Pages.MasterPage");
+
+        app.Send($"tap {Accounts.Accounts.Generic("Menu_Account")}");
+        var seen = await app.WaitForEitherAsync("== Food.Pages.MasterPage", x => x.StartsWith("-- it does not take") || x.Contains("image: icon_account_selected"));
+        Assert.DoesNotContain(Accounts.Accounts.Offers("TutorialBubble_First_Content"), seen);
+        Assert.StartsWith("== ", seen);
+    }
+
+    [Fact]
     public async Task M43_OfflineShowsTheBanner_AndBackOnlineTheRestoredOne()
     {
         await using var app = await HostSession.StartAsync("Valrolia");

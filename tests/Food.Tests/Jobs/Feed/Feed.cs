@@ -29,6 +29,13 @@ internal static class Feed
     /// <paramref name="shown"/>.</summary>
     public static async Task<string> OpenAsync(HostSession app, bool signIn = true, bool carousel = true, params string[] shown)
     {
+        await SeeOffersAsync(app, signIn);
+        return await LoadedAsync(app, signIn, carousel, shown);
+    }
+
+    /// <summary>Signs in (or skips) from the greeting, chooses the store and taps the onboarding's See my offers.</summary>
+    public static async Task SeeOffersAsync(HostSession app, bool signIn)
+    {
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
         app.Send($"tap {(signIn ? OffersTextResource.LoadingPage_SignInPage_LogIn : OffersTextResource.LoadingPage_SignInPage_Skip)}");
         var store = app.Server.Store(Store)!.Name;
@@ -40,7 +47,6 @@ internal static class Feed
         var seeOffers = Fr(OffersTextResource.ResourceManager, "OnboardingPage_Dortevik_SeeMyOffers");
         await app.WaitForPageAsync("== Food.Pages.Onboarding", seeOffers);
         app.Send($"tap {seeOffers}");
-        return await LoadedAsync(app, signIn, carousel, shown);
     }
 
     /// <summary>The feed once its sections are in (the header's aisles, the signed-in user's delivery notification, the
