@@ -241,6 +241,15 @@ public class DebugJobTests
     }
 
     [Fact]
+    public async Task M42_ACouponsLink_DuringTheSignInsStoreChoice_OpensTheCoupons_OnceTheMainPageShows()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.Feed.SeeOffersAsync(app, signIn: true, link: "https://www.grocer.example/en/coupons");
+
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", Accounts.Accounts.Offers("AllCoupons_AvailableCoupons"));
+    }
+
+    [Fact]
     public async Task M43_OfflineShowsTheBanner_AndBackOnlineTheRestoredOne()
     {
         await using var app = await HostSession.StartAsync("Valrolia");

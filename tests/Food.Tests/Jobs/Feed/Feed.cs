@@ -33,13 +33,16 @@ internal static class Feed
         return await LoadedAsync(app, signIn, carousel, shown);
     }
 
-    /// <summary>Signs in (or skips) from the greeting, chooses the store and taps the onboarding's See my offers.</summary>
-    public static async Task SeeOffersAsync(HostSession app, bool signIn)
+    /// <summary>Signs in (or skips) from the greeting, chooses the store and taps the onboarding's See my offers; the app
+    /// link <paramref name="link"/>, if any, is sent as the store list shows.</summary>
+    public static async Task SeeOffersAsync(HostSession app, bool signIn, string? link = null)
     {
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
         app.Send($"tap {(signIn ? OffersTextResource.LoadingPage_SignInPage_LogIn : OffersTextResource.LoadingPage_SignInPage_Skip)}");
         var store = app.Server.Store(Store)!.Name;
         var stores = await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
+        if (link is not null)
+            app.Send($"link {link}");
         app.Send($"tap {Action(stores, store)}");
         var select = Fr(AccountTextResource.ResourceManager, "StoreDetails_SelectButton");
         await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", select);

@@ -41,9 +41,9 @@ namespace Food.Services.Implementations
             // here. A null window or page gives null instead.
             var currentLoadingPage = ((CustomNavigationPage)App.Current.Windows.FirstOrDefault()?.Page)?.CurrentPage as LoadingPage;
             var storeSelectionPage = ((CustomNavigationPage)App.Current.Windows.FirstOrDefault()?.Page)?.CurrentPage as StoreSelectionPage;
-            // A new user on the store-selection page counts as a deep-link arrival. That page is
-            // popped before routing, even though App.MasterPage may still be null.
-            var isFromStoreSelectionDeeplink = storeSelectionPage?.Vm.IsNewUser ?? false;
+            // A new user on a store-selection page over the main page counts as a deep-link arrival.
+            // That page is popped before routing; on the sign-in's (no main page yet) the link waits.
+            var isFromStoreSelectionDeeplink = (storeSelectionPage?.Vm.IsNewUser ?? false) && storeSelectionPage.Navigation.NavigationStack[0] is MasterPage;
 
             // A null argument keeps the tree from an earlier call, so a later call without a tree
             // can still open aisle links.
