@@ -29,10 +29,20 @@ internal static class Feed
     /// <paramref name="shown"/>.</summary>
     public static async Task<string> OpenAsync(HostSession app, bool signIn = true, bool carousel = true, params string[] shown)
     {
+        await SeeOffersAsync(app, signIn);
+        return await LoadedAsync(app, signIn, carousel, shown);
+    }
+
+    /// <summary>Signs in (or skips) from the greeting, chooses the store and taps the onboarding's See my offers; the app
+    /// link <paramref name="link"/>, if any, is sent as the store list shows.</summary>
+    public static async Task SeeOffersAsync(HostSession app, bool signIn, string? link = null)
+    {
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
         app.Send($"tap {(signIn ? OffersTextResource.LoadingPage_SignInPage_LogIn : OffersTextResource.LoadingPage_SignInPage_Skip)}");
         var store = app.Server.Store(Store)!.Name;
         var stores = await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", store);
+        if (link is not null)
+            app.Send($"link {link}");
         app.Send($"tap {Action(stores, store)}");
         var select = Fr(AccountTextResource.ResourceManager, "StoreDetails_SelectButton");
         await app.WaitForPageAsync("== Food.Pages.Stores.StoreSelectionPage", select);
@@ -40,7 +50,6 @@ internal static class Feed
         var seeOffers = Fr(OffersTextResource.ResourceManager, "OnboardingPage_Dortevik_SeeMyOffers");
         await app.WaitForPageAsync("== Food.Pages.Onboarding", seeOffers);
         app.Send($"tap {seeOffers}");
-        return await LoadedAsync(app, signIn, carousel, shown);
     }
 
     /// <summary>The feed once its sections are in (the header's aisles, the signed-in user's delivery notification, the
