@@ -102,6 +102,27 @@ public class QuickShopJobTests
         Assert.Equal([(Bananas, max), (Milk, 1)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
     }
 
+    /// <summary>At a store that sells nothing online the server has no cart: the add opens the service and time-slot
+    /// page, as the feed's does.</summary>
+    [Fact]
+    public async Task AtAStoreWithNoCart_AddingTheTickedFavourites_OpensTheServiceAndTimeSlotPage()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        await Feed.OpenAsync(app);
+        var myStore = Text(AccountTextResource.ResourceManager, "Settings_FavoriteStore");
+        app.Send($"tap {Feed.Action(await app.TapAsync(Text(GenericTextResource.ResourceManager, "Menu_Account"), "== Food.Pages.MasterPage", myStore), myStore)}");
+        await Accounts.Accounts.ChooseStoreAsync(app, 6141);
+        await app.WaitForPageAsync("== Food.Pages.MasterPage", app.Server.Store(6141)!.Name);
+        await TapAsync(app, Text(GenericTextResource.ResourceManager, "Menu_QuickShop"), $"button: {Favourites}");
+        await TapAsync(app, Favourites, app.Name(Bread));
+
+        await app.TapAsync(app.Name(Bread), x => Feed.ActionBefore(x, app.Name(Bread)).ToString(), x => x.Contains("checkbox: on"));
+        var added = await app.TapAsync(app.Name(Bread), _ => $"button: {Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart")}",
+            x => x.StartsWith("-- crash report") || x.Contains("/timeslots 200: "));
+
+        Assert.Contains("/timeslots 200: ", added);
+    }
+
     [Fact]
     public async Task ExportingTheFavourites_SharesTheirListAsTheAppWritesIt()
     {

@@ -6,7 +6,9 @@ using Food.Application.ViewModels.Favourites;
 using Food.Application.ViewModels.Products;
 using Food.Application.ViewModels.QuickShop;
 using Food.Components;
+using Food.Definitions.Exceptions;
 using Food.Resources;
+using Food.Services;
 using Food.Views.AccountViews;
 using JalbeRa.Controls;
 using JalbeRa.Converters;
@@ -155,6 +157,7 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Collapsib
 {
     private static IGetGroupedFavourites _getGroupedFavourites => DependencyService.Get<IGetGroupedFavourites>();
     private static IAddAllSelectedProductsToCart _addAllSelectedProductsToCart => DependencyService.Get<IAddAllSelectedProductsToCart>();
+    private static IWebViewService _webViews => DependencyService.Get<IWebViewService>();
 
     public QuickShopView_Connected_Favourites()
         : base(QuickShopTextResource.Connected_NoFavourites_Title, QuickShopTextResource.Connected_NoFavourites_Description, AisleGroup)
@@ -173,12 +176,21 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Collapsib
     public QuickShopFavouritesViewModel Vm { get; } = new() { IsGroupedFavourites = true };
 
     /// <summary>
-    /// The server's refusals untick their boxes; the quick shop then says that some products could not be added.
+    /// The server's refusals untick their boxes; the quick shop then says that some products could not be added. Where
+    /// there is no cart to add to, the shopper chooses a service and a time slot, as from the feed.
     /// </summary>
     private async Task AddSelectedToCartAsync()
     {
         var selected = Vm.SelectedFavouritesCount;
-        await _addAllSelectedProductsToCart.ExecuteAsync(Vm);
+        try
+        {
+            await _addAllSelectedProductsToCart.ExecuteAsync(Vm);
+        }
+        catch (Exception ex) when (ex is MustCreateCartException || ex is CartException)
+        {
+            await InnerNavigation.PushAsync(await _webViews.GetServiceAndTimeslotWebViewAsync(), true);
+            return;
+        }
         if (Vm.SelectedFavouritesCount < selected && Ancestors.OfType<QuickShopView_Connected>().FirstOrDefault() is { } quickShop)
             await quickShop.AddErrorAsync(new AddToCartMultipleErrorsDismissableNotification());
     }
