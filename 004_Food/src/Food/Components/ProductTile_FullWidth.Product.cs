@@ -6,7 +6,8 @@ using ICartService = Food.Application.Services.ICartService;
 namespace Food.Components;
 
 /// <summary>
-/// The product the full-width tile shows: tapping it opens the product's page; its quantity goes to the cart.
+/// The product the full-width tile shows: tapping it opens the product's page; its quantity goes to the cart entry the
+/// app knows (one it added), else it is the quantity to add.
 /// </summary>
 public partial class ProductTile_FullWidth : CustomContentView
 {
@@ -53,7 +54,7 @@ public partial class ProductTile_FullWidth : CustomContentView
         await HandleExceptionAsync(async () =>
         {
             Product.IncrementalInputModel.Quantity += step;
-            if (Product.IsInCart)
+            if (Product.IsInCart && Product.InsertionIndex != null)
                 await UseLoadingAsync(UpdateCartQuantityAsync);
         });
 }

@@ -103,6 +103,22 @@ public class QuickShopJobTests
     }
 
     [Fact]
+    public async Task AFavouriteInTheCartSinceAnEarlierVisit_ItsPlusSetsTheQuantityToAdd_AndTheAddPutsItIn()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        // In the cart before the list was loaded: the app does not know its cart entry.
+        app.Server.Add(app.Account().Cart, Milk, 1, false, null, null);
+        await FavouritesAsync(app);
+
+        await app.TapAsync(app.Name(Milk), x => Feed.Action(x, "<IconPlus>", app.Name(Milk)).ToString(), x => Feed.Around(x, app.Name(Milk), 2).EndsWith("2 un"));
+        await app.TapAsync(app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
+        await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart"), "<IconCart>\n   3\n");
+
+        Assert.Equal([(Milk, 3)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
+        Assert.DoesNotContain(app.Reported, x => x.StartsWith("-- crash report"));
+    }
+
+    [Fact]
     public async Task ExportingTheFavourites_SharesTheirListAsTheAppWritesIt()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
