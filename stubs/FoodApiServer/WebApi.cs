@@ -55,7 +55,7 @@ public static class WebApi
         }
     }
 
-    static bool HasCart(ServerState s, Session session) => s.Store(session.StoreId)?.Ecommerce == true;
+    public static bool HasCart(ServerState s, Session session) => s.Store(session.StoreId)?.Ecommerce == true;
 
     static object Totals(Cart cart) => new { totalProducts = cart.TotalProducts, totalDifferentProducts = cart.TotalDifferentProducts };
 

@@ -89,6 +89,9 @@ public static class WebPages
         var post = HttpMethods.IsPost(http.Request.Method);
         switch (page.Kind)
         {
+            // No cart where the session's store sells nothing online (the API's rule): nothing shown, changed or ordered.
+            case "cart" or "checkout" when session != null && !WebApi.HasCart(s, session):
+                return Html(title, "<p>The store doesn't sell online: no cart.</p>" + Close(c, "cancel"));
             case "cart":
                 // A quantity changed (POST ?entry=N&qty=Q, none left takes the entry out): the page reports the entry.
                 var changed = post && int.TryParse(http.Request.Query["entry"], out var number) ? cart?.Entries.FirstOrDefault(x => x.Number == number) : null;
