@@ -447,7 +447,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
     
     public Task<string> GetProductFinderWebviewUrl(long storeId, CancellationToken cancellationToken = default)
         => Task.FromResult(StoreHasProductFinder
-            ? $"{_env.DataServerBaseUrl}webview/mobile/en/product-finder?sid=6140&psn=413&os=android"
+            ? $"{_env.DataServerBaseUrl}webview/en/product-finder/6140"
             : string.Empty);
     #endregion Miscellaneous
 
@@ -736,11 +736,11 @@ public class FakeApiGateway : IApiGateway, IDisposable
           "aisles": [
             { "aisleId": "fruits-vegetables", "name": "Fruits et légumes", "totalProducts": 2,
               "products": [
-                { "entryNumber": 0, "quantity": 2, "product": { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "pdpURL": "produit/00000001" } },
-                { "entryNumber": 1, "quantity": 1, "product": { "sku": "00000002", "name": { "parts": [ { "text": "Pommes Cortland" } ] }, "pdpURL": "produit/00000002" } } ] },
+                { "entryNumber": 0, "quantity": 2, "product": { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "pdpURL": "webview/fr/products/20000001" } },
+                { "entryNumber": 1, "quantity": 1, "product": { "sku": "00000002", "name": { "parts": [ { "text": "Pommes Cortland" } ] }, "pdpURL": "webview/fr/products/20000002" } } ] },
             { "aisleId": "dairy-eggs", "name": "Produits laitiers et oeufs", "totalProducts": 1,
               "products": [
-                { "entryNumber": 2, "quantity": 1, "product": { "sku": "00000003", "name": { "parts": [ { "text": "Lait 2 %" } ] }, "pdpURL": "produit/00000003" },
+                { "entryNumber": 2, "quantity": 1, "product": { "sku": "00000003", "name": { "parts": [ { "text": "Lait 2 %" } ] }, "pdpURL": "webview/fr/products/20000006" },
                   "options": { "pickingConfigurationCode": "FORMAT", "pickingOptionCode": "2L" } } ] }
           ]
         }
@@ -834,13 +834,17 @@ public class FakeApiGateway : IApiGateway, IDisposable
     #region Product
 
     private const string _fakePopularProductsJson = """
-        { "header": "Recherches populaires", "suggestions": { "lait": "recherche?q=lait", "pain": "recherche?q=pain", "oeufs": "recherche?q=oeufs" } }
+        { "header": "Recherches populaires", "suggestions": { "lait": "webview/fr/search/lait", "pain": "webview/fr/search/pain", "oeufs": "webview/fr/search/oeufs" } }
         """;
 
     private const string _fakeSearchSuggestionsJson = """
         {
-          "suggestions": { "bananes": "recherche?q=bananes", "bananes plantains": "recherche?q=bananes%20plantains" },
-          "products": [ { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "pdpURL": "produit/00000001" } ],
+          "suggestions": { "bananes": "webview/fr/search/bananes", "bananes plantains": "webview/fr/search/bananes%20plantains" },
+          "products": [ { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "brand": { "parts": [ { "text": "Vergers du Nord" } ] },
+            "format": { "parts": [ { "text": "1 kg" } ] }, "pdpURL": "webview/fr/products/20000001", "icons": [ "Sale" ], "variantId": "V1",
+            "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "1,49 $" } ] },
+                                                  { "title": "regularPrice", "parts": [ { "text": "1,79 $", "strikethrough": true, "color": "GRAY" } ] } ] } ],
+            "addToCart": { "minQuantity": 1, "maxQuantity": 24, "incrementQuantity": 1, "incrementUnit": "un" } } ],
           "nbrResults": 2
         }
         """;
@@ -861,25 +865,25 @@ public class FakeApiGateway : IApiGateway, IDisposable
         {
           "products": [
             { "sku": "00000001", "name": { "parts": [ { "text": "Bananes" } ] }, "brand": { "parts": [ { "text": "Vergers du Nord" } ] },
-              "format": { "parts": [ { "text": "1 kg" } ] }, "pdpURL": "produit/00000001", "icons": [ "Sale" ], "variantId": "V1",
+              "format": { "parts": [ { "text": "1 kg" } ] }, "pdpURL": "webview/fr/products/20000001", "icons": [ "Sale" ], "variantId": "V1",
               "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "1,49 $" } ] },
                                                     { "title": "regularPrice", "parts": [ { "text": "1,79 $", "strikethrough": true, "color": "GRAY" } ] } ] } ],
               "addToCart": { "minQuantity": 1, "maxQuantity": 24, "incrementQuantity": 1, "incrementUnit": "un" } },
             { "sku": "00000002", "name": { "parts": [ { "text": "Pommes Cortland" } ] }, "brand": { "parts": [ { "text": "Vergers du Nord" } ] },
-              "format": { "parts": [ { "text": "3 lb" } ] }, "pdpURL": "produit/00000002", "variantId": "V1",
+              "format": { "parts": [ { "text": "3 lb" } ] }, "pdpURL": "webview/fr/products/20000002", "variantId": "V1",
               "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "4,99 $" } ] } ] } ],
               "addToCart": { "minQuantity": 1, "maxQuantity": 12, "incrementQuantity": 1, "incrementUnit": "un" } },
             { "sku": "00000003", "name": { "parts": [ { "text": "Lait 2 %" } ] }, "brand": { "parts": [ { "text": "Laiterie Exemple" } ] },
-              "format": { "parts": [ { "text": "2 L" } ] }, "pdpURL": "produit/00000003", "icons": [ "Points" ], "variantId": "V1",
+              "format": { "parts": [ { "text": "2 L" } ] }, "pdpURL": "webview/fr/products/20000006", "icons": [ "Points" ], "variantId": "V1",
               "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "5,29 $" } ] },
                                                     { "title": "memberPrice", "parts": [ { "text": "4,99 $", "color": "RED" } ] } ] } ],
               "addToCart": { "minQuantity": 1, "maxQuantity": 10, "incrementQuantity": 1, "incrementUnit": "un" } },
             { "sku": "00000004", "name": { "parts": [ { "text": "Pain de blé entier" } ] }, "brand": { "parts": [ { "text": "Boulangerie Exemple" } ] },
-              "format": { "parts": [ { "text": "675 g" } ] }, "pdpURL": "produit/00000004", "icons": [ "HealtyChoice" ],
+              "format": { "parts": [ { "text": "675 g" } ] }, "pdpURL": "webview/fr/products/20000009", "icons": [ "HealtyChoice" ],
               "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "3,49 $" } ] } ] } ],
               "addToCart": { "minQuantity": 1, "maxQuantity": 6, "incrementQuantity": 1, "incrementUnit": "un" } },
             { "sku": "00000005", "name": { "parts": [ { "text": "Fromage cheddar" } ] }, "brand": { "parts": [ { "text": "Laiterie Exemple" } ] },
-              "format": { "parts": [ { "text": "400 g" } ] }, "pdpURL": "produit/00000005", "icons": [ "Promotion" ],
+              "format": { "parts": [ { "text": "400 g" } ] }, "pdpURL": "webview/fr/products/20000008", "icons": [ "Promotion" ],
               "priceSets": [ { "id": 1, "prices": [ { "title": "effectivePrice", "parts": [ { "text": "6,99 $" } ] },
                                                     { "title": "potentialPromo", "parts": [ { "text": "2 pour 12 $" } ] } ] } ],
               "addToCart": { "minQuantity": 1, "maxQuantity": 8, "incrementQuantity": 1, "incrementUnit": "un" } }
@@ -1100,7 +1104,18 @@ public class FakeApiGateway : IApiGateway, IDisposable
           { "page": "PRODUCT_DETAIL", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/products/{sku}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/products/{sku}" },
           { "page": "PRODUCT_SEARCH", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/search/{keyword}", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/search/{keyword}" },
           { "page": "PAYMENT_METHODS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/payment-methods", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/payment-methods" },
-          { "page": "DELIVERY_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/delivery-address", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/delivery-address" }
+          { "page": "DELIVERY_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/delivery-address", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/delivery-address" },
+          { "page": "SERVICE_TIMESLOT", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/timeslots", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/timeslots" },
+          { "page": "AIR_MILES_LOGIN", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/air-miles", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/air-miles" },
+          { "page": "ACCOUNT_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/address", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/address" },
+          { "page": "CARD_REGISTRATION", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/card", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/card" },
+          { "page": "MODIFY_ADDRESS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/modify-address", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/modify-address" },
+          { "page": "NEWSLETTERS_CONSENTS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/newsletters", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/newsletters" },
+          { "page": "NEWSLETTERS_CONSENTS_SUBSCRIPTION", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/newsletters/subscription", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/newsletters/subscription" },
+          { "page": "SUBSTITUTION_PREFERENCES", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/substitutions", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/substitutions" },
+          { "page": "UNLIMITED_DELIVERY_PASS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/delivery-pass", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/delivery-pass" },
+          { "page": "ACCOUNT_SETTINGS", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/settings", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/settings" },
+          { "page": "CARD_CONSENT", "urlFr": "{{_env.WebViewsBaseUrl}}webview/fr/account/card-consent", "urlEn": "{{_env.WebViewsBaseUrl}}webview/en/account/card-consent" }
         ]
         """;
     /// <summary>
