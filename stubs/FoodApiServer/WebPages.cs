@@ -85,13 +85,14 @@ public static class WebPages
         var session = s.SessionOf(http.Request);
         var c = new Ctx(lang, WebApi.Base(http.Request), session, session?.Account);
         var title = page.Title[lang];
-        var cart = session == null ? null : s.CartOf(session);
+        // No cart where the session's store sells nothing online (the API's rule): nothing shown, changed or ordered.
+        var noCart = session != null && !WebApi.HasCart(s, session) ? "<p>The store doesn't sell online: no cart.</p>" : null;
+        var cart = session == null || noCart != null ? null : s.CartOf(session);
         var post = HttpMethods.IsPost(http.Request.Method);
         switch (page.Kind)
         {
-            // No cart where the session's store sells nothing online (the API's rule): nothing shown, changed or ordered.
-            case "cart" or "checkout" when session != null && !WebApi.HasCart(s, session):
-                return Html(title, "<p>The store doesn't sell online: no cart.</p>" + Close(c, "cancel"));
+            case "cart" or "checkout" when noCart != null:
+                return Html(title, noCart + Close(c, "cancel"));
             case "cart":
                 // A quantity changed (POST ?entry=N&qty=Q, none left takes the entry out): the page reports the entry.
                 var changed = post && int.TryParse(http.Request.Query["entry"], out var number) ? cart?.Entries.FirstOrDefault(x => x.Number == number) : null;
@@ -142,7 +143,7 @@ public static class WebPages
                 var item = new { item_id = p.Sku, item_name = p.Name.En, price = s.PriceOf(p).ToString(CultureInfo.InvariantCulture), item_list_name = s.RootAisleOf(p).Name.En };
                 return Html(p.Name[lang], $"<img src=\"{E(c.Abs($"images/products/{p.Sku}.png"))}\"><p>{E(p.Brand)} - {E(p.Format)}</p>"
                     + $"<p>{E(ServerState.Money(s.PriceOf(p), lang))}</p><p>{E(p.Promo?[lang])}</p><p>{E(s.RootAisleOf(p).Name[lang])}</p>"
-                    + (c.Account == null ? "" : Form("add", lang == "fr" ? "Ajouter au panier" : "Add to cart")
+                    + (c.Account == null ? "" : (noCart ?? Form("add", lang == "fr" ? "Ajouter au panier" : "Add to cart"))
                         + Form("favourite", favourite ? (lang == "fr" ? "Retirer des favoris" : "Remove from favourites") : lang == "fr" ? "Ajouter aux favoris" : "Add to favourites"))
                     + (added != null ? Post(new { @event = "updateCartItem", id = p.Sku, entryNumber = added.Number, inCart = true, quantity = added.Qty })
                         : toggled ? Post(new { @event = "favouriteItem", id = p.Sku, inFavourites = favourite, quantity = 1 })
@@ -169,7 +170,7 @@ public static class WebPages
                 // Booking a day's first hour (POST ?slot=...) puts that pickup slot on the cart.
                 if (post && cart != null && DateTime.TryParse(http.Request.Query["slot"], out var slot))
                     cart.Slot = slot;
-                return Html(title, store == null ? "<p>No store chosen.</p>" : $"<p>{E(store.Name)}</p>"
+                return Html(title, store == null ? "<p>No store chosen.</p>" : $"<p>{E(store.Name)}</p>{noCart}"
                     + (cart?.Slot is { } booked ? $"<p>Booked: {booked:yyyy-MM-dd HH:mm}</p>" : "") + "<ul>" + string.Concat(ApiShapes.Days(s, store, 3)
                     .Where(d => d.OpenDay).Select(d => $"<li>{E(d.Date[..10])}: {E(d.HourFrom)} - {E(d.HourTo)}"
                         + (cart == null ? "" : $"<form method=\"post\" action=\"?slot={E(d.Date[..10])}T{E(d.HourFrom)}\"><button>Book</button></form>") + "</li>")) + "</ul>"
