@@ -23,7 +23,7 @@ public static class ApiShapes
     public static object Product(ServerState s, Ctx c, ProductSeed p)
     {
         var variants = p.Variant == null ? 0 : s.Seed.Products.Count(x => x.Variant == p.Variant);
-        var cart = c.Session == null ? null : s.CartOf(c.Session);
+        var cart = c.Session == null || !WebApi.HasCart(s, c.Session) ? null : s.CartOf(c.Session);
         var prices = new List<object> { Line(ServerState.Money(s.PriceOf(p), c.Lang), "effectivePrice", color: p.SalePrice != null ? "RED" : null) };
         if (p.SalePrice != null)
             prices.Add(Line(ServerState.Money(p.Price, c.Lang), "regularPrice", true, "GRAY"));
