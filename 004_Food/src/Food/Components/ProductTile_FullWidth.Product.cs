@@ -1,4 +1,6 @@
 using Food.Application.ViewModels.Products;
+using Food.Definitions.Exceptions;
+using Food.Pages;
 using Food.Services;
 using JalbeRa.Controls;
 using ICartService = Food.Application.Services.ICartService;
@@ -6,8 +8,9 @@ using ICartService = Food.Application.Services.ICartService;
 namespace Food.Components;
 
 /// <summary>
-/// The product the full-width tile shows: tapping it opens the product's page; its quantity goes to the cart entry the
-/// app knows (one it added), else it is the quantity to add.
+/// The product the full-width tile shows: tapping it opens the product's page. Out of insertion mode its button adds it
+/// to the cart; in it, its quantity goes to the cart entry the app knows (one it added), else it is the quantity to add
+/// (a ticked favourite's).
 /// </summary>
 public partial class ProductTile_FullWidth : CustomContentView
 {
@@ -46,6 +49,27 @@ public partial class ProductTile_FullWidth : CustomContentView
         await HandleExceptionAsync(() => UseLockAsync(async () =>
             await InnerNavigation.PushAsync(await _webViews.GetProductDetailWebViewAsync(Product), true)));
 
+    /// <summary>
+    /// As the feed's add: a visitor is asked to sign in, and where there is no cart the shopper chooses a service and a
+    /// time slot.
+    /// </summary>
+    private async void AddToCartButton_Clicked(object sender, EventArgs e) =>
+        await HandleExceptionAsync(() => UseLockAsync(async () =>
+        {
+            try
+            {
+                await _cart.AddAsync(Product);
+            }
+            catch (MustLogInException)
+            {
+                await Navigation.PushAsync(new LoadingPage(true));
+            }
+            catch (Exception ex) when (ex is MustCreateCartException || ex is CartException)
+            {
+                await InnerNavigation.PushAsync(await _webViews.GetServiceAndTimeslotWebViewAsync(), true);
+            }
+        }));
+
     private async void QuantityInput_Incremented(object sender, IncrementalInput e) => await ChangeQuantityAsync(+1);
 
     private async void QuantityInput_Decremented(object sender, IncrementalInput e) => await ChangeQuantityAsync(-1);
@@ -53,8 +77,15 @@ public partial class ProductTile_FullWidth : CustomContentView
     private async Task ChangeQuantityAsync(int step) =>
         await HandleExceptionAsync(async () =>
         {
-            Product.IncrementalInputModel.Quantity += step;
-            if (Product.IsInCart && Product.InsertionIndex != null)
-                await UseLoadingAsync(UpdateCartQuantityAsync);
+            var inCart = Product.IsInCart && Product.InsertionIndex != null;
+            // At its minimum, the decrement (the bin) takes a known entry out of the cart, as the feed's tile does.
+            if (inCart && step < 0 && Product.IncrementalInputModel.AtMinimumQuantity)
+                await UseLoadingAsync(() => _cart.RemoveAsync(Product));
+            else
+            {
+                Product.IncrementalInputModel.Quantity += step;
+                if (inCart)
+                    await UseLoadingAsync(UpdateCartQuantityAsync);
+            }
         });
 }

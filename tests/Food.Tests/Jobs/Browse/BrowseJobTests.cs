@@ -46,6 +46,24 @@ public class SearchJobTests
     }
 
     [Fact]
+    public async Task ASuggestedProductsAdd_PutsItInTheCart_AndItsPlusThenChangesTheCartsQuantity()
+    {
+        await using var app = await HostSession.StartAsync("Valrolia");
+        const string bread = "20000009";
+        await Feed.Feed.OpenAsync(app);
+        app.Send("tap <IconSearch>");
+        var search = await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_PopularSearches"));
+        app.Send($"type {Feed.Feed.Action(search, "entry: ")} pain");
+
+        await app.TapAsync(app.Name(bread), x => Feed.Feed.Action(x, "<IconCartPlus>", app.Name(bread)).ToString(), x => Feed.Feed.Around(x, app.Name(bread), 2).EndsWith("1 un"));
+        Assert.Equal([(bread, 1)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
+        await app.TapAsync(app.Name(bread), x => Feed.Feed.Action(x, "<IconPlus>", app.Name(bread)).ToString(), x => Feed.Feed.Around(x, app.Name(bread), 2).EndsWith("2 un"));
+        await app.TapAsync("<IconLongArrowLeft>", "== Food.Pages.MasterPage", "<IconCart>\n   2\n");
+
+        Assert.Equal([(bread, 2)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));
+    }
+
+    [Fact]
     public async Task AnAisleUnderShopByAisle_OpensItsProductsPage()
     {
         await using var app = await HostSession.StartAsync("Valrolia");

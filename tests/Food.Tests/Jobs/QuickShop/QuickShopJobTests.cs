@@ -131,8 +131,9 @@ public class QuickShopJobTests
         app.Server.Add(app.Account().Cart, Milk, 1, false, null, null);
         await FavouritesAsync(app);
 
+        // Ticked, it shows the quantity to add.
+        await app.TapAsync(app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => Feed.Around(x, app.Name(Milk), 2).EndsWith("1 un"));
         await app.TapAsync(app.Name(Milk), x => Feed.Action(x, "<IconPlus>", app.Name(Milk)).ToString(), x => Feed.Around(x, app.Name(Milk), 2).EndsWith("2 un"));
-        await app.TapAsync(app.Name(Milk), x => Feed.ActionBefore(x, app.Name(Milk)).ToString(), x => x.Split("checkbox: on").Length == 2);
         await TapAsync(app, Text(QuickShopTextResource.ResourceManager, "Connected_Favourites_AddToCart"), "<IconCart>\n   3\n");
 
         Assert.Equal([(Milk, 3)], app.Account().Cart.Entries.Select(x => (x.Sku, x.Qty)));

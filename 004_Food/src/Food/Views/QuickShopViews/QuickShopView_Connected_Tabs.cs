@@ -1,4 +1,5 @@
 using System.Collections.ObjectModel;
+using Food.Application.Services;
 using Food.Application.UseCases.Favourites;
 using Food.Application.UseCases.Products;
 using Food.Application.UseCases.QuickShop;
@@ -158,6 +159,7 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Collapsib
     private static IGetGroupedFavourites _getGroupedFavourites => DependencyService.Get<IGetGroupedFavourites>();
     private static IAddAllSelectedProductsToCart _addAllSelectedProductsToCart => DependencyService.Get<IAddAllSelectedProductsToCart>();
     private static IWebViewService _webViews => DependencyService.Get<IWebViewService>();
+    private static IFirebaseTrackingService _trackingService => DependencyService.Get<IFirebaseTrackingService>();
 
     public QuickShopView_Connected_Favourites()
         : base(QuickShopTextResource.Connected_NoFavourites_Title, QuickShopTextResource.Connected_NoFavourites_Description, AisleGroup)
@@ -205,12 +207,17 @@ public class QuickShopView_Connected_Favourites : QuickShopProductsTab<Collapsib
 
     protected override Task OnLoadedAsync(IReadOnlyList<CollapsibleAisleGroupViewModel> items)
     {
-        // The selection is counted again each time a box is ticked or cleared.
+        // A ticked box puts its product in mass insertion mode (its tile then sets the quantity to add); the selection is
+        // counted again each time a box is ticked or cleared.
         foreach (var product in items.SelectMany(x => x.Products))
             product.PropertyChanged += (_, e) =>
             {
                 if (e.PropertyName == nameof(CheckableProductViewModel.IsChecked))
+                {
+                    product.Product.InMassInsertionMode = product.IsChecked;
+                    _trackingService.TrackToggleMassInsertionToCart(GetType(), product);
                     Vm.UpdateFavouriteSelectionState();
+                }
             };
         Vm.GroupedFavourites = new ObservableCollection<CollapsibleAisleGroupViewModel>(items);
         return Task.CompletedTask;
