@@ -298,7 +298,10 @@ namespace Food
                             }
                             else if (fullScreenBarCodeModal.CurrentCardRotation != rotation)
                             {
-                                fullScreenBarCodeModal.SetCardOrientation(rotation);
+                                await MainThread.InvokeOnMainThreadAsync(() =>
+                                {
+                                    fullScreenBarCodeModal.SetCardOrientation(rotation);
+                                });
                             }
                         });
                         return;
