@@ -66,6 +66,7 @@ public partial class NavigationHeader : CustomContentView
             {
                 // Subscribe before the first read, so a cart change between the two still updates
                 // the badge.
+                _events.OnUpdateCart -= UpdateTotalProductCount;
                 _events.OnUpdateCart += UpdateTotalProductCount;
 
                 UpdateTotalProductCount();
@@ -109,6 +110,15 @@ public partial class NavigationHeader : CustomContentView
     private async void CartButton_Clicked(object sender, EventArgs e)
     {
         Clicked?.Invoke(this, e);
+    }
+
+    protected override void OnHandlerChanged()
+    {
+        base.OnHandlerChanged();
+        if (Handler == null)
+        {
+            _events.OnUpdateCart -= UpdateTotalProductCount;
+        }
     }
 
     private void UpdateTotalProductCount()
