@@ -86,6 +86,9 @@ public partial class ConnectivityInfoNotification : CustomContentView
             // never seen.
             InputTransparent = true;
             Opacity = 0;
+            Frame.AbortAnimation("HideDialog");
+            Frame.Opacity = 1;
+            Frame.HeightRequest = -1;
             IsVisible = true;
 
             // The short delay allows a layout pass, so Height is measured before it is used as the
