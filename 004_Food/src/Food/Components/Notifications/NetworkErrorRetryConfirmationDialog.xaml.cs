@@ -66,7 +66,7 @@ public partial class NetworkErrorRetryConfirmationDialog : CustomContentView
     {
         // A fresh source per call; the buttons null this field before hiding so a second tap finds
         // nothing to resolve.
-        _resolve = new TaskCompletionSource<bool>();
+        var resolve = _resolve = new TaskCompletionSource<bool>();
 
         //--------------------------------------------------
         //-> If a cancellation is requested, setup the resolution
@@ -89,7 +89,7 @@ public partial class NetworkErrorRetryConfirmationDialog : CustomContentView
         IRetryableEvent closure = @event;
         // A tap on either button or a cancellation completes this task; a disappearing view
         // cancels it and skips the decision.
-        if (await _resolve.Task)
+        if (await resolve.Task)
         {
             closure.Decide(true);
         }
@@ -103,7 +103,8 @@ public partial class NetworkErrorRetryConfirmationDialog : CustomContentView
 
     private async Task HideDialogAsync() => await HandleExceptionAsync(async () =>
     {
-        // Set here and never cleared, so once hiding starts no button tap is accepted again.
+        // Set here and cleared when the dialog is shown again, so once hiding starts no button tap is
+        // accepted until then.
         IsLockInUse = true;
         var tcs = new TaskCompletionSource<bool>();
         // Captured before the animation so the height shrinks from its starting value, e.g. 200 to
@@ -154,6 +155,9 @@ public partial class NetworkErrorRetryConfirmationDialog : CustomContentView
             // flash or stray tap at the final spot.
             this.InputTransparent = true;
             this.Opacity = 0;
+            IsLockInUse = false;
+            Frame.Opacity = 1;
+            Frame.HeightRequest = -1;
             this.IsVisible = true;
             // Yields one frame so layout can give the view a height before it is used as the
             // offset.
