@@ -24,6 +24,8 @@ public partial class ProductTile_FullWidth : CustomContentView
 
         int originalQuantity = 0;
 
+        Focused += (sender, e) => originalQuantity = Product.IncrementalInputModel.Quantity;
+
         // This async event handler returns void, so errors are routed through HandleExceptionAsync
         // rather than thrown from the event.
         Unfocused += async (sender, e) =>
