@@ -416,7 +416,7 @@ public partial class ResizableBottomDrawer : Grid
 
     public async Task OpenToTotalAbsoluteSizeAsync(double units)
     {
-        await RevealInnerContentAbsoluteSizeAsync(HeightWithHandle(units));
+        await RevealInnerContentAbsoluteSizeAsync(units);
     }
 
     /// <summary>
