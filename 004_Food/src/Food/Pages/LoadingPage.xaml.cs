@@ -59,6 +59,7 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
 		ImageSource = content.imageSource;
 		BlurryImageSource = content.blurryImageSource;
 		LoadingBackgroundColor = content.backgroundColor;
+		Vm = new LoadingViewModel();
 
 		InitializeComponent();
 		this.TrackAppStartupTime();
@@ -149,6 +150,7 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
 					}
 
 					await TryLoginUser();
+					stillLoading = false;
 
                     _trackingService.TrackLoadingWelcomePage(GetType());
                 }
@@ -156,6 +158,7 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
 				{
 					// Shows the greeting so a failure leaves the user with buttons instead of a
 					// spinner. The error is then rethrown to HandleExceptionAsync.
+					stillLoading = false;
 					Vm.ShowGreeting = true;
 				  throw;	
 				}
@@ -331,6 +334,10 @@ public partial class LoadingPage : CustomContentPage, IHandleStatusBars
 			{
 				await _userSettings.LoadSettingsAsync();
 				await AuthenticationHelper.HandlePostAuthAsync(Navigation, false);
+			}
+			else
+			{
+				Vm.ShowGreeting = true;
 			}
 		}
 		else
