@@ -11,4 +11,6 @@ public interface IPopupNavigation
     Task PushAsync(PopupPage page, bool animate = true);
 
     Task PopAsync(bool animate = true);
+
+    Task RemovePageAsync(PopupPage page, bool animate = true);
 }

@@ -41,4 +41,15 @@ public class PopupNavigation : IPopupNavigation
         page.Parent = null;
         return Task.CompletedTask;
     }
+
+    public Task RemovePageAsync(PopupPage page, bool animate = true)
+    {
+        lock (_stack)
+        {
+            if (!_stack.Remove(page))
+                throw new InvalidOperationException("The popup is not shown.");
+        }
+        page.Parent = null;
+        return Task.CompletedTask;
+    }
 }

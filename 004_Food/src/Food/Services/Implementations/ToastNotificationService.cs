@@ -75,11 +75,12 @@ public class ToastNotificationService : IToastNotificationService
         // unwrapped, so awaiting this does not wait for the pop to finish.
         return Task.Delay(duration).ContinueWith(async _ =>
         {
-            // Popping on an empty stack is avoided. This pops whatever popup is on top, which can
-            // be a different popup if one was pushed during the delay.
-            if (PopupNavigation.Instance.PopupStack.Count > 0)
+            // Removing when no toast is showing is avoided. This removes the oldest toast on the
+            // stack, leaving any other popup pushed during the delay in place.
+            var toast = PopupNavigation.Instance.PopupStack.OfType<ToastPopup>().FirstOrDefault();
+            if (toast != null)
             {
-                await PopupNavigation.Instance.PopAsync(true);
+                await PopupNavigation.Instance.RemovePageAsync(toast, true);
             }
         });
     }
