@@ -29,6 +29,9 @@ public partial class CardView_ThunderBucks : CustomContentView
     /// <param name="initialTab">Tab to start page in.</param>
     public CardView_ThunderBucks(CardView_ThunderBucks_TabEnum initialTab = CardView_ThunderBucks_TabEnum.Card)
     {
+        // Give this instance its own view model so tab state is not shared with other instances
+        Vm = new CardView_ThunderBucksViewModel();
+
         // Set initial tab before initializing component & obtaining current tab
         Vm.CurrentTab = initialTab;
 
@@ -72,8 +75,8 @@ public partial class CardView_ThunderBucks : CustomContentView
 
     #region Properties
     /// <summary>
-    /// The default view model is created once for this static field, so every instance that never
-    /// assigns Vm shares that one object, including the CurrentTab set in the constructor.
+    /// The default view model is created once for this static field and would be shared, so the
+    /// constructor gives each instance its own.
     /// </summary>
     private static readonly BindableProperty VmProperty = BindableProperty<CardView_ThunderBucks>.Create<CardView_ThunderBucksViewModel>(
         x => x.Vm, new CardView_ThunderBucksViewModel(), null, null, null, null, BindingMode.OneWay);
