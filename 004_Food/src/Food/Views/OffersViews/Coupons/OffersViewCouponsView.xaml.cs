@@ -9,7 +9,7 @@ public partial class OffersViewCouponsView : CustomContentView
 {
 	private async void ClipAllClicked(object sender, System.EventArgs e)
     {
-        await UseLockAsync(async () =>
+        await HandleExceptionAsync(() => UseLockAsync(async () =>
 		{
             // Both the top and bottom spinners run for the whole clip-all and are released in
             // reverse order when the block ends.
@@ -21,7 +21,7 @@ public partial class OffersViewCouponsView : CustomContentView
                 await _clipAllCoupons.ExecuteAsync();
                 SetClipAllCouponButton();
             }
-        });
+        }));
     }
 
     private async void CouponClipTapped(object sender, System.EventArgs e)
