@@ -100,7 +100,12 @@ public partial class OffersView : CustomContentView, IHandleStatusBars
         
         RefreshCommand = new Command(async () => await RefreshAllSections());
 
-        eventService!.OnStoreChanged += OnStoreChanged;
+        Loaded += (_, _) =>
+        {
+            eventService!.OnStoreChanged -= OnStoreChanged;
+            eventService!.OnStoreChanged += OnStoreChanged;
+        };
+        Unloaded += (_, _) => eventService!.OnStoreChanged -= OnStoreChanged;
     }
     
     #endregion
