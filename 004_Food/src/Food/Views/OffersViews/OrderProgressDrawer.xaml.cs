@@ -88,8 +88,9 @@ public partial class OrderProgressDrawer : CustomContentView
 
     public async Task OnRefreshRequested()
     {
-        // The work is moved off the calling thread. The caller still awaits it until it finishes.
-        await Task.Run(async () =>
+        // The work runs on the main thread, as it sets bound properties. The caller still awaits it
+        // until it finishes.
+        await _threadService.InvokeOnMainThreadAsync(async () =>
         {
             await HandleExceptionAsync(async () =>
             {
@@ -113,8 +114,13 @@ public partial class OrderProgressDrawer : CustomContentView
     {
         // The whole view model is replaced, so every binding and the visibility below are
         // refreshed from the new instance.
-        OrderProgressDrawerViewModel = await _getOrder.ExecuteAsync(_cancellationToken, forceReload);
-        UpdateDrawerVisibility();
+        var viewModel = await _getOrder.ExecuteAsync(_cancellationToken, forceReload);
+        await _threadService.InvokeOnMainThreadAsync(() =>
+        {
+            OrderProgressDrawerViewModel = viewModel;
+            UpdateDrawerVisibility();
+            return Task.CompletedTask;
+        });
     }
 
     private void UpdateDrawerVisibility()
@@ -166,6 +172,8 @@ public partial class OrderProgressDrawer : CustomContentView
         });
     }
 
+    private double _panStartY;
+
     private async void OnPanUpdated(object sender, PanUpdatedEventArgs e)
     {
         await HandleExceptionAsync(async () =>
@@ -173,10 +181,14 @@ public partial class OrderProgressDrawer : CustomContentView
             double y = 0;
             switch (e.StatusType)
             {
+                case GestureStatus.Started:
+                    _panStartY = OrderDrawer.TranslationY;
+                    break;
+
                 case GestureStatus.Running:
                     // Clamped so a drag can't push the drawer below its collapsed rest position of
                     // 0 or above the fully expanded offset.
-                    y = Math.Max(ExpendedHeight, Math.Min(0, OrderDrawer.TranslationY + e.TotalY));
+                    y = Math.Max(ExpendedHeight, Math.Min(0, _panStartY + e.TotalY));
                     OrderDrawer.TranslationY = y;
                     break;
 
