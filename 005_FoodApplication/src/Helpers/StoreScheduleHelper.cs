@@ -44,20 +44,21 @@ namespace Food.Application.Helpers
 
                 var currentTime = now.TimeOfDay;
 
-                // Unless today has an entry, the code skips straight to searching the following
-                // days.
+                // Yesterday's after-midnight window is checked first, so at 01:00 under a
+                // 20:00-02:00 schedule the store shows open with yesterday's closing time.
+                if (store.Schedule.TryGetValue(yesterday.DayOfWeek, out var yesterdaySchedule) && IsStoreClosingAfterMidnight(yesterdaySchedule) && currentTime < yesterdaySchedule.To)
+                {
+                    yield return BoldText(AccountTextResource.Store_Open, StaticResource.SuccessColor);
+                    yield return NormalText(" - ");
+                    yield return NormalText(AccountTextResource.Store_ClosesAtTime.Replace("{time}", yesterdaySchedule.ToLabel));
+                    yield break;
+                }
+
+                // Otherwise, unless today has an entry, the code skips straight to searching the
+                // following days.
                 if (store.Schedule.TryGetValue(now.DayOfWeek, out var todaySchedule))
                 {
-                    // Yesterday's after-midnight window is checked first, so at 01:00 under a
-                    // 20:00-02:00 schedule the store shows open with yesterday's closing time.
-                    if (store.Schedule.TryGetValue(yesterday.DayOfWeek, out var yesterdaySchedule) && IsStoreClosingAfterMidnight(yesterdaySchedule) && currentTime < yesterdaySchedule.To)
-                    {
-                        yield return BoldText(AccountTextResource.Store_Open, StaticResource.SuccessColor);
-                        yield return NormalText(" - ");
-                        yield return NormalText(AccountTextResource.Store_ClosesAtTime.Replace("{time}", yesterdaySchedule.ToLabel));
-                        yield break;
-                    }
-                    else if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
+                    if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
                         || (IsStoreClosingAfterMidnight(todaySchedule) && (todaySchedule.From <= currentTime || currentTime < todaySchedule.To)))
                     {
                         yield return BoldText(AccountTextResource.Store_Open, StaticResource.SuccessColor);
@@ -119,15 +120,16 @@ namespace Food.Application.Helpers
 
                 var currentTime = now.TimeOfDay;
 
+                if (store.Schedule.TryGetValue(yesterday.DayOfWeek, out var yesterdaySchedule) && IsStoreClosingAfterMidnight(yesterdaySchedule) && currentTime < yesterdaySchedule.To)
+                {
+                    yield return NormalText(OffersTextResource.Store_ProductFinder_OpenToday);
+                    yield return NormalText(yesterdaySchedule.FromHourMinuteLabel + " - " + yesterdaySchedule.ToHourMinuteLabel);
+                    yield break;
+                }
+
                 if (store.Schedule.TryGetValue(now.DayOfWeek, out var todaySchedule))
                 {
-                    if (store.Schedule.TryGetValue(yesterday.DayOfWeek, out var yesterdaySchedule) && IsStoreClosingAfterMidnight(yesterdaySchedule) && currentTime < yesterdaySchedule.To)
-                    {
-                        yield return NormalText(OffersTextResource.Store_ProductFinder_OpenToday);
-                        yield return NormalText(yesterdaySchedule.FromHourMinuteLabel + " - " + yesterdaySchedule.ToHourMinuteLabel);
-                        yield break;
-                    }
-                    else if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
+                    if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
                         || (IsStoreClosingAfterMidnight(todaySchedule) && (todaySchedule.From <= currentTime || currentTime < todaySchedule.To)))
                     {
                         yield return NormalText(OffersTextResource.Store_ProductFinder_OpenToday);
@@ -161,14 +163,14 @@ namespace Food.Application.Helpers
 
             var currentTime = now.TimeOfDay;
 
+            if (store.Schedule.TryGetValue(yesterday.DayOfWeek, out var yesterdaySchedule) && IsStoreClosingAfterMidnight(yesterdaySchedule) && currentTime < yesterdaySchedule.To)
+            {
+                return true;
+            }
+
             if (store.Schedule.TryGetValue(now.DayOfWeek, out var todaySchedule))
             {
-                if (store.Schedule.TryGetValue(yesterday.DayOfWeek, out var yesterdaySchedule) && IsStoreClosingAfterMidnight(yesterdaySchedule) && currentTime < yesterdaySchedule.To)
-                {
-                    return true;
-                }
-
-                else if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
+                if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
                     || (IsStoreClosingAfterMidnight(todaySchedule) && (todaySchedule.From <= currentTime || currentTime < todaySchedule.To)))
                 {
                     return true;

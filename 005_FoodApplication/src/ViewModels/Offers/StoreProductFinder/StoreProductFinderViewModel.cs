@@ -101,19 +101,19 @@ public class StoreProductFinderViewModel : BaseViewModel
         var yesterdayDate = currentDate.AddDays(-1);
         var currentTime = currentDate.TimeOfDay;
 
+        if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
+            out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
+            IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
+        {
+            StatusMessage = OffersTextResource.Store_ProductFinder_OpenToday;
+            ScheduleMessage =
+                $"{yesterdayStoreSchedule.FromHourMinuteLabel} - {yesterdayStoreSchedule.ToHourMinuteLabel}";
+            return;
+        }
+
         if (UserStore.Schedule.TryGetValue(currentDate.DayOfWeek,
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
-            if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
-                out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
-                IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
-            {
-                StatusMessage = OffersTextResource.Store_ProductFinder_OpenToday;
-                ScheduleMessage =
-                    $"{yesterdayStoreSchedule.FromHourMinuteLabel} - {yesterdayStoreSchedule.ToHourMinuteLabel}";
-                return;
-            }
-
             // True when the store is open now, despite its name. Opening 22:00 and closing 02:00:
             // 23:00 matches because it is after opening, and 01:00 matches because it is before
             // closing.
@@ -153,16 +153,16 @@ public class StoreProductFinderViewModel : BaseViewModel
         var currentTime = currentDate.TimeOfDay;
 
         // Unlike BuildTodayScheduleTimeParts this has no check for a null Schedule.
+        if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
+            out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
+            IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
+        {
+            return true;
+        }
+
         if (UserStore.Schedule.TryGetValue(currentDate.DayOfWeek,
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
-            if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
-                out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
-                IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
-            {
-                return true;
-            }
-
             var isStoreManuallyClosed =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
