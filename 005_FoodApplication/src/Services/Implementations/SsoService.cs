@@ -228,11 +228,11 @@ public class SsoService : ISsoService
 
     public async Task<UserContext> GetBiometricTokenSilentAsync()
     {
-        // Also uses the field directly, so the client must already exist, and the policy comes
-        // from the cached authentication type.
-        IEnumerable<IAccount>? accounts = await _publicClientApplication.GetAccountsAsync(_userCache.AuthenticationType.GetAppTokenPolicy());
+        // Uses the client built on demand, and the policy comes from the cached authentication
+        // type.
+        IEnumerable<IAccount>? accounts = await PublicClientApplication.GetAccountsAsync(_userCache.AuthenticationType.GetAppTokenPolicy());
 
-        var authResult = await _publicClientApplication.AcquireTokenSilent(_env.SSO_BiometricScopes, accounts.FirstOrDefault())
+        var authResult = await PublicClientApplication.AcquireTokenSilent(_env.SSO_BiometricScopes, accounts.FirstOrDefault())
                                 .WithB2CAuthority(_userCache.AuthenticationType.GetAppTokenAuthority())
                                 .ExecuteAsync();
 
