@@ -175,7 +175,15 @@ public class StoresService : IStoresService
         _stores = (await _api.GetAllStoresAsync())?.ToDictionary(store => store.Id) ?? new Dictionary<long, StoreModel>(0);
         // Runs inside the lock so no caller sees stores before their service descriptions are
         // filled.
-        await FillStoreServiceDescriptions();
+        try
+        {
+            await FillStoreServiceDescriptions();
+        }
+        catch
+        {
+            _stores = null;
+            throw;
+        }
     }
 
     public async Task ClearDataAsync()
