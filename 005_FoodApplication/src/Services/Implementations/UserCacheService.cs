@@ -22,8 +22,8 @@ public class UserCacheService : IUserCacheService
         AccountUserDetailsModel details = default;
         long? contextStoreId = default;
         LoyaltyProgramEnum storeLoyalty = default;
-        // On failure details and contextStore stay default, so names and email become null and the
-        // returned view model is null.
+        // On failure details and contextStore stay default, so the cached names, email and context
+        // store are kept and the returned view model is null.
         await _exceptionService.HandleAsync(
             () => _networkService.RetryIfNeededAsync(async () =>
             {
@@ -33,12 +33,15 @@ public class UserCacheService : IUserCacheService
         MinimalStoreModel contextStore = contextStoreId != null ? new MinimalStoreModel(await _storesService.GetStoreAsync(contextStoreId.Value)) : null;
 
         // Update user cache with latest values.
-        _userCache.User.FirstName = details?.FirstName;
-        _userCache.User.LastName = details?.LastName;
-        _userCache.User.Email = details?.Email;
+        if (details != null)
+        {
+            _userCache.User.FirstName = details.FirstName;
+            _userCache.User.LastName = details.LastName;
+            _userCache.User.Email = details.Email;
+            _userCache.User.ContextStore = contextStore;
+        }
         // Built from the locally cached store list, not from the API response.
         _userCache.User.PreferredStore = _userCache?.PreferredStoreId != null ? new MinimalStoreModel(await _storesService.GetStoreAsync(_userCache.PreferredStoreId.Value)) : null;
-        _userCache.User.ContextStore = contextStore;
 
         // return both my account and context store.
         return (details != null ? new UserViewModel(details, storeLoyalty) : null, contextStore);
