@@ -27,7 +27,8 @@ public class VerifyBiometrySettingsChanged : IVerifyBiometrySettingsChanged
             if (activeBiometricUser != null && _biometricService.HasBiometricSettingsChanged())
             {
                 var deviceId = await _secureStorageService.GetAsync(StorageKeys.DeviceId);
-                await _biometricUserService.SetBiometricRefusedAsync(StorageKeys.UserId);
+                var userId = await _secureStorageService.GetAsync(StorageKeys.UserId);
+                await _biometricUserService.SetBiometricRefusedAsync(userId);
 
                 _secureStorageService.Remove(StorageKeys.DeviceId);
                 _secureStorageService.Remove(StorageKeys.UserId);
