@@ -104,11 +104,11 @@ namespace Food.Application.UseCases.Stores.Implementation
                     postalCode = postalCode.Insert(3, " ");
                 postalCode = postalCode.ToUpper();                    
 
-                // The date and hour strings use the UTC values as stored, with no conversion to
-                // local time. Hours print like "9h" or "17h".
-                var deliveryStartDate = deliveryServiceInfo?.StartTimeUtc?.ToString("d/M/yyyy");
-                var deliveryStartTime = deliveryServiceInfo?.StartTimeUtc?.ToString("H'h'");
-                var deliveryEndTime = deliveryServiceInfo?.EndTimeUtc?.ToString("H'h'");
+                // The date and hour strings show the UTC values in local time. Hours print like
+                // "9h" or "17h".
+                var deliveryStartDate = deliveryServiceInfo?.StartTimeUtc?.ToLocalTime().ToString("d/M/yyyy");
+                var deliveryStartTime = deliveryServiceInfo?.StartTimeUtc?.ToLocalTime().ToString("H'h'");
+                var deliveryEndTime = deliveryServiceInfo?.EndTimeUtc?.ToLocalTime().ToString("H'h'");
 
                 // A service counts as complete only if it has a non-default type, a start time and
                 // an end time. Anything less takes the previous-order branch below.

@@ -84,9 +84,9 @@ public class GetDeliveryNotification : IGetDeliveryNotification
             {
                 postalCode = postalCode.Insert(3, " ").ToUpper();
             }
-            var startDateStr = deliveryServiceInfo?.StartTimeUtc?.ToString("d/M/yyyy");
-            var startTimeStr = deliveryServiceInfo?.StartTimeUtc?.ToString("H'h'");
-            var endTimeStr = deliveryServiceInfo?.EndTimeUtc?.ToString("H'h'");
+            var startDateStr = deliveryServiceInfo?.StartTimeUtc?.ToLocalTime().ToString("d/M/yyyy");
+            var startTimeStr = deliveryServiceInfo?.StartTimeUtc?.ToLocalTime().ToString("H'h'");
+            var endTimeStr = deliveryServiceInfo?.EndTimeUtc?.ToLocalTime().ToString("H'h'");
             // The detailed banner needs a known service type and a start date, start time and end
             // time; otherwise the short first-line banner is used.
             var timeOk = deliveryServiceInfo is not null && deliveryServiceInfo.DeliveryServiceType != DeliveryServiceTypeEnum.Unknown &&
