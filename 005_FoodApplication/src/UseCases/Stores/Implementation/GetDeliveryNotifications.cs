@@ -54,7 +54,7 @@ namespace Food.Application.UseCases.Stores.Implementation
                         // authenticatedAction.
                         return new List<DeliveryNotificationViewModel>() { new DeliveryNotificationViewModel(
                             _appContext.IsBranoZoOrSyveLin ? StaticResource.Glyph_IconNotificationGrocery : StaticResource.Glyph_IconNotificationDelivery,
-                            _appContext.IsBranoZoOrSyveLin ? OffersTextResource.DeliveryServiceNotification_PickupAt.Replace("{StoreName}", store?.Name) : OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode_Question.Replace("{PostalCode}", store.PostalCode.Substring(0,3) ?? string.Empty),
+                            _appContext.IsBranoZoOrSyveLin ? OffersTextResource.DeliveryServiceNotification_PickupAt.Replace("{StoreName}", store?.Name) : OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode_Question.Replace("{PostalCode}", store.PostalCode?.Substring(0, Math.Min(3, store.PostalCode.Length)) ?? string.Empty),
                             null,
                             OffersTextResource.DeliveryServiceNotification_ModifyMyService,
                             true,
@@ -95,7 +95,7 @@ namespace Food.Application.UseCases.Stores.Implementation
                 if (string.IsNullOrWhiteSpace(postalCode))
                 {
                     postalCode = store?.PostalCode;
-                    if (postalCode is null)
+                    if (string.IsNullOrWhiteSpace(postalCode))
                         return Array.Empty<DeliveryNotificationViewModel>();
                 }
                 // A six-character code gets a space in the middle and is upper-cased, e.g.
