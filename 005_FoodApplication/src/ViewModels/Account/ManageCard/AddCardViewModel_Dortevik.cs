@@ -381,6 +381,14 @@ public class AddCardViewModel_Dortevik : BaseViewModel, IValidatable
     public Style ProvinceEntryStyle => StaticStyle.GetOutlinedEntryStyle(ProvinceValidation);
     public Style ProvincePickerStyle => StaticStyle.GetFilledPickerStyle(ProvinceValidation);
 
+    private void OnProvinceChanged()
+    {
+        RaisePropertyChanged(x => x.ProvinceMessage);
+        RaisePropertyChanged(x => x.ProvinceHasError);
+        RaisePropertyChanged(x => x.ProvinceEntryStyle);
+        RaisePropertyChanged(x => x.ProvincePickerStyle);
+    }
+
     #endregion
 
     #region Mobile Phone
@@ -650,7 +658,7 @@ public class AddCardViewModel_Dortevik : BaseViewModel, IValidatable
         OnMobilePhoneChanged();
         OnLandlinePhoneChanged();
         OnPhoneValidationChanged();
-        OnPostalCodeChanged();
+        OnProvinceChanged();
         OnBirthYearChanged();
 
         return valid;
