@@ -92,6 +92,7 @@ namespace Food.Application.ViewModels.Coupons
                 {
                     _allCoupon = value;
                     RaisePropertyChanged("AllCoupon");
+                    RaisePropertyChanged("TutorielCoupon");
                     RaisePropertyChanged("SectionOneCoupons");
                     RaisePropertyChanged("SectionTwoCoupons");
                     RaisePropertyChanged("MoreCoupons");
