@@ -243,7 +243,7 @@ namespace Food.Application.ViewModels.Offers.OffersViewProductCarouselViewModel
         {
             var productInfo = new Dictionary<string, object>
             {
-                { "item_name", string.Join("", AnalyticsNames) },
+                { "item_name", string.Join("", AnalyticsNames ?? []) },
                 { "item_id", Sku },
                 { "price", StringHelper.GetDouble(EffectiveProductPrice) },
                 { "item_brand", string.Join("", BrandParts ?? []) },
