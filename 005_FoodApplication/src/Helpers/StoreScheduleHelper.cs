@@ -59,7 +59,7 @@ namespace Food.Application.Helpers
                 if (store.Schedule.TryGetValue(now.DayOfWeek, out var todaySchedule))
                 {
                     if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
-                        || (IsStoreClosingAfterMidnight(todaySchedule) && (todaySchedule.From <= currentTime || currentTime < todaySchedule.To)))
+                        || (IsStoreClosingAfterMidnight(todaySchedule) && todaySchedule.From <= currentTime))
                     {
                         yield return BoldText(AccountTextResource.Store_Open, StaticResource.SuccessColor);
                         yield return NormalText(" - ");
@@ -130,7 +130,7 @@ namespace Food.Application.Helpers
                 if (store.Schedule.TryGetValue(now.DayOfWeek, out var todaySchedule))
                 {
                     if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
-                        || (IsStoreClosingAfterMidnight(todaySchedule) && (todaySchedule.From <= currentTime || currentTime < todaySchedule.To)))
+                        || (IsStoreClosingAfterMidnight(todaySchedule) && todaySchedule.From <= currentTime))
                     {
                         yield return NormalText(OffersTextResource.Store_ProductFinder_OpenToday);
                         yield return NormalText(todaySchedule.FromHourMinuteLabel + " - " + todaySchedule.ToHourMinuteLabel);
@@ -171,7 +171,7 @@ namespace Food.Application.Helpers
             if (store.Schedule.TryGetValue(now.DayOfWeek, out var todaySchedule))
             {
                 if ((todaySchedule.From <= currentTime && currentTime < todaySchedule.To)
-                    || (IsStoreClosingAfterMidnight(todaySchedule) && (todaySchedule.From <= currentTime || currentTime < todaySchedule.To)))
+                    || (IsStoreClosingAfterMidnight(todaySchedule) && todaySchedule.From <= currentTime))
                 {
                     return true;
                 }

@@ -115,12 +115,12 @@ public class StoreProductFinderViewModel : BaseViewModel
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
             // True when the store is open now, despite its name. Opening 22:00 and closing 02:00:
-            // 23:00 matches because it is after opening, and 01:00 matches because it is before
-            // closing.
+            // 23:00 matches because it is after opening, while 01:00 belongs to yesterday's
+            // hours and does not match here.
             var isStoreManuallyClosed =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
-                 (todayStoreSchedule.From <= currentTime || currentTime < todayStoreSchedule.To));
+                 todayStoreSchedule.From <= currentTime);
 
             if (isStoreManuallyClosed)
             {
@@ -166,7 +166,7 @@ public class StoreProductFinderViewModel : BaseViewModel
             var isStoreManuallyClosed =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
-                 (todayStoreSchedule.From <= currentTime || currentTime < todayStoreSchedule.To));
+                 todayStoreSchedule.From <= currentTime);
 
             if (isStoreManuallyClosed)
             {
