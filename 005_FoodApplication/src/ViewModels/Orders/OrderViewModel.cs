@@ -57,23 +57,23 @@ public class OrderViewModel : BaseViewModel
     /// the format gives; a null Date yields null.
     /// </summary>
     public string FormattedDate =>
-        CultureInfo.CurrentCulture.TextInfo.ToTitleCase(Date
-            ?.ToString(GenericTextResource.DateFormat_FullDateWithDayOfTheWeek, _translateService)
+        Date is null ? null : CultureInfo.CurrentCulture.TextInfo.ToTitleCase(Date
+            ?.ToLocalTime().ToString(GenericTextResource.DateFormat_FullDateWithDayOfTheWeek, _translateService)
             .ToLower());
 
     public string FormattedDateWithTimeSlot
     {
         get
         {
-            var dateLabel = CultureInfo.CurrentCulture.TextInfo.ToTitleCase(Date
-                ?.ToString(GenericTextResource.DateFormat_MonthAndDayOfTheWeek, _translateService)
+            var dateLabel = Date is null ? null : CultureInfo.CurrentCulture.TextInfo.ToTitleCase(Date
+                ?.ToLocalTime().ToString(GenericTextResource.DateFormat_MonthAndDayOfTheWeek, _translateService)
                 .ToLower());
             // The time range is appended only when both ends are known; otherwise the label is the
             // day alone.
-            if (DeliveryInfo?.StartTimeUtc is { } && DeliveryInfo?.EndTimeUtc is { })
+            if (DeliveryInfo?.StartTimeUtc is { } startUtc && DeliveryInfo?.EndTimeUtc is { } endUtc)
             {
-                var startTimeLabel = OrderTimeSlotFormatter(DeliveryInfo.StartTimeUtc);
-                var endTimeLabel = OrderTimeSlotFormatter(DeliveryInfo.EndTimeUtc);
+                var startTimeLabel = OrderTimeSlotFormatter(startUtc.ToLocalTime());
+                var endTimeLabel = OrderTimeSlotFormatter(endUtc.ToLocalTime());
                 dateLabel = dateLabel + ", " + startTimeLabel + "-" + endTimeLabel;
             }
 
@@ -82,7 +82,7 @@ public class OrderViewModel : BaseViewModel
     }
 
     public string ShortFormattedDate =>
-        CultureInfo.CurrentCulture.TextInfo.ToTitleCase(Date?.ToString(GenericTextResource.DateFormat_MonthAndDay,
+        Date is null ? null : CultureInfo.CurrentCulture.TextInfo.ToTitleCase(Date?.ToLocalTime().ToString(GenericTextResource.DateFormat_MonthAndDay,
                 _translateService)
             .ToLower());
 
