@@ -72,6 +72,10 @@ public class OrdersCompleteHistoryViewModel : BaseViewModel
         {
             _completedOrders = value;
             RaisePropertyChanged(nameof(CompletedOrders));
+            RaisePropertyChanged(nameof(PageNumbers));
+            RaisePropertyChanged(nameof(VisiblePageNumbers));
+            RaisePropertyChanged(nameof(CanGoNext));
+            RaisePropertyChanged(nameof(HasCompletedOrdersCurrentPage));
         }
     }
 
