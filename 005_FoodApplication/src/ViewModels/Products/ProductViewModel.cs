@@ -395,7 +395,7 @@ namespace Food.Application.ViewModels.Products
         {
             var info = new Dictionary<string, object>
             {
-                { "item_name", string.Join("", AnalyticsNames) },
+                { "item_name", string.Join("", AnalyticsNames ?? new List<string>(0)) },
                 { "item_id", Sku },
                 { "price", JalbeRa.Definitions.Helpers.StringHelper.GetDouble(this.EffectiveProductPrice) },
                 { "item_brand", string.Join("", BrandParts ?? new List<string>(0)) },
