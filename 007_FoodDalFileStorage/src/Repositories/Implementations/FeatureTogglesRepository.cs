@@ -41,7 +41,7 @@ public class FeatureTogglesRepository : IFeatureTogglesRepository
 
     public async Task ClearAllAsync()
     {
-        await _exceptions.HandleAsync(() => _database.DropTableAsync<BiometricUserModel>());
+        await _exceptions.HandleAsync(() => _database.DeleteAllAsync<FeatureTogglesModel>());
     }
 
     public async Task<List<FeatureTogglesModel>> GetFeatureTogglesAsync()
