@@ -41,16 +41,16 @@ public class CartApiModel
             DeliveryServiceTypeEnum.Mpriority => DeliveryInfo.Address.PostalCode,
             DeliveryServiceTypeEnum.MpriorityPickup => Store?.PostalCode,
             DeliveryServiceTypeEnum.Pickup => Store?.PostalCode,
-            _ => DeliveryInfo.Address?.PostalCode ?? Store?.PostalCode
+            _ => DeliveryInfo?.Address?.PostalCode ?? Store?.PostalCode
         };
 
-        // DeliveryInfo is dereferenced without a null check, so a cart without delivery info
-        // throws here.
+        // DeliveryInfo may be absent, so a cart without delivery info gets null address fields
+        // here.
         return new(
             serviceType,
             postalCode,
-            DeliveryInfo.Address?.AddressLine1,
-            DeliveryInfo.Address?.City,
+            DeliveryInfo?.Address?.AddressLine1,
+            DeliveryInfo?.Address?.City,
             Store?.Name,
             Timeslot?.StartDate,
             Timeslot?.EndDate);
