@@ -114,8 +114,8 @@ public class CouponApiModel
     };
 
     /// <summary>
-    /// Unclippable is written as "ClippedPermanently", while GetCouponStatus reads
-    /// "ClippedNotUnclipable", so this text does not map back to Unclippable. None becomes
+    /// Unclippable is written as "ClippedNotUnclipable", the same text GetCouponStatus reads,
+    /// so it maps back to Unclippable. None becomes
     /// "Unknown", which also maps back to None.
     /// </summary>
     public static string GetCouponStatusName(CouponStatusEnum status) => status switch
@@ -123,7 +123,7 @@ public class CouponApiModel
         CouponStatusEnum.Available => "Available",
         CouponStatusEnum.AvailableSoon => "AvailableSoon",
         CouponStatusEnum.Clipped => "Clipped",
-        CouponStatusEnum.Unclippable => "ClippedPermanently",
+        CouponStatusEnum.Unclippable => "ClippedNotUnclipable",
         CouponStatusEnum.Burned => "Burned",
         _ => "Unknown"
     };
