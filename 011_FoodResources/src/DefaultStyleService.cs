@@ -18,7 +18,7 @@ public class DefaultStyleService : IDefaultStyleService
         // default style.
         CustomButton => StaticStyle.DefaultButton,
         CustomCheckBox => StaticStyle.CheckBoxNormal,
-        CustomEditor  => StaticStyle.OutlinedEditorError,
+        CustomEditor  => StaticStyle.OutlinedEditorNormal,
         CustomEntry   => StaticStyle.OutlinedEntryNormal,
         FlatActivityIndicator => StaticStyle.FlatActivityIndicatorFaded,
         CustomNavigationPage => StaticStyle.CustomNavigationPageStyle,
