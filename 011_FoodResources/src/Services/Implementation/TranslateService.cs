@@ -17,6 +17,14 @@ namespace Food.Resources.Services.Implementation
         private CultureInfo _customCultureInfo;
 
         /// <summary>
+        /// CurrentCulture, unless it is only the thread default that SetLanguage sets: then the
+        /// culture of the device itself.
+        /// </summary>
+        private static CultureInfo _deviceCulture => CultureInfo.CurrentCulture == CultureInfo.DefaultThreadCurrentCulture
+            ? CultureInfo.InstalledUICulture
+            : CultureInfo.CurrentCulture;
+
+        /// <summary>
         /// Resolved on each access rather than cached, so it depends on DependencyService
         /// registrations existing before SetLanguage runs.
         /// </summary>
@@ -57,7 +65,7 @@ namespace Food.Resources.Services.Implementation
                 {
                     JalbeRa.Definitions.Enums.LanguageEnum.English => new CultureInfo("en-CA"),
                     JalbeRa.Definitions.Enums.LanguageEnum.French => new CultureInfo("fr-CA"),
-                    _ => CultureInfo.CurrentCulture.Name?.ToLowerInvariant().StartsWith("fr-")
+                    _ => _deviceCulture.Name?.ToLowerInvariant().StartsWith("fr-")
                     ?? false // system language is set in french
                     ? new CultureInfo("fr-CA") : new CultureInfo("en-CA")
                 };

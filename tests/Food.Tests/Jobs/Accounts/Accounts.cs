@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.Text.RegularExpressions;
 using Food.Resources;
 using Food.Tests.Start;
@@ -17,6 +18,11 @@ internal static class Accounts
     public static string Offers(string name) => Fr(OffersTextResource.ResourceManager, name);
 
     public static string Generic(string name) => Fr(GenericTextResource.ResourceManager, name);
+
+    /// <summary>A greeting's text after a sign-out: the app has no settings then and follows the device's language,
+    /// which is this machine's (French where it is French, else English).</summary>
+    public static string Greeting(string name) => OffersTextResource.ResourceManager.GetString(name,
+        new CultureInfo(CultureInfo.InstalledUICulture.Name.StartsWith("fr-") ? "fr-CA" : "en-CA"))!;
 
     /// <summary>Taps the first action whose line holds <paramref name="text"/> (by its whole text, which the host finds
     /// on the page as it is then) and returns the next page starting with <paramref name="pageLine"/> that shows

@@ -106,7 +106,7 @@ public class SignInJobTests
         Assert.NotEqual(device.Id, Assert.Single(app.Server.Devices.Values, x => x.Owner == app.Account()).Id);
 
         app.Send($"tap {Account("ProfileAndPreferences_LogOut")}");
-        var greeting = await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_UseOtherAccount"));
+        var greeting = await app.WaitForPageAsync("== Food.Pages.LoadingPage", Greeting("LoadingPage_SignInPage_UseOtherAccount"));
         Assert.Contains($"{app.Account().FirstName} {app.Account().LastName}", greeting);
         app.Send($"tap {Feed.Feed.Action(greeting, "<IconAccount>")}");
 

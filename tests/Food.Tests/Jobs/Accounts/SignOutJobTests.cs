@@ -25,7 +25,7 @@ public class SignOutJobTests
         await app.WaitForPageAsync("== Food.Pages.MasterPage", Account("DeleteAccount_InfoDrawer_Title"));
         app.Send($"tap {gotIt}");
 
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_SignUp"));
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Greeting("LoadingPage_SignInPage_SignUp"));
         Assert.DoesNotContain(app.Server.Accounts, x => x.Token == FakeSsoService.FakeAccessToken);
     }
 
@@ -50,8 +50,8 @@ public class SignOutJobTests
         await using var app = await HostSession.StartAsync("Valrolia");
         await Feed.Feed.OpenAsync(app, carousel: false, shown: Offers("TutorialBubble_First_Title"));
         await SignOutAsync(app);
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_Skip"));
-        app.Send($"tap {Offers("LoadingPage_SignInPage_Skip")}");
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Greeting("LoadingPage_SignInPage_Skip"));
+        app.Send($"tap {Greeting("LoadingPage_SignInPage_Skip")}");
         await ChooseStoreAsync(app, Feed.Feed.Store);
 
         var aisle = app.Server.Seed.Aisles[0].Name.Fr;
@@ -72,6 +72,6 @@ public class SignOutJobTests
 
         Assert.Contains(Fr(GenericTextResource.ResourceManager, "Error_SessionExpired_Message"), await app.WaitForReportAsync("alert:"));
         app.Send("ok");
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_Skip"));
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", Greeting("LoadingPage_SignInPage_Skip"));
     }
 }
