@@ -241,7 +241,7 @@ namespace Food.Resources
                 "000019" => ImageBackground_WorldCuisine,
                 "000020" => ImageBackground_Baby,
                 "000021" => ImageBackground_VeganAndVegetarianFood,
-                "PL01" => ImageBackground_UnlimitedDelivery,
+                "PL01" => ImageBackground_LotteryTickets,
                 _ => default
             };
         }
