@@ -370,7 +370,7 @@ public static partial class StaticStyle
     public static Style ProductTilesFrameStyle =>
         new StyleBuilder<Frame>()
         {
-            { Frame.CornerRadiusProperty, new CornerRadius(_productTilesTheme.ProductTilesBorderRadius) },
+            { Frame.CornerRadiusProperty, (float)_productTilesTheme.ProductTilesBorderRadius },
             { VisualElement.BackgroundColorProperty, StaticResource.WhiteColor },
             { Frame.BorderColorProperty, StaticResource.StrokeColor },
             {
