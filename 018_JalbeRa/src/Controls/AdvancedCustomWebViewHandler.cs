@@ -55,6 +55,7 @@ public class AdvancedCustomWebViewHandler : WebViewHandler
         // This requires VirtualView to be an AdvancedCustomWebView, or Element is null here. The
         // subscription is paired with the removal in DisconnectHandler.
         Element!.ClearSessionCookies += ClearSessionCookiesAsync;
+        Element.PropertyChanged += OnElementPropertyChanged;
 
         InjectJavascriptObject();
     }
@@ -66,6 +67,7 @@ public class AdvancedCustomWebViewHandler : WebViewHandler
 
         platformView.LongClick -= InhibitLongClick;
         Element!.ClearSessionCookies -= ClearSessionCookiesAsync;
+        Element.PropertyChanged -= OnElementPropertyChanged;
 
         ClearInjectedJavascriptObject();
     }
