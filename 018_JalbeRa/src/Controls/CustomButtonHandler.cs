@@ -282,7 +282,11 @@ public class CustomButtonHandler : ButtonHandler
         // Underline text label
         if (VirtualView.TextUnderlined)
         {
-            PlatformView.PaintFlags = Android.Graphics.PaintFlags.UnderlineText;
+            PlatformView.PaintFlags |= Android.Graphics.PaintFlags.UnderlineText;
+        }
+        else
+        {
+            PlatformView.PaintFlags &= ~Android.Graphics.PaintFlags.UnderlineText;
         }
     });
 
