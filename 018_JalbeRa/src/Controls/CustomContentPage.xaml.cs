@@ -178,7 +178,7 @@ public class CustomContentPage : ContentPage, ICustomContent
 		IsLoading = true;
 		try
 		{
-			await action().ConfigureAwait(false);
+			await action();
 		}
 		finally
 		{ 

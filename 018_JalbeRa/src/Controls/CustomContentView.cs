@@ -98,7 +98,7 @@ public class CustomContentView : ContentView, ICustomContent
 
 		try
 		{
-			await action().ConfigureAwait(false);
+			await action();
 		}
 		finally
 		{

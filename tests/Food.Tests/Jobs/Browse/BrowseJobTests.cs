@@ -52,7 +52,7 @@ public class SearchJobTests
         const string bread = "20000009";
         await Feed.Feed.OpenAsync(app);
         app.Send("tap <IconSearch>");
-        var search = await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_PopularSearches"));
+        var search = await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_PopularSearches"), "button: lait");
         app.Send($"type {Feed.Feed.Action(search, "entry: ")} pain");
 
         await app.TapAsync(app.Name(bread), x => Feed.Feed.Action(x, "<IconCartPlus>", app.Name(bread)).ToString(), x => Feed.Feed.Around(x, app.Name(bread), 2).EndsWith("1 un"));
