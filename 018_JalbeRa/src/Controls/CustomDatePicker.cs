@@ -346,7 +346,7 @@ public class CustomDatePicker : DatePicker
     #region Bindable Properties
 
     public static readonly BindableProperty VariantProperty = BindableProperty.Create(nameof(Variant), typeof(VariantEnum), typeof(CustomDatePicker), VariantEnum.FullBorder);
-    public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BorderWidth), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundColor);
+    public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BackgroundColor), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundColor);
     public static readonly BindableProperty BackgroundDisabledColorProperty = BindableProperty.Create(nameof(BackgroundDisabledColor), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundDisabledColor);
     public static readonly BindableProperty BackgroundFocusedColorProperty = BindableProperty.Create(nameof(BackgroundFocusedColor), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundFocusedColor);
     public static readonly BindableProperty BorderModeProperty = BindableProperty.Create(nameof(BorderMode), typeof(BorderModeEnum), typeof(CustomDatePicker), BorderModeEnum.IfValue);
