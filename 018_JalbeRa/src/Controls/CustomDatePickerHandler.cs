@@ -33,6 +33,8 @@ public class CustomDatePickerHandler : DatePickerHandler
     protected Task HandleExceptionAsync(Func<Task> asyncAction) => HandlerHelper.HandleExceptionAsync<ViewHandler>(this, asyncAction);
     protected CustomDatePicker VirtualView => base.VirtualView as CustomDatePicker;
     Android.App.DatePickerDialog _dialog;
+    ImageSource _subscribedImageSource;
+    ImageSource _subscribedLeftImageSource;
 
     public CustomDatePickerHandler()
     {
@@ -50,10 +52,7 @@ public class CustomDatePickerHandler : DatePickerHandler
         VirtualView.OnValueVisibleChanged += _onValueVisibleChangedHandler;
         _onBorderVisibleChangedHandler = new PropertyChangedEventHandler((sender, e) => OnPropertyChanged(nameof(VirtualView.IsBorderVisible)));
         VirtualView.OnBorderVisibleChanged += _onBorderVisibleChangedHandler;
-        if (VirtualView.ImageSource != null)
-            VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
-        if (VirtualView.LeftImageSource != null)
-            VirtualView.LeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+        ResubscribeImageSources();
         UpdateGravity();
         UpdateText();
         UpdatePlaceholder();
@@ -198,10 +197,7 @@ public class CustomDatePickerHandler : DatePickerHandler
             case nameof(VirtualView.ImageSpacing):
             case nameof(VirtualView.LeftImageSource):
             case nameof(VirtualView.ImageSource):
-                if (VirtualView.LeftImageSource != null)
-                    VirtualView.LeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
-                if (VirtualView.ImageSource != null)
-                    VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+                ResubscribeImageSources();
                 await UpdateIconAsync();
                 break;
             case nameof(VirtualView.PaddingLeft):
@@ -235,6 +231,20 @@ public class CustomDatePickerHandler : DatePickerHandler
     protected async void OnImageSourcePropertyChanged(object sender, PropertyChangedEventArgs e)
     {
         await UpdateIconAsync();
+    }
+
+    private void ResubscribeImageSources()
+    {
+        if (_subscribedImageSource != null)
+            _subscribedImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        if (_subscribedLeftImageSource != null)
+            _subscribedLeftImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        _subscribedImageSource = VirtualView.ImageSource;
+        _subscribedLeftImageSource = VirtualView.LeftImageSource;
+        if (_subscribedImageSource != null)
+            _subscribedImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+        if (_subscribedLeftImageSource != null)
+            _subscribedLeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
     }
 
     protected void UpdateGravity()
