@@ -64,6 +64,7 @@ public class CustomEditor : Editor
 			// visibility.
 			case nameof(IsFocused):
 			case nameof(BorderMode):
+			case nameof(Variant):
 				RefreshBorderVisible();
 				break;
 		}
