@@ -383,8 +383,9 @@ namespace JalbeRa.Controls
 
         private void PlatformViewOnTextChanged(object sender, TextChangedEventArgs e)
         {
-            // Empty or whitespace-only text leaves the cursor where it is.
-            if (sender is not AppCompatEditText editText || string.IsNullOrWhiteSpace(editText.Text))
+            // Empty or whitespace-only text, or a change that ends before the end of the text,
+            // leaves the cursor where it is.
+            if (sender is not AppCompatEditText editText || string.IsNullOrWhiteSpace(editText.Text) || e.Start + e.AfterCount < editText.Text.Length)
             {
                 return;
             }
