@@ -40,7 +40,9 @@ public class CustomNavigationPageHandler : NavigationViewHandler
         // The listener is attached after base setup so the toolbar exists, and the current colour
         // and shadow are applied at once because later changes arrive only through
         // OnPropertyChanged.
-        CurrentToolbar.ChildViewAdded += CurrentToolbar_ChildViewAdded;
+        var currentToolbar = CurrentToolbar;
+        if (currentToolbar != null)
+            currentToolbar.ChildViewAdded += CurrentToolbar_ChildViewAdded;
         UpdateNavigationBarToolbarItemMenu();
         UpdateNavigationShadow();
     }
@@ -48,7 +50,9 @@ public class CustomNavigationPageHandler : NavigationViewHandler
     protected override void DisconnectHandler(Android.Views.View platformView)
     {
         base.DisconnectHandler(platformView);
-        CurrentToolbar.ChildViewAdded -= CurrentToolbar_ChildViewAdded;
+        var currentToolbar = CurrentToolbar;
+        if (currentToolbar != null)
+            currentToolbar.ChildViewAdded -= CurrentToolbar_ChildViewAdded;
     }
 
     /// <summary>
