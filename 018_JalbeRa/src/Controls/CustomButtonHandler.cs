@@ -23,6 +23,7 @@ public class CustomButtonHandler : ButtonHandler
     protected void HandleException(Action action) => HandlerHelper.HandleException<CustomButtonHandler>(this, action);
 
     private Android.Graphics.Rect _drawableBounds = new Android.Graphics.Rect();
+    private ImageSource _subscribedImageSource;
 
     /// <summary>
     /// Subscribing to the image source lets a change inside it, such as its colours, re-run the
@@ -33,6 +34,7 @@ public class CustomButtonHandler : ButtonHandler
     {
         base.ConnectHandler(platformView);
 
+        _subscribedImageSource = VirtualView.ImageSource;
         if (VirtualView.ImageSource != null)
         {
             VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
@@ -75,6 +77,11 @@ public class CustomButtonHandler : ButtonHandler
         {
             // Image source
             case nameof(CustomButton.ImageSource):
+                if (_subscribedImageSource != null)
+                {
+                    _subscribedImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+                }
+                _subscribedImageSource = VirtualView.ImageSource;
                 if (VirtualView.ImageSource != null)
                 {
                     VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;

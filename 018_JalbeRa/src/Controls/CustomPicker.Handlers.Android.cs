@@ -27,6 +27,25 @@ namespace JalbeRa.Controls
 
         protected CustomPicker VirtualView => base.VirtualView as CustomPicker;
 
+        private Microsoft.Maui.Controls.ImageSource _subscribedImageSource;
+        private Microsoft.Maui.Controls.ImageSource _subscribedLeftImageSource;
+
+        private void SubscribeImageSources()
+        {
+            if (_subscribedImageSource != null)
+                _subscribedImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+            if (_subscribedLeftImageSource != null)
+                _subscribedLeftImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+
+            _subscribedImageSource = VirtualView.ImageSource;
+            _subscribedLeftImageSource = VirtualView.LeftImageSource;
+
+            if (_subscribedImageSource != null)
+                _subscribedImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+            if (_subscribedLeftImageSource != null)
+                _subscribedLeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+        }
+
         /// <summary>
         /// Runs on connect as async void. Everything before the awaited icon load is applied at
         /// once; UpdateAccessibility runs only after both icons have loaded.
@@ -35,11 +54,7 @@ namespace JalbeRa.Controls
         {
             base.ConnectHandler(platformView);
 
-            if (VirtualView.ImageSource != null)
-                VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
-
-            if (VirtualView.LeftImageSource != null)
-                VirtualView.LeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+            SubscribeImageSources();
 
             UpdateFocusable();
             UpdateGravity();
@@ -85,10 +100,7 @@ namespace JalbeRa.Controls
                 case nameof(CustomPicker.ImageSpacing):
                 case nameof(CustomPicker.ImageSource):
                 case nameof(CustomPicker.LeftImageSource):
-                    if (VirtualView.LeftImageSource != null)
-                        VirtualView.LeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
-                    if (VirtualView.ImageSource != null)
-                        VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+                    SubscribeImageSources();
                     await UpdateIconAsync();
                     break;
 
