@@ -27,7 +27,7 @@ namespace JalbeRa.Controls
                                                                 typeof(VariantEnum), typeof(CustomPicker),
                                                                 VariantEnum.FullBorder, defaultBindingMode: BindingMode.TwoWay);
 
-        public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BorderWidth),
+        public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BackgroundColor),
                                                                 typeof(Color), typeof(CustomPicker),
                                                                 DefaultResource.InputSecondaryBackgroundColor,
                                                                 defaultBindingMode: BindingMode.TwoWay);
@@ -210,6 +210,7 @@ namespace JalbeRa.Controls
                 case nameof(SelectedItem):
                 case nameof(SelectedIndex):
                 case nameof(BorderMode):
+                case nameof(Variant):
                     RefreshBorderVisible();
                     break;
             }
