@@ -283,7 +283,7 @@ public class CustomRadioButton : RadioButton
         IsChecked ? 1 : 0;
 
     public Color EffectiveFillBackgroundColor =>
-        IsChecked ? CheckedFillColor : UncheckedFillColor;
+        IsEnabled ? IsChecked ? CheckedFillColor : UncheckedFillColor : IsChecked ? CheckedDisabledFillColor : UncheckedDisabledFillColor;
 
     /// <summary>
     /// Each case refreshes only the parts whose Effective value reads the changed property.
