@@ -105,6 +105,9 @@ public class CustomDatePicker : DatePicker
             case nameof(BorderMode):
                 RefreshBorderVisible();
                 break;
+            case nameof(DefaultDate):
+                RefreshBaseDate();
+                break;
         }
     }
 
@@ -129,8 +132,6 @@ public class CustomDatePicker : DatePicker
 
     /// <summary>
     /// The base picker needs a real DateTime, so an empty Date is backed by DefaultDate.
-    /// DefaultDate is not watched in OnPropertyChanged, so changing it reaches base.Date only on
-    /// the next Date change or at construction.
     /// </summary>
     protected void RefreshBaseDate()
     {

@@ -138,6 +138,10 @@ public class CustomTimePicker : TimePicker
         {
             RefreshBorderVisible();
         }
+        else if (propertyName == nameof(DefaultTime))
+        {
+            RefreshBaseTime();
+        }
     }
 
     protected override void OnHandlerChanged()
