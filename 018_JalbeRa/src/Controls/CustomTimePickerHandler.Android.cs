@@ -30,6 +30,8 @@ public partial class CustomTimePickerHandler : TimePickerHandler
     protected PropertyChangedEventHandler? _onBorderVisibleChangedHandler;
     private MauiTimePicker? _timePicker;
     private TimePickerDialog? _dialog;
+    private ImageSource? _subscribedImageSource;
+    private ImageSource? _subscribedLeftImageSource;
 
     protected void HandleException(Action action) => HandlerHelper.HandleException<ViewHandler>(this, action);
     protected Task HandleExceptionAsync(Func<Task> asyncAction) => HandlerHelper.HandleExceptionAsync<ViewHandler>(this, asyncAction);
@@ -50,10 +52,7 @@ public partial class CustomTimePickerHandler : TimePickerHandler
         VirtualView.OnBorderVisibleChanged += _onBorderVisibleChangedHandler;
 
         // Subscribe to image source changes
-        if (VirtualView.ImageSource != null)
-            VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
-        if (VirtualView.LeftImageSource != null)
-            VirtualView.LeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+        UpdateImageSourceSubscriptions();
 
         // 2. Update properties that require platform-specific handling
         UpdateGravity();
@@ -76,10 +75,12 @@ public partial class CustomTimePickerHandler : TimePickerHandler
         VirtualView.OnBorderVisibleChanged -= _onBorderVisibleChangedHandler;
 
         // Unsubscribe from image sources
-        if (VirtualView.ImageSource != null)
-            VirtualView.ImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
-        if (VirtualView.LeftImageSource != null)
-            VirtualView.LeftImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        if (_subscribedImageSource != null)
+            _subscribedImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        if (_subscribedLeftImageSource != null)
+            _subscribedLeftImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        _subscribedImageSource = null;
+        _subscribedLeftImageSource = null;
 
         // Hide and dispose any open dialog so it does not outlive the handler.
         if (_dialog != null)
@@ -179,10 +180,7 @@ public partial class CustomTimePickerHandler : TimePickerHandler
             case nameof(CustomTimePicker.ImageSource):
             case nameof(CustomTimePicker.LeftImageSource):
                 // Update subscriptions
-                if (VirtualView.LeftImageSource != null)
-                    VirtualView.LeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
-                if (VirtualView.ImageSource != null)
-                    VirtualView.ImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+                UpdateImageSourceSubscriptions();
                 await UpdateIconAsync();
                 break;
             // Padding updates
@@ -216,6 +214,20 @@ public partial class CustomTimePickerHandler : TimePickerHandler
     protected async void OnImageSourcePropertyChanged(object? sender, PropertyChangedEventArgs e)
     {
         await UpdateIconAsync();
+    }
+
+    private void UpdateImageSourceSubscriptions()
+    {
+        if (_subscribedImageSource != null)
+            _subscribedImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        if (_subscribedLeftImageSource != null)
+            _subscribedLeftImageSource.PropertyChanged -= OnImageSourcePropertyChanged;
+        _subscribedImageSource = VirtualView.ImageSource;
+        _subscribedLeftImageSource = VirtualView.LeftImageSource;
+        if (_subscribedImageSource != null)
+            _subscribedImageSource.PropertyChanged += OnImageSourcePropertyChanged;
+        if (_subscribedLeftImageSource != null)
+            _subscribedLeftImageSource.PropertyChanged += OnImageSourcePropertyChanged;
     }
 
     protected void UpdateGravity() => HandleException(() =>
