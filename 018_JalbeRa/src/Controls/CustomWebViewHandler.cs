@@ -112,8 +112,9 @@ public class CustomWebViewHandler : WebViewHandler
             _handler.PlatformView.SetWebViewClient(this);
             if (_handler.PlatformView != null && _handler.VirtualView != null)
             {
-                _handler.PlatformView.CanGoBack();
-                _handler.PlatformView.CanGoForward();
+                ((IWebViewController)_handler.VirtualView).SendNavigated(webNavigatedEventArgs);
+                ((Microsoft.Maui.IWebView)_handler.VirtualView).CanGoBack = _handler.PlatformView.CanGoBack();
+                ((Microsoft.Maui.IWebView)_handler.VirtualView).CanGoForward = _handler.PlatformView.CanGoForward();
             }
         }
 
@@ -128,8 +129,9 @@ public class CustomWebViewHandler : WebViewHandler
             _handler.PlatformView.SetWebViewClient(this);
             if (_handler.PlatformView != null && _handler.VirtualView != null)
             {
-                _handler.PlatformView.CanGoBack();
-                _handler.PlatformView.CanGoForward();
+                ((IWebViewController)_handler.VirtualView).SendNavigating(webNavigatingEventArgs);
+                ((Microsoft.Maui.IWebView)_handler.VirtualView).CanGoBack = _handler.PlatformView.CanGoBack();
+                ((Microsoft.Maui.IWebView)_handler.VirtualView).CanGoForward = _handler.PlatformView.CanGoForward();
             }
         }
 
