@@ -18,6 +18,7 @@ public partial class FlatActivityIndicator : CustomContentView, IIndicator
     public static readonly BindableProperty CursorColorProperty = BindableProperty<FlatActivityIndicator>.Create(
            x => x.CursorColor,
            defaultValue: DefaultResource.PrimaryColor,
+           propertyChanged: (x, _, v) => x.BackgroundBrush = x.GetBrush(),
            defaultBindingMode: BindingMode.OneWay);
 
     /// <summary>
@@ -153,6 +154,8 @@ public partial class FlatActivityIndicator : CustomContentView, IIndicator
 
     public bool IsRunning { get; private set; }
 
+    private int _loopGeneration;
+
     public async ValueTask<DisposeHandle> EnableAsync(CancellationToken cancellationToken)
         => await _threadService.InvokeOnMainThreadAsync(() =>
         {
@@ -195,13 +198,14 @@ public partial class FlatActivityIndicator : CustomContentView, IIndicator
             // Set before the first await so a second Start during the short delay sees IsRunning
             // and does not launch a second loop.
             IsRunning = true;
+            var generation = ++_loopGeneration;
 
             await Task.Delay(1);
 
             // Stop only clears the flag, so a slide already running finishes before the loop
             // exits. While the view is not apparent, the loop polls every 100 ms instead of
             // animating.
-            while (IsRunning == true && cancellationToken.IsCancellationRequested == false)
+            while (IsRunning == true && generation == _loopGeneration && cancellationToken.IsCancellationRequested == false)
                 if (IsCurrentlyApparent == true)
                 {
                     // Jumps the cursor instantly to just off the left edge, then slides it to the
