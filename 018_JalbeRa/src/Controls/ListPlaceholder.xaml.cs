@@ -26,7 +26,7 @@ namespace JalbeRa.Controls
             // not repeated.
             BuildAnimation();
             // Lets the RowSpacing binding in the XAML resolve against this control.
-            BindingContext = this;
+            Content.BindingContext = this;
             PropertyChanged += OnPropertyChanged;
         }
 
@@ -153,7 +153,7 @@ namespace JalbeRa.Controls
             {
                 // These change the rows themselves, so old animations are aborted before the
                 // children are cleared.
-                if (args.PropertyName == nameof(RowCount) || args.PropertyName == nameof(RowHeight) || args.PropertyName == nameof(MaximumOpacity) || args.PropertyName == nameof(MinimumOpacity))
+                if (args.PropertyName == nameof(RowCount) || args.PropertyName == nameof(RowHeight) || args.PropertyName == nameof(MaximumOpacity) || args.PropertyName == nameof(MinimumOpacity) || args.PropertyName == nameof(PlaceholderColor))
                 {
                     listPlaceholder.StopAnimation();
                     listPlaceholder.BuildAnimation();
