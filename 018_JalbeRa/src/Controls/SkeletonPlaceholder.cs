@@ -54,7 +54,8 @@ namespace JalbeRa.Controls
             propertyName: nameof(Content),
             returnType: typeof(View),
             defaultValue: null,
-            declaringType: typeof(SkeletonPlaceholder));
+            declaringType: typeof(SkeletonPlaceholder),
+            propertyChanged: OnContentPropertyChanged);
 
         public static readonly BindableProperty IsShowingProperty = BindableProperty.Create(
             propertyName: nameof(IsShowing),
@@ -63,6 +64,15 @@ namespace JalbeRa.Controls
             declaringType: typeof(SkeletonPlaceholder));
 
         #endregion
+
+        private static void OnContentPropertyChanged(BindableObject bindable, object oldValue, object newValue)
+        {
+            if (bindable is SkeletonPlaceholder placeholder
+                && !ReferenceEquals(((Border)placeholder).Content, newValue))
+            {
+                placeholder.Content = (View)newValue;
+            }
+        }
 
         public SkeletonPlaceholder()
         {
@@ -196,7 +206,12 @@ namespace JalbeRa.Controls
                     }
                     else if(!skeletonView.IsShowing)
                     {
+                        bool wasAnimated = skeletonView._isAnimated;
                         skeletonView.StopAnimation();
+                        if (wasAnimated && skeletonView._contentToSet is null)
+                        {
+                            skeletonView.Content = skeletonView.Content;
+                        }
                     }
                 }
             }
