@@ -219,7 +219,7 @@ namespace JalbeRa.Controls
 		/// </summary>
 		public Color EffectiveCheckmarkColor => !IsEnabled ? CheckmarkDisabledColor : IsFocused ? CheckmarkFocusedColor : CheckmarkColor;
 		public double EffectiveCheckmarkOpacity => IsChecked ? 1d : 0d;
-		public Color EffectiveFillBackgroundColor => IsChecked ? CheckedFillColor : UncheckedFillColor;
+		public Color EffectiveFillBackgroundColor => IsChecked ? (IsEnabled ? CheckedFillColor : CheckedDisabledFillColor) : (IsEnabled ? UncheckedFillColor : UncheckedDisabledFillColor);
 
 
 		#region Statics
@@ -445,7 +445,8 @@ namespace JalbeRa.Controls
 		{
 			var border = new Border()
 			{
-				Margin = Padding = 0,
+				Margin = 0,
+				Padding = 0,
 				BackgroundColor = Colors.Transparent,
 				InputTransparent = false
 			};
@@ -488,7 +489,9 @@ namespace JalbeRa.Controls
 				}
 			};
 
-			grid.Add(new Grid()
+			grid.SetBinding(Grid.ColumnSpacingProperty, new Binding(nameof(Spacing), source: RelativeBindingSource.TemplatedParent));
+
+			var box = new Grid()
 			{
 				VerticalOptions = BoxVerticalOptions,
 				HeightRequest = 20,
@@ -500,7 +503,9 @@ namespace JalbeRa.Controls
 					(_checkmark = BuildCheckmark()),
 					(_outline = BuildOutline())
 				}
-			}, 0, 0);
+			};
+			box.SetBinding(View.VerticalOptionsProperty, new Binding(nameof(BoxVerticalOptions), source: RelativeBindingSource.TemplatedParent));
+			grid.Add(box, 0, 0);
 
 			var contentPresenter = new ContentPresenter()
 			{
