@@ -250,7 +250,7 @@ public static class VisibilityTransition {
 
 
     /// <summary>
-    /// Runs after OnAppeared or OnDisappeared on every animated change in either direction. It
+    /// Runs after OnAppeared or OnDisappeared on every animated change that is not cancelled. It
     /// never runs for an unanimated first assignment.
     /// </summary>
     public static readonly BindableProperty OnTransitionedProperty =
@@ -348,6 +348,10 @@ public static class VisibilityTransition {
                         ? bindable.GetEasingIn()
                         : bindable.GetEasingOut(),
                     finished: (i, final) => {
+                        // A cancelled transition leaves the element to the change that replaced it.
+                        if (final) {
+                            return;
+                        }
                         // Reapplies the last progress, so the element ends on the transition's end
                         // state.
                         animation(bindable, i);

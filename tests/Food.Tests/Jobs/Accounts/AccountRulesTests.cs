@@ -23,6 +23,8 @@ public class AccountRulesTests
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
 
         Assert.Contains($"/terms", await app.WaitForReportAsync("browser: opens"));
+        // The greeting's hide, cut short by its return, leaves it shown: the page is asked for.
+        app.Send("page");
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_SignUp);
         Assert.DoesNotContain(app.Server.Sessions.Values, x => x.Account != null);
     }

@@ -33,7 +33,7 @@ internal static class Accounts
     /// <summary>Taps what <paramref name="tap"/> finds on the page shown once it holds <paramref name="on"/>, and returns
     /// the first page or report then printed that <paramref name="done"/> accepts. The page is read again before the
     /// tap, until two readings agree (its actions are numbered again as views come and go); a tutorial bubble over it
-    /// is closed first, and a tap the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
+    /// is closed first (its answer read), and a tap the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
     public static async Task<string> TapAsync(this HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
     {
         static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- the page shows no such action");
@@ -50,6 +50,8 @@ internal static class Accounts
             if (page.Contains($"button: {Offers("TutorialBubble_GotItButton")}"))
             {
                 app.Send($"tap {Offers("TutorialBubble_GotItButton")}");
+                // Its answer (the page without the bubble, or a refusal) is read here, so it is not taken for the next tap's.
+                await app.WaitForEitherAsync("== ", x => true);
                 continue;
             }
             app.Send($"tap {tap(page)}");
