@@ -18,6 +18,7 @@ public class ArithmeticOperatorConverter<TResult> : IValueConverter
     {
         // A value that cannot convert to double yields 0. Strings are parsed with the invariant
         // culture, so "1.5" works.
+        if (value is string text && !double.TryParse(text, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out _)) return 0;
         if ((value as IConvertible)?.ToDouble(CultureInfo.InvariantCulture) is not double left) return 0;
         // Without a numeric parameter the value passes through unchanged. With value 3, parameter
         // 2 and a multiply operation, the result is 6.
