@@ -14,7 +14,7 @@ public class InverseBoolConverter : IValueConverter
 
     public object ConvertBack(object value, Type targetType, object parameter, CultureInfo culture)
     {
-        // Returns value unchanged, not inverted.
-        return value;
+        // Throws when value is not a bool, including null.
+        return !(bool)value;
     }
 }
