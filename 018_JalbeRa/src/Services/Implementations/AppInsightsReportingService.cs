@@ -52,7 +52,16 @@ public class AppInsightsReportingService : IReportingErrorService
 
             // Flushing right away gives the event a chance to leave the device before the process
             // ends, which matters when reporting a crash.
-            await _telemetryClient.FlushAsync(CancellationToken.None);
+            if (DeviceInfo.Platform == DevicePlatform.iOS)
+            {
+                // On iOS the synchronous Flush is used instead of FlushAsync, as in
+                // ReportWithExtraInfoAsync.
+                _telemetryClient.Flush();
+            }
+            else
+            {
+                await _telemetryClient.FlushAsync(CancellationToken.None);
+            }
         }
         catch (Exception) { }
     }
