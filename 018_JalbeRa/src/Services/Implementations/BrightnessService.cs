@@ -1,5 +1,6 @@
 #if ANDROID
 using Android.Provider;
+using Android.Views;
 #endif
 #if ANDROID || IOS
 using Microsoft.Maui.ApplicationModel;
@@ -14,7 +15,7 @@ namespace JalbeRa.Services.Implementations
 #if ANDROID
             var attributes = Platform.CurrentActivity.Window.Attributes;
 
-            attributes.ScreenBrightness = Settings.System.GetInt(Platform.CurrentActivity.ContentResolver, Settings.System.ScreenBrightness) / 255f;
+            attributes.ScreenBrightness = WindowManagerLayoutParams.BrightnessOverrideNone;
             Platform.CurrentActivity.Window.Attributes = attributes;
 #endif
         }
