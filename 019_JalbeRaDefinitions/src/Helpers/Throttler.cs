@@ -22,6 +22,8 @@ namespace JalbeRa.Definitions.Helpers
 
         public async void ScheduleOrReplace(Action callback, CancellationToken cancellationToken = default)
         {
+            try
+            {
             using (await _lock.LockAsync(cancellationToken))
             {
                 // The local copy is compared against the field later to tell whether a newer
@@ -36,6 +38,10 @@ namespace JalbeRa.Definitions.Helpers
                         using (await _lock.LockAsync(cancellationToken))
                             callback();
                 });
+            }
+            }
+            catch (OperationCanceledException)
+            {
             }
         }
 
