@@ -16,8 +16,8 @@ using Xunit;
 namespace Food.Tests.Application;
 
 /// <summary>
-/// The account jobs' use cases (M6 preferred store, M24 delivery notifications, M28/M29 card numbers, M30 unlink a
-/// card, M32 AirMiles balance).
+/// The account jobs' use cases (preferred store, delivery notifications, card numbers, unlink a card, AirMiles
+/// balance).
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class AccountTests

@@ -13,7 +13,7 @@ using Xunit;
 namespace Food.Tests.Application;
 
 /// <summary>
-/// The cart the app keeps in step with the server (jobs M11, M13, M20): CartService, the cart store
+/// The cart the app keeps in step with the server : CartService, the cart store
 /// the screens read, the cart cache and the quick-shop "add the selected favourites" use case.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

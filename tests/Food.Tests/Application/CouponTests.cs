@@ -10,7 +10,7 @@ using Xunit;
 namespace Food.Tests.Application;
 
 /// <summary>
-/// The coupons the offers screens show (job M18): the coupon cache's counts and the clip use case.
+/// The coupons the offers screens show: the coupon cache's counts and the clip use case.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class CouponTests

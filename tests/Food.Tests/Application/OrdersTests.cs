@@ -11,7 +11,7 @@ using Xunit;
 namespace Food.Tests.Application;
 
 /// <summary>
-/// The shopper's orders (jobs M22, M23): OrdersService fills the order store from the order history,
+/// The shopper's orders: OrdersService fills the order store from the order history,
 /// and the order progress drawer shows the first current order.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

@@ -15,7 +15,7 @@ namespace Food.Tests.Data;
 /// <summary>
 /// ApiGateway (010) against a local HTTP server: the server's error answers become the project's
 /// exceptions, the session rules (refresh on 401, retried session loads), the calls the app was
-/// missing (cart add, maintenance) and the debug page's HTTP error simulation (job M48).
+/// missing (cart add, maintenance) and the debug page's HTTP error simulation.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class ApiGatewayTests : IDisposable

@@ -12,7 +12,7 @@ using Xunit;
 namespace Food.Tests.Data;
 
 /// <summary>
-/// The app's own in-process gateway (debug page, job M47): its data, its cart and its test card
+/// The app's own in-process gateway (debug page): its data, its cart and its test card
 /// rules.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

@@ -4,8 +4,8 @@ using Xunit;
 namespace Food.Tests.Resources;
 
 /// <summary>
-/// Each brand's resource DependencyInjection hands the shared lookups its own services (job M16:
-/// the aisles' icons).
+/// Each brand's resource DependencyInjection hands the shared lookups its own services (the
+/// aisles' icons).
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class BrandResourcesTests

@@ -11,7 +11,7 @@ namespace Food.Tests.Resources;
 
 /// <summary>
 /// What each brand's DependencyInjection sets up: its store, its environments (and the debug
-/// page's switch between them, job M47) and the feature toggles (job M46).
+/// page's switch between them) and the feature toggles.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class BrandServicesTests

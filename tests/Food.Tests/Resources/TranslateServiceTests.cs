@@ -13,7 +13,7 @@ using Xunit;
 namespace Food.Tests.Resources;
 
 /// <summary>
-/// Job M37: the language the app is switched to decides the texts TranslateService serves.
+/// The language the app is switched to decides the texts TranslateService serves.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class TranslateServiceTests : IDisposable

@@ -18,7 +18,7 @@ using Xunit;
 namespace Food.Tests.Screens;
 
 /// <summary>
-/// DeepLinkService's routes (job M42), in the BranoZo head with a member on the main page: an app link of the
+/// DeepLinkService's routes, in the BranoZo head with a member on the main page: an app link of the
 /// brand's host is taken by the deep-link cache and opens its tab or screen; the link is used once.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

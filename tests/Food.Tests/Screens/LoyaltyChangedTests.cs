@@ -9,7 +9,7 @@ using Xunit;
 namespace Food.Tests.Screens;
 
 /// <summary>
-/// Job M44's loyalty change in the BranoZo head, a member signed in: when the app is brought back (the window stopped,
+/// The loyalty change in the BranoZo head, a member signed in: when the app is brought back (the window stopped,
 /// then resumed, as Android restarts the activity), a user the app holds on the program IVerifyLoyaltyChanged watches
 /// (MplusSyveLin; no answer of the server maps to it, so the test puts the user on it) whose store now reports another
 /// program starts the app again from LoadingPage.

@@ -11,7 +11,7 @@ namespace Food.Tests.Screens;
 
 /// <summary>
 /// What a user does on the screen of a headless app: find what is shown, tap it; and the way into the app's main
-/// page that a visitor without an account takes (job M5: Skip, choose a store).
+/// page that a visitor without an account takes (Skip, choose a store).
 /// </summary>
 public static class Screen
 {
@@ -62,11 +62,11 @@ public static class Screen
     }
 
     /// <summary>From the greeting: Skip, the first store of the list as preferred store, and the main page with its
-    /// tabs (an anonymous session, job M5).</summary>
+    /// tabs (an anonymous session).</summary>
     public static Task<MasterPage> EnterAsVisitorAsync(this HeadlessApp app) =>
         app.EnterAsync(OffersTextResource.LoadingPage_SignInPage_Skip);
 
-    /// <summary>From the greeting: Log in (the sign-in stand-in's member), and on to the main page (job M2).</summary>
+    /// <summary>From the greeting: Log in (the sign-in stand-in's member), and on to the main page.</summary>
     public static Task<MasterPage> EnterAsMemberAsync(this HeadlessApp app) =>
         app.EnterAsync(OffersTextResource.LoadingPage_SignInPage_LogIn);
 

@@ -4,7 +4,7 @@ using Xunit;
 namespace Food.Tests.Start;
 
 /// <summary>
-/// Job M1: each head starts as the README says (the host example calls the head's MauiProgram, the server stand-in
+/// Each head starts as the README says (the host example calls the head's MauiProgram, the server stand-in
 /// answers) and the screen shows what the server's state asks for.
 /// </summary>
 public class StartTests

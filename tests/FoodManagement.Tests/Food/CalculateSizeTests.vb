@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>The size calculator of the container details (V4): a quantity of a unit in ounces.</summary>
+''' <summary>The size calculator of the container details: a quantity of a unit in ounces.</summary>
 Public Class CalculateSizeTests
 
     <Theory>

@@ -2,8 +2,8 @@ Imports TALMEBEX.FoodManagement.Food.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 
 ''' <summary>
-''' cFoodDatasetEntity's UPC search (quick search, V1) and the host-file records it builds for the full UPC file
-''' (V9) and for a save.
+''' cFoodDatasetEntity's UPC search (quick search) and the host-file records it builds for the full UPC file
+''' and for a save.
 ''' </summary>
 Public Class FoodDatasetEntityTests
 

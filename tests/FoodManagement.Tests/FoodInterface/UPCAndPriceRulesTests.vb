@@ -1,7 +1,7 @@
 Imports TALMEBEX.FoodManagement.Food.Interface.BusinessEntities
 
 ''' <summary>
-''' The rules the check-digit tool and the format change (V6, V8) and the peer-group price screens (V5, V7) rest
+''' The rules the check-digit tool and the format change and the peer-group price screens rest
 ''' on: check digits of every UPC format, UPC-E/UPC-A conversion, and which price of a peer group is in force.
 ''' </summary>
 Public Class UPCAndPriceRulesTests

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V8 from the shell: the check-digit tool of a UPC detail product.</summary>
+''' <summary>From the shell: the check-digit tool of a UPC detail product.</summary>
 Public Class CheckDigitToolJobTests
 
     <Fact>

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports TALMEBEX.CodeController.Services
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V4 from the shell: a container's details, its unit of measure and the size calculator.</summary>
+''' <summary>From the shell: a container's details, its unit of measure and the size calculator.</summary>
 Public Class ContainerDetailsJobTests
 
     <Fact>

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V5 from the shell: a container's prices per peer group.</summary>
+''' <summary>From the shell: a container's prices per peer group.</summary>
 Public Class ContainerPeerGroupPricingJobTests
 
     <Fact>

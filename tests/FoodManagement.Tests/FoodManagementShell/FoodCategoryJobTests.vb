@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V2 from the shell: browse, edit, add, delete and save the food categories.</summary>
+''' <summary>From the shell: browse, edit, add, delete and save the food categories.</summary>
 Public Class FoodCategoryJobTests
 
     <Fact>

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
 ''' <summary>
-''' Job V3 from the shell: the subcategories of a category. With the delivery method FI they are edited in
+''' From the shell: the subcategories of a category. With the delivery method FI they are edited in
 ''' FoodSubcategoryView; with EBT, FoodSubcategoryContainerView edits each with its container.
 ''' </summary>
 Public Class FoodSubcategoryJobTests

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V9 from the shell: the full UPC file, written by the module or asked of the server.</summary>
+''' <summary>From the shell: the full UPC file, written by the module or asked of the server.</summary>
 Public Class FullUPCFileJobTests
 
     Private Shared Sub Submit(ByVal driver As ShellDriver, ByVal withPrices As Boolean, ByVal status As List(Of String))

@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V6 from the shell: a container's UPC detail products.</summary>
+''' <summary>From the shell: a container's UPC detail products.</summary>
 Public Class UPCDetailProductsJobTests
 
     <Fact>

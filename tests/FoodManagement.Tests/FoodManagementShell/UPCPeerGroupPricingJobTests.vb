@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 
-''' <summary>Job V7 from the shell: the prices per peer group of a UPC (EBT).</summary>
+''' <summary>From the shell: the prices per peer group of a UPC (EBT).</summary>
 Public Class UPCPeerGroupPricingJobTests
 
     <Fact>

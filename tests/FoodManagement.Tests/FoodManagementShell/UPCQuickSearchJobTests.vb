@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports TALMEBEX.FoodManagement.Food
 Imports TALMEBEX.FoodManagement.Food.Interface.BusinessEntities
 
-''' <summary>Job V1 from the shell: UPC quick search by number and by description, and the jump to the found UPC.</summary>
+''' <summary>From the shell: UPC quick search by number and by description, and the jump to the found UPC.</summary>
 Public Class UPCQuickSearchJobTests
 
     Private Shared Function Search(ByVal view As UPCQuickSearchView, ByVal byDescription As Boolean, ByVal text As String) As String()

@@ -8,8 +8,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M25 (the account dashboards, chosen by the account's loyalty state at the stand-in), M26 (the loyalty card),
-/// M27 (add to wallet) and M31 (a lost or stolen card), the user going through the screens from the head's start.
+/// The account dashboards (chosen by the account's loyalty state at the stand-in), the loyalty card, adding it to a
+/// wallet and a lost or stolen card, the user going through the screens from the head's start.
 /// </summary>
 public class AccountJobTests
 {

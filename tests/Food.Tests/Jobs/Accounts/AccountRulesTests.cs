@@ -8,8 +8,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// The paths the server's refusals take in the account jobs: terms not yet accepted at sign-in (M2), an account
-/// that can't be deleted (M35), and a signed-in session the server forgot, which the app renews without a word (M44).
+/// The paths the server's refusals take in the account jobs: terms not yet accepted at sign-in, an account
+/// that can't be deleted, and a signed-in session the server forgot, which the app renews without a word.
 /// </summary>
 public class AccountRulesTests
 {

@@ -6,9 +6,9 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M28 (link an AirMiles card), M32 (its balance on the card view) and M30 (unlink it) on the head that offers
-/// AirMiles (BranoZo's environment turns AirMiles off), at a store of the AirMiles program, and M29 (link a Dortevik
-/// or a ThunderBucks card), signed in with the seeded account once its own card is released at the stand-in.
+/// Linking an AirMiles card, its balance on the card view and unlinking it, on the head that offers AirMiles
+/// (BranoZo's environment turns AirMiles off), at a store of the AirMiles program, and linking a Dortevik or a
+/// ThunderBucks card, signed in with the seeded account once its own card is released at the stand-in.
 /// </summary>
 public class CardLinkJobTests
 {

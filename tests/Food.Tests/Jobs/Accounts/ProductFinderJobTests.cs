@@ -10,7 +10,7 @@ using Xunit;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Job M39 (the in-store product finder), on BranoZo started as the README says,
+/// The in-store product finder, on BranoZo started as the README says,
 /// the signed-in member going through the screens.
 /// </summary>
 public class ProductFinderJobTests

@@ -5,7 +5,7 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M33 (profile and preferences), M34 (electronic-receipt consent) and M40 (need help), the user going through
+/// Profile and preferences, the electronic-receipt consent and need help, the user going through
 /// the screens from the head's start.
 /// </summary>
 public class ProfileJobTests

@@ -5,7 +5,7 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M37 (the app's language) and M38 (the legal pages), the user going through the screens from the head's start.
+/// The app's language and the legal pages, the user going through the screens from the head's start.
 /// </summary>
 public class SettingsJobTests
 {

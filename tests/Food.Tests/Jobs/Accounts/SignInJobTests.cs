@@ -7,8 +7,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M2 (sign in), M3 (create an account), M4 (biometric sign-in and its setup) and M5 (continue without an
-/// account), each head started as the README says, the user going through the screens against the stand-in.
+/// Sign in, create an account, biometric sign-in and its setup, and continue without an account, each head started as
+/// the README says, the user going through the screens against the stand-in.
 /// </summary>
 public class SignInJobTests
 {

@@ -9,7 +9,7 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M35 (delete the account), M36 (sign out) and M44 (an expired session signs out), each head started as the
+/// Delete the account, sign out, and an expired session signing out, each head started as the
 /// README says, the user going through the screens.
 /// </summary>
 public class SignOutJobTests

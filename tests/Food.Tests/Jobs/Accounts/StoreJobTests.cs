@@ -7,8 +7,9 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M6 (find and choose a store, its details, directions and call; a store of another program refused) and M7 (the invitation to join the store's
-/// program and the onboarding), each head started as the README says, the user going through the screens.
+/// Find and choose a store, its details, directions and call (a store of another program refused), and the invitation
+/// to join the store's program and the onboarding, each head started as the README says, the user going through the
+/// screens.
 /// </summary>
 public class StoreJobTests
 {

@@ -7,7 +7,7 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Browse;
 
 /// <summary>
-/// Jobs M14 (search), M15 (barcode scan), M16 (aisles), M17 (flyer) and M18 (coupons), each from the Valrolia head's
+/// Search, barcode scan, aisles, flyer and coupons, each from the Valrolia head's
 /// start through the feed, as its signed-in user goes, against the stand-in.
 /// </summary>
 public class SearchJobTests

@@ -20,7 +20,7 @@ namespace Food.Tests.Jobs.Browse;
 using App = Food.Tests.Application.App;
 
 /// <summary>
-/// The search view's autocomplete (M14): the server is asked once the typing pauses, for the last text only; an
+/// The search view's autocomplete: the server is asked once the typing pauses, for the last text only; an
 /// emptied field goes back to the popular searches without asking.
 /// </summary>
 public class AutocompleteRulesTests
@@ -46,7 +46,7 @@ public class AutocompleteRulesTests
 }
 
 /// <summary>
-/// The aisle tree the aisles tab opens (M16), as the app builds it from the stand-in's categories: the roots in
+/// The aisle tree the aisles tab opens, as the app builds it from the stand-in's categories: the roots in
 /// their order, each aisle under its parent with the path of names down to it and its own web page.
 /// </summary>
 public class AisleTreeRulesTests : ApiServerTestBase
@@ -70,7 +70,7 @@ public class AisleTreeRulesTests : ApiServerTestBase
 }
 
 /// <summary>
-/// Clipping all coupons (M18): members only; only the coupons still available go to the server; a coupon the
+/// Clipping all coupons: members only; only the coupons still available go to the server; a coupon the
 /// server could not clip reloads the coupons; with nothing to clip nothing is asked.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

@@ -10,7 +10,7 @@ using Xunit;
 namespace Food.Tests.Jobs.Browse;
 
 /// <summary>
-/// The member's coupons as the app holds them from the stand-in (M18), in the BranoZo head: those still to clip are
+/// The member's coupons as the app holds them from the stand-in, in the BranoZo head: those still to clip are
 /// what clip-all counts, and a coupon's large tile ("All coupons") clips one of them.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

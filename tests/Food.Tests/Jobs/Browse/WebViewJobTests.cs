@@ -6,10 +6,11 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Browse;
 
 /// <summary>
-/// The web views a user opens from the head's start and leaves again: M13's cart and checkout, M24's service and time
-/// slot page and M33's newsletters (each closed by the site's own control, which posts closeWebView to the app), M16's
-/// aisle products (the back arrow) and M17's flyer (its tab shows the flyers again after a product was followed); and
-/// M50's cart page opened from the debug menu before the app has a session (the web view gets no cookies).
+/// The web views a user opens from the head's start and leaves again: the cart and checkout, the delivery
+/// notification's service and time slot page and the profile's newsletters (each closed by the site's own control,
+/// which posts closeWebView to the app), an aisle's products (the back arrow) and the flyer (its tab shows the flyers
+/// again after a product was followed); and the feature pages' cart page opened from the debug menu before the app has
+/// a session (the web view gets no cookies).
 /// </summary>
 public class WebViewJobTests
 {

@@ -8,8 +8,10 @@ using Xunit;
 namespace Food.Tests.Jobs.Debug;
 
 /// <summary>
-/// Jobs M42, M43 and M45-M50, each head started as the README says: the debug menu from MaintenancePage's settings
-/// button (the stand-in in maintenance) or the visitor's account tab, its pages driven as a user does; app links and the network on the feed.
+/// App links, the offline banner and the debug menu with its pages (feature toggles, environments, HTTP error
+/// simulation, design-system gallery, feature tests), each head started as the README says: the debug menu from
+/// MaintenancePage's settings button (the stand-in in maintenance) or the visitor's account tab, its pages driven as a
+/// user does; app links and the network on the feed.
 /// </summary>
 public class DebugJobTests
 {

@@ -12,8 +12,9 @@ using Given = Food.Tests.Application.App;
 namespace Food.Tests.Jobs.Debug;
 
 /// <summary>
-/// The rules jobs M42 and M47 rest on: which app links the deep-link cache keeps (and as what route), and the
-/// simulated gateway's layers as SimulationPage stacks them, a flaky failure offered to the user as a retry.
+/// The rules app links and the simulated gateway rest on: which app links the deep-link cache keeps (and as what
+/// route), and the simulated gateway's layers as SimulationPage stacks them, a flaky failure offered to the user as a
+/// retry.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
 public class DebugRulesTests

@@ -14,7 +14,7 @@ using Xunit;
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// The rules the feed's carousel and varieties drawer rest on (jobs M9, M11, M12): the cart use cases they call
+/// The rules the feed's carousel and varieties drawer rest on: the cart use cases they call
 /// (who may add, the server's totals and entry indexes, quantity changes and removals by entry index), the quantity
 /// stepper's bounds and the favourite toggle.
 /// </summary>

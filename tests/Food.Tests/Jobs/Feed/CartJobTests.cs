@@ -6,7 +6,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// Jobs M11 (asked to sign in when anonymous, then add to the cart, change a quantity, remove) and M13 (the cart and the checkout pages, the cart count), from
+/// Add to the cart (asked to sign in when anonymous), change a quantity, remove, and the cart and the checkout pages and
+/// the cart count, from
 /// the feed's carousel and header, against the stand-in's cart.
 /// </summary>
 public class CartJobTests

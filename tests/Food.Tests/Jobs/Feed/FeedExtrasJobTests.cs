@@ -6,7 +6,7 @@ using Xunit;
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// Jobs M12 (the favourite heart), M24 (the delivery notification) and M41 (the offers tutorial), from the feed.
+/// The favourite heart, the delivery notification and the offers tutorial, from the feed.
 /// </summary>
 public class FeedExtrasJobTests
 {

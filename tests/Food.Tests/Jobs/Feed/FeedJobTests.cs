@@ -6,8 +6,8 @@ using Xunit;
 namespace Food.Tests.Jobs.Feed;
 
 /// <summary>
-/// Jobs M8 (the offers feed and its header's aisles), M22 (no order drawer for a visitor), M9 (a product's varieties) and M10 (a product's page), each head started as the README
-/// says, the user going through the screens.
+/// The offers feed and its header's aisles, no order drawer for a visitor, a product's varieties and a product's
+/// page, each head started as the README says, the user going through the screens.
 /// </summary>
 public class FeedJobTests
 {

@@ -14,7 +14,7 @@ using App = Food.Tests.Application.App;
 using ScriptedApiGateway = Food.Tests.Application.ScriptedApiGateway;
 
 /// <summary>
-/// The rules under the shopper's orders (jobs M22, M23): the history's completed orders shown a page at a time, and
+/// The rules under the shopper's orders: the history's completed orders shown a page at a time, and
 /// the step of an order under way.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]

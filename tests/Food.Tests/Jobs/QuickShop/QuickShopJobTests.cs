@@ -10,8 +10,8 @@ namespace Food.Tests.Jobs.QuickShop;
 using Feed = Food.Tests.Jobs.Feed.Feed;
 
 /// <summary>
-/// Jobs M19 (the quick shop's lists), M20 (the selected favourites to the cart), M21 (the favourites shared), M22 (the
-/// order under way) and M23 (the order history), each head started as the README says, the user going through the
+/// The quick shop's lists, the selected favourites to the cart, the favourites shared, the order under way and the
+/// order history, each head started as the README says, the user going through the
 /// screens against the stand-in's account.
 /// </summary>
 public class QuickShopJobTests

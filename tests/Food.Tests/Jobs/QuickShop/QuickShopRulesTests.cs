@@ -15,7 +15,7 @@ using App = Food.Tests.Application.App;
 using ScriptedApiGateway = Food.Tests.Application.ScriptedApiGateway;
 
 /// <summary>
-/// The rules under the quick shop's lists (jobs M19, M20): the favourites grouped by aisle and the selection across
+/// The rules under the quick shop's lists: the favourites grouped by aisle and the selection across
 /// the aisles, the previous purchases a page at a time.
 /// </summary>
 [Collection(DependencyServiceCollection.Name)]
