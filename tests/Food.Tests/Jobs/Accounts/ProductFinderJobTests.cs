@@ -16,7 +16,7 @@ namespace Food.Tests.Jobs.Accounts;
 public class ProductFinderJobTests
 {
     [Fact]
-    public async Task M39_FindTheAisle_OpensTheStoresProductFinderPage()
+    public async Task FindTheAisle_OpensTheStoresProductFinderPage()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
         var findAisle = Feed.Feed.Fr(OffersTextResource.ResourceManager, "Store_ProductFinder_FindAisleButton");

@@ -45,7 +45,7 @@ public class DebugJobTests
     [Theory]
     [InlineData("Valrolia")]
     [InlineData("BranoZo")]
-    public async Task M45_MaintenancePagesSettings_OpenTheDebugMenuAndItsPages(string head)
+    public async Task MaintenancePagesSettings_OpenTheDebugMenuAndItsPages(string head)
     {
         await using var app = await HostSession.StartAsync(head, maintenance: true);
         var menu = await OpenDebugMenuAsync(app);
@@ -61,7 +61,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M45_TheLargeCouponsFeature_BeforeAnyUserIsCached_ShowsTheCoupons()
+    public async Task TheLargeCouponsFeature_BeforeAnyUserIsCached_ShowsTheCoupons()
     {
         await using var app = await HostSession.StartAsync("BranoZo", maintenance: true);
         await OpenDebugMenuAsync(app);
@@ -74,7 +74,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M45_TheVisitorsAccountTab_OpensTheDebugMenu_AndItsConfirmKeepsTheSession()
+    public async Task TheVisitorsAccountTab_OpensTheDebugMenu_AndItsConfirmKeepsTheSession()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         await Accounts.Accounts.OpenAccountAsync(app, signIn: false, "Debug");
@@ -91,7 +91,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M46_ATurnedOffToggle_IsSaved_AndTheNextStartShowsNoAds()
+    public async Task ATurnedOffToggle_IsSaved_AndTheNextStartShowsNoAds()
     {
         await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
         await OpenDebugMenuAsync(app);
@@ -110,7 +110,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M47_TheSimulatedApi_ChosenOnAnotherEnvironment_RestartsTheAppOnIt()
+    public async Task TheSimulatedApi_ChosenOnAnotherEnvironment_RestartsTheAppOnIt()
     {
         await using var app = await HostSession.StartAsync("BranoZo", maintenance: true);
         await OpenDebugMenuAsync(app);
@@ -129,7 +129,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M48_TheChosenCall_IsAnsweredWithTheChosenError_AndTheFeedShowsIt()
+    public async Task TheChosenCall_IsAnsweredWithTheChosenError_AndTheFeedShowsIt()
     {
         await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
         await OpenDebugMenuAsync(app);
@@ -150,7 +150,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M50_FeaturePages_ReportACrash_AndOfferTheNetworkRetryDialog()
+    public async Task FeaturePages_ReportACrash_AndOfferTheNetworkRetryDialog()
     {
         await using var app = await HostSession.StartAsync("Valrolia", maintenance: true);
         await OpenDebugMenuAsync(app);
@@ -174,7 +174,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M49_EachGalleryPage_Opens()
+    public async Task EachGalleryPage_Opens()
     {
         await using var app = await HostSession.StartAsync("BranoZo", maintenance: true);
         await OpenDebugMenuAsync(app);
@@ -194,7 +194,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M42_AnAppLink_OpensItsTab_OnTheRunningApp()
+    public async Task AnAppLink_OpensItsTab_OnTheRunningApp()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
         await Feed.Feed.OpenAsync(app, signIn: false, carousel: false);
@@ -205,14 +205,14 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M42_AnAppLink_ThatStartsTheApp_OpensItsTab_OnceTheMainPageShows()
+    public async Task AnAppLink_ThatStartsTheApp_OpensItsTab_OnceTheMainPageShows()
     {
         await using var app = await HostSession.StartAsync("BranoZo");
         await FollowedAtStartAsync(app, "https://www.branozo.example/en/my-account/account-overview", false, "icon_account_selected");
     }
 
     [Fact]
-    public async Task M42_AnAisleLink_FollowedAtSignIn_LeavesTheOffersTutorialOut_AlsoWhenTheOffersOpenLater()
+    public async Task AnAisleLink_FollowedAtSignIn_LeavesTheOffersTutorialOut_AlsoWhenTheOffersOpenLater()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         await FollowedAtStartAsync(app, "https://www.grocer.example/aisles/fruits-vegetables", true, "icon_aisles_selected");
@@ -226,7 +226,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M42_AStoreLink_FollowedAtSignIn_LeavesTheMenuTakingTaps_OnceAStoreIsChosen()
+    public async Task AStoreLink_FollowedAtSignIn_LeavesTheMenuTakingTaps_OnceAStoreIsChosen()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_Skip);
@@ -243,7 +243,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M42_ACouponsLink_DuringTheSignInsStoreChoice_OpensTheCoupons_OnceTheMainPageShows()
+    public async Task ACouponsLink_DuringTheSignInsStoreChoice_OpensTheCoupons_OnceTheMainPageShows()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         await Feed.Feed.SeeOffersAsync(app, signIn: true, link: "https://www.grocer.example/en/coupons");
@@ -252,7 +252,7 @@ public class DebugJobTests
     }
 
     [Fact]
-    public async Task M43_OfflineShowsTheBanner_AndBackOnlineTheRestoredOne()
+    public async Task OfflineShowsTheBanner_AndBackOnlineTheRestoredOne()
     {
         await using var app = await HostSession.StartAsync("Valrolia");
         await Feed.Feed.OpenAsync(app, signIn: false);
