@@ -13,13 +13,13 @@ namespace Food.Definitions.Models.Favourites
         /// Each entry carries its own sort value and cart quantity; the list keeps the order given
         /// and is not sorted here.
         /// </summary>
-        public FavouriteAisleGroupModel(string aisleName, IEnumerable<(ProductModel Product, int Order, string WebValidationInfo, int cartQuantity)>? products)
+        public FavouriteAisleGroupModel(string aisleName, IEnumerable<(ProductModel Product, int Quantity, string PickingOptionCode, int EntryNumber)>? products)
         {
             AisleName = aisleName;
             Products = products?.ToList() ?? new(0);
         }
 
         public string AisleName { get; }
-        public IReadOnlyList<(ProductModel Product, int Order, string WebValidationInfo, int cartQuantity)> Products { get; }
+        public IReadOnlyList<(ProductModel Product, int Quantity, string PickingOptionCode, int EntryNumber)> Products { get; }
     }
 }

@@ -32,7 +32,7 @@ namespace Food.Application.UseCases.Favourites.Implementations
                                     await _api.GetFavouritesAsync(cancellationToken), cancellationToken)
                                     ?? new List<Definitions.Models.Favourites.FavouriteAisleGroupModel>(0);
 
-                var tuplelist = new List<(ProductModel product, int count, string column3, int entryNumber)>();
+                var tuplelist = new List<(ProductModel product, int count, string pickingOptionCode, int entryNumber)>();
                 foreach (var aisle in historyList)
                 {
                     // Products from all aisle groups are flattened into one list before
