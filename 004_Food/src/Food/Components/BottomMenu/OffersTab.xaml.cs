@@ -1,7 +1,6 @@
 using Food.Definitions.Enums;
 using Microsoft.Maui.Controls;
 using Microsoft.Maui.Controls.Xaml;
-using ClazzLayout = Microsoft.Maui.Controls.Grid;
 using TabButton = JalbeRa.Controls.CustomButton;
 
 namespace Food.Components.BottomMenu;
@@ -11,7 +10,7 @@ public partial class OffersTab : BottomMenuTab
 {
     public override NavigationStackEnum NavigationStack => NavigationStackEnum.Offers;
 
-    protected override ClazzLayout TabContainer => this.OffersTabContainer;
+    protected override Grid TabContainer => this.OffersTabContainer;
 
     protected override TabButton Button => this.OffersButton;
 
