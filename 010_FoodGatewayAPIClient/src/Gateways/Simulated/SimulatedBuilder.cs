@@ -177,8 +177,8 @@ public class Slow<TInterface> : DispatchProxy, IWrapperProxy<TInterface>
     public TInterface Impl { get; private set; }
     protected int _delayMs;
 
-    public static TInterface Of<TImpl>(int? successRate = null)
-        where TImpl : class, TInterface, new() => Of<TImpl>(new TImpl(), successRate);
+    public static TInterface Of<TImpl>(int? delayMs = null)
+        where TImpl : class, TInterface, new() => Of<TImpl>(new TImpl(), delayMs);
 
     public static TInterface Of<TImpl>(TImpl impl, int? delayMs = null)
         where TImpl : class, TInterface
