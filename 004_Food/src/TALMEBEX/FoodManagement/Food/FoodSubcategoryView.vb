@@ -659,12 +659,11 @@ Public Class FoodSubcategoryView
             'Move Infant Food up into the space of the hidden controls
             Dim Y_Adjust As Integer = 60
             Dim locInfantFood As System.Drawing.Point = Me.chkInfantFood.Location
-            ' The names are swapped: x holds the vertical coordinate and y the horizontal one. The
-            ' new point keeps X and moves up by Y_Adjust, e.g. (144, 425) becomes (144, 365), the
+            ' The new point keeps X and moves up by Y_Adjust, e.g. (144, 425) becomes (144, 365), the
             ' space left by the hidden manufacturer and auto split controls.
-            Dim x As Integer = locInfantFood.Y
-            Dim y As Integer = locInfantFood.X
-            Me.chkInfantFood.Location = New Drawing.Point(y, x - Y_Adjust)
+            Dim x As Integer = locInfantFood.X
+            Dim y As Integer = locInfantFood.Y
+            Me.chkInfantFood.Location = New Drawing.Point(x, y - Y_Adjust)
 
         End If
     End Sub
