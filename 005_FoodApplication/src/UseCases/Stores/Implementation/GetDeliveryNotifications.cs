@@ -173,17 +173,17 @@ namespace Food.Application.UseCases.Stores.Implementation
                     }
                     else
                     {
-                        // Despite its name, isPickUp is true here for the delivery types, and when
-                        // the cart failed to load while IsBranoZoOrSyveLin is unset. When true,
-                        // the delivery wording with the full postal code is shown.
-                        var isPickUp = deliveryServiceInfo is null && !_appContext.IsBranoZoOrSyveLin
+                        // isDelivery is true for the delivery types, and when the cart failed to
+                        // load while IsBranoZoOrSyveLin is unset. When true, the delivery wording
+                        // with the full postal code is shown.
+                        var isDelivery = deliveryServiceInfo is null && !_appContext.IsBranoZoOrSyveLin
                                     || deliveryServiceInfo?.DeliveryServiceType == DeliveryServiceTypeEnum.Regular
                                     || deliveryServiceInfo?.DeliveryServiceType == DeliveryServiceTypeEnum.Cornershop
                                     || deliveryServiceInfo?.DeliveryServiceType == DeliveryServiceTypeEnum.Priority;
 
                         if (!isCartEmpty)
                         {
-                            if (isPickUp)
+                            if (isDelivery)
                             {
                                 list.Add(new(null,
                                     OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode.Replace("{PostalCode}", postalCode),
@@ -206,7 +206,7 @@ namespace Food.Application.UseCases.Stores.Implementation
                         }
                         else
                         {
-                            if (isPickUp)
+                            if (isDelivery)
                             {
                                 list.Add(new(null,
                                     OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode_Question.Replace("{PostalCode}", postalCode),
