@@ -6,7 +6,7 @@ namespace Food.Application.UseCases.FeatureToggles;
 public interface ILocalFillFeatureToggles
 {
     /// <summary>
-    /// Despite the name, this is synchronous and returns the list directly.
+    /// Synchronous: returns the list directly.
     /// </summary>
-    List<FeatureToggleViewModel> ExecuteAsync();
+    List<FeatureToggleViewModel> Execute();
 }

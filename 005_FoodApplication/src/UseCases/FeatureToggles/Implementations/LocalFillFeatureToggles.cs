@@ -15,10 +15,9 @@ namespace Food.Application.UseCases.FeatureToggles.Implementations
         static IFeatureTogglesService _featureTogglesService => DependencyService.Get<IFeatureTogglesService>();
 
         /// <summary>
-        /// Despite the name this runs synchronously; every value is read from the toggle service
-        /// when called.
+        /// Runs synchronously; every value is read from the toggle service when called.
         /// </summary>
-        public List<FeatureToggleViewModel> ExecuteAsync()
+        public List<FeatureToggleViewModel> Execute()
         {
             return new()
             {

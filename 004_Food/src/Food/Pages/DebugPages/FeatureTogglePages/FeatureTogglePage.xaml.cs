@@ -34,7 +34,7 @@ public partial class FeatureTogglePage : CustomContentPage
     {
         // Refills the list each time the page appears, so unsaved switch changes are discarded on
         // return.
-        FeatureToggles = _localFillFeatureToggles.ExecuteAsync();
+        FeatureToggles = _localFillFeatureToggles.Execute();
 
         return base.OnCustomAppearing();
     }
