@@ -37,8 +37,7 @@ Public Class CalculateSizePopUp
     End Class
 
     ''' <summary>
-    ''' Codes 1 to 7 must match the codes in UnitCollection and the cases in btnClose_Click. They
-    ''' are kept in step by hand.
+    ''' Codes 1 to 7 of the units in UnitCollection and of the cases in btnClose_Click.
     ''' </summary>
     Public Class UnitType
         Public Const Pounds As Integer = 1
@@ -77,25 +76,25 @@ Public Class CalculateSizePopUp
             newUnit = New Unit(0, String.Empty)
             Me.Add(newUnit)
 
-            newUnit = New Unit(1, "Pounds")
+            newUnit = New Unit(UnitType.Pounds, "Pounds")
             Me.Add(newUnit)
 
-            newUnit = New Unit(2, "Gallons")
+            newUnit = New Unit(UnitType.Gallons, "Gallons")
             Me.Add(newUnit)
 
-            newUnit = New Unit(3, "1/2 Gallons")
+            newUnit = New Unit(UnitType.HalfGallons, "1/2 Gallons")
             Me.Add(newUnit)
 
-            newUnit = New Unit(4, "Quarts")
+            newUnit = New Unit(UnitType.Quarts, "Quarts")
             Me.Add(newUnit)
 
-            newUnit = New Unit(5, "Grams")
+            newUnit = New Unit(UnitType.Grams, "Grams")
             Me.Add(newUnit)
 
-            newUnit = New Unit(6, "Milliliters")
+            newUnit = New Unit(UnitType.Milliliters, "Milliliters")
             Me.Add(newUnit)
 
-            newUnit = New Unit(7, "Liters")
+            newUnit = New Unit(UnitType.Liters, "Liters")
             Me.Add(newUnit)
         End Sub
 
@@ -155,23 +154,23 @@ Public Class CalculateSizePopUp
         ' If the unit is blank (code 0), no case matches and _result keeps its current value,
         ' which is 0 unless set earlier.
         Select Case Me.cboUnit.SelectedValue
-            Case 1 ' pound 
+            Case UnitType.Pounds
                 ' Whole units convert to ounces: 16 per pound, 128 per gallon, 64 per half gallon
                 ' and 32 per quart. For example, 3 pounds gives 48.
                 _result = CDec(txtNumber.Text) * 16
-            Case 2 ' gallon
+            Case UnitType.Gallons
                 _result = CDec(txtNumber.Text) * 128
-            Case 3 ' 1/2 gallon
+            Case UnitType.HalfGallons
                 _result = CDec(txtNumber.Text) * 64
-            Case 4 ' quart
+            Case UnitType.Quarts
                 _result = CDec(txtNumber.Text) * 32
-            Case 5 ' gram
+            Case UnitType.Grams
                 ' Metric factors are rounded. For example, 100 grams gives 3.527, 500 milliliters
                 ' gives 16.905 and 2 liters gives 67.62804.
                 _result = CDec(txtNumber.Text) * 0.03527
-            Case 6 ' milliliter
+            Case UnitType.Milliliters
                 _result = CDec(txtNumber.Text) * 0.03381
-            Case 7 ' liter
+            Case UnitType.Liters
                 _result = CDec(txtNumber.Text) * 33.81402
         End Select
     End Sub
