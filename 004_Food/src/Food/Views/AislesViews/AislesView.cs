@@ -72,7 +72,7 @@ public partial class AislesView : CustomContentView
             }
         };
         popularSkeletonGrid.SetBinding(VisualElement.IsVisibleProperty, "IsLoading");
-        for (var column = 0; column < 4; column++)
+        for (var column = 0; column < PopularAislesCount; column++)
         {
             var skeleton = CreateSkeleton(0, column);
             skeleton.Style = StaticStyle.AislesSkeletonStyle;
