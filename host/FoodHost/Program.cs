@@ -363,7 +363,7 @@ sealed class Host
                 };
                 break;
             case "scan" when words.Length == 2:
-                foreach (var reader in ((IVisualTreeElement)ShownPage()).GetVisualTreeDescendants().OfType<CameraBarcodeReaderView>())
+                foreach (var reader in ShownPage().GetVisualTreeDescendants().OfType<CameraBarcodeReaderView>())
                     Say($"camera: sees {words[1]}, reported: {reader.Detect(new BarcodeResult(words[1], (BarcodeFormat)((int)reader.Options.Formats & -(int)reader.Options.Formats)))}");
                 break;
             case "link" when words.Length == 2: Application.Current!.SendOnAppLinkRequestReceived(new Uri(words[1])); _ = DependencyService.Get<Food.Services.IDeepLinkService>().HandleAppLinkNavigation(); break;

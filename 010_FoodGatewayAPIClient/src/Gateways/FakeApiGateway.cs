@@ -161,7 +161,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
         TestsUI = testsUI;
         SimulatedStatus = simulatedStatus;
         ContextStore = contextStore;
-        ((IJalbeRaEventsService)_events).OnUserSignedOut += ClearSessionAsync;
+        _events.OnUserSignedOut += ClearSessionAsync;
     }
 
     /// <summary>
@@ -170,7 +170,7 @@ public class FakeApiGateway : IApiGateway, IDisposable
     /// </summary>
     void IDisposable.Dispose()
     {
-        ((IJalbeRaEventsService)_events).OnUserSignedOut -= ClearSessionAsync;
+        _events.OnUserSignedOut -= ClearSessionAsync;
     }
 
     public Task<LatestVersionModel> GetLatestVersionAsync(CancellationToken cancellationToken = default)

@@ -126,7 +126,7 @@ namespace JalbeRa.Controls
 					// Cascading is turned off so that interactive children under a transparent
 					// layout can still receive input.
 					layout.CascadeInputTransparent = false;
-					((VisualElement)layout).InputTransparent = true;
+					layout.InputTransparent = true;
 					foreach (IView child in layout.Children)
 						MakeInputTransparent(child);
 					return true;
@@ -156,7 +156,7 @@ namespace JalbeRa.Controls
 				case Layout layout:
 					if (!layout.GetDeepInputTransparentMarked()) break;
 					layout.SetDeepInputTransparentMarked(false);
-					((VisualElement)layout).InputTransparent = false;
+					layout.InputTransparent = false;
 					foreach (IView child in layout.Children)
 						MakeInputNotTransparent(child);
 					break;

@@ -161,12 +161,12 @@ public class WrapLayout : Microsoft.Maui.Controls.Compatibility.Layout<View>
         if (double.IsPositiveInfinity(width))
             cellSize.Width = maxChildSize.Width;
         else
-            cellSize.Width = (width - ColumnSpacing * (columns - 1)) / (double)columns;
+            cellSize.Width = (width - ColumnSpacing * (columns - 1)) / columns;
 
         if (double.IsPositiveInfinity(height))
             cellSize.Height = maxChildSize.Height;
         else
-            cellSize.Height = (height - RowSpacing * (rows - 1)) / (double)rows;
+            cellSize.Height = (height - RowSpacing * (rows - 1)) / rows;
 
         LayoutData layoutData = new(visibleChildCount, cellSize, rows, columns);
         layoutDataCache.Add(size, layoutData);

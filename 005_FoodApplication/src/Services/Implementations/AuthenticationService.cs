@@ -380,7 +380,7 @@ namespace Food.Application.Services.Implementations
             await _loadUserSettingsService.UnloadSettingsAsync();
 
 
-            await ((IJalbeRaEventsService)_events).UserSignedOutAsync();
+            await _events.UserSignedOutAsync();
         }
 
         /// <summary>

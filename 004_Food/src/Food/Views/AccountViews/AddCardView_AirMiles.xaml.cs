@@ -296,7 +296,7 @@ public partial class AddCardView_AirMiles : CustomContentView
                     Vm.Province = address.Province;
                     Vm.PostalCode = address.PostalCode;
                     AddressCompletion.CancelCurrentSearch();
-                    (AddressCompletion as View).IsVisible = false;
+                    AddressCompletion.IsVisible = false;
                     AddressLine1Entry.UnfocusWithoutValidation();
                 });
                 await Task.CompletedTask;

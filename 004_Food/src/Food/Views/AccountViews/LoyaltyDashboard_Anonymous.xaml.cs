@@ -153,9 +153,9 @@ public partial class LoyaltyDashboard_Anonymous : CustomContentView
 
                 // Post-auth handling runs only for an authenticated result; otherwise the shopper
                 // stays on this screen.
-                if ((bool)result.IsAuthenticated)
+                if (result.IsAuthenticated)
                 {
-                    await AuthenticationHelper.HandlePostAuthAsync(Navigation, (bool)result.IsNewUser); 
+                    await AuthenticationHelper.HandlePostAuthAsync(Navigation, result.IsNewUser); 
                 }
             });
         });

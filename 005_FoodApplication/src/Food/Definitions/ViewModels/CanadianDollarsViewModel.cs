@@ -40,7 +40,7 @@ public class CanadianDollarsViewModel
     /// provider. The result replaces "{amount}" in the localized reward text.
     /// </summary>
     public string FormattedValue => 
-        _formatted ??= AccountTextResource.AccountOverview_RewardAmount.Replace("{amount}", Value.ToString("N0", (IFormatProvider)_translateService));
+        _formatted ??= AccountTextResource.AccountOverview_RewardAmount.Replace("{amount}", Value.ToString("N0", _translateService));
 
     public override string ToString() => FormattedValue;
 

@@ -28,7 +28,7 @@ public class RemoveProductToCart : IRemoveProductToCart {
             
             (_cartCache.TotalProductCount, _cartCache.TotalDifferentProductCount) = await _network.RetryIfNeededAsync(async () => {
                  // A product with no insertion index throws before any request is sent.
-                 return await _api.RemoveProductFromCartAsync((int)(product.InsertionIndex ?? throw new InvalidOperationException("Product without insertion index cannot be removed")));
+                 return await _api.RemoveProductFromCartAsync(product.InsertionIndex ?? throw new InvalidOperationException("Product without insertion index cannot be removed"));
             }, cancellationToken);
 
             // Local state is cleared only after the server call succeeds, so a failed removal
