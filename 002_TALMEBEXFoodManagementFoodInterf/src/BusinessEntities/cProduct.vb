@@ -88,7 +88,7 @@ Namespace BusinessEntities
             ' An unset date is held as Date.MinValue and comes back as Nothing, so HasValue means
             ' a real date was entered.
             If _EffectiveDtDate.Date > Date.MinValue Then
-                _effectiveDate = CDate(_EffectiveDtDate)
+                _effectiveDate = _EffectiveDtDate
             End If
             Return _effectiveDate
         End Get
@@ -100,7 +100,7 @@ Namespace BusinessEntities
             _endDate = Nothing
             ' An unset end date is held as Date.MinValue and comes back as Nothing.
             If _EndDtDate.Date > Date.MinValue Then
-                _endDate = CDate(_EndDtDate)
+                _endDate = _EndDtDate
             End If
             Return _endDate
         End Get

@@ -430,7 +430,7 @@ Public Class ContainerPeerGroupPricingView
         Dim existingPGItem As cContainerPeerGroup = CType(grdPeerGroupPricing.CurrentRow.DataBoundItem, cContainerPeerGroup)
         If _presenter.VerifyPGContainerMayBeDeleted(existingPGItem) Then
             If _presenter.ConfirmDeletion(9040, "Peer Group Pricing Entry") Then
-                Dim delRow As Int32 = CInt(Me.grdPeerGroupPricing.CurrentCell.RowIndex)
+                Dim delRow As Int32 = Me.grdPeerGroupPricing.CurrentCell.RowIndex
 
                 Dim PriceToDelete As cContainerPeerGroup = CType(bsPeerGroupPricing(delRow), cContainerPeerGroup)
                 ' Only entries that already exist go to the deleted list, for removal on save. New

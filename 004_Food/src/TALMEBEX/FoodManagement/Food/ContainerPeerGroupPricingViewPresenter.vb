@@ -960,14 +960,14 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' and product detail. A shorter list throws.
                 Dim recordPositions As List(Of Integer) = DirectCast(state, List(Of Integer))
 
-                _recStartPosCategory = CInt(recordPositions(0))
-                _recStartPosSubcategory = CInt(recordPositions(1))
-                _recStartPosContainer = CInt(recordPositions(2))
-                _recStartPosProdDtl = CInt(recordPositions(3))
+                _recStartPosCategory = recordPositions(0)
+                _recStartPosSubcategory = recordPositions(1)
+                _recStartPosContainer = recordPositions(2)
+                _recStartPosProdDtl = recordPositions(3)
 
-                _recPosCategory = CInt(recordPositions(0))
-                _recPosSubcategory = CInt(recordPositions(1))
-                _recPosContainer = CInt(recordPositions(2))
+                _recPosCategory = recordPositions(0)
+                _recPosSubcategory = recordPositions(1)
+                _recPosContainer = recordPositions(2)
             End If
 
         End Sub

@@ -386,7 +386,7 @@ Public Class FoodCategoryView
         Dim catlen As Integer = Me.CategoryNumber.Text.Length()
         ' Pads a single digit with a leading zero, so "7" becomes "07"; the field holds at most
         ' two digits and binds with the "##" format.
-        If CInt(catlen) = 1 Then
+        If catlen = 1 Then
             Me.CategoryNumber.Text = "0" & Me.CategoryNumber.Text
         End If
     End Sub

@@ -367,7 +367,7 @@ Partial Public Class FoodCategoryViewPresenter
         Dim foodCategory As cFoodCategory = New cFoodCategory(True)
         If DefaultEndDate.HasValue Then
             foodCategory.EndDtDate = DefaultEndDate.Value
-            foodCategory.EndDt = CDate(DefaultEndDate.Value)
+            foodCategory.EndDt = DefaultEndDate.Value
         End If
         Return foodCategory
     End Function

@@ -69,7 +69,7 @@ Namespace TALMEBEX.FoodManagement.Food
             _presenter = Value
 
             '''Wire the View to the Presenter
-            _presenter.View = CType(Me, IFoodSubcategoryView)
+            _presenter.View = Me
 
         End Set
     End Property

@@ -167,7 +167,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
         Friend ReadOnly Property ActiveContainerSizeCodes() As ClientList(Of cCode)
             Get
-                Dim codes As cCodeType = CType(Me._codeService.GetCodeList(CodeTypeList.ContainerSize, True), cCodeType)
+                Dim codes As cCodeType = Me._codeService.GetCodeList(CodeTypeList.ContainerSize, True)
                 Dim activeCodes As New cCodeType()
                 For Each c As cCode In codes.cCodeList
                     ' Only codes with status "D" are dropped. The UPC format and APL type lists
@@ -177,7 +177,7 @@ Namespace TALMEBEX.FoodManagement.Food
                     End If
                 Next
 
-                Return (CType(activeCodes.cCodeList, ClientList(Of cCode)))
+                Return activeCodes.cCodeList
             End Get
         End Property
 
