@@ -594,8 +594,7 @@ Public Overloads Sub Validate(ByVal results As ValidationResults)
                 Next
             End If
 
-            Dim tempSaveNeeded As Boolean = BOSaveNeeded OrElse _cProductDeletedList.Count > 0
-            Return tempSaveNeeded
+            Return BOSaveNeeded OrElse _cProductDeletedList.Count > 0
 
         End Function
 

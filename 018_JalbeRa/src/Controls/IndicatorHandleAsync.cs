@@ -66,8 +66,7 @@ namespace JalbeRa.Controls
 		{
 			return await _threadService.InvokeOnMainThreadAsync(() =>
 			{
-				var result = new IndicatorHandleAsync(button, indicator);
-				return result;
+				return new IndicatorHandleAsync(button, indicator);
 			});
 		}
 

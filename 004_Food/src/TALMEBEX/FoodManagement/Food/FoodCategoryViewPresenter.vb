@@ -589,8 +589,7 @@ Partial Public Class FoodCategoryViewPresenter
 #Region "User Services"
     Friend Function SetSecurity(ByVal viewName As String) As IUnitAccess
         Dim service = WorkItem.Services.Get(Of ISecurityService)(True)
-        Dim unitAccess As IUnitAccess = service.GetUnitPermission(viewName)
-        Return unitAccess
+        Return service.GetUnitPermission(viewName)
     End Function
     Private Sub DisplayStatus(ByVal statusMessage As String)
         WorkItem.RootWorkItem.EventTopics("StatusUpdate").Fire(Me, New EventArgs(Of String)(statusMessage), Nothing, PublicationScope.Global)

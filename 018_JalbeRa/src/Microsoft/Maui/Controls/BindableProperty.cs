@@ -84,8 +84,7 @@ public static class BindableProperty<TTarget>
 
         // Callbacks left null stay null, so the framework skips them rather than calling an empty
         // wrapper.
-        var bp = Microsoft.Maui.Controls.BindableProperty.Create(propertyName, propertyType, declaringType, defaultValue, bindingMode, validateValueDelegate, bindingPropertyChanged, bindingPropertyChanging, coerceValueDelegate, createdefaultValueCreator);
-        return bp;
+        return Microsoft.Maui.Controls.BindableProperty.Create(propertyName, propertyType, declaringType, defaultValue, bindingMode, validateValueDelegate, bindingPropertyChanged, bindingPropertyChanging, coerceValueDelegate, createdefaultValueCreator);
     }
 
     /// <summary>
@@ -119,7 +118,6 @@ public static class BindableProperty<TTarget>
         BindableProperty.CoerceValueDelegate? coerceValueDelegate = coerceValue == null ? null : (target, value) => coerceValue((TTarget)target, value!);
 
         // The declaring type registered is TTarget, not the type that holds the getter.
-        var bp = Microsoft.Maui.Controls.BindableProperty.CreateAttached(propertyName, propertyType, declaringType, defaultValue, bindingMode, validateValueDelegate, bindingPropertyChanged, bindingPropertyChanging, coerceValueDelegate, createdefaultValueCreator);
-        return bp;
+        return Microsoft.Maui.Controls.BindableProperty.CreateAttached(propertyName, propertyType, declaringType, defaultValue, bindingMode, validateValueDelegate, bindingPropertyChanged, bindingPropertyChanging, coerceValueDelegate, createdefaultValueCreator);
     }
 }
