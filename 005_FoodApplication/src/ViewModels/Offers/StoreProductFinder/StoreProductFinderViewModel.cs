@@ -114,15 +114,15 @@ public class StoreProductFinderViewModel : BaseViewModel
         if (UserStore.Schedule.TryGetValue(currentDate.DayOfWeek,
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
-            // True when the store is open now, despite its name. Opening 22:00 and closing 02:00:
+            // True when the store is open now. Opening 22:00 and closing 02:00:
             // 23:00 matches because it is after opening, while 01:00 belongs to yesterday's
             // hours and does not match here.
-            var isStoreManuallyClosed =
+            var isStoreOpen =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
                  todayStoreSchedule.From <= currentTime);
 
-            if (isStoreManuallyClosed)
+            if (isStoreOpen)
             {
                 StatusMessage = OffersTextResource.Store_ProductFinder_OpenToday;
                 ScheduleMessage =
@@ -163,12 +163,12 @@ public class StoreProductFinderViewModel : BaseViewModel
         if (UserStore.Schedule.TryGetValue(currentDate.DayOfWeek,
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
-            var isStoreManuallyClosed =
+            var isStoreOpen =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
                  todayStoreSchedule.From <= currentTime);
 
-            if (isStoreManuallyClosed)
+            if (isStoreOpen)
             {
                 return true;
             }
