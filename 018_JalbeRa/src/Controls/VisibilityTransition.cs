@@ -347,9 +347,9 @@ public static class VisibilityTransition {
                     easing: newValue.Value
                         ? bindable.GetEasingIn()
                         : bindable.GetEasingOut(),
-                    finished: (i, final) => {
+                    finished: (i, cancelled) => {
                         // A cancelled transition leaves the element to the change that replaced it.
-                        if (final) {
+                        if (cancelled) {
                             return;
                         }
                         // Reapplies the last progress, so the element ends on the transition's end
