@@ -20,7 +20,7 @@ namespace Food.Resources.Services.Implementation
         /// CurrentCulture, unless it is only the thread default that SetLanguage sets: then the
         /// culture of the device itself.
         /// </summary>
-        private static CultureInfo _deviceCulture => CultureInfo.CurrentCulture == CultureInfo.DefaultThreadCurrentCulture
+        private static CultureInfo DeviceCulture => CultureInfo.CurrentCulture == CultureInfo.DefaultThreadCurrentCulture
             ? CultureInfo.InstalledUICulture
             : CultureInfo.CurrentCulture;
 
@@ -65,7 +65,7 @@ namespace Food.Resources.Services.Implementation
                 {
                     JalbeRa.Definitions.Enums.LanguageEnum.English => new CultureInfo("en-CA"),
                     JalbeRa.Definitions.Enums.LanguageEnum.French => new CultureInfo("fr-CA"),
-                    _ => _deviceCulture.Name?.ToLowerInvariant().StartsWith("fr-")
+                    _ => DeviceCulture.Name?.ToLowerInvariant().StartsWith("fr-")
                     ?? false // system language is set in french
                     ? new CultureInfo("fr-CA") : new CultureInfo("en-CA")
                 };
