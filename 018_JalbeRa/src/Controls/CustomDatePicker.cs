@@ -105,6 +105,9 @@ public class CustomDatePicker : DatePicker
             case nameof(BorderMode):
                 RefreshBorderVisible();
                 break;
+            case nameof(DefaultDate):
+                RefreshBaseDate();
+                break;
         }
     }
 
@@ -129,8 +132,6 @@ public class CustomDatePicker : DatePicker
 
     /// <summary>
     /// The base picker needs a real DateTime, so an empty Date is backed by DefaultDate.
-    /// DefaultDate is not watched in OnPropertyChanged, so changing it reaches base.Date only on
-    /// the next Date change or at construction.
     /// </summary>
     protected void RefreshBaseDate()
     {
@@ -346,7 +347,7 @@ public class CustomDatePicker : DatePicker
     #region Bindable Properties
 
     public static readonly BindableProperty VariantProperty = BindableProperty.Create(nameof(Variant), typeof(VariantEnum), typeof(CustomDatePicker), VariantEnum.FullBorder);
-    public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BorderWidth), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundColor);
+    public static readonly BindableProperty BackgroundColorProperty = BindableProperty.Create(nameof(BackgroundColor), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundColor);
     public static readonly BindableProperty BackgroundDisabledColorProperty = BindableProperty.Create(nameof(BackgroundDisabledColor), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundDisabledColor);
     public static readonly BindableProperty BackgroundFocusedColorProperty = BindableProperty.Create(nameof(BackgroundFocusedColor), typeof(Color), typeof(CustomDatePicker), DefaultResource.InputSecondaryBackgroundFocusedColor);
     public static readonly BindableProperty BorderModeProperty = BindableProperty.Create(nameof(BorderMode), typeof(BorderModeEnum), typeof(CustomDatePicker), BorderModeEnum.IfValue);

@@ -8,8 +8,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// The paths the server's refusals take in the account jobs: terms not yet accepted at sign-in (M2), an account
-/// that can't be deleted (M35), and a signed-in session the server forgot, which the app renews without a word (M44).
+/// The paths the server's refusals take in the account jobs: terms not yet accepted at sign-in, an account
+/// that can't be deleted, and a signed-in session the server forgot, which the app renews without a word.
 /// </summary>
 public class AccountRulesTests
 {
@@ -23,6 +23,8 @@ public class AccountRulesTests
         app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_LogIn}");
 
         Assert.Contains($"/terms", await app.WaitForReportAsync("browser: opens"));
+        // The greeting's hide, cut short by its return, leaves it shown: the page is asked for.
+        app.Send("page");
         await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_SignUp);
         Assert.DoesNotContain(app.Server.Sessions.Values, x => x.Account != null);
     }

@@ -1,3 +1,4 @@
+using System.Globalization;
 using System.Text.RegularExpressions;
 using Food.Resources;
 using Food.Tests.Start;
@@ -18,6 +19,11 @@ internal static class Accounts
 
     public static string Generic(string name) => Fr(GenericTextResource.ResourceManager, name);
 
+    /// <summary>A greeting's text after a sign-out: the app has no settings then and follows the device's language,
+    /// which is this machine's (French where it is French, else English).</summary>
+    public static string Greeting(string name) => OffersTextResource.ResourceManager.GetString(name,
+        new CultureInfo(CultureInfo.InstalledUICulture.Name.StartsWith("fr-") ? "fr-CA" : "en-CA"))!;
+
     /// <summary>Taps the first action whose line holds <paramref name="text"/> (by its whole text, which the host finds
     /// on the page as it is then) and returns the next page starting with <paramref name="pageLine"/> that shows
     /// <paramref name="shown"/>.</summary>
@@ -27,7 +33,7 @@ internal static class Accounts
     /// <summary>Taps what <paramref name="tap"/> finds on the page shown once it holds <paramref name="on"/>, and returns
     /// the first page or report then printed that <paramref name="done"/> accepts. The page is read again before the
     /// tap, until two readings agree (its actions are numbered again as views come and go); a tutorial bubble over it
-    /// is closed first, and a tap the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
+    /// is closed first (its answer read), and a tap the page refuses (held by the tutorial, or its action not in yet) is made again.</summary>
     public static async Task<string> TapAsync(this HostSession app, string on, Func<string, string> tap, Func<string, bool> done)
     {
         static bool Refused(string x) => x.StartsWith("-- it does not take the tap") || x.StartsWith("-- the page shows no such action");
@@ -44,6 +50,8 @@ internal static class Accounts
             if (page.Contains($"button: {Offers("TutorialBubble_GotItButton")}"))
             {
                 app.Send($"tap {Offers("TutorialBubble_GotItButton")}");
+                // Its answer (the page without the bubble, or a refusal) is read here, so it is not taken for the next tap's.
+                await app.WaitForEitherAsync("== ", x => true);
                 continue;
             }
             app.Send($"tap {tap(page)}");

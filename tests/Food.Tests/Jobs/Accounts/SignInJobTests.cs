@@ -7,8 +7,8 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Accounts;
 
 /// <summary>
-/// Jobs M2 (sign in), M3 (create an account), M4 (biometric sign-in and its setup) and M5 (continue without an
-/// account), each head started as the README says, the user going through the screens against the stand-in.
+/// Sign in, create an account, biometric sign-in and its setup, and continue without an account, each head started as
+/// the README says, the user going through the screens against the stand-in.
 /// </summary>
 public class SignInJobTests
 {
@@ -106,7 +106,7 @@ public class SignInJobTests
         Assert.NotEqual(device.Id, Assert.Single(app.Server.Devices.Values, x => x.Owner == app.Account()).Id);
 
         app.Send($"tap {Account("ProfileAndPreferences_LogOut")}");
-        var greeting = await app.WaitForPageAsync("== Food.Pages.LoadingPage", Offers("LoadingPage_SignInPage_UseOtherAccount"));
+        var greeting = await app.WaitForPageAsync("== Food.Pages.LoadingPage", Greeting("LoadingPage_SignInPage_UseOtherAccount"));
         Assert.Contains($"{app.Account().FirstName} {app.Account().LastName}", greeting);
         app.Send($"tap {Feed.Feed.Action(greeting, "<IconAccount>")}");
 

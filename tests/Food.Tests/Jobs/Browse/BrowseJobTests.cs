@@ -7,7 +7,7 @@ using static Food.Tests.Jobs.Accounts.Accounts;
 namespace Food.Tests.Jobs.Browse;
 
 /// <summary>
-/// Jobs M14 (search), M15 (barcode scan), M16 (aisles), M17 (flyer) and M18 (coupons), each from the Valrolia head's
+/// Search, barcode scan, aisles, flyer and coupons, each from the Valrolia head's
 /// start through the feed, as its signed-in user goes, against the stand-in.
 /// </summary>
 public class SearchJobTests
@@ -52,7 +52,7 @@ public class SearchJobTests
         const string bread = "20000009";
         await Feed.Feed.OpenAsync(app);
         app.Send("tap <IconSearch>");
-        var search = await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_PopularSearches"));
+        var search = await app.WaitForPageAsync("== Food.Pages.MasterPage", Feed.Feed.Fr(AislesTextResource.ResourceManager, "SearchView_PopularSearches"), "button: lait");
         app.Send($"type {Feed.Feed.Action(search, "entry: ")} pain");
 
         await app.TapAsync(app.Name(bread), x => Feed.Feed.Action(x, "<IconCartPlus>", app.Name(bread)).ToString(), x => Feed.Feed.Around(x, app.Name(bread), 2).EndsWith("1 un"));

@@ -54,7 +54,7 @@ namespace Food.Application.UseCases.Stores.Implementation
                         // authenticatedAction.
                         return new List<DeliveryNotificationViewModel>() { new DeliveryNotificationViewModel(
                             _appContext.IsBranoZoOrSyveLin ? StaticResource.Glyph_IconNotificationGrocery : StaticResource.Glyph_IconNotificationDelivery,
-                            _appContext.IsBranoZoOrSyveLin ? OffersTextResource.DeliveryServiceNotification_PickupAt.Replace("{StoreName}", store?.Name) : OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode_Question.Replace("{PostalCode}", store.PostalCode.Substring(0,3) ?? string.Empty),
+                            _appContext.IsBranoZoOrSyveLin ? OffersTextResource.DeliveryServiceNotification_PickupAt.Replace("{StoreName}", store?.Name) : OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode_Question.Replace("{PostalCode}", store.PostalCode?.Substring(0, Math.Min(3, store.PostalCode.Length)) ?? string.Empty),
                             null,
                             OffersTextResource.DeliveryServiceNotification_ModifyMyService,
                             true,
@@ -95,7 +95,7 @@ namespace Food.Application.UseCases.Stores.Implementation
                 if (string.IsNullOrWhiteSpace(postalCode))
                 {
                     postalCode = store?.PostalCode;
-                    if (postalCode is null)
+                    if (string.IsNullOrWhiteSpace(postalCode))
                         return Array.Empty<DeliveryNotificationViewModel>();
                 }
                 // A six-character code gets a space in the middle and is upper-cased, e.g.
@@ -104,11 +104,11 @@ namespace Food.Application.UseCases.Stores.Implementation
                     postalCode = postalCode.Insert(3, " ");
                 postalCode = postalCode.ToUpper();                    
 
-                // The date and hour strings use the UTC values as stored, with no conversion to
-                // local time. Hours print like "9h" or "17h".
-                var deliveryStartDate = deliveryServiceInfo?.StartTimeUtc?.ToString("d/M/yyyy");
-                var deliveryStartTime = deliveryServiceInfo?.StartTimeUtc?.ToString("H'h'");
-                var deliveryEndTime = deliveryServiceInfo?.EndTimeUtc?.ToString("H'h'");
+                // The date and hour strings show the UTC values in local time. Hours print like
+                // "9h" or "17h".
+                var deliveryStartDate = deliveryServiceInfo?.StartTimeUtc?.ToLocalTime().ToString("d/M/yyyy");
+                var deliveryStartTime = deliveryServiceInfo?.StartTimeUtc?.ToLocalTime().ToString("H'h'");
+                var deliveryEndTime = deliveryServiceInfo?.EndTimeUtc?.ToLocalTime().ToString("H'h'");
 
                 // A service counts as complete only if it has a non-default type, a start time and
                 // an end time. Anything less takes the previous-order branch below.
@@ -173,17 +173,17 @@ namespace Food.Application.UseCases.Stores.Implementation
                     }
                     else
                     {
-                        // Despite its name, isPickUp is true here for the delivery types, and when
-                        // the cart failed to load while IsBranoZoOrSyveLin is unset. When true,
-                        // the delivery wording with the full postal code is shown.
-                        var isPickUp = deliveryServiceInfo is null && !_appContext.IsBranoZoOrSyveLin
+                        // isDelivery is true for the delivery types, and when the cart failed to
+                        // load while IsBranoZoOrSyveLin is unset. When true, the delivery wording
+                        // with the full postal code is shown.
+                        var isDelivery = deliveryServiceInfo is null && !_appContext.IsBranoZoOrSyveLin
                                     || deliveryServiceInfo?.DeliveryServiceType == DeliveryServiceTypeEnum.Regular
                                     || deliveryServiceInfo?.DeliveryServiceType == DeliveryServiceTypeEnum.Cornershop
                                     || deliveryServiceInfo?.DeliveryServiceType == DeliveryServiceTypeEnum.Priority;
 
                         if (!isCartEmpty)
                         {
-                            if (isPickUp)
+                            if (isDelivery)
                             {
                                 list.Add(new(null,
                                     OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode.Replace("{PostalCode}", postalCode),
@@ -206,7 +206,7 @@ namespace Food.Application.UseCases.Stores.Implementation
                         }
                         else
                         {
-                            if (isPickUp)
+                            if (isDelivery)
                             {
                                 list.Add(new(null,
                                     OffersTextResource.DeliveryServiceNotification_DeliveryToPostalCode_Question.Replace("{PostalCode}", postalCode),

@@ -101,28 +101,28 @@ public class StoreProductFinderViewModel : BaseViewModel
         var yesterdayDate = currentDate.AddDays(-1);
         var currentTime = currentDate.TimeOfDay;
 
+        if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
+            out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
+            IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
+        {
+            StatusMessage = OffersTextResource.Store_ProductFinder_OpenToday;
+            ScheduleMessage =
+                $"{yesterdayStoreSchedule.FromHourMinuteLabel} - {yesterdayStoreSchedule.ToHourMinuteLabel}";
+            return;
+        }
+
         if (UserStore.Schedule.TryGetValue(currentDate.DayOfWeek,
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
-            if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
-                out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
-                IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
-            {
-                StatusMessage = OffersTextResource.Store_ProductFinder_OpenToday;
-                ScheduleMessage =
-                    $"{yesterdayStoreSchedule.FromHourMinuteLabel} - {yesterdayStoreSchedule.ToHourMinuteLabel}";
-                return;
-            }
-
-            // True when the store is open now, despite its name. Opening 22:00 and closing 02:00:
-            // 23:00 matches because it is after opening, and 01:00 matches because it is before
-            // closing.
-            var isStoreManuallyClosed =
+            // True when the store is open now. Opening 22:00 and closing 02:00:
+            // 23:00 matches because it is after opening, while 01:00 belongs to yesterday's
+            // hours and does not match here.
+            var isStoreOpen =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
-                 (todayStoreSchedule.From <= currentTime || currentTime < todayStoreSchedule.To));
+                 todayStoreSchedule.From <= currentTime);
 
-            if (isStoreManuallyClosed)
+            if (isStoreOpen)
             {
                 StatusMessage = OffersTextResource.Store_ProductFinder_OpenToday;
                 ScheduleMessage =
@@ -153,22 +153,22 @@ public class StoreProductFinderViewModel : BaseViewModel
         var currentTime = currentDate.TimeOfDay;
 
         // Unlike BuildTodayScheduleTimeParts this has no check for a null Schedule.
+        if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
+            out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
+            IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
+        {
+            return true;
+        }
+
         if (UserStore.Schedule.TryGetValue(currentDate.DayOfWeek,
                 out StoreScheduleDayViewModel todayStoreSchedule))
         {
-            if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
-                out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
-                IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
-            {
-                return true;
-            }
-
-            var isStoreManuallyClosed =
+            var isStoreOpen =
                 todayStoreSchedule.From <= currentTime && currentTime < todayStoreSchedule.To ||
                 (IsStoreClosingAfterMidnight(todayStoreSchedule) &&
-                 (todayStoreSchedule.From <= currentTime || currentTime < todayStoreSchedule.To));
+                 todayStoreSchedule.From <= currentTime);
 
-            if (isStoreManuallyClosed)
+            if (isStoreOpen)
             {
                 return true;
             }
