@@ -242,6 +242,7 @@ Namespace BusinessEntities
             _EndDate = String.Empty
             _ExcludeFromAllAuthorized = String.Empty
             _Generic = String.Empty
+            _UPCLength = String.Empty
         End Sub
 #End Region
 
