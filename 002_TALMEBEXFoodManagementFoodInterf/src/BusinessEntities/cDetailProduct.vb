@@ -374,8 +374,8 @@ Public Class cDetailProduct
 
             concatDescAndUPC.Append(" "c, 1)
 
-            ' Description must not be Nothing here; Trim is called on it directly.
-            Dim desc As String = Me._Description.Trim()
+            ' A Description of Nothing is treated as empty.
+            Dim desc As String = If(Me._Description Is Nothing, String.Empty, Me._Description.Trim())
 
             concatDescAndUPC.Append(desc)
 
@@ -610,6 +610,15 @@ Public Class cDetailProduct
 
                 results.AddResult(New WICValidationResult(placeHolders, "9097", Me, "UPC/PLU Number", Nothing, Nothing))
                 Me._StoredUPC = String.Empty
+            ElseIf atLeastOneRuleFails = (Not Me._UPC.Trim.All(Function(ch As Char) ch >= "0"c AndAlso ch <= "9"c)) Then
+                'UPC holds a character that is not a digit, so no check digit can be worked out
+
+                'Cache the placeholders for this particular message's replaceable variables.
+                Dim placeHolders As New List(Of String)
+                placeHolders.Add("UPC/PLU Number")
+
+                results.AddResult(New WICValidationResult(placeHolders, "9011", Me, "UPC/PLU Number", Nothing, Nothing))
+                Me._StoredUPC = String.Empty
             ElseIf atLeastOneRuleFails = (Me._TypeCd = "PLU ") Then
                 'Validate PLU
                 ' (EBT xnet - PLU is also a UPCE and will require the 1-2-7 check digit)
@@ -726,7 +735,7 @@ Public Class cDetailProduct
                     placeHolders.Add("Units for a CVV detail product")
                     placeHolders.Add("1")
 
-                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Units", Nothing, Nothing))
 
                 End If
 
@@ -776,7 +785,7 @@ Public Class cDetailProduct
                     placeHolders.Add("Benefit Quantity for a CVV detail product")
                     placeHolders.Add("1")
 
-                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Benefit Quantity", Nothing, Nothing))
 
                 End If
 
@@ -862,7 +871,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Units for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Units", Nothing, Nothing))
 
                     End If
 
@@ -913,7 +922,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Benefit Quantity for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Benefit Quantity", Nothing, Nothing))
 
                     End If
 
@@ -944,7 +953,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Units for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Units", Nothing, Nothing))
 
                     End If
 
@@ -974,7 +983,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Benefit Quantity for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Benefit Quantity", Nothing, Nothing))
 
                     End If
 
@@ -1502,6 +1511,9 @@ Public Class cDetailProduct
 
         If Not String.IsNullOrEmpty(UPCWithoutCheckDigit) Then
             UPCWithoutCheckDigit = UPCWithoutCheckDigit.Trim
+            If Not UPCWithoutCheckDigit.All(Function(ch As Char) ch >= "0"c AndAlso ch <= "9"c) Then
+                Return checkDigit
+            End If
             Dim finalResult As Short = 0
             Dim bulkSum As Short = 0
             Dim checkDigit10 As Byte = 0
@@ -1521,9 +1533,9 @@ Public Class cDetailProduct
             End If
 
 
-            ' The counter is a Byte, so input longer than 256 characters overflows here. Every
-            ' character must be a digit, or Convert.ToByte throws FormatException. Only the ends
-            ' are trimmed, not inner spaces.
+            ' The counter is a Byte, so input longer than 256 characters overflows here. Input
+            ' with any character that is not a digit, inner spaces included, returned String.Empty
+            ' above. Only the ends are trimmed.
             For c As Byte = 0 To CByte(UPCWithoutCheckDigit.Length - 1)
 
                 If fromRight Then

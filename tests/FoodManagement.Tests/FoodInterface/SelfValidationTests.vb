@@ -79,6 +79,7 @@ Public Class SelfValidationTests
     <InlineData("UPCA", "036000291452", "", "00000036000291452")>
     <InlineData("UPCA", "036000291453", "30013:UPC/PLU Number:036000291453|2", "")>
     <InlineData("UPCA", "03600029145", "9043:UPC/PLU Number:The UPC/PLU length|12", "")>
+    <InlineData("UPCA", "0360002914-2", "9011:UPC/PLU Number:UPC/PLU Number", "")>
     <InlineData("PLU ", "9011", "", "10000000000090117")>
     <InlineData("PLU ", "4011", "30020:UPC/PLU Number:", "")>
     Public Sub DetailProductUPCIsCheckedForItsFormat(ByVal typeCd As String, ByVal upc As String, ByVal failure As String, ByVal storedUPC As String)
