@@ -678,8 +678,8 @@ Namespace BusinessEntities
             ' If the system factor default is available use it to create pricing.
             ' Else don't create pricing automatically
             If DefaultSystemFactor.HasValue Then
-                ' With no default factor set, the factor stays 0 and is still passed on to new
-                ' cash value voucher pricing.
+                ' With no default factor set, the factor stays 0 and no cash value voucher
+                ' pricing is created.
                 thisSystemFactor = Me.FoodDefaultSystemFactor()
             End If
             ' clear collections to hold new or changed UPC code records
@@ -696,12 +696,15 @@ Namespace BusinessEntities
                         ' for each detail record
                         For Each itemDetail In itemContainer.cDetailProductList
                             ' New cash value voucher items get default prices for every peer
-                            ' group. Other new items that lack a price for some peer group have
-                            ' their UPC listed once. Items with an empty UPC are not listed.
+                            ' group when a default factor is set. Other new items that lack a
+                            ' price for some peer group have their UPC listed once. Items with an
+                            ' empty UPC are not listed.
                             If itemDetail.isNew Then
                                 If itemCtg.CashValueVoucherIn.HasValue AndAlso itemCtg.CashValueVoucherIn.Value Then
                                     ' if new insert pricing for pg's for CVV
-                                    Me.CreatePeerGroupPricing(itemDetail, thisSystemFactor, itemContainer)
+                                    If DefaultSystemFactor.HasValue Then
+                                        Me.CreatePeerGroupPricing(itemDetail, thisSystemFactor, itemContainer)
+                                    End If
                                 Else
                                     If Not itemDetail.PricingExistsForAllPeerGroups() Then
                                         If Not String.IsNullOrEmpty(itemDetail.UPC) Then
@@ -925,9 +928,10 @@ Namespace BusinessEntities
                 newD4Record.Generic = itemDetail.GenericIn
                 'Indicate which prices to use
                 If inPGP Then
-                    If isFull Then
+                    If isFull AndAlso tblPeerGroupList IsNot Nothing Then
                         ' A full build first appends the current read-only price for each peer
-                        ' group. The loop below then sends every entry in the item's price list.
+                        ' group when the price history was fetched. The loop below then sends
+                        ' every entry in the item's price list.
                         For Each pg As cPeerGroup In cPeerGroupList
                             Dim ht As New Hashtable()
                             ht.Add("PG_ID", pg.ID)
