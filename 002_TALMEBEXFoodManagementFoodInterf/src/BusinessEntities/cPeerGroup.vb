@@ -126,7 +126,8 @@ Namespace BusinessEntities
             .InsertStfpID = Me._InsertStfpID,
             .InsertDt = Me._InsertDt,
             .ModifyStfpID = Me._ModifyStfpID,
-            .ModifyDt = Me._ModifyDt
+            .ModifyDt = Me._ModifyDt,
+            .DisplayPeerGroupNumber = Me._DisplayPeerGroupNumber
             }
             Return result
         End Function

@@ -751,8 +751,8 @@ Namespace BusinessEntities
     Public Overridable Function CloneMe() As cProduct
         ' Built with the parameterless constructor, so SubcategoryAssigned and
         ' MinimumIssuanceAssigned are True in the clone whatever they are here. EBTState,
-        ' CashValueVoucherIn, CategoryFormulaIn, BundlePreferenceNr and the deleted list are not
-        ' copied and keep their defaults.
+        ' CashValueVoucherIn, CategoryFormulaIn and the deleted list are not copied and keep their
+        ' defaults.
         Dim Clone As New cProduct()
         'Assign all Properties 
 
@@ -779,6 +779,7 @@ Namespace BusinessEntities
         Clone.EndDtAsSaved = Me._EndDtAsSaved
         Clone.EndDtDate = Me._EndDtDate
         Clone.ShortName = Me._ShortName
+        Clone.BundlePreferenceNr = Me._BundlePreferenceNr
 
         ' Each container is cloned through its own CloneMe, so the clone's list holds new
         ' container objects.
