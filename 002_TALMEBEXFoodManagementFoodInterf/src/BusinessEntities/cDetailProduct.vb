@@ -1148,6 +1148,7 @@ Public Class cDetailProduct
 
             'Determine if we are the first node of a Peer Group's DP PG's
             Dim cpgPrevNode As LinkedListNode(Of cDetailProductPeerGroup) = cpgNode.Previous
+            cpgNode.Value.HasPreviousPGP = False
             ' A change of PeerGroupNumber starts a new section, which relies on the ordering by
             ' PeerGroupNumber first. Example: rows dated today+5, today and today-30 in one group
             ' get MostRecent False, True, False.

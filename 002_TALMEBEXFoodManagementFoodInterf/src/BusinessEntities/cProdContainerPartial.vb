@@ -328,6 +328,7 @@ Namespace BusinessEntities
 
             While Not current Is Nothing
                 Dim prev As LinkedListNode(Of cContainerPeerGroup) = current.Previous
+                current.Value.HasPreviousPGP = False
 
                 ' is this a new PG or is this the most recent pg group?
                 If prev Is Nothing OrElse (prev.Value.PeerGroupNumber <> current.Value.PeerGroupNumber) Then
@@ -358,7 +359,7 @@ Namespace BusinessEntities
                     End If
                     ' Every entry with an older entry of the same group behind it gets
                     ' HasPreviousPGP True; in the example, the next-month and last-month entries
-                    ' get it. This routine only sets the flag and never clears it.
+                    ' get it. Every other entry has the flag cleared.
                     prev.Value.HasPreviousPGP = True
 
                 End If

@@ -61,4 +61,26 @@ Public Class UPCAndPriceRulesTests
         Assert.Equal({False, True, True, False}, upcPrices.Select(Function(p) p.HasPreviousPGP))
     End Sub
 
+    ''' <summary>Once the only older price of a peer group is deleted, the re-sort leaves the other one without a previous one.</summary>
+    <Fact>
+    Public Sub DeletingTheOlderPriceLeavesTheOtherWithoutAPreviousOne()
+        Dim container As New cProdContainer(True, Guid.NewGuid(), False)
+        Dim peerGroupID As Guid = Guid.NewGuid()
+        Dim containerPrices = {-100, -10}.Select(Function(days) New cContainerPeerGroup(True, container.ID, peerGroupID, 1, 1D, 1D) With {.EffectiveDt = Today.AddDays(days)}).ToList()
+        container.cContainerPeerGroupList.AddRange(containerPrices)
+        container.SortContainerPeerGroups()
+        container.cContainerPeerGroupDeletedList.Add(containerPrices(0))
+        container.UpdateContainerPeerGroupsFromFiltered()
+
+        Dim upc As New cDetailProduct(True, container.ID)
+        Dim upcPrices = {-100, -10}.Select(Function(days) New cDetailProductPeerGroup(True, peerGroupID, upc.ID) With {.EffectiveDt = Today.AddDays(days)}).ToList()
+        upc.cDetailProductPeerGroupList.AddRange(upcPrices)
+        upc.SortDetailProductPeerGroups()
+        upc.cDetailProductPeerGroupList.Remove(upcPrices(0))
+        upc.UpdateDPPeerGroupsFromFiltered()
+
+        Assert.False(containerPrices(1).HasPreviousPGP)
+        Assert.False(upcPrices(1).HasPreviousPGP)
+    End Sub
+
 End Class
