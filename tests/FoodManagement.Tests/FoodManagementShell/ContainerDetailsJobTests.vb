@@ -90,4 +90,15 @@ Public Class ContainerDetailsJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ContainerDetailsOpenWhereNoDirectShipParameterIsSet()
+        Using ShellDriver.ControllerData("<Parameter name=""System.DirectShipFoodItems"" character=""No"" />", String.Empty)
+            Using driver As New ShellDriver()
+                driver.SelectNode("nodeContainerDetails")
+                Dim view As ContainerDetailsView = driver.View(Of ContainerDetailsView)()
+                Assert.False(view.Controls.Find("chkDirectShipCandidate", True).Single().Visible)
+            End Using
+        End Using
+    End Sub
+
 End Class

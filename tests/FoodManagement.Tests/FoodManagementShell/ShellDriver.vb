@@ -42,6 +42,14 @@ Friend Class ShellDriver
         Return New Restore(data)
     End Function
 
+    ''' <summary>Until disposed, the controllers read a copy of ControllerData.xml with the text replaced (through TALMEBEX_CONTROLLER_DATA).</summary>
+    Public Shared Function ControllerData(ByVal text As String, ByVal replacement As String) As IDisposable
+        Dim data As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(data, IO.File.ReadAllText(IO.Path.Combine(Folder, "ControllerData.xml")).Replace(text, replacement))
+        Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
+        Return New Restore(data)
+    End Function
+
     Private Class Restore
         Implements IDisposable
         Private ReadOnly _data As String

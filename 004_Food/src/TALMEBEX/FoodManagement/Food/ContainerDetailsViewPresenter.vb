@@ -181,7 +181,7 @@ Public Class ContainerDetailsViewPresenter
         Get
             If String.IsNullOrEmpty(_directShipFoodItems) Then
                 Dim systemParameter As cSystemParameter = _systemParmService.GetSystemParameter("System.DirectShipFoodItems")
-                If systemParameter.CharacterValue Is Nothing Then
+                If systemParameter Is Nothing OrElse systemParameter.CharacterValue Is Nothing Then
                     _directShipFoodItems = "No"
                 Else
                     _directShipFoodItems = systemParameter.CharacterValue
@@ -201,7 +201,9 @@ Public Class ContainerDetailsViewPresenter
             If _vendorPricingType Is Nothing Then
                 _vendorPricingType = "SD".AssignCode()
                 Dim systemParameter As cSystemParameter = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                _vendorPricingType = systemParameter.CharacterValue
+                If systemParameter IsNot Nothing AndAlso systemParameter.CharacterValue IsNot Nothing Then
+                    _vendorPricingType = systemParameter.CharacterValue
+                End If
             End If
 
             Return _vendorPricingType
@@ -391,6 +393,7 @@ Public Class ContainerDetailsViewPresenter
 
                     '' Register translators
                     Dim translators As List(Of IEntityTranslator) = Me.RegisterTranslators
+                    Try
 
                     '' Service agent boundary
                     Dim foodManagementService As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
@@ -408,8 +411,10 @@ Public Class ContainerDetailsViewPresenter
                     End If
                     foodManagementService = Nothing
 
+                    Finally
                     '' Remove translators that are registered
                     Me.RemoveTranslators(translators)
+                    End Try
 
                     '' Update the state var and reload (code elsewhere) the tree in the nav pnl.
                     WorkItem.State.Item("FoodDatasetEntity") = _foodDatasetEntity
@@ -935,6 +940,7 @@ Public Class ContainerDetailsViewPresenter
 
             '' Register translators
             Dim translators As List(Of IEntityTranslator) = Me.RegisterTranslators
+            Try
 
             _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(foodDatasetEntity)
 
@@ -942,8 +948,10 @@ Public Class ContainerDetailsViewPresenter
             foodDatasetEntity.Dispose()
             foodDatasetEntity = Nothing
 
+            Finally
             '' Remove translators that are registered
             Me.RemoveTranslators(translators)
+            End Try
 
             WorkItem.State.Item("FoodDatasetEntity") = _foodDatasetEntity
             DisplayStatus("Ready")
