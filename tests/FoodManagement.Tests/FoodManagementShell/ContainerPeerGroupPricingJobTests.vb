@@ -91,4 +91,46 @@ Public Class ContainerPeerGroupPricingJobTests
         End Using
     End Sub
 
+    ' A peer group no longer active still filters the full history; a row added there has no peer group yet.
+    <Fact>
+    Public Sub RowAddedWhileAnInactivePeerGroupFiltersIsShownToChooseItsPeerGroup()
+        Using driver As New ShellDriver()
+            Dim foods = driver.Server.GetFoods()
+            Dim inactive = foods.PeerGroupList.Single(Function(p) p.PeerGroupNumber = 3)
+            inactive.Status = "I"
+            inactive.isChanged = True
+            driver.Server.SaveFoods(foods)
+            driver.SelectNode("nodePeerGroupPricing")
+            Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            ShellDriver.Click(view, "rdoPeerGroupHistory")
+            ShellDriver.Pick(view, "cboPeerGroup", "3")
+            ShellDriver.Click(view, "btnAddRow")
+            Assert.Equal(5, grid.RowCount)
+            Assert.Equal(4, grid.CurrentRow.Index)
+            Assert.Contains("PG# is required.", driver.Messages)
+        End Using
+    End Sub
+
+    ' With no peer group active there is no row to add, and Cheese, priced only from next year, shows none today.
+    <Fact>
+    Public Sub AddingRowsForAllPeerGroupsWhereNoneIsActiveLeavesTheGridEmpty()
+        Using driver As New ShellDriver()
+            Dim foods = driver.Server.GetFoods()
+            For Each peerGroup In foods.PeerGroupList
+                peerGroup.Status = "I"
+                peerGroup.isChanged = True
+            Next
+            Dim price = foods.FoodCategoryList(1).ProductList(0).ProdContainerList(0).ContainerPeerGroupList.Single()
+            price.EffectiveDt = New DateTimeOffset(Today.AddYears(1))
+            price.isChanged = True
+            driver.Server.SaveFoods(foods)
+            driver.SelectNode("nodePeerGroupPricing")
+            Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+            Assert.Equal(0, driver.Find(Of DataGridView)("grdPeerGroupPricing").RowCount)
+        End Using
+    End Sub
+
 End Class

@@ -325,6 +325,8 @@ Public Class ContainerPeerGroupPricingView
                     _newPG_ID = CType(cboPeerGroup.SelectedValue, System.Guid)
                 Else
                     _newPG_ID = Guid.Empty
+                    ' A row with no peer group is only visible without a peer group filter.
+                    cboPeerGroup.SelectedIndex = 0
                 End If
             Else
                 _newPG_ID = Guid.Empty
@@ -402,7 +404,9 @@ Public Class ContainerPeerGroupPricingView
             FilterValues(True)
 
             ' Focuses the first row of the refiltered Most Recent view.
-            Me.grdPeerGroupPricing.CurrentCell = Me.grdPeerGroupPricing.Item(0, 0)
+            If Me.grdPeerGroupPricing.RowCount > 0 Then
+                Me.grdPeerGroupPricing.CurrentCell = Me.grdPeerGroupPricing.Item(0, 0)
+            End If
             bsPeerGroupPricing.CurrencyManager.Refresh()
             Me.grdPeerGroupPricing.BeginEdit(True)
 
