@@ -59,6 +59,21 @@ Public Class ContainerPeerGroupPricingJobTests
         End Using
     End Sub
 
+    ' Where the pricing state type has no value, prices are by standard deviation: the WIC 50% row takes factor 0.
+    <Fact>
+    Public Sub RowsForAllPeerGroupsAreAddedWhereThePricingStateTypeHasNoValue()
+        Using ShellDriver.ControllerData("<Parameter name=""Vendor.PricingStateType"" character=""SD"" />", "<Parameter name=""Vendor.PricingStateType"" />")
+            Using driver As New ShellDriver()
+                driver.SelectNode("nodePeerGroupPricing")
+                Dim view As ContainerPeerGroupPricingView = driver.View(Of ContainerPeerGroupPricingView)()
+                Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+                ShellDriver.Click(view, "btnAddRowsForAllPeerGroups")
+                ShellDriver.EditCell(grid, 3, "txtPrice", "4.59")
+                Assert.Empty(driver.Messages)
+            End Using
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ACategoryWithoutSubcategoryHasNoContainerToPrice()
         Using driver As New ShellDriver()

@@ -149,13 +149,15 @@ Namespace TALMEBEX.FoodManagement.Food
 
         Friend ReadOnly Property FoodPricingStateType() As String
             Get
-                ' The value is cached once it is not Nothing. A Nothing parameter value is read
-                ' again on the next access.
+                ' The value is cached on the first access. A missing parameter, or one with no character
+                ' value, leaves the default SD code.
                 If _vendorPricingType Is Nothing Then
                     _vendorPricingType = WICExtensions.WICExtensions.AssignCode("SD")
                     Dim sysparm As SystemParameterController.Interface.BusinessEntities.cSystemParameter
                     sysparm = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = sysparm.CharacterValue
+                    If sysparm IsNot Nothing AndAlso sysparm.CharacterValue IsNot Nothing Then
+                        _vendorPricingType = sysparm.CharacterValue
+                    End If
                 End If
                 Return _vendorPricingType
             End Get
@@ -274,7 +276,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
                 ' Check for pricing added to a new UPC against the automatic update categories when the EBT Delivery Method is used
                 If StateFoodDeliveryType = "EBT" Then
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
                     'See if any new products with pricing will cause automatic default pricing
                     If _foodDatasetEntity.NewUPCNoPGPricingTbl.Count > 0 Then
                         Dim i As Integer = 0
@@ -322,6 +324,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
                             'Save data
                             Dim actionsToRegister As List(Of IEntityTranslator) = RegisterTranslators()
+                            Try
                             Dim dataset As Services.FoodManagement.BusinessObjects.FoodDatasetEntity = _translator.Translate(Of Services.FoodManagement.BusinessObjects.FoodDatasetEntity)(_foodDatasetEntity)
                             Dim savedDataSet As Services.FoodManagement.BusinessObjects.FoodDatasetEntity = _foodManagementService.SaveFoods(dataset)
 
@@ -335,7 +338,9 @@ Namespace TALMEBEX.FoodManagement.Food
                             End If
                             dataset.Dispose()
                             dataset = Nothing
+                            Finally
                             RemoveTranslators(actionsToRegister)
+                            End Try
 
                             'Notify the Configuration Service that the food rules changed.
                             _cacheConfigService.UpdateFoodRule()
@@ -939,10 +944,13 @@ Namespace TALMEBEX.FoodManagement.Food
 
                 'Translate the DataSet into a FoodBucket            
                 Dim actionsToRegister As List(Of IEntityTranslator) = RegisterTranslators()
+                Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(dataset)
                 dataset.Dispose()
                 dataset = Nothing
+                Finally
                 RemoveTranslators(actionsToRegister)
+                End Try
 
                 ' Save to state and process locally
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
@@ -1010,6 +1018,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 For Each pRD As cProduct In cat.cProductList
                     For Each pC As cProdContainer In pRD.cProdContainerList
                         'Make a filtered list of all the prod container peergroups that can be edited for the container
+                        pC.cContainerPeerGroupFilteredList.Clear()
                         For Each pcPG As cContainerPeerGroup In pC.cContainerPeerGroupList
                             pC.cContainerPeerGroupFilteredList.Add(pcPG)
                         Next
