@@ -65,6 +65,32 @@ Public Class FoodCategoryJobTests
         End Using
     End Sub
 
+    ' After a move with > the flags still exclude each other in Edit: medical food checked, the voucher can't be.
+    <Fact>
+    Public Sub MedicalFoodExcludesTheVoucherAfterAMove()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeCategory")
+            Dim view As FoodCategoryView = driver.View(Of FoodCategoryView)()
+            ShellDriver.ClickNavigator(view, ">")
+            ShellDriver.ClickNavigator(view, "Edit")
+            ClickCheckBox(view, "chkWICEligibleMedicalFood")
+            ClickCheckBox(view, "chkCheckValueVoucher")
+            driver.Save()
+            Dim cheese = driver.Server.GetFoods().FoodCategoryList.Single(Function(c) c.Name = "Cheese")
+            Assert.Equal({True, False}, {cheese.MedicalFoodIn.Value, cheese.CashValueVoucherIn.GetValueOrDefault()})
+        End Using
+    End Sub
+
+    ''' <summary>Clicks the named check box of the view as the user does, where it is enabled.</summary>
+    Private Shared Sub ClickCheckBox(ByVal view As Control, ByVal name As String)
+        Dim box As CheckBox = DirectCast(view.Controls.Find(name, True).Single(), CheckBox)
+        If Not box.Enabled Then Return
+        box.Focus()
+        GetType(CheckBox).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
+        view.SelectNextControl(box, True, True, True, True)
+        Application.DoEvents()
+    End Sub
+
     <Fact>
     Public Sub NavigatorListShowsTheCategoryLeftAfterAnUnsavedOneIsDeleted()
         Using driver As New ShellDriver()

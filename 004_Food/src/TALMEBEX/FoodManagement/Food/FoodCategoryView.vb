@@ -153,14 +153,16 @@ Public Class FoodCategoryView
     End Sub
 
     Protected Overrides Sub OnMoveNextItemClick()
-        MyBase.OnMoveNextItemClick()
         Me._moveEvent = True
+        MyBase.OnMoveNextItemClick()
+        Me._moveEvent = False
         Me._presenter.ClearWarningMessages()
     End Sub
 
     Protected Overrides Sub OnMovePreviousItemClick()
-        MyBase.OnMovePreviousItemClick()
         Me._moveEvent = True
+        MyBase.OnMovePreviousItemClick()
+        Me._moveEvent = False
         Me._presenter.ClearWarningMessages()
     End Sub
 
@@ -496,8 +498,10 @@ Public Class FoodCategoryView
             Else
                 ' Exempt formula is not re-enabled here; it waits until infant formula is clicked
                 ' on again.
-                Me.chkInfantFormulaCategory.Enabled = True
-                Me.chkWICEligibleMedicalFood.Enabled = True
+                If Not Me.txtCategoryName.ReadOnly Then
+                    Me.chkInfantFormulaCategory.Enabled = True
+                    Me.chkWICEligibleMedicalFood.Enabled = True
+                End If
             End If
         End If
     End Sub
