@@ -151,6 +151,25 @@ Public Class FoodSubcategoryJobTests
         End Using
     End Sub
 
+    ' Food Subcategories (FI) opens on a catalogue that holds no category yet: nothing to edit.
+    <Fact>
+    Public Sub FISubcategoriesOpenOnACatalogueWithoutCategories()
+        Dim catalogue As String = IO.Path.GetTempFileName()
+        Dim seed As XDocument = XDocument.Load(IO.Path.Combine(ShellDriver.Folder, "FoodCatalogue.xml"))
+        seed.Root.Elements("FoodCategory").Remove()
+        seed.Save(catalogue)
+        Using ShellDriver.SystemParameter("System.FoodBenefitDeliveryMethod", "FI")
+            Using driver As New ShellDriver()
+                driver.Shell.RootWorkItem.Services.Add(Of TALMEBEX.FoodManagementProxyService.IFoodManagementProxyService)(New FoodManagementServer.FoodManagementService(catalogue))
+                driver.SelectNode("nodeSubcategory")
+                Dim view As FoodSubcategoryView = driver.View(Of FoodSubcategoryView)()
+                Assert.Empty(ShellDriver.NavigatorItems(view, "bngPrimary"))
+                Assert.False(ShellDriver.NavigatorButton(view, "Edit").Enabled)
+            End Using
+        End Using
+        IO.File.Delete(catalogue)
+    End Sub
+
     ''' <summary>Adds the Juice category, opens the view of that node on it and adds its first subcategory: number 0, the
     ''' receipt name, effective tomorrow, rules in fluid ounces; its name is left to the test.</summary>
     Private Shared Function AddJuiceSubcategory(Of T As Control)(ByVal driver As ShellDriver, ByVal node As String, ByVal receiptName As String) As T

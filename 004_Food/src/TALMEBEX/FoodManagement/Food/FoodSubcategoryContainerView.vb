@@ -614,7 +614,7 @@ Namespace TALMEBEX.FoodManagement.Food
             Me.NavigatorControl.ResetCurrent()
 
             ' With no subcategories, the view is formatted for navigation here.
-            If Me.CurrentBoundCategory.cProductList.Count <= 0 Then
+            If Me.CurrentBoundCategory Is Nothing OrElse Me.CurrentBoundCategory.cProductList.Count <= 0 Then
                 FormatView(FormatType.Navigating)
 
             End If

@@ -519,7 +519,7 @@ Public Class FoodSubcategoryView
         If Not _changingEnabling Then
             Me.NavigatorControl.ResetCurrent()  'forces navigation and current in synch (Current is necessary for Control refreshing)
             ' An empty category is reformatted so the Edit button is disabled.
-            If Me.CurrentBoundCategory.cProductList.Count <= 0 Then
+            If Me.CurrentBoundCategory Is Nothing OrElse Me.CurrentBoundCategory.cProductList.Count <= 0 Then
                 Me.FormatView(FormatType.Navigating)
             End If
         End If
@@ -701,7 +701,7 @@ Public Class FoodSubcategoryView
                     ' Edit by right, turned on again where a category without subcategory had turned it off.
                     Me.baseNavigatorUserControl.NavigatorEditIsEnabled = _canEdit
                     'Special to disable the Edit button if there are no records
-                    If Me.CurrentBoundCategory.cProductList.Count <= 0 Then
+                    If Me.CurrentBoundCategory Is Nothing OrElse Me.CurrentBoundCategory.cProductList.Count <= 0 Then
                         _changingEnabling = True
                         'Disable Edit buttons
                         Me.baseNavigatorUserControl.NavigatorEditIsEnabled = False
