@@ -170,6 +170,18 @@ Public Class FoodSubcategoryJobTests
         IO.File.Delete(catalogue)
     End Sub
 
+    ' Subcategories and Containers opens where System.DirectShipFoodItems is not configured: no direct ship.
+    <Fact>
+    Public Sub EBTSubcategoriesOpenWithoutTheDirectShipParameter()
+        Using ShellDriver.ControllerData("""System.DirectShipFoodItems""", """Unset""")
+            Using driver As New ShellDriver()
+                driver.SelectNode("nodeSubcategoryDetails")
+                Dim view As FoodSubcategoryContainerView = driver.View(Of FoodSubcategoryContainerView)()
+                Assert.False(view.Controls.Find("chkDirectShipCandidate", True).Single().Visible)
+            End Using
+        End Using
+    End Sub
+
     ''' <summary>Adds the Juice category, opens the view of that node on it and adds its first subcategory: number 0, the
     ''' receipt name, effective tomorrow, rules in fluid ounces; its name is left to the test.</summary>
     Private Shared Function AddJuiceSubcategory(Of T As Control)(ByVal driver As ShellDriver, ByVal node As String, ByVal receiptName As String) As T

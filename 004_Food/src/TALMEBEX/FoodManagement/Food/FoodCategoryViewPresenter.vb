@@ -114,7 +114,9 @@ Partial Public Class FoodCategoryViewPresenter
             If _vendorPricingType Is Nothing Then
                 _vendorPricingType = AssignCode("SD")
                 Dim vendorPricingParameter As cSystemParameter = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                _vendorPricingType = vendorPricingParameter.CharacterValue
+                If vendorPricingParameter IsNot Nothing AndAlso vendorPricingParameter.CharacterValue IsNot Nothing Then
+                    _vendorPricingType = vendorPricingParameter.CharacterValue
+                End If
             End If
 
             Return _vendorPricingType
@@ -176,7 +178,7 @@ Partial Public Class FoodCategoryViewPresenter
             Dim strInfoMsg As String = String.Empty
 
             If StateFoodDeliveryType = "EBT" Then
-                _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
 
                 If _foodDatasetEntity.NewUPCNoPGPricingTbl.Count > 0 Then
                     Dim counter As Integer = 0
@@ -219,6 +221,7 @@ Partial Public Class FoodCategoryViewPresenter
                         ' Translators are registered only around the two Translate calls and then
                         ' removed.
                         Dim translators = RegisterTranslators()
+                        Try
                         Dim result = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
                         If result IsNot Nothing Then
                             _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(result)
@@ -231,7 +234,9 @@ Partial Public Class FoodCategoryViewPresenter
                             result.Dispose()
                         End If
                         result = Nothing
+                        Finally
                         RemoveTranslators(translators)
+                        End Try
                         ' The food rule cache is refreshed only when something was actually saved.
                         _cacheConfigService.UpdateFoodRule()
                         WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
@@ -538,10 +543,13 @@ Partial Public Class FoodCategoryViewPresenter
             DisplayStatus("Loading Food ....")
             Dim datasetEntity As FoodDatasetEntity = _foodManagementService.GetFoods
             Dim translators = RegisterTranslators()
+            Try
             _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(datasetEntity)
             datasetEntity.Dispose()
             datasetEntity = Nothing
+            Finally
             RemoveTranslators(translators)
+            End Try
             WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
             DisplayStatus("Ready")
         Else

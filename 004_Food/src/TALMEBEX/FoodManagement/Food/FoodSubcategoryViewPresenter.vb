@@ -302,7 +302,9 @@ Namespace TALMEBEX.FoodManagement.Food
                     _vendorPricingType = TALMEBEX.Infrastructure.Interface.WICExtensions.WICExtensions.AssignCode("SD")
                     Dim sysParm As cSystemParameter
                     sysParm = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = sysParm.CharacterValue
+                    If sysParm IsNot Nothing AndAlso sysParm.CharacterValue IsNot Nothing Then
+                        _vendorPricingType = sysParm.CharacterValue
+                    End If
 				End If
 				Return _vendorPricingType
 			End Get
@@ -316,7 +318,7 @@ Namespace TALMEBEX.FoodManagement.Food
                     Dim sysParm As cSystemParameter
                     sysParm = _systemParmService.GetSystemParameter("System.DirectShipFoodItems")
 
-                    If sysParm.CharacterValue IsNot Nothing Then
+                    If sysParm IsNot Nothing AndAlso sysParm.CharacterValue IsNot Nothing Then
                         _directShipFoodItems = sysParm.CharacterValue
                     Else
                         _directShipFoodItems = "No"
@@ -437,7 +439,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 If (StateFoodDeliveryType = "EBT") Then
                     'Initialize automatic update warning if pricing needs updated based on system factor change, pricing change,
                     'or new pricing needed.
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
 
                     ' A new UPC without peer-group pricing blocks the save outright, because a
                     ' non-empty errorMsg skips the save branch below. InitializeAutomaticUpdates
@@ -493,6 +495,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             _foodDatasetEntity.RemoveUnchanged()
 
                             filteredTable = RegisterTranslators()
+                            Try
 
                             Dim resultDataSet As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
 
@@ -510,7 +513,9 @@ Namespace TALMEBEX.FoodManagement.Food
                             End If
                             resultDataSet = Nothing
 
+                            Finally
                             RemoveTranslators(filteredTable)
+                            End Try
                             _cacheConfigService.UpdateFoodRule()
 
                             'Refresh entity in state for when the view is refreshed
@@ -1016,10 +1021,10 @@ Namespace TALMEBEX.FoodManagement.Food
             End If
 
             ' These flags replace the True set earlier in this method. The container is therefore
-            ' validated against the actual delivery settings. The fields are read directly, so
-            ' their values are whatever the cached properties have already loaded.
-            cntnr.EBTState = IsEqual(_stateFoodDeliveryType, "EBT")
-            cntnr.OnlineEBT = IsEqual(_ebtDeliveryType, "Online")
+            ' validated against the actual delivery settings. The values are read through the
+            ' properties, which load the settings when they are not yet cached.
+            cntnr.EBTState = IsEqual(StateFoodDeliveryType, "EBT")
+            cntnr.OnlineEBT = IsEqual(EBTDeliveryType, "Online")
             Dim containerResults As ValidationResults = Validation.Validate(cntnr)
 
             For Each MyResult As WICValidationResult In containerResults
@@ -1237,11 +1242,14 @@ Namespace TALMEBEX.FoodManagement.Food
                 Dim filteredTable As System.Collections.Generic.List(Of IEntityTranslator)
 
                 filteredTable = RegisterTranslators()
+                Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(newEntityDataSet)
 
                 newEntityDataSet.Dispose()    'No longer needed
                 newEntityDataSet = Nothing
+                Finally
                 RemoveTranslators(filteredTable)
+                End Try
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
                 DisplayStatus("Ready")
             Else
