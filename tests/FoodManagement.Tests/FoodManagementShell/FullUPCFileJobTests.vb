@@ -46,4 +46,21 @@ Public Class FullUPCFileJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FileIsPricedByTheDefaultTypeWhenNoPricingStateTypeIsSet()
+        Using driver As New ShellDriver()
+            Dim status As New List(Of String)
+            ' The controllers' data without the parameter.
+            Using ShellDriver.ControllerData("""Vendor.PricingStateType""", """Vendor.Unset""")
+                Submit(driver, True, status)
+            End Using
+
+            Assert.Equal({"File Finished"}, status)
+            Dim trace = driver.Server.FileTraces.Single()
+            Dim lines As String() = File.ReadAllLines(Path.Combine(ShellDriver.Folder, "upcfiles", trace.FileNm))
+            ' Standard deviation pricing: 4.15 + 0.25 x 1.5.
+            Assert.Equal("DP00000300000011110220011" & "20240101" & "02" & "0000453" & "002", lines(2))
+        End Using
+    End Sub
+
 End Class

@@ -64,12 +64,14 @@ Namespace TALMEBEX.FoodManagement.Food
 		Friend ReadOnly Property FoodPricingStateType() As String
 			Get
 				' Read once per presenter and cached, so a changed setting is seen only by a new
-				' presenter. If the parameter has no character value, the lookup repeats on each
-				' call.
+				' presenter. If the parameter is missing or has no character value, the default
+				' code is used.
 				If _vendorPricingType Is Nothing Then
 					_vendorPricingType = "SD".AssignCode()
 					Dim state As cSystemParameter = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-					_vendorPricingType = state.CharacterValue
+					If state IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(state.CharacterValue) Then
+						_vendorPricingType = state.CharacterValue
+					End If
 				End If
 
 				Return _vendorPricingType
@@ -92,6 +94,7 @@ Namespace TALMEBEX.FoodManagement.Food
 						 Not String.IsNullOrWhiteSpace(EBTdeliveryMethodParameter.CharacterValue) AndAlso _
 						 EBTdeliveryMethodParameter.CharacterValue.IsEqual("Online") Then
 				LockMouse()
+				Try
 				View.ShowMessage("Setting the Request Indicator ....")
 				' The work runs on the UI thread, so the status text is painted only if messages
 				' are pumped before the blocking call.
@@ -100,10 +103,12 @@ Namespace TALMEBEX.FoodManagement.Food
 				' Only flags the request and passes the pricing choice on; no file is built on
 				' this path.
 				_foodManagementService.RequestToSendUPCFile(View.UPCPricingIncluded)
+				Finally
 				UnLockMouse()
+				CType(View, FullUPCFile).Cursor = Cursors.Default
+				End Try
 				View.ShowMessage("Ready")
 				Application.DoEvents()
-				CType(View, FullUPCFile).Cursor = Cursors.Default
 			Else
 				CreateFullUPCFile(View.UPCPricingIncluded)
 			End If
@@ -111,13 +116,15 @@ Namespace TALMEBEX.FoodManagement.Food
 
 		Protected Sub CreateFullUPCFile(ByVal withPrices As Boolean)
 			LockMouse()
+			Dim translators As List(Of IEntityTranslator) = Nothing
+			Try
 			View.ShowMessage("Loading Food ....")
 			Application.DoEvents()
-			CType(View, FullUPCFile).Cursor = Cursors.Default
+			CType(View, FullUPCFile).Cursor = Cursors.WaitCursor
 			Dim foodDataset As FoodDatasetEntity = _foodManagementService.GetFoods()
 			' Translators must be registered before the Translate call below, and stay registered
 			' until RemoveTranslators runs.
-			Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+			translators = RegisterTranslators()
 			_foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(foodDataset)
 
 			Dim detailProductReadOnlyDataset As DetailProductReadOnlyDatasetEntity = Nothing
@@ -136,14 +143,14 @@ Namespace TALMEBEX.FoodManagement.Food
 
 			View.ShowMessage("Creating UPC File ....")
 			Application.DoEvents()
-			CType(View, FullUPCFile).Cursor = Cursors.Default
+			CType(View, FullUPCFile).Cursor = Cursors.WaitCursor
 			' Fills cUPCDetailHostFileRecordList, which the step below copies, so this must run
 			' first.
 			_foodDatasetEntity.InitializeAutomaticUpdates(True, withPrices, _detailProductReadOnlyDatasetEntity, FoodPricingStateType)
 
 			View.ShowMessage("Writing UPC File ....")
 			Application.DoEvents()
-			CType(View, FullUPCFile).Cursor = Cursors.Default
+			CType(View, FullUPCFile).Cursor = Cursors.WaitCursor
 			' Only the record list goes into a new entity, so only those records are translated
 			' and sent for writing.
 			Dim foodDatasetEntity_ReadNecessaryDataSet As New cFoodDatasetEntity
@@ -158,12 +165,15 @@ Namespace TALMEBEX.FoodManagement.Food
 			foodDataset.Dispose()
 			foodDataset = Nothing
 
-			' Removes exactly the instances added by RegisterTranslators, so they do not outlive
-			' this run in the shared translator service.
-			RemoveTranslators(translators)
 			' The built entity, with its record list, stays in work item state under this key.
 			WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
+			Finally
+			' Removes exactly the instances added by RegisterTranslators, so they do not outlive
+			' this run in the shared translator service.
+			If translators IsNot Nothing Then RemoveTranslators(translators)
 			UnLockMouse()
+			CType(View, FullUPCFile).Cursor = Cursors.Default
+			End Try
 			View.ShowMessage("File Finished")
 		End Sub
 

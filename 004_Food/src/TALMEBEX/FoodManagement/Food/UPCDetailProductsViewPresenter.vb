@@ -226,7 +226,10 @@ Namespace TALMEBEX.FoodManagement.Food
                 If _vendorPricingType Is Nothing Then
                     _vendorPricingType = WICExtensions.AssignCode("SD")
                     Dim retVendorPricingType As cSystemParameter = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = retVendorPricingType.CharacterValue
+                    ' If the parameter is missing or has no character value, the default code is used.
+                    If retVendorPricingType IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(retVendorPricingType.CharacterValue) Then
+                        _vendorPricingType = retVendorPricingType.CharacterValue
+                    End If
                 End If
                 Return _vendorPricingType
             End Get
