@@ -1011,6 +1011,7 @@ Partial Public Class UPCDetailProductsView
     ''' 14.
     ''' </summary>
     Private Sub cboUPCFormat_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboUPCFormat.SelectedValueChanged
+        If Me.CurrentBoundItem Is Nothing Then Exit Sub
         Me.txtUPCNumber.MaxLength = Me.CurrentBoundItem.GetFormattedUPCMaxLength
     End Sub
 
