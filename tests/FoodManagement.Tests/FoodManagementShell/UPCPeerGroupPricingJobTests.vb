@@ -80,4 +80,24 @@ Public Class UPCPeerGroupPricingJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UPCPricedForSomePeerGroupsTakesAPriceForOneMore()
+        Using driver As New ShellDriver()
+            driver.SelectNode("nodeEBTPeerGroupPricing")
+            Dim view As UPCPeerGroupPricingView = driver.View(Of UPCPeerGroupPricingView)()
+            ' The Mild Cheddar is priced for peer group 1 only.
+            ShellDriver.ClickNavigator(view, ">", "bngPrimary")
+            ShellDriver.Click(view, "rdoPeerGroupHistory")
+            ShellDriver.Pick(view, "cboPeerGroup", "2")
+            ShellDriver.Click(view, "btnAddRow")
+            Dim grid As DataGridView = driver.Find(Of DataGridView)("grdPeerGroupPricing")
+            ShellDriver.EditCell(grid, grid.RowCount - 1, "txtPrice", "5.39")
+            driver.Save()
+            Assert.Empty(driver.MessageBoxes)
+            Dim cheddar = driver.Server.GetFoods().FoodCategoryList(1).ProductList(0).ProdContainerList(0).DetailProductList.Single(Function(d) d.UPC = "041556120019")
+            Dim saved = driver.Server.GetDetailProduct(cheddar.ID).DetailProductReadOnlyList.Single().DetailProductPeerGroupReadOnlyList
+            Assert.Equal({5.39D, 5.49D}, saved.Select(Function(p) p.PriceAmt).OrderBy(Function(p) p))
+        End Using
+    End Sub
+
 End Class

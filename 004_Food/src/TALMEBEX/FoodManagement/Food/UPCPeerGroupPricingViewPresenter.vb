@@ -217,14 +217,16 @@ Public WriteOnly Property CodeService() As ICodeService
 
     Friend ReadOnly Property FoodPricingStateType() As String
         Get
-            ' Cached once read. The check is for Nothing, so an empty parameter value is cached as
-            ' well.
+            ' Cached once read. If the parameter is missing or has no character value, the
+            ' default code is used.
             If _VendorPricingType Is Nothing Then
                 _VendorPricingType = "SD".AssignCode()
 
                 Dim param As cSystemParameter = Me._systemParmService.GetSystemParameter("Vendor.PricingStateType")
 
-                _VendorPricingType = param.CharacterValue
+                If param IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(param.CharacterValue) Then
+                    _VendorPricingType = param.CharacterValue
+                End If
 
             End If
 
@@ -434,7 +436,7 @@ Public WriteOnly Property CodeService() As ICodeService
 
             If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
                 If String.IsNullOrEmpty(strTestMsg) Then
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_VendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(Me.FoodPricingStateType)
                     ' Builds the UPC list for message 30023. One entry gives "A", two give "A and
                     ' B", three give "A, B and C". The order follows Hashtable enumeration, not
                     ' insertion order.
@@ -485,6 +487,7 @@ Public WriteOnly Property CodeService() As ICodeService
 
                     'Register translators
                     translators = Me.RegisterTranslators()
+                    Try
                     foodDatasetTranslated = _translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity)
                     updatedFoodDatasetEntity = _foodManagementService.SaveFoods(foodDatasetTranslated)
 
@@ -500,8 +503,10 @@ Public WriteOnly Property CodeService() As ICodeService
                     End If
                     updatedFoodDatasetEntity = Nothing
 
+                    Finally
                     'Remove all translators
                     RemoveTranslators(translators)
+                    End Try
 
                     ' Runs only after a real save.
                     Me._cacheConfigService.UpdateFoodRule()
@@ -1051,10 +1056,10 @@ Public WriteOnly Property CodeService() As ICodeService
             Dim missingPeerGroupNum As String = String.Empty
 
             ' The coverage check runs only when the bound product has at least as many pricing
-            ' rows as there are peer groups. For example, with 5 peer groups and 4 rows it is
-            ' skipped and error 30009 is never raised here. A peer group counts as covered by any
-            ' row with its PG_ID whose effective date is today or earlier. Only the first
-            ' uncovered group is reported.
+            ' rows as there are peer groups, so that its prices can be entered one peer group at a
+            ' time; a new UPC still short of a peer group is refused at save (30023). A peer group
+            ' counts as covered by any row with its PG_ID whose effective date is today or earlier.
+            ' Only the first uncovered group is reported.
             If _foodDatasetEntity.cPeerGroupList.Count <= Me.View.CurrentBoundItem.cDetailProductPeerGroupList.Count Then
                 For Each peerGrp In _foodDatasetEntity.cPeerGroupList
                     Dim peerGrpCovered As Boolean = False
@@ -1258,14 +1263,17 @@ Public WriteOnly Property CodeService() As ICodeService
             Dim foods As FoodDatasetEntity = _foodManagementService.GetFoods
             'Register translators
             Dim translators As List(Of IEntityTranslator) = Me.RegisterTranslators()
+            Try
             ' Translators are registered only around the translation and then removed. The service
             ' entity is disposed once its client copy exists.
             Me._foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(foods)
             ' dispose of foods entity
             foods.Dispose()
             foods = Nothing
+            Finally
             'Remove all translators
             RemoveTranslators(translators)
+            End Try
             Me.WorkItem.State("FoodDatasetEntity") = Me._foodDatasetEntity
             Me.DisplayStatus("Ready")
         Else
