@@ -581,7 +581,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
                 Dim strConfirmMsg As String = String.Empty
                 If StateFoodDeliveryType = "EBT" Then
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
                     ' When the EBT update finds new UPCs with no peer group pricing, the
                     ' confirmation text is non-empty. That alone blocks the save below, even with
                     ' no validation errors, and the message is shown instead.
@@ -627,6 +627,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             _foodDatasetEntity.RemoveUnchanged()
                             ' now translate the entities so we can save them on the server
                             Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+                            Try
                             Dim ds As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
 
                             ' If the server returns no dataset, the whole catalog is fetched again
@@ -642,8 +643,10 @@ Namespace TALMEBEX.FoodManagement.Food
                             End If
                             ds = Nothing
 
+                            Finally
                             'UnWind any registered translators
                             Me.RemoveTranslators(translators)
+                            End Try
                             _cacheConfigService.UpdateFoodRule()
 
                             ' The filtered active and inactive lists must be rebuilt on the new
@@ -1208,12 +1211,15 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' need to let the proxy objects for units if trace object was not retrieved from server
 
                 Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+                Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(ds)
 
                 ds.Dispose()
                 ds = Nothing
+                Finally
                 'UnWind any registered translators
                 Me.RemoveTranslators(translators)
+                End Try
                 ' finished with the service so make sure it's not needlessly held in memory
                 Me.WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
 

@@ -102,11 +102,14 @@ Namespace TALMEBEX.FoodManagement.Food
                 Dim udtSystemParameter As SystemParameterController.Interface.BusinessEntities.cSystemParameter
 
                 ' The pricing type is read once and cached. Later reads return the stored value
-                ' without querying the system parameter again.
+                ' without querying the system parameter again. If the parameter is missing or has
+                ' no character value, the default code is used.
                 If (_vendorPricingType Is Nothing) Then
                     _vendorPricingType = "SD".AssignCode
                     udtSystemParameter = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = udtSystemParameter.CharacterValue
+                    If udtSystemParameter IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(udtSystemParameter.CharacterValue) Then
+                        _vendorPricingType = udtSystemParameter.CharacterValue
+                    End If
                 End If
                 Return (_vendorPricingType)
             End Get
@@ -138,7 +141,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 Dim strErrors As String = String.Empty
                 Dim strErrorMsg As String = String.Empty
                 If (Me.StateFoodDeliveryType = "EBT") Then
-                    Me._foodDatasetEntity.InitializeAutomaticUpdates(Me._vendorPricingType)
+                    Me._foodDatasetEntity.InitializeAutomaticUpdates(Me.FoodPricingStateType)
                     If Me._foodDatasetEntity.NewUPCNoPGPricingTbl.Count > 0 Then
                         Dim cnt As Integer = 0
                         Dim upcList As String = String.Empty
@@ -182,6 +185,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
                         'send entity to service layer for db update
                         Dim regTrans As List(Of IEntityTranslator) = RegisterTranslators()
+                        Try
 
                         Dim udtFoodDatasetEntity As Services.FoodManagement.BusinessObjects.FoodDatasetEntity
                         udtFoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of Services.FoodManagement.BusinessObjects.FoodDatasetEntity)(_foodDatasetEntity))
@@ -202,7 +206,9 @@ Namespace TALMEBEX.FoodManagement.Food
                         udtFoodDatasetEntity = Nothing
 
 
+                        Finally
                         RemoveTranslators(regTrans)
+                        End Try
                         'refresh the foodRuleCache
                         _cacheConfigService.UpdateFoodRule()
                         ' The reloaded entity replaces the old one in state, so other food views
@@ -561,6 +567,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' Registered after GetFoods returns and before Translate, because the translators
                 ' carry the current session and staff identifiers.
                 Dim regTrans As List(Of IEntityTranslator) = RegisterTranslators()
+                Try
 
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(entService)
 
@@ -569,7 +576,9 @@ Namespace TALMEBEX.FoodManagement.Food
                 entService.Dispose()
                 entService = Nothing
 
+                Finally
                 RemoveTranslators(regTrans)
+                End Try
 
                 WorkItem.State("FoodDatasetEntity") = Me._foodDatasetEntity
                 DisplayStatus("Ready")
