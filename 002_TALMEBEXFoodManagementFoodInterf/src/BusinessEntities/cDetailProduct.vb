@@ -1307,24 +1307,24 @@ Public Class cDetailProduct
         correctMatch = True  ' IF NO CHECK DIGIT, RETURN CORRECT MATCH AS TRUE
 
         If Not String.IsNullOrEmpty(Me._UPC) Then
-            Dim sCheckDigit As Object = Me._UPC.Trim()
+            Dim upcWithCheckDigit As String = Me._UPC.Trim()
             ' Convert UPCE to UPCA format
             Const UPCE As String = "UPCE"
 
             If Me._TypeCd = UPCE Then
-                sCheckDigit = UPCEtoUPCA(CStr(sCheckDigit))
+                upcWithCheckDigit = UPCEtoUPCA(upcWithCheckDigit)
             End If
 
             ' Drops the last character and recomputes the check digit over the rest. For UPCE this
             ' is the converted 12-digit UPCA, so the weighting runs over its first 11 digits. From
             ' Validate, the UPC is at least 2 characters long here because the length checks run
             ' first.
-            checkDigit = GetCheckDigit(sCheckDigit.Substring(0, sCheckDigit.Length - 1))
+            checkDigit = GetCheckDigit(upcWithCheckDigit.Substring(0, upcWithCheckDigit.Length - 1))
 
             ' Only the last character of the entered or converted code is compared. A mismatch
             ' sets correctMatch to False, and the computed digit is still returned for the error
             ' message.
-            If checkDigit.Substring(0, 1) <> sCheckDigit.Substring(sCheckDigit.Length - 1, 1) Then
+            If checkDigit.Substring(0, 1) <> upcWithCheckDigit.Substring(upcWithCheckDigit.Length - 1, 1) Then
                 correctMatch = False
             End If
 
