@@ -1639,21 +1639,21 @@ Public Class cDetailProduct
         Dim UPCE As String = String.Empty
         'Convert UPCA to UPCE
         If UPCA.Length = 12 AndAlso (UPCA.Substring(0, 1) = "0" And UPCA.Substring(6, 2) = "00") Then
-            Dim Parameter As String = UPCA.Substring(11, 1)
+            Dim CheckDigit As String = UPCA.Substring(11, 1)
             ' Select Case True takes the first matching pattern, so the order of these cases
             ' decides the output when several match. Example: "012000003455" matches the first
             ' case and gives "1234505", the reverse of UPCEtoUPCA.
             Select Case True
                 Case UPCA.Substring(3, 3) = "000" OrElse UPCA.Substring(3, 3) = "100" OrElse UPCA.Substring(3, 3) = "200"
-                    UPCE = UPCA.Substring(1, 2) & UPCA.Substring(8, 3) & UPCA.Substring(3, 1) & Parameter
+                    UPCE = UPCA.Substring(1, 2) & UPCA.Substring(8, 3) & UPCA.Substring(3, 1) & CheckDigit
                 Case UPCA.Substring(4, 2) = "00" And UPCA.Substring(8, 1) = "0"
-                    UPCE = UPCA.Substring(1, 3) & UPCA.Substring(9, 2) & "3" & Parameter
+                    UPCE = UPCA.Substring(1, 3) & UPCA.Substring(9, 2) & "3" & CheckDigit
                 Case UPCA.Substring(5, 1) = "0" And UPCA.Substring(8, 2) = "00"
-                    UPCE = UPCA.Substring(1, 4) & UPCA.Substring(10, 1) & "4" & Parameter
+                    UPCE = UPCA.Substring(1, 4) & UPCA.Substring(10, 1) & "4" & CheckDigit
                 ' These are single-character string comparisons, which order the digits the same
                 ' way as their numeric values.
                 Case (UPCA.Substring(10, 1) >= "5" And UPCA.Substring(10, 1) <= "9") And UPCA.Substring(8, 2) = "00"
-                    UPCE = UPCA.Substring(1, 5) & UPCA.Substring(10, 1) & Parameter
+                    UPCE = UPCA.Substring(1, 5) & UPCA.Substring(10, 1) & CheckDigit
             End Select
         End If
 
