@@ -895,20 +895,20 @@ Namespace BusinessEntities
                 ' upc type code -- upca, upce, ean13, ean14, ean8, plu -- default to upca
                 Select Case itemDetail.TypeCd.Trim()
                     Case "UPCA"
-                        newD4Record.UPCLength = CByte((12).ToString("00"))
+                        newD4Record.UPCLength = 12
                     Case "UPCE"
-                        newD4Record.UPCLength = CByte((12).ToString("00"))
+                        newD4Record.UPCLength = 12
                     Case "EA13"
-                        newD4Record.UPCLength = CByte((13).ToString("00"))
+                        newD4Record.UPCLength = 13
                     Case "EA14"
-                        newD4Record.UPCLength = CByte((14).ToString("00"))
+                        newD4Record.UPCLength = 14
                     Case "EAN8"
-                        newD4Record.UPCLength = CByte((8).ToString("00"))
+                        newD4Record.UPCLength = 8
                     Case "PLU"
                         If itemDetail.UPC.Length = 4 Then
-                            newD4Record.UPCLength = CByte((5).ToString("00"))
+                            newD4Record.UPCLength = 5
                         Else
-                            newD4Record.UPCLength = CByte((6).ToString("00"))
+                            newD4Record.UPCLength = 6
                         End If
                     Case Else
                         If String.IsNullOrEmpty(itemDetail.UPC) Then
