@@ -630,17 +630,13 @@ Namespace BusinessEntities
         End Function
 
         Private Function IssuanceUSDAUOMDescription(ByVal theCode As String) As String
-            Dim result As String = String.Empty
             Dim service As ICodeService = New CodeService
-            result = service.GetCodeDescription(186, theCode)
-            Return result
+            Return service.GetCodeDescription(186, theCode)
         End Function
 
         Private Function IssuanceUOMDescription(ByVal theCode As String) As String
-            Dim result As String = String.Empty
             Dim service As ICodeService = New CodeService
-            result = service.GetCodeDescription(46, theCode)
-            Return result
+            Return service.GetCodeDescription(46, theCode)
         End Function
 
         Public Property cUPCDetailHostFileRecordList() As ClientList(Of cUPCDetailHostFileRecord)
