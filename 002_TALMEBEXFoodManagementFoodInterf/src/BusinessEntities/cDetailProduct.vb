@@ -252,7 +252,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 06/15/2010      Created for ID3258, revision d4
+    ''' 06/15/2010      Created
     ''' </history>
     Public Overridable ReadOnly Property DescriptionViewStringWithDate() As String
         Get
@@ -355,7 +355,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 06/15/2010      Created for ID3258, revision d4
+    ''' 06/15/2010      Created
     ''' </history>
     Public Overridable ReadOnly Property UPCViewStringWithDate() As String
         Get
@@ -503,7 +503,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 6/22/2010     Created for ID3171, revision n5
+    ''' 6/22/2010     Created
     '''     FormulaIn - status is derived in px by checking which formulas are turned on; if the
     '''                 'Formula IN' formula is in the person's PLC/CSA assignments, then this
     '''                 flag is set to 'true'.
@@ -526,7 +526,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 6/22/2010     Created for ID3171, revision n5
+    ''' 6/22/2010     Created
     '''     FormulaIn - status is derived in px by checking which formulas are turned on; if the
     '''                 'Formula IN' formula is in the person's PLC/CSA assignments, then this
     '''                 flag is set to 'true'.
@@ -793,7 +793,7 @@ Public Class cDetailProduct
 
         End If
 
-        'Added for ID2349, to give error message when UPC value exists but format is blank.
+        'Give an error message when a format is set but the UPC is blank.
         If Not String.IsNullOrEmpty(Me._TypeCd) Then
             If Not Me.EBTState AndAlso String.IsNullOrEmpty(Me._UPC) Then
 
@@ -809,9 +809,7 @@ Public Class cDetailProduct
                 results.AddResult(New WICValidationResult(placeHolders, "9003", Me, "UPC/PLU Number", Nothing, Nothing))
             End If
         End If
-        'End of added for ID2349
-
-        'Added for ID2349, UPC and Format-required validation for Standard Detail Products
+        'UPC and Format-required validation for Standard Detail Products
 
         If Not String.IsNullOrEmpty(Me._UPC) Then
             If Not Me.EBTState Then
@@ -1385,7 +1383,7 @@ Public Class cDetailProduct
             ' The code is "PLU " with a trailing space. "PLU" without it falls through and is
             ' stored unchanged.
             Case "PLU "
-                'Added for ID2006, allow PLU to save as 5 digit UPC
+                'Allow PLU to save as 5 digit UPC
                 If Me._UPC.Length = 4 Then
                     'Convert to 14 digit
                     UPC = "100000000000" & Me._UPC & Me.GetCheckDigit(Me.UPC)
@@ -1438,7 +1436,7 @@ Public Class cDetailProduct
                 'For PLU (should be no spaces, just the PLU number, up to 5 digits)
                 'Note: Constant is used since it would not be expandable in future.
                 '  For example, if GS 1 Databar is added, the length will change.
-                'Changed for ID2006, allow PLU to save as 5 digit UPC
+                'Allow PLU to save as 5 digit UPC
                 FormattedUPCMaxLength = 5
             Case Else
                 FormattedUPCMaxLength = 17

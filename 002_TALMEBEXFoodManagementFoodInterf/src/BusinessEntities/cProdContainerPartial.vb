@@ -273,7 +273,7 @@ Namespace BusinessEntities
                                                                   "Detail Product's End date" & maxDtlEndate.Date.ToString("MM/dd/yyyy"), _
                                                                   Nothing))
                     End If
-                    ' containers can exist without detail product for a window of time. Refer to MMIS 4326.
+                    ' containers can exist without detail product for a window of time.
                     If _subCategoryNr > 0 OrElse EBTState = False Then
                         ClsDtl = Nothing
                         ' Matches any detail product that starts on or after the container's
