@@ -75,13 +75,13 @@ Namespace BusinessEntities
                 ' For cash-value-voucher containers the size code must equal "$$$" when OnlineEBT
                 ' is set and "P" otherwise. Any other code gives 30015.
                 If _CashValueVoucherIn Then
-                    Dim value_enabled As String = String.Empty
+                    Dim requiredSizeCd As String = String.Empty
                     If _onlineEBT Then
-                        value_enabled = "$$$"
+                        requiredSizeCd = "$$$"
                     Else
-                        value_enabled = "P"
+                        requiredSizeCd = "P"
                     End If
-                    If Not _ContainerSizeCd.IsEqual(value_enabled) Then
+                    If Not _ContainerSizeCd.IsEqual(requiredSizeCd) Then
                         Dim errlist1 As New List(Of String)
                         If _EBTState Then
                             errlist1.Add("Issuance UOM")
