@@ -239,14 +239,14 @@ Namespace BusinessEntities
             ' The detail-product date rules run only when both container dates are set.
             If EffectiveDate IsNot Nothing Then
                 If EndDate IsNot Nothing Then
-                    Dim ClsDtl As IEnumerable(Of cDetailProduct) = Nothing
+                    Dim matchingDetails As IEnumerable(Of cDetailProduct) = Nothing
                     ' Any detail product that starts before the container gives 9059. The message
                     ' cites the earliest such start date.
-                    ClsDtl = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate < EffectiveDate.Value)
-                    If ClsDtl IsNot Nothing AndAlso ClsDtl.Count > 0 Then
+                    matchingDetails = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate < EffectiveDate.Value)
+                    If matchingDetails IsNot Nothing AndAlso matchingDetails.Count > 0 Then
                         ' Converting the Date to a DateTimeOffset and taking .Date keeps the same
                         ' calendar date for the MM/dd/yyyy text.
-                        Dim minDtlEffectiveDate = CType(ClsDtl.Min(Function(Item) Item.EffectiveDtDate), DateTimeOffset)
+                        Dim minDtlEffectiveDate = CType(matchingDetails.Min(Function(Item) Item.EffectiveDtDate), DateTimeOffset)
                         ErrList = New List(Of String)
                         ErrList.Add(ContainerOrSubCat & "'s Effective Date")
                         ErrList.Add("Detail Product's Effective date " & minDtlEffectiveDate.Date.ToString("MM/dd/yyyy"))
@@ -257,12 +257,12 @@ Namespace BusinessEntities
                                                                   "Detail Product's Effective date" & minDtlEffectiveDate.Date.ToString("MM/dd/yyyy"), _
                                                                   Nothing))
                     End If
-                    ClsDtl = Nothing
+                    matchingDetails = Nothing
                     ' The filter compares ViewEndDate with the container's end date, but the date
                     ' shown is the largest EndDtDate among the matching items.
-                    ClsDtl = cDetailProductList.Where(Function(Item) Item.ViewEndDate IsNot Nothing AndAlso Item.ViewEndDate.Value > EndDate.Value)
-                    If ClsDtl IsNot Nothing AndAlso ClsDtl.Count > 0 Then
-                        Dim maxDtlEndate = CType(ClsDtl.Max(Function(Item) Item.EndDtDate), DateTimeOffset)
+                    matchingDetails = cDetailProductList.Where(Function(Item) Item.ViewEndDate IsNot Nothing AndAlso Item.ViewEndDate.Value > EndDate.Value)
+                    If matchingDetails IsNot Nothing AndAlso matchingDetails.Count > 0 Then
+                        Dim maxDtlEndate = CType(matchingDetails.Max(Function(Item) Item.EndDtDate), DateTimeOffset)
                         ErrList = New List(Of String)
                         ErrList.Add(ContainerOrSubCat & "'s End Date")
                         ErrList.Add("Detail Product's End date " & maxDtlEndate.Date.ToString("MM/dd/yyyy"))
@@ -275,15 +275,15 @@ Namespace BusinessEntities
                     End If
                     ' containers can exist without detail product for a window of time.
                     If _subCategoryNr > 0 OrElse EBTState = False Then
-                        ClsDtl = Nothing
+                        matchingDetails = Nothing
                         ' Matches any detail product that starts on or after the container's
                         ' effective date, or whose ViewEndDate falls on or before the container's
                         ' end date. 32012 is reported only when none match, which includes an
                         ' empty detail list. EBT-state containers with SubcategoryNr 0 skip this
                         ' check.
-                        ClsDtl = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate >= EffectiveDate.Value OrElse _
+                        matchingDetails = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate >= EffectiveDate.Value OrElse _
                                                           (Item.ViewEndDate IsNot Nothing AndAlso Item.ViewEndDate.Value <= EndDate.Value.Date))
-                        If ClsDtl Is Nothing OrElse ClsDtl.Count = 0 Then
+                        If matchingDetails Is Nothing OrElse matchingDetails.Count = 0 Then
                             ErrList = New List(Of String)
                             ErrList.Add("Detail Product")
                             ErrList.Add("Subcategory")
