@@ -1130,13 +1130,13 @@ Public Class cDetailProduct
     Public Sub SortDetailProductPeerGroups()
 
         'Put into an ordered list
-        Dim todCPGs = From thisCPG As cDetailProductPeerGroup In _cDetailProductPeerGroupList Order By thisCPG.PeerGroupNumber, thisCPG.EffectiveDt Descending, thisCPG.isNew Descending, thisCPG.InsertDt Descending
+        Dim sortedPGs = From thisCPG As cDetailProductPeerGroup In _cDetailProductPeerGroupList Order By thisCPG.PeerGroupNumber, thisCPG.EffectiveDt Descending, thisCPG.isNew Descending, thisCPG.InsertDt Descending
 
         'Recasting as a linked list for failsafe iteration, allows the node to be removed when looping
-        Dim todCPGsLL = New LinkedList(Of cDetailProductPeerGroup)(todCPGs)
+        Dim sortedPGList = New LinkedList(Of cDetailProductPeerGroup)(sortedPGs)
 
         'Need an extra reference for the node because neither .Add nor .AddAfter work
-        Dim cpgNode As LinkedListNode(Of cDetailProductPeerGroup) = todCPGsLL.First
+        Dim cpgNode As LinkedListNode(Of cDetailProductPeerGroup) = sortedPGList.First
 
         ' found is True while the current peer group still has no MostRecent row, meaning every
         ' row seen so far is future dated.
@@ -1203,7 +1203,7 @@ Public Class cDetailProduct
 
         ' The list is refilled in sorted order. EnableRemoveGroup reads the MostRecent and
         ' HasPreviousPGP values computed above, so sort before asking it.
-        Me.cDetailProductPeerGroupList.AddRange(todCPGsLL.ToList)
+        Me.cDetailProductPeerGroupList.AddRange(sortedPGList.ToList)
     End Sub
 
     ''' <summary>
