@@ -400,9 +400,6 @@ Namespace TALMEBEX.FoodManagement.Food
             MyBase.EndSave(isDone)
         End Sub
 
-        ' 2017.01.10 - TMP#16 Modified Prepare to Close to
-        '              write state variables only if the 
-        '              Food module has been selected.
         ''' <summary>
         ''' Prepare to close
         ''' </summary>
@@ -686,7 +683,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' Get the peer group number
                 item.PeerGroupNumber = _foodDatasetEntity.GetPGNumberForID(item.PG_ID)
 
-                ' US 269 Price for Cash Value Voucher Category
+                ' Price for Cash Value Voucher Category
                 Dim price As Decimal = 0
                 ' This price derivation must stay in step with the one in
                 ' CreateContainerPeerGroupPricing. The price is 0 unless the category is a cash
@@ -892,7 +889,6 @@ Namespace TALMEBEX.FoodManagement.Food
             actionsToRegister.Add(prodtrnsltr)
             trnsltrSvc.RegisterEntityTranslator(prodtrnsltr)
 
-            'US 4052 Price Roll peer group feature
             Dim pgtrnsltr As IEntityTranslator = New EntityTranslators.PeerGroupTranslator(stfpId, allUserDisplayNames)
             actionsToRegister.Add(pgtrnsltr)
             trnsltrSvc.RegisterEntityTranslator(pgtrnsltr)
@@ -1012,7 +1008,6 @@ Namespace TALMEBEX.FoodManagement.Food
             Return securityService.GetUnitPermission(viewName)
         End Function
 
-        ' US 4052 price roll
         Public Sub InitializeFilteredLists(ByRef foodDS As cFoodDatasetEntity)
             For Each cat As cFoodCategory In foodDS.cFoodCategoryList
                 For Each pRD As cProduct In cat.cProductList
@@ -1030,7 +1025,6 @@ Namespace TALMEBEX.FoodManagement.Food
         End Sub
 
         Friend Sub ReinitializeFilteredListFor1Container(ByRef cntnr As cProdContainer)
-            ' US 4052 price roll
             ' need to reinitialize the filter for this container
             cntnr.cContainerPeerGroupFilteredList.Clear()
             For Each cpcpg As cContainerPeerGroup In cntnr.cContainerPeerGroupList
