@@ -323,7 +323,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             View.PrepareToSave()
 
                             'Save data
-                            Dim actionsToRegister As List(Of IEntityTranslator) = RegisterTranslators()
+                            Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
                             Try
                             Dim dataset As Services.FoodManagement.BusinessObjects.FoodDatasetEntity = _translator.Translate(Of Services.FoodManagement.BusinessObjects.FoodDatasetEntity)(_foodDatasetEntity)
                             Dim savedDataSet As Services.FoodManagement.BusinessObjects.FoodDatasetEntity = _foodManagementService.SaveFoods(dataset)
@@ -339,7 +339,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             dataset.Dispose()
                             dataset = Nothing
                             Finally
-                            RemoveTranslators(actionsToRegister)
+                            RemoveTranslators(translators)
                             End Try
 
                             'Notify the Configuration Service that the food rules changed.
@@ -850,70 +850,70 @@ Namespace TALMEBEX.FoodManagement.Food
             Dim sessionId As Guid = loginService.GetSessionID
             Dim allUserDisplayNames As Dictionary(Of Guid, String) = loginService.GetUserNames()
 
-            Dim actionsToRegister As New List(Of IEntityTranslator)
-            Dim trnsltrSvc As IEntityTranslatorService = WorkItem.Services.Get(Of IEntityTranslatorService)(True)
+            Dim translators As New List(Of IEntityTranslator)
+            Dim translatorService As IEntityTranslatorService = WorkItem.Services.Get(Of IEntityTranslatorService)(True)
 
             Dim fooddatasetTrnsltr As IEntityTranslator = New EntityTranslators.FoodDatasetTranslator(sessionId)
-            actionsToRegister.Add(fooddatasetTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(fooddatasetTrnsltr)
+            translators.Add(fooddatasetTrnsltr)
+            translatorService.RegisterEntityTranslator(fooddatasetTrnsltr)
 
             Dim catTrnsltr As IEntityTranslator = New EntityTranslators.FoodCategoryTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(catTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(catTrnsltr)
+            translators.Add(catTrnsltr)
+            translatorService.RegisterEntityTranslator(catTrnsltr)
 
             Dim manTrnsltr As IEntityTranslator = New EntityTranslators.ManufacturerTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(manTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(manTrnsltr)
+            translators.Add(manTrnsltr)
+            translatorService.RegisterEntityTranslator(manTrnsltr)
 
             Dim cpgtrnsltr As IEntityTranslator = New EntityTranslators.ContainerPeerGroupTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(cpgtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(cpgtrnsltr)
+            translators.Add(cpgtrnsltr)
+            translatorService.RegisterEntityTranslator(cpgtrnsltr)
 
             Dim dppgtrnsltr As IEntityTranslator = New EntityTranslators.DetailProductPeerGroupTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(dppgtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(dppgtrnsltr)
+            translators.Add(dppgtrnsltr)
+            translatorService.RegisterEntityTranslator(dppgtrnsltr)
 
             Dim dpapltypetrnsltr As IEntityTranslator = New EntityTranslators.DetailProductAPLTypeTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(dpapltypetrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(dpapltypetrnsltr)
+            translators.Add(dpapltypetrnsltr)
+            translatorService.RegisterEntityTranslator(dpapltypetrnsltr)
 
             Dim dptrnsltr As IEntityTranslator = New EntityTranslators.DetailProductTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(dptrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(dptrnsltr)
+            translators.Add(dptrnsltr)
+            translatorService.RegisterEntityTranslator(dptrnsltr)
 
             Dim pctrnsltr As IEntityTranslator = New EntityTranslators.ProdContainerTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(pctrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(pctrnsltr)
+            translators.Add(pctrnsltr)
+            translatorService.RegisterEntityTranslator(pctrnsltr)
 
             Dim prodtrnsltr As IEntityTranslator = New EntityTranslators.ProductTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(prodtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(prodtrnsltr)
+            translators.Add(prodtrnsltr)
+            translatorService.RegisterEntityTranslator(prodtrnsltr)
 
             Dim pgtrnsltr As IEntityTranslator = New EntityTranslators.PeerGroupTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(pgtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(pgtrnsltr)
+            translators.Add(pgtrnsltr)
+            translatorService.RegisterEntityTranslator(pgtrnsltr)
 
             Dim detailHostTrnsltr As IEntityTranslator = New EntityTranslators.UPCDetailHostFileRecordTranslator
-            actionsToRegister.Add(detailHostTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(detailHostTrnsltr)
+            translators.Add(detailHostTrnsltr)
+            translatorService.RegisterEntityTranslator(detailHostTrnsltr)
 
             Dim pricingHostTrnsltr As IEntityTranslator = New EntityTranslators.UPCPricingHostFileRecordTranslator
-            actionsToRegister.Add(pricingHostTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(pricingHostTrnsltr)
+            translators.Add(pricingHostTrnsltr)
+            translatorService.RegisterEntityTranslator(pricingHostTrnsltr)
 
             ' The file trace translators are registered only for EBT delivery. RemoveTranslators
             ' removes whatever this list holds.
             If StateFoodDeliveryType = "EBT" Then
                 'Debug information for Systems
                 Dim filetracedstrnsltr As IEntityTranslator = New EntityTranslators.FileTraceDatasetTranslator(sessionId)
-                actionsToRegister.Add(filetracedstrnsltr)
-                trnsltrSvc.RegisterEntityTranslator(filetracedstrnsltr)
+                translators.Add(filetracedstrnsltr)
+                translatorService.RegisterEntityTranslator(filetracedstrnsltr)
 
                 Dim filetraceitemtrnsltr As IEntityTranslator = New EntityTranslators.FileTraceTranslator(stfpId, allUserDisplayNames)
-                actionsToRegister.Add(filetraceitemtrnsltr)
-                trnsltrSvc.RegisterEntityTranslator(filetraceitemtrnsltr)
+                translators.Add(filetraceitemtrnsltr)
+                translatorService.RegisterEntityTranslator(filetraceitemtrnsltr)
             End If
-            Return actionsToRegister
+            Return translators
         End Function
 
         Private Sub RemoveTranslators(ByVal translators As List(Of IEntityTranslator))
@@ -939,13 +939,13 @@ Namespace TALMEBEX.FoodManagement.Food
                 dataset = _foodManagementService.GetFoods
 
                 'Translate the DataSet into a FoodBucket            
-                Dim actionsToRegister As List(Of IEntityTranslator) = RegisterTranslators()
+                Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
                 Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(dataset)
                 dataset.Dispose()
                 dataset = Nothing
                 Finally
-                RemoveTranslators(actionsToRegister)
+                RemoveTranslators(translators)
                 End Try
 
                 ' Save to state and process locally
