@@ -426,7 +426,7 @@ Namespace TALMEBEX.FoodManagement.Food
         Protected Function CheckAndSave() As Boolean
             ' Force a focus error and return false if there is one 
             View.SetFocus()
-            Dim cancelCloseMeView As Boolean = False
+            Dim mayClose As Boolean = False
 
             ' Save workitem state
             WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
@@ -440,8 +440,8 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' Here the result means the close may proceed. With the Food module selected there
                 ' is no save prompt, and the close proceeds only when no validation errors are
                 ' pending.
-                cancelCloseMeView = _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0
-                If Not cancelCloseMeView Then
+                mayClose = _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0
+                If Not mayClose Then
                     ' Display error message
                     MessageBox.Show(_strErrorMsg.ToString, "Save Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
@@ -453,28 +453,28 @@ Namespace TALMEBEX.FoodManagement.Food
                     ' keeps it open.
                     Select Case MessageBox.Show(saveErrMsg, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                         Case DialogResult.Yes
-                            cancelCloseMeView = Save()
+                            mayClose = Save()
                         Case DialogResult.No
                             Dim e As New Infrastructure.Interface.EventArgs(Of ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage))(New ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage))
                             RaiseEvent SendMessages(Me, e)
-                            cancelCloseMeView = True
+                            mayClose = True
                         Case DialogResult.Cancel
                             Dim e As New Infrastructure.Interface.EventArgs(Of String)
                             e.Data = "nodePeerGroupPricing"
                             RaiseEvent SelectTreeNodeByName(Me, e)
-                            cancelCloseMeView = False
+                            mayClose = False
                     End Select
                 Else
-                    cancelCloseMeView = True
+                    mayClose = True
                 End If
             End If
 
-            If Not cancelCloseMeView Then
+            If Not mayClose Then
                 ' A refused close clears the flag, so the next close attempt prompts again unless
                 ' the Food node is selected again.
                 _foodModuleSelected = False
             End If
-            Return cancelCloseMeView
+            Return mayClose
         End Function
 
         Public Sub OnCloseView()
