@@ -272,7 +272,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' Save workitem state
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
 
-                Dim errorMsg2 As String = String.Empty
+                Dim missingPricingText As String = String.Empty
 
                 ' Check for pricing added to a new UPC against the automatic update categories when the EBT Delivery Method is used
                 If StateFoodDeliveryType = "EBT" Then
@@ -280,29 +280,29 @@ Namespace TALMEBEX.FoodManagement.Food
                     'See if any new products with pricing will cause automatic default pricing
                     If _foodDatasetEntity.NewUPCNoPGPricingTbl.Count > 0 Then
                         Dim i As Integer = 0
-                        Dim addedUpcHostFirst4chars As String = String.Empty
+                        Dim upcList As String = String.Empty
                         For Each upc As DictionaryEntry In _foodDatasetEntity.NewUPCNoPGPricingTbl
                             i += 1
                             ' This joins the values as "A", "A and B" or "A, B and C". With a
                             ' single entry the first case wins, so no " and " is added.
                             Select Case i
                                 Case 1
-                                    addedUpcHostFirst4chars = CStr(upc.Value)
+                                    upcList = CStr(upc.Value)
                                 Case _foodDatasetEntity.NewUPCNoPGPricingTbl.Count
-                                    addedUpcHostFirst4chars = addedUpcHostFirst4chars & (" and " & upc.Value)
+                                    upcList = upcList & (" and " & upc.Value)
                                 Case Else
-                                    addedUpcHostFirst4chars = addedUpcHostFirst4chars & (", " & upc.Value)
+                                    upcList = upcList & (", " & upc.Value)
                             End Select
                         Next
-                        Dim adpw As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = WorkItem.Services.Get(Of ErrorMessageController.Interface.Services.IErrorMessageService)(True).GetErrorMessage(30023)
-                        adpw.PublicErrorDc = String.Format(adpw.PublicErrorDc, addedUpcHostFirst4chars)
-                        errorMsg2 = adpw.PublicErrorDc & vbCrLf
+                        Dim missingPricingMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = WorkItem.Services.Get(Of ErrorMessageController.Interface.Services.IErrorMessageService)(True).GetErrorMessage(30023)
+                        missingPricingMessage.PublicErrorDc = String.Format(missingPricingMessage.PublicErrorDc, upcList)
+                        missingPricingText = missingPricingMessage.PublicErrorDc & vbCrLf
                     End If
                 End If
 
 
                 If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
-                    If String.IsNullOrEmpty(errorMsg2) Then
+                    If String.IsNullOrEmpty(missingPricingText) Then
                         ' This is captured before the data is replaced so EndSave can rebind to
                         ' the same container by ID.
                         _savedItem = View.CurrentBoundItem
@@ -369,9 +369,9 @@ Namespace TALMEBEX.FoodManagement.Food
 
                 ' Display error message
                 If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
-                    MessageBox.Show(errorMsg2, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(missingPricingText, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
-                    MessageBox.Show(_strErrorMsg.ToString & errorMsg2, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(_strErrorMsg.ToString & missingPricingText, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
 
                 Return False
