@@ -584,12 +584,12 @@ Public Class ContainerPeerGroupPricingView
 
     Private Sub grdPeerGroupPricing_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdPeerGroupPricing.CellEnter
         Dim cgpItem As cContainerPeerGroup = CType(grdPeerGroupPricing.Rows(e.RowIndex).DataBoundItem, cContainerPeerGroup)
-        Dim isOldRow As Boolean = cgpItem.isNew
+        Dim isNewRow As Boolean = cgpItem.isNew
         ' Remove is allowed only in the All view, only on rows where isNew is True, and only when
         ' the row has a previous price or no peer group.
-        Me.btnRemoveRow.Enabled = (isOldRow AndAlso (cgpItem.HasPreviousPGP OrElse cgpItem.PG_ID.Equals(Guid.Empty)) AndAlso rdoPeerGroupHistory.Checked)
+        Me.btnRemoveRow.Enabled = (isNewRow AndAlso (cgpItem.HasPreviousPGP OrElse cgpItem.PG_ID.Equals(Guid.Empty)) AndAlso rdoPeerGroupHistory.Checked)
         ' Rows where isNew is False are locked.
-        Me.grdPeerGroupPricing.Rows(e.RowIndex).ReadOnly = Not isOldRow
+        Me.grdPeerGroupPricing.Rows(e.RowIndex).ReadOnly = Not isNewRow
     End Sub
 
     Private Sub ContainerPeerGroupPricingView_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
@@ -665,11 +665,11 @@ Public Class ContainerPeerGroupPricingView
             ' A result of 0 means everything is valid, and only then is navigation unlocked. A
             ' result of 1 still marks the current row valid. A result of 2 or more marks it
             ' invalid and blocks adding.
-            Dim isFullValidated As Byte = _presenter.DoFullValidation(CurrentBoundItem, CurrentBoundContainerPeerGroup, _groupValidation, rdoPeerGroupHistory.Checked)
+            Dim validationResult As Byte = _presenter.DoFullValidation(CurrentBoundItem, CurrentBoundContainerPeerGroup, _groupValidation, rdoPeerGroupHistory.Checked)
 
-            Me.grdPeerGroupPricing.RowValid = (isFullValidated < 2)
+            Me.grdPeerGroupPricing.RowValid = (validationResult < 2)
 
-            maxRO = (isFullValidated = 0)
+            maxRO = (validationResult = 0)
             ' Validation results in the filtered entries are copied back to the container's full
             ' list.
             CurrentBoundItem.UpdateContainerPeerGroupsFromFiltered()
