@@ -396,20 +396,20 @@ Public Class ContainerDetailsViewPresenter
                     Try
 
                     '' Service agent boundary
-                    Dim foodManagementService As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
+                    Dim savedFoods As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
 
                     ' re-populate business object
-                    If Not foodManagementService Is Nothing Then
-                        _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(foodManagementService)
+                    If Not savedFoods Is Nothing Then
+                        _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(savedFoods)
                     Else
                         _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(_foodManagementService.GetFoods())
                     End If
 
-                    '' Dispose the service agent
-                    If Not foodManagementService Is Nothing Then
-                        foodManagementService.Dispose()
+                    '' Dispose the returned dataset
+                    If Not savedFoods Is Nothing Then
+                        savedFoods.Dispose()
                     End If
-                    foodManagementService = Nothing
+                    savedFoods = Nothing
 
                     Finally
                     '' Remove translators that are registered
