@@ -687,11 +687,11 @@ Public Class ContainerDetailsView
 
     Private Sub txtProrate2Pct_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles txtProrate2Pct.LostFocus
-        Dim x As Decimal
+        Dim percentage As Decimal
         ' The text is reformatted to three decimals, for example "1" becomes "1.000" and ".5"
         ' becomes "0.500". Text that does not parse is left as typed.
-        If Decimal.TryParse(txtProrate2Pct.Text, x) Then
-            txtProrate2Pct.Text = x.ToString("0.000")
+        If Decimal.TryParse(txtProrate2Pct.Text, percentage) Then
+            txtProrate2Pct.Text = percentage.ToString("0.000")
         End If
 
     End Sub
@@ -714,11 +714,11 @@ Public Class ContainerDetailsView
     Private Sub txtProrate1Pct_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles txtProrate1Pct.LostFocus
 
-        Dim x As Decimal
+        Dim percentage As Decimal
         ' The text is reformatted to three decimals, for example "2.25" becomes "2.250". Text that
         ' does not parse is left as typed.
-        If Decimal.TryParse(txtProrate1Pct.Text, x) Then
-            txtProrate1Pct.Text = x.ToString("0.000")
+        If Decimal.TryParse(txtProrate1Pct.Text, percentage) Then
+            txtProrate1Pct.Text = percentage.ToString("0.000")
         End If
 
     End Sub
