@@ -674,10 +674,8 @@ Public Class ContainerDetailsView
     End Sub
     Private Sub ContainerDetailsView_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles Me.SizeChanged
-        Dim formSize As Size = Me.Size
-        Dim formWidth As Integer = formSize.Width
         Dim sizeNav As Size = bngSecondary.Size
-        sizeNav.Width = formWidth
+        sizeNav.Width = Me.Size.Width
         ' The secondary navigator follows the form width but never shrinks below its 800 pixel
         ' minimum.
         If sizeNav.Width >= bngSecondary.MinimumSize.Width Then

@@ -593,11 +593,10 @@ Public Class ContainerPeerGroupPricingView
     End Sub
 
     Private Sub ContainerPeerGroupPricingView_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
-        Dim formWidth As Integer = Me.Size.Width
         Dim navSize As System.Drawing.Size = bngSecondary.Size
         ' Stretches the subcategory navigator to the form width, but never below its 800 pixel
         ' minimum.
-        navSize.Width = formWidth
+        navSize.Width = Me.Size.Width
         If navSize.Width >= bngSecondary.MinimumSize.Width Then
             bngSecondary.Size = navSize
         End If

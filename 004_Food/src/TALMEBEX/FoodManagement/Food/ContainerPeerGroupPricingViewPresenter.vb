@@ -671,14 +671,11 @@ Namespace TALMEBEX.FoodManagement.Food
                 End If
 
                 'WIC 50% PG processing.
-                Dim thisWIC50Pct As Byte = WIC50PctPeerGroupNbr
-                Dim thisPricingStateType As String = FoodPricingStateType
-                Dim thisWIC50PctName As String = WIC50PctName
                 ' These values are stamped on new rows before the field-based validation below
                 ' reads the item.
-                item.WIC50PctPGNum = thisWIC50Pct
-                item.FactoringType = thisPricingStateType
-                item.WIC50PctName = thisWIC50PctName
+                item.WIC50PctPGNum = WIC50PctPeerGroupNbr
+                item.FactoringType = FoodPricingStateType
+                item.WIC50PctName = WIC50PctName
 
                 ' Get the peer group number
                 item.PeerGroupNumber = _foodDatasetEntity.GetPGNumberForID(item.PG_ID)
