@@ -468,7 +468,7 @@ Public Class ContainerPeerGroupPricingView
             DirectValidationAndNavigation()
         End If
         'work-around for formatting issue in the combo boxes that use a data source
-        If TypeOf grdPeerGroupPricing.EditingControl Is ComboBox AndAlso grdPeerGroupPricing.CurrentCell.ColumnIndex = CInt(GridColumn.PeerGroup) Then
+        If TypeOf grdPeerGroupPricing.EditingControl Is ComboBox AndAlso grdPeerGroupPricing.CurrentCell.ColumnIndex = GridColumn.PeerGroup Then
             Dim cb As ComboBox = CType(grdPeerGroupPricing.EditingControl, ComboBox)
             ' Read before DataSource is replaced, because rebinding changes the selection. An
             ' inactive current peer group falls back to the first active one.
@@ -616,9 +616,9 @@ Public Class ContainerPeerGroupPricingView
         Dim cboSize As New System.Drawing.Size(340, 25)
         Dim lblSize As New System.Drawing.Size(140, 22)
 
-        CType(bngPrimary.cboNavigator, ToolStripComboBox).Size = cboSize
+        bngPrimary.cboNavigator.Size = cboSize
         cboSubcategoryNavigator.Size = cboSize
-        CType(baseNavigatorUserControl.cboNavigator, ToolStripComboBox).Size = cboSize
+        baseNavigatorUserControl.cboNavigator.Size = cboSize
 
         bngPrimary.lblNavigatorLeft.Size = lblSize
         lblNavigatorLeft.Size = lblSize

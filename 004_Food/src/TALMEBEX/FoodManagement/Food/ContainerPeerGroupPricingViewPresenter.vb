@@ -603,7 +603,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 End If
                 If errorcount <> errors.Count Then
                     ' The bit is added only when this step increased the error count.
-                    pgErrCd += CShort(2)
+                    pgErrCd += 2
                 End If
             End If
             ' Messages are published even when validation was skipped. In that case the list is
