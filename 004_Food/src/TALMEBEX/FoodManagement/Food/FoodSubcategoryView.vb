@@ -154,9 +154,9 @@ Public Class FoodSubcategoryView
         ' A deactivated item is not validated and navigation stays enabled. Otherwise navigation
         ' is allowed only while the item validates.
         If CurrentBoundItem.Deactivate = False Then
-            Dim bTrue As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
-            Me.NavigatorControl.EnableNavigation = bTrue
-            If bTrue Then
+            Dim isValid As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
+            Me.NavigatorControl.EnableNavigation = isValid
+            If isValid Then
                 Me.FormatView(FormatType.ValidatedTrue)
             Else
                 Me.FormatView(FormatType.ValidatedFalse)
@@ -466,7 +466,7 @@ Public Class FoodSubcategoryView
         'Disable manipulation of binding navigator buttons
         If Not _changingEnabling Then
             Dim DoNotCheck As Boolean = False
-            Dim bTrue As Boolean = False
+            Dim isValid As Boolean = False
 
             If _enableValidate AndAlso Not _presenter Is Nothing AndAlso Not Me.NavigatorControl.BindingSource Is Nothing _
                 AndAlso Not Me.CurrentBoundItem Is Nothing AndAlso Me.CurrentBoundItem.isNew Then
@@ -476,9 +476,9 @@ Public Class FoodSubcategoryView
                 Me.FormatView(FormatType.Adding)
 
                 DoNotCheck = True
-                bTrue = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
-                Me.NavigatorControl.EnableNavigation = bTrue
-                Me.bngPrimary.EnableNavigation = bTrue
+                isValid = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
+                Me.NavigatorControl.EnableNavigation = isValid
+                Me.bngPrimary.EnableNavigation = isValid
 
             End If
 
@@ -486,7 +486,7 @@ Public Class FoodSubcategoryView
             ' if the user has pressed <tab key> the TextChange event will toggle the EnableNavigation to
             ' false.  We must reset the EnableNavigation flag here if we have passed validation
             If DoNotCheck Then
-                If bTrue Then
+                If isValid Then
                     Me.FormatView(FormatType.ValidatedTrue)
                 Else
                     Me.FormatView(FormatType.ValidatedFalse)
@@ -543,14 +543,14 @@ Public Class FoodSubcategoryView
                     'Check if cursor is on same Category and Subcategory
                     If _presenter.RecPosCategory = bsFoodCategory.Position And _presenter.RecPosSubcategory = bsProduct.Position Then
                         'Update ValidateRecord
-                        Dim bTrue As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
-                        Me.NavigatorControl.EnableNavigation = bTrue
-                        Me.bngPrimary.EnableNavigation = bTrue
+                        Dim isValid As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
+                        Me.NavigatorControl.EnableNavigation = isValid
+                        Me.bngPrimary.EnableNavigation = isValid
 
                         ' New items are formatted by OnCurrentChanged through the Adding path, so
                         ' only existing items are formatted here.
                         If Not CurrentBoundItem Is Nothing AndAlso Not CurrentBoundItem.isNew Then
-                            If bTrue Then
+                            If isValid Then
                                 Me.FormatView(FormatType.ValidatedTrue)
                             Else
                                 Me.FormatView(FormatType.ValidatedFalse)
