@@ -173,15 +173,15 @@ Public Class FoodSubcategoryView
 
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
 
-        Dim timeUnitAccess As IUnitAccess
+        Dim unitAccess As IUnitAccess
 
-        timeUnitAccess = _presenter.SetSecurity(MyBase.ViewName)
+        unitAccess = _presenter.SetSecurity(MyBase.ViewName)
 
         ' If no access object is returned, all add, edit and delete rights are off.
-        If Not timeUnitAccess Is Nothing Then
-            _canAdd = timeUnitAccess.CanAdd
-            _canEdit = timeUnitAccess.CanEdit
-            _canDelete = timeUnitAccess.CanDelete
+        If Not unitAccess Is Nothing Then
+            _canAdd = unitAccess.CanAdd
+            _canEdit = unitAccess.CanEdit
+            _canDelete = unitAccess.CanDelete
         Else
             _canAdd = False
             _canEdit = False
@@ -195,9 +195,9 @@ Public Class FoodSubcategoryView
 
             _manufacturerCanAccess = True
 
-            timeUnitAccess = _presenter.SetSecurity("Manufacturer - Details")
+            unitAccess = _presenter.SetSecurity("Manufacturer - Details")
 
-            If Not timeUnitAccess Is Nothing AndAlso timeUnitAccess.CanAccess Then
+            If Not unitAccess Is Nothing AndAlso unitAccess.CanAccess Then
             Else
                 _manufacturerCanAccess = False
             End If
