@@ -482,7 +482,7 @@ Namespace TALMEBEX.FoodManagement.Food
                         Dim currentItem As cProduct = View.CurrentBoundItem
                         DisplayStatus("Saving Food Changes...")
 
-                        Dim filteredTable As System.Collections.Generic.List(Of IEntityTranslator)
+                        Dim translators As System.Collections.Generic.List(Of IEntityTranslator)
 
                         ' The order here matters. The change check runs before RemoveUnchanged,
                         ' the translators are registered only around the service calls, and the
@@ -494,7 +494,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             StopReportingChanges(_foodDatasetEntity)
                             _foodDatasetEntity.RemoveUnchanged()
 
-                            filteredTable = RegisterTranslators()
+                            translators = RegisterTranslators()
                             Try
 
                             Dim resultDataSet As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
@@ -514,7 +514,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             resultDataSet = Nothing
 
                             Finally
-                            RemoveTranslators(filteredTable)
+                            RemoveTranslators(translators)
                             End Try
                             _cacheConfigService.UpdateFoodRule()
 
@@ -1152,70 +1152,70 @@ Namespace TALMEBEX.FoodManagement.Food
 
             Dim usernames As Generic.Dictionary(Of Guid, String) = loginSvc.GetUserNames()
 
-            Dim filteredTable As New System.Collections.Generic.List(Of IEntityTranslator)
+            Dim translators As New System.Collections.Generic.List(Of IEntityTranslator)
             Dim EntityTranslatorService As IEntityTranslatorService = WorkItem.Services.Get(Of IEntityTranslatorService)(True)
 
             Dim entityTranslator As IEntityTranslator
 
             entityTranslator = New TALMEBEX.FoodManagement.Food.EntityTranslators.FoodDatasetTranslator(linkServerID)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New FoodCategoryTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ManufacturerTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ContainerPeerGroupTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New DetailProductPeerGroupTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New DetailProductAPLTypeTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New DetailProductTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ProdContainerTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ProductTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New PeerGroupTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New UPCDetailHostFileRecordTranslator
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New UPCPricingHostFileRecordTranslator
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             If (StateFoodDeliveryType = "EBT") Then
                 entityTranslator = New FileTraceDatasetTranslator(linkServerID)
-                filteredTable.Add(entityTranslator)
+                translators.Add(entityTranslator)
                 EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
                 entityTranslator = New FileTraceTranslator(stfpID, usernames)
-                filteredTable.Add(entityTranslator)
+                translators.Add(entityTranslator)
                 EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
             End If
 
-            Return filteredTable
+            Return translators
         End Function
 
         Private Sub RemoveTranslators(ByVal translators As System.Collections.Generic.List(Of IEntityTranslator))
@@ -1239,16 +1239,16 @@ Namespace TALMEBEX.FoodManagement.Food
                 DisplayStatus("Loading Food ....")
 
                 Dim newEntityDataSet As FoodDatasetEntity = _foodManagementService.GetFoods
-                Dim filteredTable As System.Collections.Generic.List(Of IEntityTranslator)
+                Dim translators As System.Collections.Generic.List(Of IEntityTranslator)
 
-                filteredTable = RegisterTranslators()
+                translators = RegisterTranslators()
                 Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(newEntityDataSet)
 
                 newEntityDataSet.Dispose()    'No longer needed
                 newEntityDataSet = Nothing
                 Finally
-                RemoveTranslators(filteredTable)
+                RemoveTranslators(translators)
                 End Try
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
                 DisplayStatus("Ready")
