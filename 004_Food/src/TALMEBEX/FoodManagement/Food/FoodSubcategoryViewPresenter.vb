@@ -1148,7 +1148,7 @@ Namespace TALMEBEX.FoodManagement.Food
         Private Function RegisterTranslators() As System.Collections.Generic.List(Of IEntityTranslator)
             Dim loginSvc As ILoginService = WorkItem.Services.Get(Of ILoginService)(True)
             Dim stfpID As Guid = loginSvc.GetStfpID()
-            Dim linkServerID As Guid = loginSvc.GetSessionID()
+            Dim sessionID As Guid = loginSvc.GetSessionID()
 
             Dim usernames As Generic.Dictionary(Of Guid, String) = loginSvc.GetUserNames()
 
@@ -1157,7 +1157,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
             Dim entityTranslator As IEntityTranslator
 
-            entityTranslator = New TALMEBEX.FoodManagement.Food.EntityTranslators.FoodDatasetTranslator(linkServerID)
+            entityTranslator = New TALMEBEX.FoodManagement.Food.EntityTranslators.FoodDatasetTranslator(sessionID)
             translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
@@ -1206,7 +1206,7 @@ Namespace TALMEBEX.FoodManagement.Food
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             If (StateFoodDeliveryType = "EBT") Then
-                entityTranslator = New FileTraceDatasetTranslator(linkServerID)
+                entityTranslator = New FileTraceDatasetTranslator(sessionID)
                 translators.Add(entityTranslator)
                 EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
