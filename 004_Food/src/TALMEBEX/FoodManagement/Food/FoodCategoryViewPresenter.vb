@@ -138,13 +138,13 @@ Partial Public Class FoodCategoryViewPresenter
     Friend ReadOnly Property DefaultEndDate() As DateTime?
         Get
             DefaultEndDate = Nothing
-            Dim date1 As Date
+            Dim endDate As Date
             Dim dateParam As cSystemParameter = _systemParmService.GetSystemParameter("Food.DefaultUPCPLUEndDate")
 
             If dateParam IsNot Nothing AndAlso Not String.IsNullOrEmpty(dateParam.CharacterValue) Then
-                If Date.TryParse(dateParam.CharacterValue, date1) = True Then
-                    If date1 > Today() Then
-                        DefaultEndDate = date1
+                If Date.TryParse(dateParam.CharacterValue, endDate) = True Then
+                    If endDate > Today() Then
+                        DefaultEndDate = endDate
                     End If
                 End If
             End If
