@@ -301,7 +301,7 @@ Public Class FoodCategoryView
         ' Only new, unsaved items are validated when the current item changes; existing items just
         ' take the navigating format.
         If Me._enableValidate AndAlso Not Me._presenter Is Nothing AndAlso Not Me.NavigatorControl.BindingSource Is Nothing AndAlso _
-        Not Me.CurrentBoundItem Is Nothing AndAlso CType(Me.CurrentBoundItem, cWicBusinessObject).isNew Then
+        Not Me.CurrentBoundItem Is Nothing AndAlso Me.CurrentBoundItem.isNew Then
 
             showMessage = True
             FormatView(FormatType.Adding)
