@@ -49,19 +49,19 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 #Region "Methods"
 
         Private Function GetStfpID() As Guid
-            Dim empty As Guid = Guid.Empty
+            Dim stfpId As Guid = Guid.Empty
 
             ' Guid is a value type, so Equals(Nothing) matches Guid.Empty just like the second
             ' test. When no ID was supplied, every call creates a LoginService to ask for the
             ' current login's ID.
-            If _stfpId.Equals(Nothing) OrElse _stfpId.Equals(empty) Then
+            If _stfpId.Equals(Nothing) OrElse _stfpId.Equals(Guid.Empty) Then
                 Dim loginController As ILoginService = New LoginService()
-                empty = loginController.GetStfpID()
+                stfpId = loginController.GetStfpID()
             Else
-                empty = _stfpId
+                stfpId = _stfpId
             End If
 
-            Return empty
+            Return stfpId
         End Function
 
         Private Function GetUserName(ByVal id As Guid) As String
