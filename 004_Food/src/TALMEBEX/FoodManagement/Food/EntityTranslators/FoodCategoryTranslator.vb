@@ -212,11 +212,9 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
             Target.OriginalValues.Add("EndDt", Target.EndDt)
             Target.ShortName = value.ShortName
             Target.OriginalValues.Add("ShortName", value.ShortName)
-            Dim cFoodCategorys() As cProduct = service.Translate(Of cProduct())(value.ProductList)
-            Target.cProductList = New ClientList(Of cProduct)(cFoodCategorys)
+            Target.cProductList = New ClientList(Of cProduct)(service.Translate(Of cProduct())(value.ProductList))
 
-            Dim DeletedGuids() As cProduct = service.Translate(Of cProduct())(value.ProductDeletedList)
-            Target.cProductDeletedList = New ClientList(Of cProduct)(DeletedGuids)
+            Target.cProductDeletedList = New ClientList(Of cProduct)(service.Translate(Of cProduct())(value.ProductDeletedList))
             Return Target
 
         End Function
