@@ -1014,11 +1014,11 @@ Public WriteOnly Property CodeService() As ICodeService
             'using the current Detail Product Peer Group item PG_ID.
 
             'Set values required for EntLib Validation
-            Dim factoringType As Byte = CByte(Me.WIC50PctPeerGroupNbr)
+            Dim wic50PctPGNum As Byte = CByte(Me.WIC50PctPeerGroupNbr)
             Dim wic50Name = Me.WIC50PctName
             ' These values are set on the row before the Enterprise Library validation below,
             ' because its validators read them from the row.
-            item.WIC50PctPGNum = factoringType
+            item.WIC50PctPGNum = wic50PctPGNum
             item.FactoringType = Me.FoodPricingStateType
             item.WIC50PctName = wic50Name
             item.PeerGroupNumber = Me._foodDatasetEntity.GetPGNumberForID(item.PG_ID)
