@@ -992,8 +992,6 @@ Public WriteOnly Property CodeService() As ICodeService
         'Reset the error flag
         _multiRowErrors = False
 
-        Dim offlineDeliveryMode As Boolean = Me._stateFoodDeliveryType.IsEqual("EBT")
-
         Dim ebtDeliveryModeValue As Boolean = Me.EBTDeliveryType.IsEqual("Online")
         'Item: Validate only if no problems for online ebt
         If (ebtDeliveryModeValue AndAlso Not item.SentIn) _
