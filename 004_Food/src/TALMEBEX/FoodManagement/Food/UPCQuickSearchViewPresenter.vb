@@ -233,13 +233,13 @@ Namespace TALMEBEX.FoodManagement.Food
             If (_foodModuleSelected) Then
                 Return True
             End If
-            Dim udtShowSaveConfirmationDualDAO As System.Windows.Forms.DialogResult
+            Dim udtUserResponse As System.Windows.Forms.DialogResult
             ' Yes returns the result of Save, which is False when messages block the save. No
             ' discards the changes and allows the close. Cancel reselects this node and stops the
             ' close.
             If (_foodDatasetEntity.HasChanges()) Then
-                udtShowSaveConfirmationDualDAO = MessageBox.Show(WorkItem.Services.Get(Of IErrorMessageService)(True).GetErrorMessage(9041).PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
-                Select Case udtShowSaveConfirmationDualDAO
+                udtUserResponse = MessageBox.Show(WorkItem.Services.Get(Of IErrorMessageService)(True).GetErrorMessage(9041).PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+                Select Case udtUserResponse
                     Case System.Windows.Forms.DialogResult.Yes
                         udtResult = Save()
                     Case System.Windows.Forms.DialogResult.No
