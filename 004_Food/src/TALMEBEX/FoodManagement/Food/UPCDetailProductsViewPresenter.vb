@@ -849,15 +849,15 @@ Namespace TALMEBEX.FoodManagement.Food
         End Function
 
         Friend Function CreateDefaultDetailProductAPLType(ByVal DP_ID As Guid) As cDetailProductAPLType
-            Dim cddpaplt As cDetailProductAPLType = Nothing
+            Dim defaultAPLType As cDetailProductAPLType = Nothing
             ' These are the backing fields, not the properties. A default is returned only after
             ' APLTypeIsUsed and APLTypeDefault have been read at least once and the default is
             ' non-blank; otherwise the result is Nothing.
             If _APLTypeIsUsed AndAlso Not String.IsNullOrWhiteSpace(_APLTypeDefault) Then
-                cddpaplt = New cDetailProductAPLType(True, DP_ID, _APLTypeDefault)
+                defaultAPLType = New cDetailProductAPLType(True, DP_ID, _APLTypeDefault)
             End If
 
-            Return cddpaplt
+            Return defaultAPLType
         End Function
 
         Friend Function Validate(ByVal item As cDetailProduct, ByRef allItems As ClientList(Of cDetailProduct), _
@@ -1052,9 +1052,9 @@ Namespace TALMEBEX.FoodManagement.Food
 
         Friend Function GetContainerUOMDescription(ByVal UOMCode As String) As String
             Dim strUomDesc As String = String.Empty
-            For Each as2 As cCode In Me.ContainerSizeDescriptions
-                If as2.AssignedCd = UOMCode Then
-                    strUomDesc = as2.LongDc
+            For Each sizeCode As cCode In Me.ContainerSizeDescriptions
+                If sizeCode.AssignedCd = UOMCode Then
+                    strUomDesc = sizeCode.LongDc
                     Exit For
                 End If
             Next
