@@ -671,7 +671,7 @@ Namespace TALMEBEX.FoodManagement.Food
                         Exit Try
                     End If
                 End If
-                ' 06/20 - Response to FD-1497, also show ValidationResult error message if there is any
+                ' Also show the validation error messages, if there are any.
                 If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
                     strConfirmMsg = strConfirmMsg
                 Else
@@ -718,7 +718,7 @@ Namespace TALMEBEX.FoodManagement.Food
             If _foodModuleSelected Then
 
                 'not been checking in with the food module, send check in message
-                ' 06/20 - Response to FD-1497, also show ValidationResult error message if there is any
+                ' Also show the validation error messages, if there are any.
                 RetValue = (_strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0)
                 If Not RetValue Then
                     MessageBox.Show(_strErrorMsg.ToString(), "Save Information", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
