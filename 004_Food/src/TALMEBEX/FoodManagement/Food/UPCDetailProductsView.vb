@@ -618,12 +618,12 @@ Partial Public Class UPCDetailProductsView
             Else
                 ' The trimmed test makes a blank-only UPC count as empty. For example, "   "
                 ' leaves these fields optional.
-                Dim regFields As Boolean = Not String.IsNullOrEmpty(Me.txtUPCNumber.Text) AndAlso Not String.IsNullOrEmpty(Me.txtUPCNumber.Text.Trim)
-                Me.extBase.SetRequired(Me.lblUPCFormat, regFields)
-                Me.extBase.SetRequired(Me.lblUPCUnitOfMeasure, regFields)
-                Me.extBase.SetRequired(Me.lblPackageSize, regFields)
-                Me.extBase.SetRequired(Me.lblBenefitQuantity, regFields)
-                Me.extBase.SetRequired(Me.lblBenefitDescription, regFields)
+                Dim fieldsRequired As Boolean = Not String.IsNullOrEmpty(Me.txtUPCNumber.Text) AndAlso Not String.IsNullOrEmpty(Me.txtUPCNumber.Text.Trim)
+                Me.extBase.SetRequired(Me.lblUPCFormat, fieldsRequired)
+                Me.extBase.SetRequired(Me.lblUPCUnitOfMeasure, fieldsRequired)
+                Me.extBase.SetRequired(Me.lblPackageSize, fieldsRequired)
+                Me.extBase.SetRequired(Me.lblBenefitQuantity, fieldsRequired)
+                Me.extBase.SetRequired(Me.lblBenefitDescription, fieldsRequired)
             End If
         End If
     End Sub
