@@ -68,28 +68,22 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
                                              New Infrastructure.Interface.BusinessEntities.ClientList(Of String)(value.ServiceMessages)}
 
             Dim foodCategoryList As cFoodCategory() = service.Translate(Of cFoodCategory())(value.FoodCategoryList)
-            Dim list As New Infrastructure.Interface.BusinessEntities.ClientList(Of cFoodCategory)(foodCategoryList)
-            data.cFoodCategoryList = list
+            data.cFoodCategoryList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cFoodCategory)(foodCategoryList)
 
             Dim foodCategoryDeletedList As cFoodCategory() = service.Translate(Of cFoodCategory())(value.FoodCategoryDeletedList)
-            Dim deletedList As New Infrastructure.Interface.BusinessEntities.ClientList(Of cFoodCategory)(foodCategoryDeletedList)
-            data.cFoodCategoryDeletedList = deletedList
+            data.cFoodCategoryDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cFoodCategory)(foodCategoryDeletedList)
 
             Dim ManufacturerList As cManufacturer() = service.Translate(Of cManufacturer())(value.ManufacturerList)
-            Dim manufacturerList1 As New Infrastructure.Interface.BusinessEntities.ClientList(Of cManufacturer)(ManufacturerList)
-            data.cManufacturerList = manufacturerList1
+            data.cManufacturerList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cManufacturer)(ManufacturerList)
 
             Dim ManufacturerDeletedList As cManufacturer() = service.Translate(Of cManufacturer())(value.ManufacturerDeletedList)
-            Dim manufacturerDeletedList1 As New Infrastructure.Interface.BusinessEntities.ClientList(Of cManufacturer)(ManufacturerDeletedList)
-            data.cManufacturerDeletedList = manufacturerDeletedList1
+            data.cManufacturerDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cManufacturer)(ManufacturerDeletedList)
 
             Dim keywordGroupList As cPeerGroup() = service.Translate(Of cPeerGroup())(value.PeerGroupList)
-            Dim peerGroupList1 As New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(keywordGroupList)
-            data.cPeerGroupList = peerGroupList1
+            data.cPeerGroupList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(keywordGroupList)
 
             Dim keywordGroupDeletedList As cPeerGroup() = service.Translate(Of cPeerGroup())(value.PeerGroupDeletedList)
-            Dim peerGroupDeletedList1 As New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(keywordGroupDeletedList)
-            data.cPeerGroupDeletedList = peerGroupDeletedList1
+            data.cPeerGroupDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(keywordGroupDeletedList)
             Return data
         End Function
 
