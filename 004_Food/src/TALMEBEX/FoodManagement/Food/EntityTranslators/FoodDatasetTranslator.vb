@@ -79,11 +79,11 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
             Dim ManufacturerDeletedList As cManufacturer() = service.Translate(Of cManufacturer())(value.ManufacturerDeletedList)
             data.cManufacturerDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cManufacturer)(ManufacturerDeletedList)
 
-            Dim keywordGroupList As cPeerGroup() = service.Translate(Of cPeerGroup())(value.PeerGroupList)
-            data.cPeerGroupList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(keywordGroupList)
+            Dim peerGroupList As cPeerGroup() = service.Translate(Of cPeerGroup())(value.PeerGroupList)
+            data.cPeerGroupList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(peerGroupList)
 
-            Dim keywordGroupDeletedList As cPeerGroup() = service.Translate(Of cPeerGroup())(value.PeerGroupDeletedList)
-            data.cPeerGroupDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(keywordGroupDeletedList)
+            Dim peerGroupDeletedList As cPeerGroup() = service.Translate(Of cPeerGroup())(value.PeerGroupDeletedList)
+            data.cPeerGroupDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of cPeerGroup)(peerGroupDeletedList)
             Return data
         End Function
 
