@@ -49,18 +49,18 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 #Region "Methods"
 
         Private Function GetStfpID() As Guid
-            Dim empty As Guid = Guid.Empty
+            Dim result As Guid = Guid.Empty
 
             ' Guid is a value type, so both tests catch Guid.Empty. Without a supplied ID, each
             ' call creates a LoginService, and a new record calls this twice.
-            If _stfpId.Equals(Nothing) OrElse _stfpId.Equals(empty) Then
+            If _stfpId.Equals(Nothing) OrElse _stfpId.Equals(Guid.Empty) Then
                 Dim loginController As ILoginService = New LoginService()
-                empty = loginController.GetStfpID()
+                result = loginController.GetStfpID()
             Else
-                empty = _stfpId
+                result = _stfpId
             End If
 
-            Return empty
+            Return result
         End Function
 
         Private Function GetUserName(ByVal id As Guid) As String
