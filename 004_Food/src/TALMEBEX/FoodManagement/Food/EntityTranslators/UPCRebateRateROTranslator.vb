@@ -44,8 +44,8 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
             Dim ReturnValue As Guid = Guid.Empty
             ' An empty staff id falls back to asking a new LoginService.
             If _stfpId.Equals(Nothing) OrElse _stfpId.Equals(Guid.Empty) Then
-                Dim atsLoginImpersonator As ILoginService = New LoginService()
-                ReturnValue = atsLoginImpersonator.GetStfpID()
+                Dim loginService As ILoginService = New LoginService()
+                ReturnValue = loginService.GetStfpID()
             Else
                 ReturnValue = _stfpId
             End If
@@ -57,8 +57,8 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
             ' When no user map was passed in, the map is loaded once on first use and then kept.
             ' An unknown id returns an empty string instead of failing.
             If _users Is Nothing Then
-                Dim atsLoginImpersonator As ILoginService = New LoginService()
-                _users = atsLoginImpersonator.GetUserNames
+                Dim loginService As ILoginService = New LoginService()
+                _users = loginService.GetUserNames
             End If
             If Not (_users Is Nothing) AndAlso _
                 _users.ContainsKey(id) Then
