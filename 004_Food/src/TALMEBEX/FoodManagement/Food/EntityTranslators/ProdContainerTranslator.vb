@@ -59,7 +59,7 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 			' service is asked afresh on every call, so a new record makes two calls, one for
 			' insert and one for modify.
 			If _stfpID.Equals(Nothing) OrElse _stfpID.Equals(Guid.Empty) Then
-				stfpId = DirectCast(New LoginService, LoginController.Interface.Services.ILoginService).GetStfpID()
+				stfpId = New LoginService().GetStfpID()
 
 			Else
 				stfpId = _stfpID

@@ -59,7 +59,7 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 			' service is asked on each call, once for the insert stamp and once for the modify
 			' stamp.
 			If _stfpID.Equals(Nothing) OrElse _stfpID.Equals(Guid.Empty) Then
-				stfpId = DirectCast(New LoginService, LoginController.Interface.Services.ILoginService).GetStfpID()
+				stfpId = New LoginService().GetStfpID()
 
 			Else
 				stfpId = _stfpID
