@@ -70,7 +70,7 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 		''' gets the user name
 		''' </summary>
 		Private Function GetUserName(ByVal id As Guid) As String
-			Dim passedValue As String = String.Empty
+			Dim userName As String = String.Empty
 
 			' The map is loaded once per instance. If the service returns Nothing, the load is
 			' tried again on the next call.
@@ -81,11 +81,11 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 			' An unknown ID, including Guid.Empty, yields an empty string rather than an error.
 			If _users IsNot Nothing Then
 				If _users.ContainsKey(id) = True Then
-					passedValue = _users(id)
+					userName = _users(id)
 				End If
 			End If
 		
-			Return passedValue
+			Return userName
 		End Function
 #End Region
 #Region "Overriden"
@@ -93,176 +93,176 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 		''' Overriddent translation function
 		''' </summary>
 		Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As [Interface].BusinessEntities.cProdContainer) As Services.FoodManagement.BusinessObjects.ProdContainer
-			Dim passedValue As New Services.FoodManagement.BusinessObjects.ProdContainer
-			passedValue.isNew = value.isNew
-			passedValue.isChanged = value.isChanged
-			passedValue.ID = value.ID
-			passedValue.Prod_ID = value.Prod_ID
-			passedValue.UnitsPerContainerNr = value.UnitsPerContainerNr
-			passedValue.ContainerSizeCd = value.ContainerSizeCd
-			passedValue.FIDc = value.FIDc
-			passedValue.PreparedSizeNr = value.PreparedSizeNr
-			passedValue.OPCon_ID = value.OPCon_ID
-			passedValue.OPCon_OptEquivalentRt = value.OPCon_OptEquivalentRt
-			passedValue.MaxOverridePriceAmt = value.MaxOverridePriceAmt
+			Dim svcContainer As New Services.FoodManagement.BusinessObjects.ProdContainer
+			svcContainer.isNew = value.isNew
+			svcContainer.isChanged = value.isChanged
+			svcContainer.ID = value.ID
+			svcContainer.Prod_ID = value.Prod_ID
+			svcContainer.UnitsPerContainerNr = value.UnitsPerContainerNr
+			svcContainer.ContainerSizeCd = value.ContainerSizeCd
+			svcContainer.FIDc = value.FIDc
+			svcContainer.PreparedSizeNr = value.PreparedSizeNr
+			svcContainer.OPCon_ID = value.OPCon_ID
+			svcContainer.OPCon_OptEquivalentRt = value.OPCon_OptEquivalentRt
+			svcContainer.MaxOverridePriceAmt = value.MaxOverridePriceAmt
 			' Only new records get insert stamps. Existing ones carry their stored insert staff
 			' and time back unchanged.
 			If value.isNew = True Then
-				passedValue.InsertStfpID = GetStfpID()
+				svcContainer.InsertStfpID = GetStfpID()
 			Else
-				passedValue.InsertStfpID = value.InsertStfpID
+				svcContainer.InsertStfpID = value.InsertStfpID
 			End If
 			If value.isNew = True Then
-				passedValue.InsertDt = DateTime.UtcNow
+				svcContainer.InsertDt = DateTime.UtcNow
 			Else
-				passedValue.InsertDt = value.InsertDt
+				svcContainer.InsertDt = value.InsertDt
 			End If
 
 			' A new record also counts as modified, so its modify stamp is set along with the
 			' insert stamp. Each UtcNow is read separately, so InsertDt and ModifyDt can differ by
 			' a few ticks.
 			If value.isChanged = True Or value.isNew = True Then
-				passedValue.ModifyStfpID = GetStfpID()
+				svcContainer.ModifyStfpID = GetStfpID()
 			Else
-				passedValue.ModifyStfpID = value.ModifyStfpID
+				svcContainer.ModifyStfpID = value.ModifyStfpID
 			End If
 
 			If value.isChanged = True Or value.isNew = True Then
-				passedValue.ModifyDt = DateTime.UtcNow
+				svcContainer.ModifyDt = DateTime.UtcNow
 			Else
-				passedValue.ModifyDt = value.ModifyDt
+				svcContainer.ModifyDt = value.ModifyDt
 			End If
 
-			passedValue.DirectShipCandidateIn = value.DirectShipCandidateIn
-			passedValue.PriceResendIn = value.PriceResendIn
-			passedValue.CombineAverageIn = value.CombineAverageIn
-			passedValue.ProrateToZeroIn = value.ProrateToZeroIn
-			passedValue.Prorate2Pct = value.Prorate2Pct
-			passedValue.Prorate1Pct = value.Prorate1Pct
+			svcContainer.DirectShipCandidateIn = value.DirectShipCandidateIn
+			svcContainer.PriceResendIn = value.PriceResendIn
+			svcContainer.CombineAverageIn = value.CombineAverageIn
+			svcContainer.ProrateToZeroIn = value.ProrateToZeroIn
+			svcContainer.Prorate2Pct = value.Prorate2Pct
+			svcContainer.Prorate1Pct = value.Prorate1Pct
 			' EffectiveDt holds the local form of the saved value. If it still matches, the user
 			' left it alone, so the exact saved value goes back and the conversion cannot shift
 			' it. For example, 05:00 saved shows as 00:00 at UTC-5, and 05:00 is returned.
 			' Otherwise the edited local value is sent as entered.
 			If value.EffectiveDtAsSaved.ToLocalTime().Equals(value.EffectiveDt) Then
-				passedValue.EffectiveDt = value.EffectiveDtAsSaved
+				svcContainer.EffectiveDt = value.EffectiveDtAsSaved
 			Else
-				passedValue.EffectiveDt = value.EffectiveDt
+				svcContainer.EffectiveDt = value.EffectiveDt
 			End If
 			' Same rule as the effective date: an untouched end date is sent back in its saved
 			' form.
 			If value.EndDtAsSaved.ToLocalTime.Equals(value.EndDt) Then
-				passedValue.EndDt = value.EndDtAsSaved
+				svcContainer.EndDt = value.EndDtAsSaved
 			Else
-				passedValue.EndDt = value.EndDt
+				svcContainer.EndDt = value.EndDt
 			End If
-			passedValue.MinOverridePriceAmt = value.MinOverridePriceAmt
-            passedValue.AllowWithInfantIn = value.AllowWithInfantIn
+			svcContainer.MinOverridePriceAmt = value.MinOverridePriceAmt
+            svcContainer.AllowWithInfantIn = value.AllowWithInfantIn
 
 			' ToArray on a list that is Nothing throws, so the entity must always carry all four
 			' child lists, even when empty.
-			passedValue.ContainerPeerGroupList = service.Translate(Of Services.FoodManagement.BusinessObjects.ContainerPeerGroup())(value.cContainerPeerGroupList.ToArray)
+			svcContainer.ContainerPeerGroupList = service.Translate(Of Services.FoodManagement.BusinessObjects.ContainerPeerGroup())(value.cContainerPeerGroupList.ToArray)
 
 			' Deleted rows are sent along with live ones so the service receives the removals in
 			' the same object.
-			passedValue.ContainerPeerGroupDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.ContainerPeerGroup())(value.cContainerPeerGroupDeletedList.ToArray)
+			svcContainer.ContainerPeerGroupDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.ContainerPeerGroup())(value.cContainerPeerGroupDeletedList.ToArray)
 
 			' Loop and translate all product
-			passedValue.DetailProductList = service.Translate(Of Services.FoodManagement.BusinessObjects.DetailProduct())(value.cDetailProductList.ToArray)
+			svcContainer.DetailProductList = service.Translate(Of Services.FoodManagement.BusinessObjects.DetailProduct())(value.cDetailProductList.ToArray)
 
 			' Loop and translate all deleted product
-			passedValue.DetailProductDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.DetailProduct())(value.cDetailProductDeletedList.ToArray)
+			svcContainer.DetailProductDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.DetailProduct())(value.cDetailProductDeletedList.ToArray)
 
-			Return passedValue
+			Return svcContainer
 		End Function
 		''' <summary>
 		''' Overridden Service to Business Function
 		''' </summary>
 		Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.ProdContainer) As [Interface].BusinessEntities.cProdContainer
 
-			Dim passedValue As New [Interface].BusinessEntities.cProdContainer
+			Dim clientContainer As New [Interface].BusinessEntities.cProdContainer
 			' Clear out the old original values
-			passedValue.OriginalValues.Clear()
+			clientContainer.OriginalValues.Clear()
 
 			' Each field is both set and recorded in OriginalValues so later edits can be compared
 			' with what was loaded.
-			passedValue.ID = value.ID
-			passedValue.OriginalValues.Add("ID", value.ID)
-			passedValue.Prod_ID = value.Prod_ID
-			passedValue.OriginalValues.Add("Prod_ID", value.Prod_ID)
-			passedValue.UnitsPerContainerNr = value.UnitsPerContainerNr
-			passedValue.OriginalValues.Add("UnitsPerContainerNr", value.UnitsPerContainerNr)
-			passedValue.ContainerSizeCd = value.ContainerSizeCd
-			passedValue.OriginalValues.Add("ContainerSizeCd", value.ContainerSizeCd)
-			passedValue.FIDc = value.FIDc
-			passedValue.OriginalValues.Add("FIDc", value.FIDc)
-			passedValue.PreparedSizeNr = value.PreparedSizeNr
-			passedValue.OriginalValues.Add("PreparedSizeNr", value.PreparedSizeNr)
-			passedValue.OPCon_ID = value.OPCon_ID
-			passedValue.OriginalValues.Add("OPCon_ID", value.OPCon_ID)
-			passedValue.OPCon_OptEquivalentRt = value.OPCon_OptEquivalentRt
-			passedValue.OriginalValues.Add("OPCon_OptEquivalentRt", value.OPCon_OptEquivalentRt)
-			passedValue.MaxOverridePriceAmt = value.MaxOverridePriceAmt
-			passedValue.OriginalValues.Add("MaxOverridePriceAmt", value.MaxOverridePriceAmt)
-			passedValue.InsertStfpID = value.InsertStfpID
-			passedValue.OriginalValues.Add("InsertStfpID", value.InsertStfpID)
-			passedValue.InsertDt = value.InsertDt
-			passedValue.OriginalValues.Add("InsertDt", value.InsertDt)
+			clientContainer.ID = value.ID
+			clientContainer.OriginalValues.Add("ID", value.ID)
+			clientContainer.Prod_ID = value.Prod_ID
+			clientContainer.OriginalValues.Add("Prod_ID", value.Prod_ID)
+			clientContainer.UnitsPerContainerNr = value.UnitsPerContainerNr
+			clientContainer.OriginalValues.Add("UnitsPerContainerNr", value.UnitsPerContainerNr)
+			clientContainer.ContainerSizeCd = value.ContainerSizeCd
+			clientContainer.OriginalValues.Add("ContainerSizeCd", value.ContainerSizeCd)
+			clientContainer.FIDc = value.FIDc
+			clientContainer.OriginalValues.Add("FIDc", value.FIDc)
+			clientContainer.PreparedSizeNr = value.PreparedSizeNr
+			clientContainer.OriginalValues.Add("PreparedSizeNr", value.PreparedSizeNr)
+			clientContainer.OPCon_ID = value.OPCon_ID
+			clientContainer.OriginalValues.Add("OPCon_ID", value.OPCon_ID)
+			clientContainer.OPCon_OptEquivalentRt = value.OPCon_OptEquivalentRt
+			clientContainer.OriginalValues.Add("OPCon_OptEquivalentRt", value.OPCon_OptEquivalentRt)
+			clientContainer.MaxOverridePriceAmt = value.MaxOverridePriceAmt
+			clientContainer.OriginalValues.Add("MaxOverridePriceAmt", value.MaxOverridePriceAmt)
+			clientContainer.InsertStfpID = value.InsertStfpID
+			clientContainer.OriginalValues.Add("InsertStfpID", value.InsertStfpID)
+			clientContainer.InsertDt = value.InsertDt
+			clientContainer.OriginalValues.Add("InsertDt", value.InsertDt)
 			' ToLocalTime treats an Unspecified Kind as UTC, which matches values stamped with
 			' UtcNow on save.
-			passedValue.LocalInsertDt = value.InsertDt.ToLocalTime()
-			passedValue.ModifyStfpID = value.ModifyStfpID
-			passedValue.OriginalValues.Add("ModifyStfpID", value.ModifyStfpID)
-			passedValue.ModifiedUserName = GetUserName(value.ModifyStfpID)
-			passedValue.ModifyDt = value.ModifyDt
-			passedValue.OriginalValues.Add("ModifyDt", value.ModifyDt)
+			clientContainer.LocalInsertDt = value.InsertDt.ToLocalTime()
+			clientContainer.ModifyStfpID = value.ModifyStfpID
+			clientContainer.OriginalValues.Add("ModifyStfpID", value.ModifyStfpID)
+			clientContainer.ModifiedUserName = GetUserName(value.ModifyStfpID)
+			clientContainer.ModifyDt = value.ModifyDt
+			clientContainer.OriginalValues.Add("ModifyDt", value.ModifyDt)
 			' ModifiedDate formats the stored value and LocalModifiedDate the converted one, so
 			' near midnight they can show different days. The "/" in the format becomes the
 			' current culture's date separator.
-			passedValue.ModifiedDate = value.ModifyDt.ToString("MM/dd/yyyy")
-			passedValue.LocalModifiedDt = value.ModifyDt.ToLocalTime()
-			passedValue.LocalModifiedDate = value.ModifyDt.ToLocalTime().ToString("MM/dd/yyyy")
-			passedValue.DirectShipCandidateIn = value.DirectShipCandidateIn
-			passedValue.OriginalValues.Add("DirectShipCandidateIn", value.DirectShipCandidateIn)
-			passedValue.PriceResendIn = value.PriceResendIn
-			passedValue.OriginalValues.Add("PriceResendIn", value.PriceResendIn)
-			passedValue.CombineAverageIn = value.CombineAverageIn
-			passedValue.OriginalValues.Add("CombineAverageIn", value.CombineAverageIn)
-			passedValue.ProrateToZeroIn = value.ProrateToZeroIn
-			passedValue.OriginalValues.Add("ProrateToZeroIn", value.ProrateToZeroIn)
-			passedValue.Prorate2Pct = value.Prorate2Pct
-			passedValue.OriginalValues.Add("Prorate2Pct", value.Prorate2Pct)
-			passedValue.Prorate1Pct = value.Prorate1Pct
-			passedValue.OriginalValues.Add("Prorate1Pct", value.Prorate1Pct)
+			clientContainer.ModifiedDate = value.ModifyDt.ToString("MM/dd/yyyy")
+			clientContainer.LocalModifiedDt = value.ModifyDt.ToLocalTime()
+			clientContainer.LocalModifiedDate = value.ModifyDt.ToLocalTime().ToString("MM/dd/yyyy")
+			clientContainer.DirectShipCandidateIn = value.DirectShipCandidateIn
+			clientContainer.OriginalValues.Add("DirectShipCandidateIn", value.DirectShipCandidateIn)
+			clientContainer.PriceResendIn = value.PriceResendIn
+			clientContainer.OriginalValues.Add("PriceResendIn", value.PriceResendIn)
+			clientContainer.CombineAverageIn = value.CombineAverageIn
+			clientContainer.OriginalValues.Add("CombineAverageIn", value.CombineAverageIn)
+			clientContainer.ProrateToZeroIn = value.ProrateToZeroIn
+			clientContainer.OriginalValues.Add("ProrateToZeroIn", value.ProrateToZeroIn)
+			clientContainer.Prorate2Pct = value.Prorate2Pct
+			clientContainer.OriginalValues.Add("Prorate2Pct", value.Prorate2Pct)
+			clientContainer.Prorate1Pct = value.Prorate1Pct
+			clientContainer.OriginalValues.Add("Prorate1Pct", value.Prorate1Pct)
 			' EffectiveDt holds local time, while EffectiveDtAsSaved keeps the stored value for
 			' the comparison in BusinessToService.
-			passedValue.EffectiveDt = value.EffectiveDt.ToLocalTime()
-			passedValue.EffectiveDtAsSaved = value.EffectiveDt
+			clientContainer.EffectiveDt = value.EffectiveDt.ToLocalTime()
+			clientContainer.EffectiveDtAsSaved = value.EffectiveDt
 			' This is the date part of the stored value, not the local one. At UTC-5, 02:00 stored
 			' is 21:00 the day before, so EffectiveDtDate and EffectiveDt.Date can differ.
-			passedValue.EffectiveDtDate = value.EffectiveDt.Date
+			clientContainer.EffectiveDtDate = value.EffectiveDt.Date
 			' The local value is recorded here, unlike InsertDt and ModifyDt, so it compares
 			' directly with the EffectiveDt the user edits.
-			passedValue.OriginalValues.Add("EffectiveDt", passedValue.EffectiveDt)
-			passedValue.EndDt = value.EndDt.ToLocalTime()
-			passedValue.EndDtAsSaved = value.EndDt
-			passedValue.EndDtDate = value.EndDt.Date
-			passedValue.OriginalValues.Add("EndDt", passedValue.EndDt)
-			passedValue.MinOverridePriceAmt = value.MinOverridePriceAmt
-			passedValue.OriginalValues.Add("MinOverridePriceAmt", value.MinOverridePriceAmt)
-			passedValue.AllowWithInfantIn = value.AllowWithInfantIn
-			passedValue.OriginalValues.Add("AllowWithInfantIn", value.AllowWithInfantIn)
+			clientContainer.OriginalValues.Add("EffectiveDt", clientContainer.EffectiveDt)
+			clientContainer.EndDt = value.EndDt.ToLocalTime()
+			clientContainer.EndDtAsSaved = value.EndDt
+			clientContainer.EndDtDate = value.EndDt.Date
+			clientContainer.OriginalValues.Add("EndDt", clientContainer.EndDt)
+			clientContainer.MinOverridePriceAmt = value.MinOverridePriceAmt
+			clientContainer.OriginalValues.Add("MinOverridePriceAmt", value.MinOverridePriceAmt)
+			clientContainer.AllowWithInfantIn = value.AllowWithInfantIn
+			clientContainer.OriginalValues.Add("AllowWithInfantIn", value.AllowWithInfantIn)
 
-			passedValue.cContainerPeerGroupList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cContainerPeerGroup)(service.Translate(Of [Interface].BusinessEntities.cContainerPeerGroup())(value.ContainerPeerGroupList))
+			clientContainer.cContainerPeerGroupList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cContainerPeerGroup)(service.Translate(Of [Interface].BusinessEntities.cContainerPeerGroup())(value.ContainerPeerGroupList))
 
-			passedValue.cContainerPeerGroupDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cContainerPeerGroup)(service.Translate(Of [Interface].BusinessEntities.cContainerPeerGroup())(value.ContainerPeerGroupDeletedList))
+			clientContainer.cContainerPeerGroupDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cContainerPeerGroup)(service.Translate(Of [Interface].BusinessEntities.cContainerPeerGroup())(value.ContainerPeerGroupDeletedList))
 
 			' Loop and translate all product
-			passedValue.cDetailProductList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cDetailProduct)(service.Translate(Of [Interface].BusinessEntities.cDetailProduct())(value.DetailProductList))
+			clientContainer.cDetailProductList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cDetailProduct)(service.Translate(Of [Interface].BusinessEntities.cDetailProduct())(value.DetailProductList))
 
 			' Loop and translate all deleted product
-			passedValue.cDetailProductDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cDetailProduct)(service.Translate(Of [Interface].BusinessEntities.cDetailProduct())(value.DetailProductDeletedList))
+			clientContainer.cDetailProductDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cDetailProduct)(service.Translate(Of [Interface].BusinessEntities.cDetailProduct())(value.DetailProductDeletedList))
 
-			Return passedValue
+			Return clientContainer
 		End Function
 
 #End Region

@@ -70,7 +70,7 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 		''' gets the user name
 		''' </summary>
 		Private Function GetUserName(ByVal id As Guid) As String
-			Dim passedValue As String = String.Empty
+			Dim userName As String = String.Empty
 
 			' The user map is fetched at most once per instance unless the service returns
 			' Nothing, in which case it is fetched again next time.
@@ -81,10 +81,10 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
 			' An ID missing from the map, such as Guid.Empty, gives an empty name.
 			If _users IsNot Nothing Then
 				If _users.ContainsKey(id) = True Then
-					passedValue = _users(id)
+					userName = _users(id)
 				End If
 			End If
-			Return passedValue
+			Return userName
 		End Function
 
 #End Region
@@ -96,48 +96,48 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
         Protected Overrides Function BusinessToService(ByVal service As IEntityTranslatorService, ByVal value As [Interface].BusinessEntities.cProduct) As Services.FoodManagement.BusinessObjects.Product
             ' ToArray is called on both container lists, so neither may be Nothing, though either
             ' may be empty. Deleted containers travel with the live ones.
-            Dim passedValue As New Services.FoodManagement.BusinessObjects.Product
-            passedValue.isNew = value.isNew
-            passedValue.isChanged = value.isChanged
-            passedValue.ID = value.ID
-            passedValue.FC_ID = value.FC_ID
-            passedValue.Name = value.Name
-            passedValue.SubCategoryNr = value.SubCategoryNr
-            passedValue.UOMCd = value.UOMCd
-            passedValue.DecimalBasedIssuanceCd = value.DecimalBasedIssuanceCd
-            passedValue.FormulaTypeCd = value.FormulaTypeCd
-            passedValue.InfantFoodIn = value.InfantFoodIn
-            passedValue.AutoSplitAcrossFIIn = value.AutoSplitAcrossFIIn
-            passedValue.Man_ID = value.Man_ID
-            passedValue.MinimumIssuanceNr = value.MinimumIssuanceNr
-            passedValue.MultiplierIssuanceNr = value.MultiplierIssuanceNr
-            passedValue.BundlePreferenceNr = value.BundlePreferenceNr
+            Dim svcProduct As New Services.FoodManagement.BusinessObjects.Product
+            svcProduct.isNew = value.isNew
+            svcProduct.isChanged = value.isChanged
+            svcProduct.ID = value.ID
+            svcProduct.FC_ID = value.FC_ID
+            svcProduct.Name = value.Name
+            svcProduct.SubCategoryNr = value.SubCategoryNr
+            svcProduct.UOMCd = value.UOMCd
+            svcProduct.DecimalBasedIssuanceCd = value.DecimalBasedIssuanceCd
+            svcProduct.FormulaTypeCd = value.FormulaTypeCd
+            svcProduct.InfantFoodIn = value.InfantFoodIn
+            svcProduct.AutoSplitAcrossFIIn = value.AutoSplitAcrossFIIn
+            svcProduct.Man_ID = value.Man_ID
+            svcProduct.MinimumIssuanceNr = value.MinimumIssuanceNr
+            svcProduct.MultiplierIssuanceNr = value.MultiplierIssuanceNr
+            svcProduct.BundlePreferenceNr = value.BundlePreferenceNr
 
             ' Insert stamps are set only for new records. Existing rows resend their stored insert
             ' staff and time.
             If value.isNew = True Then
-                passedValue.InsertStfpID = GetStfpID()
+                svcProduct.InsertStfpID = GetStfpID()
             Else
-                passedValue.InsertStfpID = value.InsertStfpID
+                svcProduct.InsertStfpID = value.InsertStfpID
             End If
             If value.isNew = True Then
-                passedValue.InsertDt = DateTime.UtcNow
+                svcProduct.InsertDt = DateTime.UtcNow
             Else
-                passedValue.InsertDt = value.InsertDt
+                svcProduct.InsertDt = value.InsertDt
             End If
 
             ' New records also get modify stamps. Separate UtcNow reads can leave InsertDt and
             ' ModifyDt a few ticks apart.
             If value.isChanged = True Or value.isNew = True Then
-                passedValue.ModifyStfpID = GetStfpID()
+                svcProduct.ModifyStfpID = GetStfpID()
             Else
-                passedValue.ModifyStfpID = value.ModifyStfpID
+                svcProduct.ModifyStfpID = value.ModifyStfpID
             End If
 
             If value.isChanged = True Or value.isNew = True Then
-                passedValue.ModifyDt = DateTime.UtcNow
+                svcProduct.ModifyDt = DateTime.UtcNow
             Else
-                passedValue.ModifyDt = value.ModifyDt
+                svcProduct.ModifyDt = value.ModifyDt
             End If
 
             ' EffectiveDt holds the saved value converted to local time. If it is unchanged, the
@@ -145,106 +145,106 @@ Namespace TALMEBEX.FoodManagement.Food.EntityTranslators
             ' For example, 05:00 saved shows as 00:00 at UTC-5 and goes back as 05:00. An edited
             ' value is sent as entered.
             If value.EffectiveDtAsSaved.ToLocalTime().Equals(value.EffectiveDt) Then
-                passedValue.EffectiveDt = value.EffectiveDtAsSaved
+                svcProduct.EffectiveDt = value.EffectiveDtAsSaved
             Else
-                passedValue.EffectiveDt = value.EffectiveDt
+                svcProduct.EffectiveDt = value.EffectiveDt
             End If
             ' The end date follows the same rule as the effective date.
             If value.EndDtAsSaved.ToLocalTime.Equals(value.EndDt) Then
-                passedValue.EndDt = value.EndDtAsSaved
+                svcProduct.EndDt = value.EndDtAsSaved
             Else
-                passedValue.EndDt = value.EndDt
+                svcProduct.EndDt = value.EndDt
             End If
-            passedValue.ShortName = value.ShortName
+            svcProduct.ShortName = value.ShortName
 
             ' Loop and translate all product
-            passedValue.ProdContainerList = service.Translate(Of Services.FoodManagement.BusinessObjects.ProdContainer())(value.cProdContainerList.ToArray)
+            svcProduct.ProdContainerList = service.Translate(Of Services.FoodManagement.BusinessObjects.ProdContainer())(value.cProdContainerList.ToArray)
 
             ' Loop and translate all deleted product
-            passedValue.ProdContainerDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.ProdContainer())(value.cProdContainerDeletedList.ToArray)
+            svcProduct.ProdContainerDeletedList = service.Translate(Of Services.FoodManagement.BusinessObjects.ProdContainer())(value.cProdContainerDeletedList.ToArray)
 
-            Return passedValue
+            Return svcProduct
         End Function
 		''' <summary>
 		''' Overridden Service to Business Function
 		''' </summary>
         Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As Services.FoodManagement.BusinessObjects.Product) As [Interface].BusinessEntities.cProduct
 
-            Dim passedValue As New [Interface].BusinessEntities.cProduct
+            Dim clientProduct As New [Interface].BusinessEntities.cProduct
             ' Clear out the old original values
-            passedValue.OriginalValues.Clear()
+            clientProduct.OriginalValues.Clear()
 
             ' Every loaded field is copied and also stored in OriginalValues as the baseline for
             ' change detection.
-            passedValue.ID = value.ID
-            passedValue.OriginalValues.Add("ID", value.ID)
-            passedValue.FC_ID = value.FC_ID
-            passedValue.OriginalValues.Add("FC_ID", value.FC_ID)
-            passedValue.Name = value.Name
-            passedValue.OriginalValues.Add("Name", value.Name)
-            passedValue.SubCategoryNr = value.SubCategoryNr
-            passedValue.OriginalValues.Add("SubCategoryNr", value.SubCategoryNr)
-            passedValue.UOMCd = value.UOMCd
-            passedValue.OriginalValues.Add("UOMCd", value.UOMCd)
-            passedValue.DecimalBasedIssuanceCd = value.DecimalBasedIssuanceCd
-            passedValue.OriginalValues.Add("DecimalBasedIssuanceCd", value.DecimalBasedIssuanceCd)
-            passedValue.FormulaTypeCd = value.FormulaTypeCd
-            passedValue.OriginalValues.Add("FormulaTypeCd", value.FormulaTypeCd)
-            passedValue.InfantFoodIn = value.InfantFoodIn
-            passedValue.OriginalValues.Add("InfantFoodIn", value.InfantFoodIn)
-            passedValue.AutoSplitAcrossFIIn = value.AutoSplitAcrossFIIn
-            passedValue.OriginalValues.Add("AutoSplitAcrossFIIn", value.AutoSplitAcrossFIIn)
-            passedValue.Man_ID = value.Man_ID
-            passedValue.OriginalValues.Add("Man_ID", value.Man_ID)
-            passedValue.MinimumIssuanceNr = value.MinimumIssuanceNr
-            passedValue.OriginalValues.Add("MinimumIssuanceNr", value.MinimumIssuanceNr)
-            passedValue.MultiplierIssuanceNr = value.MultiplierIssuanceNr
-            passedValue.OriginalValues.Add("MultiplierIssuanceNr", value.MultiplierIssuanceNr)
-            passedValue.BundlePreferenceNr = value.BundlePreferenceNr
-            passedValue.OriginalValues.Add("BundlePreferenceNr", value.BundlePreferenceNr)
+            clientProduct.ID = value.ID
+            clientProduct.OriginalValues.Add("ID", value.ID)
+            clientProduct.FC_ID = value.FC_ID
+            clientProduct.OriginalValues.Add("FC_ID", value.FC_ID)
+            clientProduct.Name = value.Name
+            clientProduct.OriginalValues.Add("Name", value.Name)
+            clientProduct.SubCategoryNr = value.SubCategoryNr
+            clientProduct.OriginalValues.Add("SubCategoryNr", value.SubCategoryNr)
+            clientProduct.UOMCd = value.UOMCd
+            clientProduct.OriginalValues.Add("UOMCd", value.UOMCd)
+            clientProduct.DecimalBasedIssuanceCd = value.DecimalBasedIssuanceCd
+            clientProduct.OriginalValues.Add("DecimalBasedIssuanceCd", value.DecimalBasedIssuanceCd)
+            clientProduct.FormulaTypeCd = value.FormulaTypeCd
+            clientProduct.OriginalValues.Add("FormulaTypeCd", value.FormulaTypeCd)
+            clientProduct.InfantFoodIn = value.InfantFoodIn
+            clientProduct.OriginalValues.Add("InfantFoodIn", value.InfantFoodIn)
+            clientProduct.AutoSplitAcrossFIIn = value.AutoSplitAcrossFIIn
+            clientProduct.OriginalValues.Add("AutoSplitAcrossFIIn", value.AutoSplitAcrossFIIn)
+            clientProduct.Man_ID = value.Man_ID
+            clientProduct.OriginalValues.Add("Man_ID", value.Man_ID)
+            clientProduct.MinimumIssuanceNr = value.MinimumIssuanceNr
+            clientProduct.OriginalValues.Add("MinimumIssuanceNr", value.MinimumIssuanceNr)
+            clientProduct.MultiplierIssuanceNr = value.MultiplierIssuanceNr
+            clientProduct.OriginalValues.Add("MultiplierIssuanceNr", value.MultiplierIssuanceNr)
+            clientProduct.BundlePreferenceNr = value.BundlePreferenceNr
+            clientProduct.OriginalValues.Add("BundlePreferenceNr", value.BundlePreferenceNr)
 
-            passedValue.InsertStfpID = value.InsertStfpID
-            passedValue.OriginalValues.Add("InsertStfpID", value.InsertStfpID)
-            passedValue.InsertDt = value.InsertDt
-            passedValue.OriginalValues.Add("InsertDt", value.InsertDt)
+            clientProduct.InsertStfpID = value.InsertStfpID
+            clientProduct.OriginalValues.Add("InsertStfpID", value.InsertStfpID)
+            clientProduct.InsertDt = value.InsertDt
+            clientProduct.OriginalValues.Add("InsertDt", value.InsertDt)
             ' ToLocalTime treats an Unspecified Kind as UTC, matching the UtcNow stamps written on
             ' save.
-            passedValue.LocalInsertDt = value.InsertDt.ToLocalTime()
+            clientProduct.LocalInsertDt = value.InsertDt.ToLocalTime()
 
-            passedValue.ModifyStfpID = value.ModifyStfpID
-            passedValue.OriginalValues.Add("ModifyStfpID", value.ModifyStfpID)
-            passedValue.ModifiedUserName = GetUserName(value.ModifyStfpID)
-            passedValue.ModifyDt = value.ModifyDt
-            passedValue.OriginalValues.Add("ModifyDt", value.ModifyDt)
+            clientProduct.ModifyStfpID = value.ModifyStfpID
+            clientProduct.OriginalValues.Add("ModifyStfpID", value.ModifyStfpID)
+            clientProduct.ModifiedUserName = GetUserName(value.ModifyStfpID)
+            clientProduct.ModifyDt = value.ModifyDt
+            clientProduct.OriginalValues.Add("ModifyDt", value.ModifyDt)
             ' This is the stored value formatted without conversion, while LocalModifiedDate uses
             ' local time, so the two can name different days. The "/" follows the current
             ' culture's date separator.
-            passedValue.ModifiedDate = value.ModifyDt.ToString("MM/dd/yyyy")
-            passedValue.LocalModifiedDt = value.ModifyDt.ToLocalTime()
-            passedValue.LocalModifiedDate = value.ModifyDt.ToLocalTime().ToString("MM/dd/yyyy")
+            clientProduct.ModifiedDate = value.ModifyDt.ToString("MM/dd/yyyy")
+            clientProduct.LocalModifiedDt = value.ModifyDt.ToLocalTime()
+            clientProduct.LocalModifiedDate = value.ModifyDt.ToLocalTime().ToString("MM/dd/yyyy")
 
-            passedValue.EffectiveDt = value.EffectiveDt.ToLocalTime()
-            passedValue.EffectiveDtAsSaved = value.EffectiveDt
+            clientProduct.EffectiveDt = value.EffectiveDt.ToLocalTime()
+            clientProduct.EffectiveDtAsSaved = value.EffectiveDt
             ' This takes the date of the stored value, not the local one. At UTC-5, 02:00 stored
             ' becomes 21:00 on the previous day, so this can differ from EffectiveDt.Date.
-            passedValue.EffectiveDtDate = value.EffectiveDt.Date
+            clientProduct.EffectiveDtDate = value.EffectiveDt.Date
             ' The recorded original is the local value, matching what the user edits. InsertDt and
             ' ModifyDt are recorded unconverted.
-            passedValue.OriginalValues.Add("EffectiveDt", passedValue.EffectiveDt)
-            passedValue.EndDt = value.EndDt.ToLocalTime()
-            passedValue.EndDtAsSaved = value.EndDt
-            passedValue.EndDtDate = value.EndDt.Date
-            passedValue.OriginalValues.Add("EndDt", passedValue.EndDt)
-            passedValue.ShortName = value.ShortName
-            passedValue.OriginalValues.Add("ShortName", value.ShortName)
+            clientProduct.OriginalValues.Add("EffectiveDt", clientProduct.EffectiveDt)
+            clientProduct.EndDt = value.EndDt.ToLocalTime()
+            clientProduct.EndDtAsSaved = value.EndDt
+            clientProduct.EndDtDate = value.EndDt.Date
+            clientProduct.OriginalValues.Add("EndDt", clientProduct.EndDt)
+            clientProduct.ShortName = value.ShortName
+            clientProduct.OriginalValues.Add("ShortName", value.ShortName)
 
             ' Loop and translate all product
-            passedValue.cProdContainerList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cProdContainer)(service.Translate(Of [Interface].BusinessEntities.cProdContainer())(value.ProdContainerList))
+            clientProduct.cProdContainerList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cProdContainer)(service.Translate(Of [Interface].BusinessEntities.cProdContainer())(value.ProdContainerList))
 
             ' Loop and translate all deleted product
-            passedValue.cProdContainerDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cProdContainer)(service.Translate(Of [Interface].BusinessEntities.cProdContainer())(value.ProdContainerDeletedList))
+            clientProduct.cProdContainerDeletedList = New Infrastructure.Interface.BusinessEntities.ClientList(Of [Interface].BusinessEntities.cProdContainer)(service.Translate(Of [Interface].BusinessEntities.cProdContainer())(value.ProdContainerDeletedList))
 
-            Return passedValue
+            Return clientProduct
         End Function
 
 #End Region
