@@ -245,12 +245,12 @@ Namespace BusinessEntities
          ' The check is skipped when the derived price is zero or negative. Both sides are rounded
          ' to 4 places, so 2.50004 and 2.50000 match. The parameter is the expected price.
          If _containerDerivedPriceForCVV > 0D Then
-            Dim temp As Decimal = Math.Round(_PriceAmt, 4)
-            Dim temp2 As Decimal = Math.Round(_containerDerivedPriceForCVV, 4)
-            If temp <> temp2 Then
+            Dim roundedPrice As Decimal = Math.Round(_PriceAmt, 4)
+            Dim roundedDerivedPrice As Decimal = Math.Round(_containerDerivedPriceForCVV, 4)
+            If roundedPrice <> roundedDerivedPrice Then
 
                Dim Parms As New List(Of String)
-               Parms.Add(temp2.ToString)
+               Parms.Add(roundedDerivedPrice.ToString)
                results.AddResult(New WICValidationResult(Parms, "30016", _
                    Me, "Price For Peer Group", Nothing, Nothing))
             End If
