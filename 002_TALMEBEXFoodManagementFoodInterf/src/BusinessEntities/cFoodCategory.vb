@@ -220,40 +220,40 @@ Public Overloads Sub Validate(ByVal results As ValidationResults)
             'Category Name
             If String.IsNullOrEmpty(_Name) OrElse String.IsNullOrEmpty(_Name.Trim) Then
                 ' A name of only spaces counts as missing, the same as null or empty.
-                Dim dict As New List(Of String)
-                dict.Add("Category Name")
-                results.AddResult(New WICValidationResult(dict, "9001", Me, "Category Name", Nothing, Nothing))
+                Dim parameters As New List(Of String)
+                parameters.Add("Category Name")
+                results.AddResult(New WICValidationResult(parameters, "9001", Me, "Category Name", Nothing, Nothing))
             End If
 
             ''Category Number
             If Me._CategoryAssigned = False Then
                 ' This check looks only at the assigned flag, not at the number's value. A new
                 ' category fails here until CategoryAssigned is set to True.
-                Dim dict As New List(Of String)
-                dict.Add("Category Number")
-                results.AddResult(New WICValidationResult(dict, "9001", Me, "Category Number", Nothing, Nothing))
+                Dim parameters As New List(Of String)
+                parameters.Add("Category Number")
+                results.AddResult(New WICValidationResult(parameters, "9001", Me, "Category Number", Nothing, Nothing))
             End If
 
             ''Receipt Name
             If String.IsNullOrWhiteSpace(_ShortName) Then
-                Dim dict As New List(Of String)
-                dict.Add("Receipt Name")
-                results.AddResult(New WICValidationResult(dict, "9001", Me, "Receipt Name", Nothing, Nothing))
+                Dim parameters As New List(Of String)
+                parameters.Add("Receipt Name")
+                results.AddResult(New WICValidationResult(parameters, "9001", Me, "Receipt Name", Nothing, Nothing))
             End If
 
             'Changed on 3/25/13
             If Not (Me.EffectiveDate.HasValue) OrElse Me.EffectiveDate.Value = DateTimeOffset.MinValue Then
                 ' EffectiveDate is already Nothing when the stored date is Date.MinValue, so the
                 ' HasValue test catches an unset date.
-                Dim dict As New List(Of String)
-                dict.Add("Effective Date")
-                results.AddResult(New WICValidationResult(dict, "9001", Me, "Effective Date", Nothing, Nothing))
+                Dim parameters As New List(Of String)
+                parameters.Add("Effective Date")
+                results.AddResult(New WICValidationResult(parameters, "9001", Me, "Effective Date", Nothing, Nothing))
             End If
             'Changed on 3/25/13
             If Not (Me.EndDate.HasValue) OrElse Me.EndDate.Value = DateTimeOffset.MinValue Then
-                Dim dict As New List(Of String)
-                dict.Add("End Date")
-                results.AddResult(New WICValidationResult(dict, "9001", Me, "End Date", Nothing, Nothing))
+                Dim parameters As New List(Of String)
+                parameters.Add("End Date")
+                results.AddResult(New WICValidationResult(parameters, "9001", Me, "End Date", Nothing, Nothing))
             End If
 
             'Effective Date and End Date Required which happens in above code....
@@ -266,44 +266,44 @@ Public Overloads Sub Validate(ByVal results As ValidationResults)
                     ' Equal effective and end dates are allowed. Only an effective date strictly
                     ' after the end date is an error.
                     If Me.EffectiveDate.Value > Me.EndDate.Value Then
-                        Dim dict As New List(Of String)
-                        dict.Add("End Date")
-                        dict.Add("Effective Date")
-                        results.AddResult(New WICValidationResult(dict, "9097", Me, "End Date", "Effective Date",
+                        Dim parameters As New List(Of String)
+                        parameters.Add("End Date")
+                        parameters.Add("Effective Date")
+                        results.AddResult(New WICValidationResult(parameters, "9097", Me, "End Date", "Effective Date",
                                                                   Nothing))
                     End If
                     ''Subcategory Effective date must be greater than or equal to category effective date
-                    Dim tempDate As IEnumerable(Of cProduct) = Nothing
+                    Dim subcategories As IEnumerable(Of cProduct) = Nothing
                     ' Only the date parts are compared, and products with no effective date are
                     ' skipped.
-                    tempDate = (From Item In Me.cProductList _
+                    subcategories = (From Item In Me.cProductList _
                                 Where Item.EffectiveDate.HasValue AndAlso Item.EffectiveDate.Value.Date < Me.EffectiveDate.Value.Date)
-                    If tempDate IsNot Nothing AndAlso tempDate.Count > 0 Then
+                    If subcategories IsNot Nothing AndAlso subcategories.Count > 0 Then
                         ' The message names the earliest date among the offending subcategories.
                         ' It is taken from EffectiveDtDate, not EffectiveDate.
-                        Dim earliestDate As Date = tempDate.Min(Function(prod) prod.EffectiveDtDate)
-                        Dim dict As New List(Of String)
-                        dict.Add("Category's Effective Date")
-                        dict.Add("Subcategory's Effective Date " & earliestDate.Date.ToString("MM/dd/yyyy"))
-                        results.AddResult(New WICValidationResult(dict, "9059", Me, "Category's Effective Date",
+                        Dim earliestDate As Date = subcategories.Min(Function(prod) prod.EffectiveDtDate)
+                        Dim parameters As New List(Of String)
+                        parameters.Add("Category's Effective Date")
+                        parameters.Add("Subcategory's Effective Date " & earliestDate.Date.ToString("MM/dd/yyyy"))
+                        results.AddResult(New WICValidationResult(parameters, "9059", Me, "Category's Effective Date",
                                                                   "Subcategory's Effective Date " & earliestDate.ToString("MM/dd/yyyy"),
                                                                   Nothing))
 
                     End If
                     ''Subcategory End date must be less than or equal to category's end date
-                    tempDate = Nothing
+                    subcategories = Nothing
                     ' Code 9097 is also used for the effective-after-end error above. The member
                     ' names passed with it tell the two cases apart.
-                    tempDate = (From Item In Me.cProductList _
+                    subcategories = (From Item In Me.cProductList _
                                 Where Item.EndDate.HasValue AndAlso Item.EndDate.Value.Date > Me.EndDate.Value.Date)
-                    If tempDate IsNot Nothing AndAlso tempDate.Count > 0 Then
+                    If subcategories IsNot Nothing AndAlso subcategories.Count > 0 Then
                         ' The message names the latest date among the offending subcategories,
                         ' taken from EndDtDate.
-                        Dim latestDate As Date = tempDate.Max(Function(prod) prod.EndDtDate)
-                        Dim dict As New List(Of String)
-                        dict.Add("Category's End Date")
-                        dict.Add("Subcategory's End Date " & latestDate.Date.ToString("MM/dd/yyyy"))
-                        results.AddResult(New WICValidationResult(dict, "9097", Me, "Category's End Date",
+                        Dim latestDate As Date = subcategories.Max(Function(prod) prod.EndDtDate)
+                        Dim parameters As New List(Of String)
+                        parameters.Add("Category's End Date")
+                        parameters.Add("Subcategory's End Date " & latestDate.Date.ToString("MM/dd/yyyy"))
+                        results.AddResult(New WICValidationResult(parameters, "9097", Me, "Category's End Date",
                                                                   "Subcategory's End Date " & latestDate.ToString("MM/dd/yyyy"),
                                                                   Nothing))
                     End If
