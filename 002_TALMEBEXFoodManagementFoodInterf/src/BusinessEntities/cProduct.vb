@@ -543,7 +543,7 @@ Namespace BusinessEntities
                 ' Any container that starts before the product's effective date is an error,
                 ' compared by day. The message carries the earliest such start date, formatted
                 ' MM/dd/yyyy whatever the user's culture.
-                cProdContcheck = From Item As cProdContainer In Me.cProdContainerList Where Item.EffectiveDate.HasValue AndAlso CDate(Item.EffectiveDate.Value.Date) < CDate(Me.EffectiveDate).Date
+                cProdContcheck = From Item As cProdContainer In Me.cProdContainerList Where Item.EffectiveDate.HasValue AndAlso Item.EffectiveDate.Value.Date < CDate(Me.EffectiveDate).Date
                 If Not cProdContcheck Is Nothing AndAlso cProdContcheck.Count > 0 Then
                     Dim minimumContainerDate As Date = cProdContcheck.Min(Function(Item As cProdContainer) Item.EffectiveDtDate)
                     ValidationList = New List(Of String)
@@ -556,7 +556,7 @@ Namespace BusinessEntities
                 cProdContcheck = Nothing
                 ' Any container that ends after the product's end date is an error. The message
                 ' carries the latest such end date.
-                cProdContcheck = From Item As cProdContainer In Me.cProdContainerList Where Item.EndDate.HasValue AndAlso CDate(Item.EndDate.Value.Date) > CDate(Me.EndDate)
+                cProdContcheck = From Item As cProdContainer In Me.cProdContainerList Where Item.EndDate.HasValue AndAlso Item.EndDate.Value.Date > CDate(Me.EndDate)
                 If Not cProdContcheck Is Nothing AndAlso cProdContcheck.Count > 0 Then
                     Dim maximumContainerDate As Date = cProdContcheck.Max(Function(Item As cProdContainer) Item.EndDtDate)
                     ValidationList = New List(Of String)
@@ -576,7 +576,7 @@ Namespace BusinessEntities
                     ' At least one container must start on or after the product's effective date
                     ' or end on or before its end date. With no containers the query is empty, so
                     ' a non-EBT product with no containers always gets 32012.
-                    cProdContcheck = From Item As cProdContainer In Me.cProdContainerList Where (Item.EffectiveDate.HasValue AndAlso CDate(Item.EffectiveDate.Value.Date) >= CDate(Me.EffectiveDate).Date) OrElse (Item.EndDate.HasValue AndAlso CDate(Item.EndDate.Value.Date) <= CDate(Me.EndDate).Date)
+                    cProdContcheck = From Item As cProdContainer In Me.cProdContainerList Where (Item.EffectiveDate.HasValue AndAlso Item.EffectiveDate.Value.Date >= CDate(Me.EffectiveDate).Date) OrElse (Item.EndDate.HasValue AndAlso Item.EndDate.Value.Date <= CDate(Me.EndDate).Date)
 
                     If cProdContcheck Is Nothing OrElse cProdContcheck.Count = 0 Then
                         'Return Date falls in the containment date range of the container. 
