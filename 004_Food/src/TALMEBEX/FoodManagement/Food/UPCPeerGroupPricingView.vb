@@ -826,11 +826,10 @@ Public Class UPCPeerGroupPricingView
 
         If _presenter.FoodPricingStateType.IsEqual("PCT") Then
             Dim colWidth As Integer
-            ' Column 4 is Std Dev. Under PCT pricing it is hidden, and the grid and its title
-            ' label shrink by its width. For example, an 80 wide column turns a 657 wide grid into
-            ' 577.
-            colWidth = grdPeerGroupPricing.Columns(4).Width
-            grdPeerGroupPricing.Columns(4).Visible = False
+            ' Under PCT pricing the Std Dev column is hidden, and the grid and its title label
+            ' shrink by its width. For example, an 80 wide column turns a 657 wide grid into 577.
+            colWidth = grdPeerGroupPricing.Columns(GridColumn.StandardDev).Width
+            grdPeerGroupPricing.Columns(GridColumn.StandardDev).Visible = False
             Dim newSize As New Size(Me.grdPeerGroupPricing.Width - colWidth, Me.grdPeerGroupPricing.Height)
             Me.grdPeerGroupPricing.Size = newSize
             newSize = New Size(Me.lblPeerGroupPricing.Width - colWidth, Me.lblPeerGroupPricing.Height)
