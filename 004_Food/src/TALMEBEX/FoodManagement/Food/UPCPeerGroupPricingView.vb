@@ -653,10 +653,10 @@ Public Class UPCPeerGroupPricingView
     Private Sub rdoSortBy_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoByUPCNumber.CheckedChanged, rdoByDescription.CheckedChanged
 
         If rdoByUPCNumber.Checked Then
-            ' _currentSort holds 1 for UPC order and 0 for description order. All three detail
+            ' _currentSort holds the DetailProductSortOrder shown. All three detail
             ' lists in every container are sorted, so switching the Include filter keeps the same
             ' order.
-            If _currentSort <> 1 Then
+            If _currentSort <> DetailProductSortOrder.UPC Then
                 Dim prodDtlID As Guid = Guid.Empty
                 If Not CurrentBoundItem Is Nothing Then
                     prodDtlID = CurrentBoundItem.ID
@@ -673,7 +673,7 @@ Public Class UPCPeerGroupPricingView
                     Next
                 Next
 
-                _currentSort = 1
+                _currentSort = DetailProductSortOrder.UPC
                 Me.bsDetailProduct.CurrencyManager.Refresh()
                 bsPeerGroupPricing.CurrencyManager.Refresh()
                 ResetProdDetailPosition(prodDtlID)
@@ -681,7 +681,7 @@ Public Class UPCPeerGroupPricingView
 
             End If
         ElseIf rdoByDescription.Checked Then
-            If _currentSort <> 0 Then
+            If _currentSort <> DetailProductSortOrder.DESCRIPTION Then
                 Dim prodDtlID As Guid = Guid.Empty
                 If Not CurrentBoundItem Is Nothing Then
                     prodDtlID = CurrentBoundItem.ID
@@ -697,7 +697,7 @@ Public Class UPCPeerGroupPricingView
                         Next
                     Next
                 Next
-                _currentSort = 0
+                _currentSort = DetailProductSortOrder.DESCRIPTION
                 Me.bsDetailProduct.CurrencyManager.Refresh()
                 bsPeerGroupPricing.CurrencyManager.Refresh()
                 ResetProdDetailPosition(prodDtlID)
