@@ -226,7 +226,7 @@ Public Class CheckDigitToolPopupPresenter
 
     Public ReadOnly Property GetUPCFormatDescription(ByVal sUPCFormatCode As String) As String
         Get
-            Return _codeService.GetCodeDescription(171, sUPCFormatCode)
+            Return _codeService.GetCodeDescription(CodeController.Interface.BusinessEntities.CodeTypeList.UPCFormat, sUPCFormatCode)
         End Get
     End Property
 
