@@ -113,15 +113,13 @@ Public WriteOnly Property Presenter() As UPCQuickSearchViewPresenter
     End Sub
 
     Private Sub rdoUPC_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdoUPC.CheckedChanged
-        Dim byResult As Boolean = True
-
         ' Setting MaxLength does not shorten existing text, so the box is cleared first. Otherwise
         ' a 25-character description could remain in the 16-character UPC box.
         Me.txtUPCNumber.Text = String.Empty
 
         ' This handler also runs when the UPC button is unchecked, so it covers both buttons. The
         ' first branch runs only when Description is checked.
-        If byResult = Me.rdoDescription.Checked Then
+        If Me.rdoDescription.Checked Then
             _typSearch = "Desc"
             Me.txtUPCNumber.MaxLength = 25
             Me.extBase.SetValueType(Me.txtUPCNumber, AcceptedType.UserDefined)
