@@ -1,8 +1,8 @@
 Namespace Services.FoodManagement.BusinessObjects
 
     ''' <summary>
-    ''' What the Food Management server exchanges for one detail product a p l type (the client maps it 1:1 to
-    ''' its business entity).
+    ''' What the Food Management server exchanges for one APL type of a detail product (the client maps it 1:1
+    ''' to its business entity).
     ''' </summary>
     <Serializable()>
     Public Class DetailProductAPLType

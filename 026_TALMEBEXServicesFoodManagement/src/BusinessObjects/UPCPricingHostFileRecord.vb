@@ -1,7 +1,7 @@
 Namespace Services.FoodManagement.BusinessObjects
 
     ''' <summary>
-    ''' What the Food Management server exchanges for one u p c pricing host file record (the client maps it 1:1
+    ''' What the Food Management server exchanges for one UPC pricing host-file record (the client maps it 1:1
     ''' to its business entity).
     ''' </summary>
     <Serializable()>

@@ -1,8 +1,8 @@
 Namespace Services.FoodManagement.BusinessObjects
 
     ''' <summary>
-    ''' What the Food Management server exchanges for one u p c rebate rate r o (the client maps it 1:1 to its
-    ''' business entity).
+    ''' What the Food Management server exchanges for one UPC rebate rate, read-only (the client maps it 1:1 to
+    ''' its business entity).
     ''' </summary>
     <Serializable()>
     Public Class UPCRebateRateRO
