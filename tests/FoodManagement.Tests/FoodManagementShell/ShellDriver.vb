@@ -244,12 +244,12 @@ Friend Class ShellDriver
 
     Public ReadOnly Property Status As String
         Get
-            Return DirectCast(Shell.Controls.OfType(Of StatusStrip)().Single().Items("lblStatus"), ToolStripItem).Text
+            Return Shell.Controls.OfType(Of StatusStrip)().Single().Items("lblStatus").Text
         End Get
     End Property
 
     Public Sub Save()
-        DirectCast(Shell.Controls.OfType(Of ToolStrip)().First(Function(t) Not TypeOf t Is StatusStrip).Items("btnSave"), ToolStripItem).PerformClick()
+        Shell.Controls.OfType(Of ToolStrip)().First(Function(t) Not TypeOf t Is StatusStrip).Items("btnSave").PerformClick()
         Application.DoEvents()
     End Sub
 
