@@ -49,7 +49,7 @@ Public Class UPCPeerGroupPricingView
         KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
         KeepDataMember(Me.bsProduct, "cProductList")
         KeepDataMember(Me.bsProductContainer, "cProdContainerList")
-        KeepDataMember(Me.bsDetailProduct, "cDetailActiveProductList")
+        KeepDataMember(Me.bsDetailProduct, ACTIVE_DETAIL_LIST)
         KeepDataMember(Me.bsPeerGroupPricing, "cDetailProductPeerGroupList")
 
         ' Set this to false so it can be placed within a windows panel.
