@@ -729,7 +729,6 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' changes and clears the message panel, and Cancel reselects this node and keeps
                 ' the user here.
                 If _foodDatasetEntity.HasChanges() Then
-                    'UPC-8
                     Dim _errorService As IErrorMessageService = Me.WorkItem.Services.Get(Of IErrorMessageService)(True)
                     Dim eMsg = _errorService.GetErrorMessage(9041)
                     Dim dr As DialogResult = MessageBox.Show(eMsg.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
@@ -1033,7 +1032,6 @@ Namespace TALMEBEX.FoodManagement.Food
                         ' The error text uses the item's end date, so this message assumes the
                         ' item has one.
                         If detailProductDescriptionDupe IsNot Nothing AndAlso detailProductDescriptionDupe IsNot item Then
-                            ' 08/24/2013 - FD-1709
                             Dim _errorService1 As IErrorMessageService = Me.WorkItem.Services.Get(Of IErrorMessageService)(True)
                             Dim ecClientlistEndDate = _errorService1.GetErrorMessage(9034)
                             ecClientlistEndDate.PublicErrorDc = String.Format(ecClientlistEndDate.PublicErrorDc, "Detail Product " & item.Description.Trim(), item.EffectiveDtDate.ToString("MM/dd/yyyy"), item.ViewEndDate.Value.Date.ToString("MM/dd/yyyy"))
