@@ -252,7 +252,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 06/15/2010      Created for ID3258, revision d4
+    ''' 06/15/2010      Created
     ''' </history>
     Public Overridable ReadOnly Property DescriptionViewStringWithDate() As String
         Get
@@ -355,7 +355,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 06/15/2010      Created for ID3258, revision d4
+    ''' 06/15/2010      Created
     ''' </history>
     Public Overridable ReadOnly Property UPCViewStringWithDate() As String
         Get
@@ -374,8 +374,8 @@ Public Class cDetailProduct
 
             concatDescAndUPC.Append(" "c, 1)
 
-            ' Description must not be Nothing here; Trim is called on it directly.
-            Dim desc As String = Me._Description.Trim()
+            ' A Description of Nothing is treated as empty.
+            Dim desc As String = If(Me._Description Is Nothing, String.Empty, Me._Description.Trim())
 
             concatDescAndUPC.Append(desc)
 
@@ -503,7 +503,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 6/22/2010     Created for ID3171, revision n5
+    ''' 6/22/2010     Created
     '''     FormulaIn - status is derived in px by checking which formulas are turned on; if the
     '''                 'Formula IN' formula is in the person's PLC/CSA assignments, then this
     '''                 flag is set to 'true'.
@@ -526,7 +526,7 @@ Public Class cDetailProduct
     ''' <returns></returns>
     ''' <remarks></remarks>
     ''' <history>
-    ''' 6/22/2010     Created for ID3171, revision n5
+    ''' 6/22/2010     Created
     '''     FormulaIn - status is derived in px by checking which formulas are turned on; if the
     '''                 'Formula IN' formula is in the person's PLC/CSA assignments, then this
     '''                 flag is set to 'true'.
@@ -609,6 +609,15 @@ Public Class cDetailProduct
                 placeHolders.Add(Me.GetFormattedUPCMinLength.ToString())
 
                 results.AddResult(New WICValidationResult(placeHolders, "9097", Me, "UPC/PLU Number", Nothing, Nothing))
+                Me._StoredUPC = String.Empty
+            ElseIf atLeastOneRuleFails = (Not Me._UPC.Trim.All(Function(ch As Char) ch >= "0"c AndAlso ch <= "9"c)) Then
+                'UPC holds a character that is not a digit, so no check digit can be worked out
+
+                'Cache the placeholders for this particular message's replaceable variables.
+                Dim placeHolders As New List(Of String)
+                placeHolders.Add("UPC/PLU Number")
+
+                results.AddResult(New WICValidationResult(placeHolders, "9011", Me, "UPC/PLU Number", Nothing, Nothing))
                 Me._StoredUPC = String.Empty
             ElseIf atLeastOneRuleFails = (Me._TypeCd = "PLU ") Then
                 'Validate PLU
@@ -726,7 +735,7 @@ Public Class cDetailProduct
                     placeHolders.Add("Units for a CVV detail product")
                     placeHolders.Add("1")
 
-                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Units", Nothing, Nothing))
 
                 End If
 
@@ -776,7 +785,7 @@ Public Class cDetailProduct
                     placeHolders.Add("Benefit Quantity for a CVV detail product")
                     placeHolders.Add("1")
 
-                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                    results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Benefit Quantity", Nothing, Nothing))
 
                 End If
 
@@ -784,7 +793,7 @@ Public Class cDetailProduct
 
         End If
 
-        'Added for ID2349, to give error message when UPC value exists but format is blank.
+        'Give an error message when a format is set but the UPC is blank.
         If Not String.IsNullOrEmpty(Me._TypeCd) Then
             If Not Me.EBTState AndAlso String.IsNullOrEmpty(Me._UPC) Then
 
@@ -800,9 +809,7 @@ Public Class cDetailProduct
                 results.AddResult(New WICValidationResult(placeHolders, "9003", Me, "UPC/PLU Number", Nothing, Nothing))
             End If
         End If
-        'End of added for ID2349
-
-        'Added for ID2349, UPC and Format-required validation for Standard Detail Products
+        'UPC and Format-required validation for Standard Detail Products
 
         If Not String.IsNullOrEmpty(Me._UPC) Then
             If Not Me.EBTState Then
@@ -862,7 +869,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Units for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Units", Nothing, Nothing))
 
                     End If
 
@@ -913,7 +920,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Benefit Quantity for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Benefit Quantity", Nothing, Nothing))
 
                     End If
 
@@ -944,7 +951,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Units for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Units", Nothing, Nothing))
 
                     End If
 
@@ -974,7 +981,7 @@ Public Class cDetailProduct
                         placeHolders.Add("Benefit Quantity for a CVV detail product")
                         placeHolders.Add("1")
 
-                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Package Size", Nothing, Nothing))
+                        results.AddResult(New WICValidationResult(placeHolders, "9043", Me, "Benefit Quantity", Nothing, Nothing))
 
                     End If
 
@@ -1123,13 +1130,13 @@ Public Class cDetailProduct
     Public Sub SortDetailProductPeerGroups()
 
         'Put into an ordered list
-        Dim todCPGs = From thisCPG As cDetailProductPeerGroup In _cDetailProductPeerGroupList Order By thisCPG.PeerGroupNumber, thisCPG.EffectiveDt Descending, thisCPG.isNew Descending, thisCPG.InsertDt Descending
+        Dim sortedPGs = From thisCPG As cDetailProductPeerGroup In _cDetailProductPeerGroupList Order By thisCPG.PeerGroupNumber, thisCPG.EffectiveDt Descending, thisCPG.isNew Descending, thisCPG.InsertDt Descending
 
         'Recasting as a linked list for failsafe iteration, allows the node to be removed when looping
-        Dim todCPGsLL = New LinkedList(Of cDetailProductPeerGroup)(todCPGs)
+        Dim sortedPGList = New LinkedList(Of cDetailProductPeerGroup)(sortedPGs)
 
         'Need an extra reference for the node because neither .Add nor .AddAfter work
-        Dim cpgNode As LinkedListNode(Of cDetailProductPeerGroup) = todCPGsLL.First
+        Dim cpgNode As LinkedListNode(Of cDetailProductPeerGroup) = sortedPGList.First
 
         ' found is True while the current peer group still has no MostRecent row, meaning every
         ' row seen so far is future dated.
@@ -1139,6 +1146,7 @@ Public Class cDetailProduct
 
             'Determine if we are the first node of a Peer Group's DP PG's
             Dim cpgPrevNode As LinkedListNode(Of cDetailProductPeerGroup) = cpgNode.Previous
+            cpgNode.Value.HasPreviousPGP = False
             ' A change of PeerGroupNumber starts a new section, which relies on the ordering by
             ' PeerGroupNumber first. Example: rows dated today+5, today and today-30 in one group
             ' get MostRecent False, True, False.
@@ -1195,7 +1203,7 @@ Public Class cDetailProduct
 
         ' The list is refilled in sorted order. EnableRemoveGroup reads the MostRecent and
         ' HasPreviousPGP values computed above, so sort before asking it.
-        Me.cDetailProductPeerGroupList.AddRange(todCPGsLL.ToList)
+        Me.cDetailProductPeerGroupList.AddRange(sortedPGList.ToList)
     End Sub
 
     ''' <summary>
@@ -1297,24 +1305,24 @@ Public Class cDetailProduct
         correctMatch = True  ' IF NO CHECK DIGIT, RETURN CORRECT MATCH AS TRUE
 
         If Not String.IsNullOrEmpty(Me._UPC) Then
-            Dim sCheckDigit As Object = Me._UPC.Trim()
+            Dim upcWithCheckDigit As String = Me._UPC.Trim()
             ' Convert UPCE to UPCA format
             Const UPCE As String = "UPCE"
 
             If Me._TypeCd = UPCE Then
-                sCheckDigit = UPCEtoUPCA(CStr(sCheckDigit))
+                upcWithCheckDigit = UPCEtoUPCA(upcWithCheckDigit)
             End If
 
             ' Drops the last character and recomputes the check digit over the rest. For UPCE this
             ' is the converted 12-digit UPCA, so the weighting runs over its first 11 digits. From
             ' Validate, the UPC is at least 2 characters long here because the length checks run
             ' first.
-            checkDigit = GetCheckDigit(sCheckDigit.Substring(0, sCheckDigit.Length - 1))
+            checkDigit = GetCheckDigit(upcWithCheckDigit.Substring(0, upcWithCheckDigit.Length - 1))
 
             ' Only the last character of the entered or converted code is compared. A mismatch
             ' sets correctMatch to False, and the computed digit is still returned for the error
             ' message.
-            If checkDigit.Substring(0, 1) <> sCheckDigit.Substring(sCheckDigit.Length - 1, 1) Then
+            If checkDigit.Substring(0, 1) <> upcWithCheckDigit.Substring(upcWithCheckDigit.Length - 1, 1) Then
                 correctMatch = False
             End If
 
@@ -1375,7 +1383,7 @@ Public Class cDetailProduct
             ' The code is "PLU " with a trailing space. "PLU" without it falls through and is
             ' stored unchanged.
             Case "PLU "
-                'Added for ID2006, allow PLU to save as 5 digit UPC
+                'Allow PLU to save as 5 digit UPC
                 If Me._UPC.Length = 4 Then
                     'Convert to 14 digit
                     UPC = "100000000000" & Me._UPC & Me.GetCheckDigit(Me.UPC)
@@ -1428,7 +1436,7 @@ Public Class cDetailProduct
                 'For PLU (should be no spaces, just the PLU number, up to 5 digits)
                 'Note: Constant is used since it would not be expandable in future.
                 '  For example, if GS 1 Databar is added, the length will change.
-                'Changed for ID2006, allow PLU to save as 5 digit UPC
+                'Allow PLU to save as 5 digit UPC
                 FormattedUPCMaxLength = 5
             Case Else
                 FormattedUPCMaxLength = 17
@@ -1502,6 +1510,9 @@ Public Class cDetailProduct
 
         If Not String.IsNullOrEmpty(UPCWithoutCheckDigit) Then
             UPCWithoutCheckDigit = UPCWithoutCheckDigit.Trim
+            If Not UPCWithoutCheckDigit.All(Function(ch As Char) ch >= "0"c AndAlso ch <= "9"c) Then
+                Return checkDigit
+            End If
             Dim finalResult As Short = 0
             Dim bulkSum As Short = 0
             Dim checkDigit10 As Byte = 0
@@ -1521,9 +1532,9 @@ Public Class cDetailProduct
             End If
 
 
-            ' The counter is a Byte, so input longer than 256 characters overflows here. Every
-            ' character must be a digit, or Convert.ToByte throws FormatException. Only the ends
-            ' are trimmed, not inner spaces.
+            ' The counter is a Byte, so input longer than 256 characters overflows here. Input
+            ' with any character that is not a digit, inner spaces included, returned String.Empty
+            ' above. Only the ends are trimmed.
             For c As Byte = 0 To CByte(UPCWithoutCheckDigit.Length - 1)
 
                 If fromRight Then
@@ -1626,21 +1637,21 @@ Public Class cDetailProduct
         Dim UPCE As String = String.Empty
         'Convert UPCA to UPCE
         If UPCA.Length = 12 AndAlso (UPCA.Substring(0, 1) = "0" And UPCA.Substring(6, 2) = "00") Then
-            Dim Parameter As String = UPCA.Substring(11, 1)
+            Dim CheckDigit As String = UPCA.Substring(11, 1)
             ' Select Case True takes the first matching pattern, so the order of these cases
             ' decides the output when several match. Example: "012000003455" matches the first
             ' case and gives "1234505", the reverse of UPCEtoUPCA.
             Select Case True
                 Case UPCA.Substring(3, 3) = "000" OrElse UPCA.Substring(3, 3) = "100" OrElse UPCA.Substring(3, 3) = "200"
-                    UPCE = UPCA.Substring(1, 2) & UPCA.Substring(8, 3) & UPCA.Substring(3, 1) & Parameter
+                    UPCE = UPCA.Substring(1, 2) & UPCA.Substring(8, 3) & UPCA.Substring(3, 1) & CheckDigit
                 Case UPCA.Substring(4, 2) = "00" And UPCA.Substring(8, 1) = "0"
-                    UPCE = UPCA.Substring(1, 3) & UPCA.Substring(9, 2) & "3" & Parameter
+                    UPCE = UPCA.Substring(1, 3) & UPCA.Substring(9, 2) & "3" & CheckDigit
                 Case UPCA.Substring(5, 1) = "0" And UPCA.Substring(8, 2) = "00"
-                    UPCE = UPCA.Substring(1, 4) & UPCA.Substring(10, 1) & "4" & Parameter
+                    UPCE = UPCA.Substring(1, 4) & UPCA.Substring(10, 1) & "4" & CheckDigit
                 ' These are single-character string comparisons, which order the digits the same
                 ' way as their numeric values.
                 Case (UPCA.Substring(10, 1) >= "5" And UPCA.Substring(10, 1) <= "9") And UPCA.Substring(8, 2) = "00"
-                    UPCE = UPCA.Substring(1, 5) & UPCA.Substring(10, 1) & Parameter
+                    UPCE = UPCA.Substring(1, 5) & UPCA.Substring(10, 1) & CheckDigit
             End Select
         End If
 

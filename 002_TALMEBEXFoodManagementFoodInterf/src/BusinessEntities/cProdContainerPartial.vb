@@ -75,13 +75,13 @@ Namespace BusinessEntities
                 ' For cash-value-voucher containers the size code must equal "$$$" when OnlineEBT
                 ' is set and "P" otherwise. Any other code gives 30015.
                 If _CashValueVoucherIn Then
-                    Dim value_enabled As String = String.Empty
+                    Dim requiredSizeCd As String = String.Empty
                     If _onlineEBT Then
-                        value_enabled = "$$$"
+                        requiredSizeCd = "$$$"
                     Else
-                        value_enabled = "P"
+                        requiredSizeCd = "P"
                     End If
-                    If Not _ContainerSizeCd.IsEqual(value_enabled) Then
+                    If Not _ContainerSizeCd.IsEqual(requiredSizeCd) Then
                         Dim errlist1 As New List(Of String)
                         If _EBTState Then
                             errlist1.Add("Issuance UOM")
@@ -239,14 +239,14 @@ Namespace BusinessEntities
             ' The detail-product date rules run only when both container dates are set.
             If EffectiveDate IsNot Nothing Then
                 If EndDate IsNot Nothing Then
-                    Dim ClsDtl As IEnumerable(Of cDetailProduct) = Nothing
+                    Dim matchingDetails As IEnumerable(Of cDetailProduct) = Nothing
                     ' Any detail product that starts before the container gives 9059. The message
                     ' cites the earliest such start date.
-                    ClsDtl = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate < EffectiveDate.Value)
-                    If ClsDtl IsNot Nothing AndAlso ClsDtl.Count > 0 Then
+                    matchingDetails = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate < EffectiveDate.Value)
+                    If matchingDetails IsNot Nothing AndAlso matchingDetails.Count > 0 Then
                         ' Converting the Date to a DateTimeOffset and taking .Date keeps the same
                         ' calendar date for the MM/dd/yyyy text.
-                        Dim minDtlEffectiveDate = CType(ClsDtl.Min(Function(Item) Item.EffectiveDtDate), DateTimeOffset)
+                        Dim minDtlEffectiveDate = CType(matchingDetails.Min(Function(Item) Item.EffectiveDtDate), DateTimeOffset)
                         ErrList = New List(Of String)
                         ErrList.Add(ContainerOrSubCat & "'s Effective Date")
                         ErrList.Add("Detail Product's Effective date " & minDtlEffectiveDate.Date.ToString("MM/dd/yyyy"))
@@ -257,12 +257,12 @@ Namespace BusinessEntities
                                                                   "Detail Product's Effective date" & minDtlEffectiveDate.Date.ToString("MM/dd/yyyy"), _
                                                                   Nothing))
                     End If
-                    ClsDtl = Nothing
+                    matchingDetails = Nothing
                     ' The filter compares ViewEndDate with the container's end date, but the date
                     ' shown is the largest EndDtDate among the matching items.
-                    ClsDtl = cDetailProductList.Where(Function(Item) Item.ViewEndDate IsNot Nothing AndAlso Item.ViewEndDate.Value > EndDate.Value)
-                    If ClsDtl IsNot Nothing AndAlso ClsDtl.Count > 0 Then
-                        Dim maxDtlEndate = CType(ClsDtl.Max(Function(Item) Item.EndDtDate), DateTimeOffset)
+                    matchingDetails = cDetailProductList.Where(Function(Item) Item.ViewEndDate IsNot Nothing AndAlso Item.ViewEndDate.Value > EndDate.Value)
+                    If matchingDetails IsNot Nothing AndAlso matchingDetails.Count > 0 Then
+                        Dim maxDtlEndate = CType(matchingDetails.Max(Function(Item) Item.EndDtDate), DateTimeOffset)
                         ErrList = New List(Of String)
                         ErrList.Add(ContainerOrSubCat & "'s End Date")
                         ErrList.Add("Detail Product's End date " & maxDtlEndate.Date.ToString("MM/dd/yyyy"))
@@ -273,17 +273,17 @@ Namespace BusinessEntities
                                                                   "Detail Product's End date" & maxDtlEndate.Date.ToString("MM/dd/yyyy"), _
                                                                   Nothing))
                     End If
-                    ' containers can exist without detail product for a window of time. Refer to MMIS 4326.
+                    ' containers can exist without detail product for a window of time.
                     If _subCategoryNr > 0 OrElse EBTState = False Then
-                        ClsDtl = Nothing
+                        matchingDetails = Nothing
                         ' Matches any detail product that starts on or after the container's
                         ' effective date, or whose ViewEndDate falls on or before the container's
                         ' end date. 32012 is reported only when none match, which includes an
                         ' empty detail list. EBT-state containers with SubcategoryNr 0 skip this
                         ' check.
-                        ClsDtl = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate >= EffectiveDate.Value OrElse _
+                        matchingDetails = cDetailProductList.Where(Function(Item) Item.EffectiveDtDate >= EffectiveDate.Value OrElse _
                                                           (Item.ViewEndDate IsNot Nothing AndAlso Item.ViewEndDate.Value <= EndDate.Value.Date))
-                        If ClsDtl Is Nothing OrElse ClsDtl.Count = 0 Then
+                        If matchingDetails Is Nothing OrElse matchingDetails.Count = 0 Then
                             ErrList = New List(Of String)
                             ErrList.Add("Detail Product")
                             ErrList.Add("Subcategory")
@@ -328,6 +328,7 @@ Namespace BusinessEntities
 
             While Not current Is Nothing
                 Dim prev As LinkedListNode(Of cContainerPeerGroup) = current.Previous
+                current.Value.HasPreviousPGP = False
 
                 ' is this a new PG or is this the most recent pg group?
                 If prev Is Nothing OrElse (prev.Value.PeerGroupNumber <> current.Value.PeerGroupNumber) Then
@@ -358,7 +359,7 @@ Namespace BusinessEntities
                     End If
                     ' Every entry with an older entry of the same group behind it gets
                     ' HasPreviousPGP True; in the example, the next-month and last-month entries
-                    ' get it. This routine only sets the flag and never clears it.
+                    ' get it. Every other entry has the flag cleared.
                     prev.Value.HasPreviousPGP = True
 
                 End If

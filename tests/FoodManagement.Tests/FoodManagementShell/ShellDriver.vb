@@ -42,6 +42,14 @@ Friend Class ShellDriver
         Return New Restore(data)
     End Function
 
+    ''' <summary>Until disposed, the controllers read a copy of ControllerData.xml with the text replaced (through TALMEBEX_CONTROLLER_DATA).</summary>
+    Public Shared Function ControllerData(ByVal text As String, ByVal replacement As String) As IDisposable
+        Dim data As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(data, IO.File.ReadAllText(IO.Path.Combine(Folder, "ControllerData.xml")).Replace(text, replacement))
+        Environment.SetEnvironmentVariable("TALMEBEX_CONTROLLER_DATA", data)
+        Return New Restore(data)
+    End Function
+
     Private Class Restore
         Implements IDisposable
         Private ReadOnly _data As String
@@ -236,12 +244,12 @@ Friend Class ShellDriver
 
     Public ReadOnly Property Status As String
         Get
-            Return DirectCast(Shell.Controls.OfType(Of StatusStrip)().Single().Items("lblStatus"), ToolStripItem).Text
+            Return Shell.Controls.OfType(Of StatusStrip)().Single().Items("lblStatus").Text
         End Get
     End Property
 
     Public Sub Save()
-        DirectCast(Shell.Controls.OfType(Of ToolStrip)().First(Function(t) Not TypeOf t Is StatusStrip).Items("btnSave"), ToolStripItem).PerformClick()
+        Shell.Controls.OfType(Of ToolStrip)().First(Function(t) Not TypeOf t Is StatusStrip).Items("btnSave").PerformClick()
         Application.DoEvents()
     End Sub
 

@@ -325,6 +325,8 @@ Public Class ContainerPeerGroupPricingView
                     _newPG_ID = CType(cboPeerGroup.SelectedValue, System.Guid)
                 Else
                     _newPG_ID = Guid.Empty
+                    ' A row with no peer group is only visible without a peer group filter.
+                    cboPeerGroup.SelectedIndex = 0
                 End If
             Else
                 _newPG_ID = Guid.Empty
@@ -402,7 +404,9 @@ Public Class ContainerPeerGroupPricingView
             FilterValues(True)
 
             ' Focuses the first row of the refiltered Most Recent view.
-            Me.grdPeerGroupPricing.CurrentCell = Me.grdPeerGroupPricing.Item(0, 0)
+            If Me.grdPeerGroupPricing.RowCount > 0 Then
+                Me.grdPeerGroupPricing.CurrentCell = Me.grdPeerGroupPricing.Item(0, 0)
+            End If
             bsPeerGroupPricing.CurrencyManager.Refresh()
             Me.grdPeerGroupPricing.BeginEdit(True)
 
@@ -464,7 +468,7 @@ Public Class ContainerPeerGroupPricingView
             DirectValidationAndNavigation()
         End If
         'work-around for formatting issue in the combo boxes that use a data source
-        If TypeOf grdPeerGroupPricing.EditingControl Is ComboBox AndAlso grdPeerGroupPricing.CurrentCell.ColumnIndex = CInt(GridColumn.PeerGroup) Then
+        If TypeOf grdPeerGroupPricing.EditingControl Is ComboBox AndAlso grdPeerGroupPricing.CurrentCell.ColumnIndex = GridColumn.PeerGroup Then
             Dim cb As ComboBox = CType(grdPeerGroupPricing.EditingControl, ComboBox)
             ' Read before DataSource is replaced, because rebinding changes the selection. An
             ' inactive current peer group falls back to the first active one.
@@ -580,20 +584,19 @@ Public Class ContainerPeerGroupPricingView
 
     Private Sub grdPeerGroupPricing_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdPeerGroupPricing.CellEnter
         Dim cgpItem As cContainerPeerGroup = CType(grdPeerGroupPricing.Rows(e.RowIndex).DataBoundItem, cContainerPeerGroup)
-        Dim isOldRow As Boolean = cgpItem.isNew
+        Dim isNewRow As Boolean = cgpItem.isNew
         ' Remove is allowed only in the All view, only on rows where isNew is True, and only when
         ' the row has a previous price or no peer group.
-        Me.btnRemoveRow.Enabled = (isOldRow AndAlso (cgpItem.HasPreviousPGP OrElse cgpItem.PG_ID.Equals(Guid.Empty)) AndAlso rdoPeerGroupHistory.Checked)
+        Me.btnRemoveRow.Enabled = (isNewRow AndAlso (cgpItem.HasPreviousPGP OrElse cgpItem.PG_ID.Equals(Guid.Empty)) AndAlso rdoPeerGroupHistory.Checked)
         ' Rows where isNew is False are locked.
-        Me.grdPeerGroupPricing.Rows(e.RowIndex).ReadOnly = Not isOldRow
+        Me.grdPeerGroupPricing.Rows(e.RowIndex).ReadOnly = Not isNewRow
     End Sub
 
     Private Sub ContainerPeerGroupPricingView_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
-        Dim formWidth As Integer = Me.Size.Width
         Dim navSize As System.Drawing.Size = bngSecondary.Size
         ' Stretches the subcategory navigator to the form width, but never below its 800 pixel
         ' minimum.
-        navSize.Width = formWidth
+        navSize.Width = Me.Size.Width
         If navSize.Width >= bngSecondary.MinimumSize.Width Then
             bngSecondary.Size = navSize
         End If
@@ -613,9 +616,9 @@ Public Class ContainerPeerGroupPricingView
         Dim cboSize As New System.Drawing.Size(340, 25)
         Dim lblSize As New System.Drawing.Size(140, 22)
 
-        CType(bngPrimary.cboNavigator, ToolStripComboBox).Size = cboSize
+        bngPrimary.cboNavigator.Size = cboSize
         cboSubcategoryNavigator.Size = cboSize
-        CType(baseNavigatorUserControl.cboNavigator, ToolStripComboBox).Size = cboSize
+        baseNavigatorUserControl.cboNavigator.Size = cboSize
 
         bngPrimary.lblNavigatorLeft.Size = lblSize
         lblNavigatorLeft.Size = lblSize
@@ -661,11 +664,11 @@ Public Class ContainerPeerGroupPricingView
             ' A result of 0 means everything is valid, and only then is navigation unlocked. A
             ' result of 1 still marks the current row valid. A result of 2 or more marks it
             ' invalid and blocks adding.
-            Dim isFullValidated As Byte = _presenter.DoFullValidation(CurrentBoundItem, CurrentBoundContainerPeerGroup, _groupValidation, rdoPeerGroupHistory.Checked)
+            Dim validationResult As Byte = _presenter.DoFullValidation(CurrentBoundItem, CurrentBoundContainerPeerGroup, _groupValidation, rdoPeerGroupHistory.Checked)
 
-            Me.grdPeerGroupPricing.RowValid = (isFullValidated < 2)
+            Me.grdPeerGroupPricing.RowValid = (validationResult < 2)
 
-            maxRO = (isFullValidated = 0)
+            maxRO = (validationResult = 0)
             ' Validation results in the filtered entries are copied back to the container's full
             ' list.
             CurrentBoundItem.UpdateContainerPeerGroupsFromFiltered()

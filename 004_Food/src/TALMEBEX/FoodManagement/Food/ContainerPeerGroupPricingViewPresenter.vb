@@ -149,13 +149,15 @@ Namespace TALMEBEX.FoodManagement.Food
 
         Friend ReadOnly Property FoodPricingStateType() As String
             Get
-                ' The value is cached once it is not Nothing. A Nothing parameter value is read
-                ' again on the next access.
+                ' The value is cached on the first access. A missing parameter, or one with no character
+                ' value, leaves the default SD code.
                 If _vendorPricingType Is Nothing Then
                     _vendorPricingType = WICExtensions.WICExtensions.AssignCode("SD")
                     Dim sysparm As SystemParameterController.Interface.BusinessEntities.cSystemParameter
                     sysparm = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = sysparm.CharacterValue
+                    If sysparm IsNot Nothing AndAlso sysparm.CharacterValue IsNot Nothing Then
+                        _vendorPricingType = sysparm.CharacterValue
+                    End If
                 End If
                 Return _vendorPricingType
             End Get
@@ -270,37 +272,37 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' Save workitem state
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
 
-                Dim errorMsg2 As String = String.Empty
+                Dim missingPricingText As String = String.Empty
 
                 ' Check for pricing added to a new UPC against the automatic update categories when the EBT Delivery Method is used
                 If StateFoodDeliveryType = "EBT" Then
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
                     'See if any new products with pricing will cause automatic default pricing
                     If _foodDatasetEntity.NewUPCNoPGPricingTbl.Count > 0 Then
                         Dim i As Integer = 0
-                        Dim addedUpcHostFirst4chars As String = String.Empty
+                        Dim upcList As String = String.Empty
                         For Each upc As DictionaryEntry In _foodDatasetEntity.NewUPCNoPGPricingTbl
                             i += 1
                             ' This joins the values as "A", "A and B" or "A, B and C". With a
                             ' single entry the first case wins, so no " and " is added.
                             Select Case i
                                 Case 1
-                                    addedUpcHostFirst4chars = CStr(upc.Value)
+                                    upcList = CStr(upc.Value)
                                 Case _foodDatasetEntity.NewUPCNoPGPricingTbl.Count
-                                    addedUpcHostFirst4chars = addedUpcHostFirst4chars & (" and " & upc.Value)
+                                    upcList = upcList & (" and " & upc.Value)
                                 Case Else
-                                    addedUpcHostFirst4chars = addedUpcHostFirst4chars & (", " & upc.Value)
+                                    upcList = upcList & (", " & upc.Value)
                             End Select
                         Next
-                        Dim adpw As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = WorkItem.Services.Get(Of ErrorMessageController.Interface.Services.IErrorMessageService)(True).GetErrorMessage(30023)
-                        adpw.PublicErrorDc = String.Format(adpw.PublicErrorDc, addedUpcHostFirst4chars)
-                        errorMsg2 = adpw.PublicErrorDc & vbCrLf
+                        Dim missingPricingMessage As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = WorkItem.Services.Get(Of ErrorMessageController.Interface.Services.IErrorMessageService)(True).GetErrorMessage(30023)
+                        missingPricingMessage.PublicErrorDc = String.Format(missingPricingMessage.PublicErrorDc, upcList)
+                        missingPricingText = missingPricingMessage.PublicErrorDc & vbCrLf
                     End If
                 End If
 
 
                 If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
-                    If String.IsNullOrEmpty(errorMsg2) Then
+                    If String.IsNullOrEmpty(missingPricingText) Then
                         ' This is captured before the data is replaced so EndSave can rebind to
                         ' the same container by ID.
                         _savedItem = View.CurrentBoundItem
@@ -321,7 +323,8 @@ Namespace TALMEBEX.FoodManagement.Food
                             View.PrepareToSave()
 
                             'Save data
-                            Dim actionsToRegister As List(Of IEntityTranslator) = RegisterTranslators()
+                            Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+                            Try
                             Dim dataset As Services.FoodManagement.BusinessObjects.FoodDatasetEntity = _translator.Translate(Of Services.FoodManagement.BusinessObjects.FoodDatasetEntity)(_foodDatasetEntity)
                             Dim savedDataSet As Services.FoodManagement.BusinessObjects.FoodDatasetEntity = _foodManagementService.SaveFoods(dataset)
 
@@ -335,7 +338,9 @@ Namespace TALMEBEX.FoodManagement.Food
                             End If
                             dataset.Dispose()
                             dataset = Nothing
-                            RemoveTranslators(actionsToRegister)
+                            Finally
+                            RemoveTranslators(translators)
+                            End Try
 
                             'Notify the Configuration Service that the food rules changed.
                             _cacheConfigService.UpdateFoodRule()
@@ -364,9 +369,9 @@ Namespace TALMEBEX.FoodManagement.Food
 
                 ' Display error message
                 If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
-                    MessageBox.Show(errorMsg2, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(missingPricingText, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Else
-                    MessageBox.Show(_strErrorMsg.ToString & errorMsg2, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(_strErrorMsg.ToString & missingPricingText, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
 
                 Return False
@@ -395,9 +400,6 @@ Namespace TALMEBEX.FoodManagement.Food
             MyBase.EndSave(isDone)
         End Sub
 
-        ' 2017.01.10 - TMP#16 Modified Prepare to Close to
-        '              write state variables only if the 
-        '              Food module has been selected.
         ''' <summary>
         ''' Prepare to close
         ''' </summary>
@@ -424,7 +426,7 @@ Namespace TALMEBEX.FoodManagement.Food
         Protected Function CheckAndSave() As Boolean
             ' Force a focus error and return false if there is one 
             View.SetFocus()
-            Dim cancelCloseMeView As Boolean = False
+            Dim mayClose As Boolean = False
 
             ' Save workitem state
             WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
@@ -438,8 +440,8 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' Here the result means the close may proceed. With the Food module selected there
                 ' is no save prompt, and the close proceeds only when no validation errors are
                 ' pending.
-                cancelCloseMeView = _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0
-                If Not cancelCloseMeView Then
+                mayClose = _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0
+                If Not mayClose Then
                     ' Display error message
                     MessageBox.Show(_strErrorMsg.ToString, "Save Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
@@ -451,28 +453,28 @@ Namespace TALMEBEX.FoodManagement.Food
                     ' keeps it open.
                     Select Case MessageBox.Show(saveErrMsg, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                         Case DialogResult.Yes
-                            cancelCloseMeView = Save()
+                            mayClose = Save()
                         Case DialogResult.No
                             Dim e As New Infrastructure.Interface.EventArgs(Of ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage))(New ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage))
                             RaiseEvent SendMessages(Me, e)
-                            cancelCloseMeView = True
+                            mayClose = True
                         Case DialogResult.Cancel
                             Dim e As New Infrastructure.Interface.EventArgs(Of String)
                             e.Data = "nodePeerGroupPricing"
                             RaiseEvent SelectTreeNodeByName(Me, e)
-                            cancelCloseMeView = False
+                            mayClose = False
                     End Select
                 Else
-                    cancelCloseMeView = True
+                    mayClose = True
                 End If
             End If
 
-            If Not cancelCloseMeView Then
+            If Not mayClose Then
                 ' A refused close clears the flag, so the next close attempt prompts again unless
                 ' the Food node is selected again.
                 _foodModuleSelected = False
             End If
-            Return cancelCloseMeView
+            Return mayClose
         End Function
 
         Public Sub OnCloseView()
@@ -601,7 +603,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 End If
                 If errorcount <> errors.Count Then
                     ' The bit is added only when this step increased the error count.
-                    pgErrCd += CShort(2)
+                    pgErrCd += 2
                 End If
             End If
             ' Messages are published even when validation was skipped. In that case the list is
@@ -669,19 +671,16 @@ Namespace TALMEBEX.FoodManagement.Food
                 End If
 
                 'WIC 50% PG processing.
-                Dim thisWIC50Pct As Byte = WIC50PctPeerGroupNbr
-                Dim thisPricingStateType As String = FoodPricingStateType
-                Dim thisWIC50PctName As String = WIC50PctName
                 ' These values are stamped on new rows before the field-based validation below
                 ' reads the item.
-                item.WIC50PctPGNum = thisWIC50Pct
-                item.FactoringType = thisPricingStateType
-                item.WIC50PctName = thisWIC50PctName
+                item.WIC50PctPGNum = WIC50PctPeerGroupNbr
+                item.FactoringType = FoodPricingStateType
+                item.WIC50PctName = WIC50PctName
 
                 ' Get the peer group number
                 item.PeerGroupNumber = _foodDatasetEntity.GetPGNumberForID(item.PG_ID)
 
-                ' US 269 Price for Cash Value Voucher Category
+                ' Price for Cash Value Voucher Category
                 Dim price As Decimal = 0
                 ' This price derivation must stay in step with the one in
                 ' CreateContainerPeerGroupPricing. The price is 0 unless the category is a cash
@@ -848,71 +847,70 @@ Namespace TALMEBEX.FoodManagement.Food
             Dim sessionId As Guid = loginService.GetSessionID
             Dim allUserDisplayNames As Dictionary(Of Guid, String) = loginService.GetUserNames()
 
-            Dim actionsToRegister As New List(Of IEntityTranslator)
-            Dim trnsltrSvc As IEntityTranslatorService = WorkItem.Services.Get(Of IEntityTranslatorService)(True)
+            Dim translators As New List(Of IEntityTranslator)
+            Dim translatorService As IEntityTranslatorService = WorkItem.Services.Get(Of IEntityTranslatorService)(True)
 
             Dim fooddatasetTrnsltr As IEntityTranslator = New EntityTranslators.FoodDatasetTranslator(sessionId)
-            actionsToRegister.Add(fooddatasetTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(fooddatasetTrnsltr)
+            translators.Add(fooddatasetTrnsltr)
+            translatorService.RegisterEntityTranslator(fooddatasetTrnsltr)
 
             Dim catTrnsltr As IEntityTranslator = New EntityTranslators.FoodCategoryTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(catTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(catTrnsltr)
+            translators.Add(catTrnsltr)
+            translatorService.RegisterEntityTranslator(catTrnsltr)
 
             Dim manTrnsltr As IEntityTranslator = New EntityTranslators.ManufacturerTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(manTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(manTrnsltr)
+            translators.Add(manTrnsltr)
+            translatorService.RegisterEntityTranslator(manTrnsltr)
 
             Dim cpgtrnsltr As IEntityTranslator = New EntityTranslators.ContainerPeerGroupTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(cpgtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(cpgtrnsltr)
+            translators.Add(cpgtrnsltr)
+            translatorService.RegisterEntityTranslator(cpgtrnsltr)
 
             Dim dppgtrnsltr As IEntityTranslator = New EntityTranslators.DetailProductPeerGroupTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(dppgtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(dppgtrnsltr)
+            translators.Add(dppgtrnsltr)
+            translatorService.RegisterEntityTranslator(dppgtrnsltr)
 
             Dim dpapltypetrnsltr As IEntityTranslator = New EntityTranslators.DetailProductAPLTypeTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(dpapltypetrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(dpapltypetrnsltr)
+            translators.Add(dpapltypetrnsltr)
+            translatorService.RegisterEntityTranslator(dpapltypetrnsltr)
 
             Dim dptrnsltr As IEntityTranslator = New EntityTranslators.DetailProductTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(dptrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(dptrnsltr)
+            translators.Add(dptrnsltr)
+            translatorService.RegisterEntityTranslator(dptrnsltr)
 
             Dim pctrnsltr As IEntityTranslator = New EntityTranslators.ProdContainerTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(pctrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(pctrnsltr)
+            translators.Add(pctrnsltr)
+            translatorService.RegisterEntityTranslator(pctrnsltr)
 
             Dim prodtrnsltr As IEntityTranslator = New EntityTranslators.ProductTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(prodtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(prodtrnsltr)
+            translators.Add(prodtrnsltr)
+            translatorService.RegisterEntityTranslator(prodtrnsltr)
 
-            'US 4052 Price Roll peer group feature
             Dim pgtrnsltr As IEntityTranslator = New EntityTranslators.PeerGroupTranslator(stfpId, allUserDisplayNames)
-            actionsToRegister.Add(pgtrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(pgtrnsltr)
+            translators.Add(pgtrnsltr)
+            translatorService.RegisterEntityTranslator(pgtrnsltr)
 
             Dim detailHostTrnsltr As IEntityTranslator = New EntityTranslators.UPCDetailHostFileRecordTranslator
-            actionsToRegister.Add(detailHostTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(detailHostTrnsltr)
+            translators.Add(detailHostTrnsltr)
+            translatorService.RegisterEntityTranslator(detailHostTrnsltr)
 
             Dim pricingHostTrnsltr As IEntityTranslator = New EntityTranslators.UPCPricingHostFileRecordTranslator
-            actionsToRegister.Add(pricingHostTrnsltr)
-            trnsltrSvc.RegisterEntityTranslator(pricingHostTrnsltr)
+            translators.Add(pricingHostTrnsltr)
+            translatorService.RegisterEntityTranslator(pricingHostTrnsltr)
 
             ' The file trace translators are registered only for EBT delivery. RemoveTranslators
             ' removes whatever this list holds.
             If StateFoodDeliveryType = "EBT" Then
                 'Debug information for Systems
                 Dim filetracedstrnsltr As IEntityTranslator = New EntityTranslators.FileTraceDatasetTranslator(sessionId)
-                actionsToRegister.Add(filetracedstrnsltr)
-                trnsltrSvc.RegisterEntityTranslator(filetracedstrnsltr)
+                translators.Add(filetracedstrnsltr)
+                translatorService.RegisterEntityTranslator(filetracedstrnsltr)
 
                 Dim filetraceitemtrnsltr As IEntityTranslator = New EntityTranslators.FileTraceTranslator(stfpId, allUserDisplayNames)
-                actionsToRegister.Add(filetraceitemtrnsltr)
-                trnsltrSvc.RegisterEntityTranslator(filetraceitemtrnsltr)
+                translators.Add(filetraceitemtrnsltr)
+                translatorService.RegisterEntityTranslator(filetraceitemtrnsltr)
             End If
-            Return actionsToRegister
+            Return translators
         End Function
 
         Private Sub RemoveTranslators(ByVal translators As List(Of IEntityTranslator))
@@ -938,11 +936,14 @@ Namespace TALMEBEX.FoodManagement.Food
                 dataset = _foodManagementService.GetFoods
 
                 'Translate the DataSet into a FoodBucket            
-                Dim actionsToRegister As List(Of IEntityTranslator) = RegisterTranslators()
+                Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+                Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(dataset)
                 dataset.Dispose()
                 dataset = Nothing
-                RemoveTranslators(actionsToRegister)
+                Finally
+                RemoveTranslators(translators)
+                End Try
 
                 ' Save to state and process locally
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
@@ -1004,12 +1005,12 @@ Namespace TALMEBEX.FoodManagement.Food
             Return securityService.GetUnitPermission(viewName)
         End Function
 
-        ' US 4052 price roll
         Public Sub InitializeFilteredLists(ByRef foodDS As cFoodDatasetEntity)
             For Each cat As cFoodCategory In foodDS.cFoodCategoryList
                 For Each pRD As cProduct In cat.cProductList
                     For Each pC As cProdContainer In pRD.cProdContainerList
                         'Make a filtered list of all the prod container peergroups that can be edited for the container
+                        pC.cContainerPeerGroupFilteredList.Clear()
                         For Each pcPG As cContainerPeerGroup In pC.cContainerPeerGroupList
                             pC.cContainerPeerGroupFilteredList.Add(pcPG)
                         Next
@@ -1021,7 +1022,6 @@ Namespace TALMEBEX.FoodManagement.Food
         End Sub
 
         Friend Sub ReinitializeFilteredListFor1Container(ByRef cntnr As cProdContainer)
-            ' US 4052 price roll
             ' need to reinitialize the filter for this container
             cntnr.cContainerPeerGroupFilteredList.Clear()
             For Each cpcpg As cContainerPeerGroup In cntnr.cContainerPeerGroupList

@@ -153,14 +153,16 @@ Public Class FoodCategoryView
     End Sub
 
     Protected Overrides Sub OnMoveNextItemClick()
-        MyBase.OnMoveNextItemClick()
         Me._moveEvent = True
+        MyBase.OnMoveNextItemClick()
+        Me._moveEvent = False
         Me._presenter.ClearWarningMessages()
     End Sub
 
     Protected Overrides Sub OnMovePreviousItemClick()
-        MyBase.OnMovePreviousItemClick()
         Me._moveEvent = True
+        MyBase.OnMovePreviousItemClick()
+        Me._moveEvent = False
         Me._presenter.ClearWarningMessages()
     End Sub
 
@@ -299,7 +301,7 @@ Public Class FoodCategoryView
         ' Only new, unsaved items are validated when the current item changes; existing items just
         ' take the navigating format.
         If Me._enableValidate AndAlso Not Me._presenter Is Nothing AndAlso Not Me.NavigatorControl.BindingSource Is Nothing AndAlso _
-        Not Me.CurrentBoundItem Is Nothing AndAlso CType(Me.CurrentBoundItem, cWicBusinessObject).isNew Then
+        Not Me.CurrentBoundItem Is Nothing AndAlso Me.CurrentBoundItem.isNew Then
 
             showMessage = True
             FormatView(FormatType.Adding)
@@ -496,8 +498,10 @@ Public Class FoodCategoryView
             Else
                 ' Exempt formula is not re-enabled here; it waits until infant formula is clicked
                 ' on again.
-                Me.chkInfantFormulaCategory.Enabled = True
-                Me.chkWICEligibleMedicalFood.Enabled = True
+                If Not Me.txtCategoryName.ReadOnly Then
+                    Me.chkInfantFormulaCategory.Enabled = True
+                    Me.chkWICEligibleMedicalFood.Enabled = True
+                End If
             End If
         End If
     End Sub

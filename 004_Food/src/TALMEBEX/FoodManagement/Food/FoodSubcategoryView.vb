@@ -154,9 +154,9 @@ Public Class FoodSubcategoryView
         ' A deactivated item is not validated and navigation stays enabled. Otherwise navigation
         ' is allowed only while the item validates.
         If CurrentBoundItem.Deactivate = False Then
-            Dim bTrue As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
-            Me.NavigatorControl.EnableNavigation = bTrue
-            If bTrue Then
+            Dim isValid As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
+            Me.NavigatorControl.EnableNavigation = isValid
+            If isValid Then
                 Me.FormatView(FormatType.ValidatedTrue)
             Else
                 Me.FormatView(FormatType.ValidatedFalse)
@@ -173,15 +173,15 @@ Public Class FoodSubcategoryView
 
     Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
 
-        Dim timeUnitAccess As IUnitAccess
+        Dim unitAccess As IUnitAccess
 
-        timeUnitAccess = _presenter.SetSecurity(MyBase.ViewName)
+        unitAccess = _presenter.SetSecurity(MyBase.ViewName)
 
         ' If no access object is returned, all add, edit and delete rights are off.
-        If Not timeUnitAccess Is Nothing Then
-            _canAdd = timeUnitAccess.CanAdd
-            _canEdit = timeUnitAccess.CanEdit
-            _canDelete = timeUnitAccess.CanDelete
+        If Not unitAccess Is Nothing Then
+            _canAdd = unitAccess.CanAdd
+            _canEdit = unitAccess.CanEdit
+            _canDelete = unitAccess.CanDelete
         Else
             _canAdd = False
             _canEdit = False
@@ -195,9 +195,9 @@ Public Class FoodSubcategoryView
 
             _manufacturerCanAccess = True
 
-            timeUnitAccess = _presenter.SetSecurity("Manufacturer - Details")
+            unitAccess = _presenter.SetSecurity("Manufacturer - Details")
 
-            If Not timeUnitAccess Is Nothing AndAlso timeUnitAccess.CanAccess Then
+            If Not unitAccess Is Nothing AndAlso unitAccess.CanAccess Then
             Else
                 _manufacturerCanAccess = False
             End If
@@ -466,7 +466,7 @@ Public Class FoodSubcategoryView
         'Disable manipulation of binding navigator buttons
         If Not _changingEnabling Then
             Dim DoNotCheck As Boolean = False
-            Dim bTrue As Boolean = False
+            Dim isValid As Boolean = False
 
             If _enableValidate AndAlso Not _presenter Is Nothing AndAlso Not Me.NavigatorControl.BindingSource Is Nothing _
                 AndAlso Not Me.CurrentBoundItem Is Nothing AndAlso Me.CurrentBoundItem.isNew Then
@@ -476,9 +476,9 @@ Public Class FoodSubcategoryView
                 Me.FormatView(FormatType.Adding)
 
                 DoNotCheck = True
-                bTrue = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
-                Me.NavigatorControl.EnableNavigation = bTrue
-                Me.bngPrimary.EnableNavigation = bTrue
+                isValid = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
+                Me.NavigatorControl.EnableNavigation = isValid
+                Me.bngPrimary.EnableNavigation = isValid
 
             End If
 
@@ -486,7 +486,7 @@ Public Class FoodSubcategoryView
             ' if the user has pressed <tab key> the TextChange event will toggle the EnableNavigation to
             ' false.  We must reset the EnableNavigation flag here if we have passed validation
             If DoNotCheck Then
-                If bTrue Then
+                If isValid Then
                     Me.FormatView(FormatType.ValidatedTrue)
                 Else
                     Me.FormatView(FormatType.ValidatedFalse)
@@ -519,7 +519,7 @@ Public Class FoodSubcategoryView
         If Not _changingEnabling Then
             Me.NavigatorControl.ResetCurrent()  'forces navigation and current in synch (Current is necessary for Control refreshing)
             ' An empty category is reformatted so the Edit button is disabled.
-            If Me.CurrentBoundCategory.cProductList.Count <= 0 Then
+            If Me.CurrentBoundCategory Is Nothing OrElse Me.CurrentBoundCategory.cProductList.Count <= 0 Then
                 Me.FormatView(FormatType.Navigating)
             End If
         End If
@@ -543,14 +543,14 @@ Public Class FoodSubcategoryView
                     'Check if cursor is on same Category and Subcategory
                     If _presenter.RecPosCategory = bsFoodCategory.Position And _presenter.RecPosSubcategory = bsProduct.Position Then
                         'Update ValidateRecord
-                        Dim bTrue As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
-                        Me.NavigatorControl.EnableNavigation = bTrue
-                        Me.bngPrimary.EnableNavigation = bTrue
+                        Dim isValid As Boolean = _presenter.ValidateSubctg(CurrentBoundItem, CType(bsProduct.List, ClientList(Of cProduct)))
+                        Me.NavigatorControl.EnableNavigation = isValid
+                        Me.bngPrimary.EnableNavigation = isValid
 
                         ' New items are formatted by OnCurrentChanged through the Adding path, so
                         ' only existing items are formatted here.
                         If Not CurrentBoundItem Is Nothing AndAlso Not CurrentBoundItem.isNew Then
-                            If bTrue Then
+                            If isValid Then
                                 Me.FormatView(FormatType.ValidatedTrue)
                             Else
                                 Me.FormatView(FormatType.ValidatedFalse)
@@ -701,7 +701,7 @@ Public Class FoodSubcategoryView
                     ' Edit by right, turned on again where a category without subcategory had turned it off.
                     Me.baseNavigatorUserControl.NavigatorEditIsEnabled = _canEdit
                     'Special to disable the Edit button if there are no records
-                    If Me.CurrentBoundCategory.cProductList.Count <= 0 Then
+                    If Me.CurrentBoundCategory Is Nothing OrElse Me.CurrentBoundCategory.cProductList.Count <= 0 Then
                         _changingEnabling = True
                         'Disable Edit buttons
                         Me.baseNavigatorUserControl.NavigatorEditIsEnabled = False

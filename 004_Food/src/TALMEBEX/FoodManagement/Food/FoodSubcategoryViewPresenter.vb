@@ -302,7 +302,9 @@ Namespace TALMEBEX.FoodManagement.Food
                     _vendorPricingType = TALMEBEX.Infrastructure.Interface.WICExtensions.WICExtensions.AssignCode("SD")
                     Dim sysParm As cSystemParameter
                     sysParm = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = sysParm.CharacterValue
+                    If sysParm IsNot Nothing AndAlso sysParm.CharacterValue IsNot Nothing Then
+                        _vendorPricingType = sysParm.CharacterValue
+                    End If
 				End If
 				Return _vendorPricingType
 			End Get
@@ -316,7 +318,7 @@ Namespace TALMEBEX.FoodManagement.Food
                     Dim sysParm As cSystemParameter
                     sysParm = _systemParmService.GetSystemParameter("System.DirectShipFoodItems")
 
-                    If sysParm.CharacterValue IsNot Nothing Then
+                    If sysParm IsNot Nothing AndAlso sysParm.CharacterValue IsNot Nothing Then
                         _directShipFoodItems = sysParm.CharacterValue
                     Else
                         _directShipFoodItems = "No"
@@ -437,7 +439,7 @@ Namespace TALMEBEX.FoodManagement.Food
                 If (StateFoodDeliveryType = "EBT") Then
                     'Initialize automatic update warning if pricing needs updated based on system factor change, pricing change,
                     'or new pricing needed.
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
 
                     ' A new UPC without peer-group pricing blocks the save outright, because a
                     ' non-empty errorMsg skips the save branch below. InitializeAutomaticUpdates
@@ -480,7 +482,7 @@ Namespace TALMEBEX.FoodManagement.Food
                         Dim currentItem As cProduct = View.CurrentBoundItem
                         DisplayStatus("Saving Food Changes...")
 
-                        Dim filteredTable As System.Collections.Generic.List(Of IEntityTranslator)
+                        Dim translators As System.Collections.Generic.List(Of IEntityTranslator)
 
                         ' The order here matters. The change check runs before RemoveUnchanged,
                         ' the translators are registered only around the service calls, and the
@@ -492,7 +494,8 @@ Namespace TALMEBEX.FoodManagement.Food
                             StopReportingChanges(_foodDatasetEntity)
                             _foodDatasetEntity.RemoveUnchanged()
 
-                            filteredTable = RegisterTranslators()
+                            translators = RegisterTranslators()
+                            Try
 
                             Dim resultDataSet As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
 
@@ -510,7 +513,9 @@ Namespace TALMEBEX.FoodManagement.Food
                             End If
                             resultDataSet = Nothing
 
-                            RemoveTranslators(filteredTable)
+                            Finally
+                            RemoveTranslators(translators)
+                            End Try
                             _cacheConfigService.UpdateFoodRule()
 
                             'Refresh entity in state for when the view is refreshed
@@ -1016,10 +1021,10 @@ Namespace TALMEBEX.FoodManagement.Food
             End If
 
             ' These flags replace the True set earlier in this method. The container is therefore
-            ' validated against the actual delivery settings. The fields are read directly, so
-            ' their values are whatever the cached properties have already loaded.
-            cntnr.EBTState = IsEqual(_stateFoodDeliveryType, "EBT")
-            cntnr.OnlineEBT = IsEqual(_ebtDeliveryType, "Online")
+            ' validated against the actual delivery settings. The values are read through the
+            ' properties, which load the settings when they are not yet cached.
+            cntnr.EBTState = IsEqual(StateFoodDeliveryType, "EBT")
+            cntnr.OnlineEBT = IsEqual(EBTDeliveryType, "Online")
             Dim containerResults As ValidationResults = Validation.Validate(cntnr)
 
             For Each MyResult As WICValidationResult In containerResults
@@ -1143,74 +1148,74 @@ Namespace TALMEBEX.FoodManagement.Food
         Private Function RegisterTranslators() As System.Collections.Generic.List(Of IEntityTranslator)
             Dim loginSvc As ILoginService = WorkItem.Services.Get(Of ILoginService)(True)
             Dim stfpID As Guid = loginSvc.GetStfpID()
-            Dim linkServerID As Guid = loginSvc.GetSessionID()
+            Dim sessionID As Guid = loginSvc.GetSessionID()
 
             Dim usernames As Generic.Dictionary(Of Guid, String) = loginSvc.GetUserNames()
 
-            Dim filteredTable As New System.Collections.Generic.List(Of IEntityTranslator)
+            Dim translators As New System.Collections.Generic.List(Of IEntityTranslator)
             Dim EntityTranslatorService As IEntityTranslatorService = WorkItem.Services.Get(Of IEntityTranslatorService)(True)
 
             Dim entityTranslator As IEntityTranslator
 
-            entityTranslator = New TALMEBEX.FoodManagement.Food.EntityTranslators.FoodDatasetTranslator(linkServerID)
-            filteredTable.Add(entityTranslator)
+            entityTranslator = New TALMEBEX.FoodManagement.Food.EntityTranslators.FoodDatasetTranslator(sessionID)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New FoodCategoryTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ManufacturerTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ContainerPeerGroupTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New DetailProductPeerGroupTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New DetailProductAPLTypeTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New DetailProductTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ProdContainerTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New ProductTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New PeerGroupTranslator(stfpID, usernames)
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New UPCDetailHostFileRecordTranslator
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             entityTranslator = New UPCPricingHostFileRecordTranslator
-            filteredTable.Add(entityTranslator)
+            translators.Add(entityTranslator)
             EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
             If (StateFoodDeliveryType = "EBT") Then
-                entityTranslator = New FileTraceDatasetTranslator(linkServerID)
-                filteredTable.Add(entityTranslator)
+                entityTranslator = New FileTraceDatasetTranslator(sessionID)
+                translators.Add(entityTranslator)
                 EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
 
                 entityTranslator = New FileTraceTranslator(stfpID, usernames)
-                filteredTable.Add(entityTranslator)
+                translators.Add(entityTranslator)
                 EntityTranslatorService.RegisterEntityTranslator(entityTranslator)
             End If
 
-            Return filteredTable
+            Return translators
         End Function
 
         Private Sub RemoveTranslators(ByVal translators As System.Collections.Generic.List(Of IEntityTranslator))
@@ -1234,14 +1239,17 @@ Namespace TALMEBEX.FoodManagement.Food
                 DisplayStatus("Loading Food ....")
 
                 Dim newEntityDataSet As FoodDatasetEntity = _foodManagementService.GetFoods
-                Dim filteredTable As System.Collections.Generic.List(Of IEntityTranslator)
+                Dim translators As System.Collections.Generic.List(Of IEntityTranslator)
 
-                filteredTable = RegisterTranslators()
+                translators = RegisterTranslators()
+                Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(newEntityDataSet)
 
                 newEntityDataSet.Dispose()    'No longer needed
                 newEntityDataSet = Nothing
-                RemoveTranslators(filteredTable)
+                Finally
+                RemoveTranslators(translators)
+                End Try
                 WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
                 DisplayStatus("Ready")
             Else

@@ -226,7 +226,10 @@ Namespace TALMEBEX.FoodManagement.Food
                 If _vendorPricingType Is Nothing Then
                     _vendorPricingType = WICExtensions.AssignCode("SD")
                     Dim retVendorPricingType As cSystemParameter = _systemParmService.GetSystemParameter("Vendor.PricingStateType")
-                    _vendorPricingType = retVendorPricingType.CharacterValue
+                    ' If the parameter is missing or has no character value, the default code is used.
+                    If retVendorPricingType IsNot Nothing AndAlso Not String.IsNullOrWhiteSpace(retVendorPricingType.CharacterValue) Then
+                        _vendorPricingType = retVendorPricingType.CharacterValue
+                    End If
                 End If
                 Return _vendorPricingType
             End Get
@@ -578,7 +581,7 @@ Namespace TALMEBEX.FoodManagement.Food
 
                 Dim strConfirmMsg As String = String.Empty
                 If StateFoodDeliveryType = "EBT" Then
-                    _foodDatasetEntity.InitializeAutomaticUpdates(_vendorPricingType)
+                    _foodDatasetEntity.InitializeAutomaticUpdates(FoodPricingStateType)
                     ' When the EBT update finds new UPCs with no peer group pricing, the
                     ' confirmation text is non-empty. That alone blocks the save below, even with
                     ' no validation errors, and the message is shown instead.
@@ -624,6 +627,7 @@ Namespace TALMEBEX.FoodManagement.Food
                             _foodDatasetEntity.RemoveUnchanged()
                             ' now translate the entities so we can save them on the server
                             Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+                            Try
                             Dim ds As FoodDatasetEntity = _foodManagementService.SaveFoods(_translator.Translate(Of FoodDatasetEntity)(_foodDatasetEntity))
 
                             ' If the server returns no dataset, the whole catalog is fetched again
@@ -639,8 +643,10 @@ Namespace TALMEBEX.FoodManagement.Food
                             End If
                             ds = Nothing
 
+                            Finally
                             'UnWind any registered translators
                             Me.RemoveTranslators(translators)
+                            End Try
                             _cacheConfigService.UpdateFoodRule()
 
                             ' The filtered active and inactive lists must be rebuilt on the new
@@ -665,7 +671,7 @@ Namespace TALMEBEX.FoodManagement.Food
                         Exit Try
                     End If
                 End If
-                ' 06/20 - Response to FD-1497, also show ValidationResult error message if there is any
+                ' Also show the validation error messages, if there are any.
                 If _strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0 Then
                     strConfirmMsg = strConfirmMsg
                 Else
@@ -712,7 +718,7 @@ Namespace TALMEBEX.FoodManagement.Food
             If _foodModuleSelected Then
 
                 'not been checking in with the food module, send check in message
-                ' 06/20 - Response to FD-1497, also show ValidationResult error message if there is any
+                ' Also show the validation error messages, if there are any.
                 RetValue = (_strErrorMsg Is Nothing OrElse _strErrorMsg.Length <= 0)
                 If Not RetValue Then
                     MessageBox.Show(_strErrorMsg.ToString(), "Save Information", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -723,7 +729,6 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' changes and clears the message panel, and Cancel reselects this node and keeps
                 ' the user here.
                 If _foodDatasetEntity.HasChanges() Then
-                    'UPC-8
                     Dim _errorService As IErrorMessageService = Me.WorkItem.Services.Get(Of IErrorMessageService)(True)
                     Dim eMsg = _errorService.GetErrorMessage(9041)
                     Dim dr As DialogResult = MessageBox.Show(eMsg.PublicErrorDc, "Save Confirmation", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
@@ -843,15 +848,15 @@ Namespace TALMEBEX.FoodManagement.Food
         End Function
 
         Friend Function CreateDefaultDetailProductAPLType(ByVal DP_ID As Guid) As cDetailProductAPLType
-            Dim cddpaplt As cDetailProductAPLType = Nothing
+            Dim defaultAPLType As cDetailProductAPLType = Nothing
             ' These are the backing fields, not the properties. A default is returned only after
             ' APLTypeIsUsed and APLTypeDefault have been read at least once and the default is
             ' non-blank; otherwise the result is Nothing.
             If _APLTypeIsUsed AndAlso Not String.IsNullOrWhiteSpace(_APLTypeDefault) Then
-                cddpaplt = New cDetailProductAPLType(True, DP_ID, _APLTypeDefault)
+                defaultAPLType = New cDetailProductAPLType(True, DP_ID, _APLTypeDefault)
             End If
 
-            Return cddpaplt
+            Return defaultAPLType
         End Function
 
         Friend Function Validate(ByVal item As cDetailProduct, ByRef allItems As ClientList(Of cDetailProduct), _
@@ -1027,7 +1032,6 @@ Namespace TALMEBEX.FoodManagement.Food
                         ' The error text uses the item's end date, so this message assumes the
                         ' item has one.
                         If detailProductDescriptionDupe IsNot Nothing AndAlso detailProductDescriptionDupe IsNot item Then
-                            ' 08/24/2013 - FD-1709
                             Dim _errorService1 As IErrorMessageService = Me.WorkItem.Services.Get(Of IErrorMessageService)(True)
                             Dim ecClientlistEndDate = _errorService1.GetErrorMessage(9034)
                             ecClientlistEndDate.PublicErrorDc = String.Format(ecClientlistEndDate.PublicErrorDc, "Detail Product " & item.Description.Trim(), item.EffectiveDtDate.ToString("MM/dd/yyyy"), item.ViewEndDate.Value.Date.ToString("MM/dd/yyyy"))
@@ -1046,9 +1050,9 @@ Namespace TALMEBEX.FoodManagement.Food
 
         Friend Function GetContainerUOMDescription(ByVal UOMCode As String) As String
             Dim strUomDesc As String = String.Empty
-            For Each as2 As cCode In Me.ContainerSizeDescriptions
-                If as2.AssignedCd = UOMCode Then
-                    strUomDesc = as2.LongDc
+            For Each sizeCode As cCode In Me.ContainerSizeDescriptions
+                If sizeCode.AssignedCd = UOMCode Then
+                    strUomDesc = sizeCode.LongDc
                     Exit For
                 End If
             Next
@@ -1205,12 +1209,15 @@ Namespace TALMEBEX.FoodManagement.Food
                 ' need to let the proxy objects for units if trace object was not retrieved from server
 
                 Dim translators As List(Of IEntityTranslator) = RegisterTranslators()
+                Try
                 _foodDatasetEntity = _translator.Translate(Of cFoodDatasetEntity)(ds)
 
                 ds.Dispose()
                 ds = Nothing
+                Finally
                 'UnWind any registered translators
                 Me.RemoveTranslators(translators)
+                End Try
                 ' finished with the service so make sure it's not needlessly held in memory
                 Me.WorkItem.State("FoodDatasetEntity") = _foodDatasetEntity
 

@@ -49,7 +49,7 @@ Public Class UPCPeerGroupPricingView
         KeepDataMember(Me.bsFoodCategory, "cFoodCategoryList")
         KeepDataMember(Me.bsProduct, "cProductList")
         KeepDataMember(Me.bsProductContainer, "cProdContainerList")
-        KeepDataMember(Me.bsDetailProduct, "cDetailActiveProductList")
+        KeepDataMember(Me.bsDetailProduct, ACTIVE_DETAIL_LIST)
         KeepDataMember(Me.bsPeerGroupPricing, "cDetailProductPeerGroupList")
 
         ' Set this to false so it can be placed within a windows panel.
@@ -653,10 +653,10 @@ Public Class UPCPeerGroupPricingView
     Private Sub rdoSortBy_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdoByUPCNumber.CheckedChanged, rdoByDescription.CheckedChanged
 
         If rdoByUPCNumber.Checked Then
-            ' _currentSort holds 1 for UPC order and 0 for description order. All three detail
+            ' _currentSort holds the DetailProductSortOrder shown. All three detail
             ' lists in every container are sorted, so switching the Include filter keeps the same
             ' order.
-            If _currentSort <> 1 Then
+            If _currentSort <> DetailProductSortOrder.UPC Then
                 Dim prodDtlID As Guid = Guid.Empty
                 If Not CurrentBoundItem Is Nothing Then
                     prodDtlID = CurrentBoundItem.ID
@@ -673,7 +673,7 @@ Public Class UPCPeerGroupPricingView
                     Next
                 Next
 
-                _currentSort = 1
+                _currentSort = DetailProductSortOrder.UPC
                 Me.bsDetailProduct.CurrencyManager.Refresh()
                 bsPeerGroupPricing.CurrencyManager.Refresh()
                 ResetProdDetailPosition(prodDtlID)
@@ -681,7 +681,7 @@ Public Class UPCPeerGroupPricingView
 
             End If
         ElseIf rdoByDescription.Checked Then
-            If _currentSort <> 0 Then
+            If _currentSort <> DetailProductSortOrder.DESCRIPTION Then
                 Dim prodDtlID As Guid = Guid.Empty
                 If Not CurrentBoundItem Is Nothing Then
                     prodDtlID = CurrentBoundItem.ID
@@ -697,7 +697,7 @@ Public Class UPCPeerGroupPricingView
                         Next
                     Next
                 Next
-                _currentSort = 0
+                _currentSort = DetailProductSortOrder.DESCRIPTION
                 Me.bsDetailProduct.CurrencyManager.Refresh()
                 bsPeerGroupPricing.CurrencyManager.Refresh()
                 ResetProdDetailPosition(prodDtlID)
@@ -826,11 +826,10 @@ Public Class UPCPeerGroupPricingView
 
         If _presenter.FoodPricingStateType.IsEqual("PCT") Then
             Dim colWidth As Integer
-            ' Column 4 is Std Dev. Under PCT pricing it is hidden, and the grid and its title
-            ' label shrink by its width. For example, an 80 wide column turns a 657 wide grid into
-            ' 577.
-            colWidth = grdPeerGroupPricing.Columns(4).Width
-            grdPeerGroupPricing.Columns(4).Visible = False
+            ' Under PCT pricing the Std Dev column is hidden, and the grid and its title label
+            ' shrink by its width. For example, an 80 wide column turns a 657 wide grid into 577.
+            colWidth = grdPeerGroupPricing.Columns(GridColumn.StandardDev).Width
+            grdPeerGroupPricing.Columns(GridColumn.StandardDev).Visible = False
             Dim newSize As New Size(Me.grdPeerGroupPricing.Width - colWidth, Me.grdPeerGroupPricing.Height)
             Me.grdPeerGroupPricing.Size = newSize
             newSize = New Size(Me.lblPeerGroupPricing.Width - colWidth, Me.lblPeerGroupPricing.Height)
