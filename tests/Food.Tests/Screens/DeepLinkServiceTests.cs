@@ -187,6 +187,25 @@ public class DeepLinkServiceTests(MemberApp member) : IClassFixture<MemberApp>, 
         Assert.Null(DependencyService.Get<IDeepLinkCache>().CurrentAppLink);
     }
 
+    /// <summary>The app starts again on LoadingPage (as it does when the loyalty changed): a link that comes before the
+    /// main page exists waits, and the main page follows it once the member's session has brought it up.</summary>
+    [Fact]
+    public async Task ALinkWhileTheLoadingPageStartsTheAppIsFollowedOnceTheMainPageShows()
+    {
+        await member.App.OnMainAsync(async () =>
+        {
+            await Food.App.NavigateToPageAsync<LoadingPage>();
+            var host = DependencyService.Get<IAppConfigsService>().DeepLinkDomainHost;
+            DependencyService.Get<IDeepLinkCache>().SetCurrentAppLink(new Uri($"https://{host}/aisles"));
+            await DependencyService.Get<IDeepLinkService>().HandleAppLinkNavigation();
+        });
+
+        await member.App.WaitForAsync<MasterPage>(master => master.CurrentContentView is not null);
+        await member.App.SettleAsync();
+        Assert.Equal(NavigationStackEnum.Aisles, await OnMain(() => Master.CurrentTab));
+        Assert.Null(DependencyService.Get<IDeepLinkCache>().CurrentAppLink);
+    }
+
     [Fact]
     public async Task ALinkOfAnotherHostIsNotTaken()
     {

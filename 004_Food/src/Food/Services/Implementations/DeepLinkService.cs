@@ -49,16 +49,15 @@ namespace Food.Services.Implementations
             // can still open aisle links.
             _aisleTree = aisleTree ?? _aisleTree;
 
-            // && binds tighter than ||, so a LoadingPage on top enters this branch on its own,
-            // even with no pending link or no active session. Otherwise a link is handled only for
-            // a user with an active session, once the master page exists or the store-selection
-            // page is showing for a new user.
-            if (_deepLinkCache.CurrentAppLink is not null && _userCache.User is not null && _userCache.User.AuthenticationStatus.IsASession() && (App.MasterPage is not null || isFromStoreSelectionDeeplink) || currentLoadingPage is not null)
+            // A link is handled only for a user with an active session, once the master page is
+            // on top, or under the store-selection page showing for a new user, or under a loading
+            // page. Before the master page exists, the link waits for it to appear.
+            if (_deepLinkCache.CurrentAppLink is not null && _userCache.User is not null && _userCache.User.AuthenticationStatus.IsASession() && (App.MasterPage is not null || isFromStoreSelectionDeeplink || currentLoadingPage?.Navigation.NavigationStack[0] is MasterPage))
             {
                 // The tutorial stays off for every link except home, which turns it back on.
                 CanShowTutorial = false;
-                // True only when the loading page sits on top and no master page exists yet. In
-                // that case ClosePageBeforeNavigation pops the loading page.
+                // True only when the loading page sits on top of the master page. In that case
+                // ClosePageBeforeNavigation pops the loading page.
                 var hasActiveSessionOnLoadingPage = !isFromStoreSelectionDeeplink && App.MasterPage is null && currentLoadingPage is not null;
                 // Interim pages must close before the switch below, so the target screen ends up
                 // on top and not under them.
