@@ -36,7 +36,7 @@ public partial class StoreDetails : CustomContentView
             IsSaving = true;
             await using (var indicator = await (sender as CustomButton).UseIndicatorAsync(SaveAsFavActivityIndicator))
             {
-                await Selected.InvokeAsync();
+                await _savePreferredStore.ExecuteAsync(Store);
                 IsSaving = false;
             }
         }));
