@@ -141,7 +141,7 @@ public partial class ScanProductBarCodeView : CustomContentView
                 {
                     // A null product still opens a result drawer, which receives null. Open
                     // drawers are not closed first and nothing is stored as recently scanned.
-                    await InnerNavigation.PushModalAsync(new ProductScanResultDrawer(product));
+                    await _threadService.InvokeOnMainThreadAsync(async () => await InnerNavigation.PushModalAsync(new ProductScanResultDrawer(product)));
                 }
             });
         });
