@@ -17,15 +17,15 @@ public class OffersViewBoundIncrementalInputViewModel : BaseViewModel
 
     /// <summary>
     /// The formatter parameter is ignored; the model supplies it. The quantity starts at the
-    /// model's minimum.
+    /// model's minimum; without a model it stays at 0, as the product cannot be added.
     /// </summary>
     public OffersViewBoundIncrementalInputViewModel(ProductModel.AddToCartModel model, Formatter formatter = null)
     {
-        Minimum = model.MinQuantity;
-        Maximum = model.MaxQuantity;
-        _step = model.IncrementQuantity;
+        Minimum = model?.MinQuantity ?? 0;
+        Maximum = model?.MaxQuantity ?? 0;
+        _step = model?.IncrementQuantity ?? 1;
         _formatter = model.GetFormatter();
-        _quantity = model.MinQuantity;
+        _quantity = model?.MinQuantity ?? 0;
     }
 
     public int Minimum { get; }
