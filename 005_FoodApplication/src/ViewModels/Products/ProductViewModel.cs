@@ -185,13 +185,13 @@ namespace Food.Application.ViewModels.Products
 
             _isInCart = model.AddToCart?.InCart ?? false;
 
-            // AddToCart is read without a null check here, unlike the lines above; the picker
-            // starts at MinQuantity.
+            // The picker starts at MinQuantity; without add-to-cart data it stays at 0, as the
+            // product cannot be added.
             IncrementalInputModel = new BoundIncrementalInputViewModel(
-                model.AddToCart.MinQuantity,
-                model.AddToCart.MinQuantity,
-                model.AddToCart.MaxQuantity,
-                model.AddToCart.IncrementQuantity,
+                model.AddToCart?.MinQuantity ?? 0,
+                model.AddToCart?.MinQuantity ?? 0,
+                model.AddToCart?.MaxQuantity ?? 0,
+                model.AddToCart?.IncrementQuantity ?? 1,
                 GetFormatter(model.AddToCart));
         }
 

@@ -1,5 +1,6 @@
 using Food.Application.Caches;
 using Food.Application.UseCases.NewOffers.OffersViewProductCarousel;
+using Food.Application.UseCases.Products;
 using Food.Application.ViewModels.Offers.OffersViewProductCarouselViewModel;
 using Food.Definitions.Enums;
 using Food.Definitions.Exceptions;
@@ -121,6 +122,21 @@ public class CarouselRulesTests
         Assert.Equal(StaticResource.Glyph_IconMinus, stepper.DecrementButtonGlyph);
         Assert.False(stepper.IsIncrementButtonEnabled);
         Assert.True(stepper.AtMaximumQuantity);
+    }
+
+    [Fact]
+    public async Task AVarietyWithoutCartData_IsListed_WithAStepperThatAddsNothing()
+    {
+        await Given.SignInAsync();
+        var gala = new ProductModel(null, null, null, null, null, null, false, null, null, null, null, null, null, null, [], null, "gala",
+            null, null, null, false, "APPLES", null);
+        _api.Answer<List<ProductModel>>("GetProductVariantsAsync", _ => [gala]);
+
+        var drawer = (await Given.Get<IGetOffersViewProductVariants>().ExecuteAsync("apples", "APPLES", "varieties", default)).Variants.Single();
+        var tile = (await Given.Get<IGetProductVariants>().ExecuteAsync(await Given.ProductAsync("apples"))).Single();
+
+        Assert.Equal((0, false), (drawer.IncrementalInputModel.Quantity, drawer.IncrementalInputModel.IsIncrementButtonEnabled));
+        Assert.Equal((0, false), (tile.IncrementalInputModel.Quantity, tile.IncrementalInputModel.IsIncrementButtonEnabled));
     }
 
     [Fact]
