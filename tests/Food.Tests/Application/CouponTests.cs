@@ -3,6 +3,7 @@ using Food.Application.UseCases.Coupons;
 using Food.Application.ViewModels.Coupons;
 using Food.Definitions.Enums;
 using Food.Definitions.Models.Coupons;
+using Food.Resources;
 using Food.Services.Events;
 using Food.Tests.Resources;
 using Xunit;
@@ -39,6 +40,17 @@ public class CouponTests
         Assert.Equal((40, 12.5), (Cache.TotalInPoints, Cache.TotalInDollars));
         Assert.True(Cache.IsLoaded);
         Assert.Equal(1, changes);
+    }
+
+    [Fact]
+    public async Task AProductOfQuebecCoupon_ShowsTheCanadaShape_WhenNoUserIsCached()
+    {
+        await App.Get<IUserCache>().ClearAsync();
+
+        Cache.CacheCoupons(Coupons(0, new CouponModel("qc", null, null, null, "qc", null, null, null, null, null, null, false, CouponStatusEnum.Available, false, default, true, false)));
+
+        Assert.True(Cache.Coupons[0].ShowProductIciIcon);
+        Assert.Equal(StaticResource.Shape_CanadaRed, Cache.Coupons[0].ProductIciIcon);
     }
 
     [Fact]

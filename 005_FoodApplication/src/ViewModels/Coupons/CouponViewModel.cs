@@ -316,8 +316,8 @@ namespace Food.Application.ViewModels.Coupons
         {
             get
             {
-                // Throws when no user is cached; callers should check ShowProductIciIcon first.
-                var inQc = _userCache.User!.ContextStore.Province == ProvinceEnum.Quebec;
+                // With no user cached, the shapes for outside Quebec apply.
+                var inQc = _userCache.User?.ContextStore.Province == ProvinceEnum.Quebec;
                 if (!ProductOfQuebec && !ProductOfCanada)
                 {
                     return string.Empty;
