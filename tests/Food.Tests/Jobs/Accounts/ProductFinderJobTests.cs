@@ -41,4 +41,13 @@ public class ProductFinderJobTests
         Assert.False(finder.CheckIsStoreOpen(at(20, 1)));
         Assert.False(finder.CheckIsStoreOpen(at(19, 0))); // Saturday 0:30, Friday closed at 21:00
     }
+
+    [Fact]
+    public void AStoreWithNoHoursGiven_IsClosed()
+    {
+        var finder = new StoreProductFinderViewModel { UserStore = new StoreViewModel(new StoreModel(7202, LoyaltyProgramEnum.None, 1, "Queen",
+            "1", "Queen St", "Toronto", ProvinceEnum.Ontario, "M5V1A1", null, null, 0, 0, false, false, true, false, true, null, null, 0, new Dictionary<string, StoreServiceModel>())) };
+
+        Assert.False(finder.CheckIsStoreOpen(DateTime.UtcNow));
+    }
 }

@@ -148,11 +148,12 @@ public class StoreProductFinderViewModel : BaseViewModel
             return true;
         }
 
+        // With no schedule the store is answered closed.
+        if (UserStore.Schedule == null) return false;
         var currentDate = TimeZoneInfo.ConvertTime(queryTime, UserStore.Timezone);
         var yesterdayDate = currentDate.AddDays(-1);
         var currentTime = currentDate.TimeOfDay;
 
-        // Unlike BuildTodayScheduleTimeParts this has no check for a null Schedule.
         if (UserStore.Schedule.TryGetValue(yesterdayDate.DayOfWeek,
             out StoreScheduleDayViewModel yesterdayStoreSchedule) &&
             IsStoreClosingAfterMidnight(yesterdayStoreSchedule) && currentTime < yesterdayStoreSchedule.To)
