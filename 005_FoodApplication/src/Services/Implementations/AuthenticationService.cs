@@ -305,18 +305,20 @@ namespace Food.Application.Services.Implementations
 
                 await _loadUserSettingsService.LoadSettingsAsync();
 
-                // When the retried call returns true, sign-in reports failure and skips store,
-                // membership and tracking loading, while the newly cached user stays in place.
+                // The session's answer tells whether the user is new. When the retried call returns
+                // true (terms not yet accepted), sign-in reports failure and skips store, membership
+                // and tracking loading, while the newly cached user stays in place.
                 if (await _networkService.RetryIfNeededAsync<bool>(async () =>
                 {
                     try
                     {
-                        return await _api.LoadAuthenticatedSessionIdAsync();
+                        isNewUser = await _api.LoadAuthenticatedSessionIdAsync();
+                        return false;
                     }
                     catch (MustAcceptTermsAndConditionsException ex)
                     {
                         // As at account creation the terms open in the external browser; without a
-                        // session the sign-in ends unauthenticated, as for the answer above.
+                        // session the sign-in ends unauthenticated.
                         await _browser.OpenAsync(ex.WebViewToOpen, BrowserLaunchMode.External);
                         _trackingService.TrackOutboutLink(viewType, ex);
                         return true;

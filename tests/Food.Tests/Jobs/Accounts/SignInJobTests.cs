@@ -44,15 +44,20 @@ public class SignInJobTests
         Assert.Contains(app.Server.Sessions.Values, x => x.Account == app.Account());
     }
 
-    [Fact]
-    public async Task SigningUp_MakesANewAccountAtTheChosenStore()
+    /// <summary>Signing up, or logging in, makes the account of a user the server does not know yet: the new user then
+    /// chooses the store.</summary>
+    [Theory]
+    [InlineData(true)]
+    [InlineData(false)]
+    public async Task SigningUpOrInWithNoAccountYet_MakesANewAccountAtTheChosenStore(bool signUp)
     {
         await using var app = await HostSession.StartAsync("BranoZo");
         // The sign-in service's user has no account on the server yet.
         lock (app.Server)
             app.Server.Accounts.Remove(app.Account());
-        await app.WaitForPageAsync("== Food.Pages.LoadingPage", OffersTextResource.LoadingPage_SignInPage_SignUp);
-        app.Send($"tap {OffersTextResource.LoadingPage_SignInPage_SignUp}");
+        var button = signUp ? OffersTextResource.LoadingPage_SignInPage_SignUp : OffersTextResource.LoadingPage_SignInPage_LogIn;
+        await app.WaitForPageAsync("== Food.Pages.LoadingPage", button);
+        app.Send($"tap {button}");
 
         // A store without a program to join: the onboarding follows the store selection.
         await ChooseStoreAsync(app, 7201);
