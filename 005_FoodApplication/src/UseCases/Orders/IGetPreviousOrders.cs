@@ -8,10 +8,10 @@ namespace Food.Application.UseCases.Orders;
 public interface IGetPreviousOrders
 {
     /// <summary>
-    /// Pages are 1-based with 10 items by default; the total count allows paging beyond the first
-    /// page.
+    /// Pages are 1-based with 10 items by default; the page count, as the order history gives it,
+    /// allows paging beyond the first page.
     /// </summary>
-    Task<(List<OrderViewModel> orders, int totalItemsCount)> ExecuteAsync(
+    Task<(List<OrderViewModel> orders, int pageCount)> ExecuteAsync(
         int page = 1,
         int pageSize = 10,
         CancellationToken cancellationToken = default);
